@@ -1,0 +1,4 @@
+Partial Class ICustomerCreditInfo
+    Inherits System.Windows.Forms.Control
+
+End Class

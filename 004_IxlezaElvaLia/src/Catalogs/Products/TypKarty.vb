@@ -1,0 +1,11 @@
+Namespace Catalogs.Products
+    ''' <summary>
+    ''' _unknown is -1, so a defaulted variable (0) is neither unknown nor a defined type.
+    ''' </summary>
+    Public Enum TypKarty As Integer
+        _unknown = -1
+        Produkt = 1
+        Sluzba = 2
+    End Enum
+
+End Namespace

@@ -1,0 +1,6 @@
+Namespace Reflect
+    Public Class Enums
+
+    End Class
+
+End Namespace

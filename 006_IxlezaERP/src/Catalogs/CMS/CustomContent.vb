@@ -1,0 +1,4 @@
+Namespace Catalogs.CMS
+
+
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Catalogs
+Public Class Catalog
+
+End Class
+End Namespace

@@ -1,0 +1,148 @@
+Imports Ixleza.ERP.Catalogs.Products
+Imports Ixleza.ERP.Config.Global
+Imports Ixleza.ERP.Database
+Imports Ixleza.ERP.Documents.Pricing
+Imports Ixleza.ERP.Errors
+Imports Ixleza.ElvaLia
+Imports Ixleza.ElvaLia.Documents
+Imports Ixleza.ElvaLia.SQLClient
+Imports System.Data.SqlDbType
+Imports Ixleza.ERP.Documents.Invoices
+Imports Ixleza.ERP.Accounting
+
+
+Namespace Documents.Invoices.Received
+    Public Class ReceivedInvoiceItem
+        Inherits Invoices.InvoiceItem
+        Implements Received.IReceivedInvoiceItem
+
+        Sub New(ByVal ID As Integer)
+            MyBase.New(ID)
+        End Sub
+
+
+        Protected Function CreateInternal(ByVal p As CreateParams) As CreateResult
+            Try
+
+            Catch ex As Exception
+                Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
+                ' A failure yields a result whose ID stays -1.
+                Return New CreateResult
+            End Try
+        End Function
+
+
+        ''' <summary>
+        ''' Inputs for a new received invoice line. The identity and VAT fields are fixed by a
+        ''' constructor. Prices, discounts, exchange rate, session and note can be set afterwards.
+        ''' </summary>
+        Public Class CreateParams
+
+            Public ReadOnly Property IDDocument As Integer = -1
+            Public ReadOnly Property IDSupplier As Integer = -1
+            Public ReadOnly Property IDBranch As Integer = -1
+            Public ReadOnly Property ItemType As DocumentItemType = CType(-1, DocumentItemType)
+            Public ReadOnly Property Qty As Double = 0
+            Public ReadOnly Property IDCatalogItem As Integer = -1
+
+            Public ReadOnly Property SupplierItemCode As String = ""
+            Public ReadOnly Property SupplierItemBrand As String = ""
+            Public ReadOnly Property SupplierItemText As String = ""
+
+            Public ReadOnly Property IDVATRate As Integer = -1
+            Public ReadOnly Property VATRate As Double = 0
+            Public Property VATFree As Boolean = False
+
+            Public Property Session As Session = Nothing
+            ''' <summary>
+            ''' The default of 1 means the foreign amounts are not converted.
+            ''' </summary>
+            Public Property ExRate As Double = 1
+            Public Property UnitPriceForeign As Double = 0
+            Public Property TotalPriceForeign As Double = 0
+            Public Property DiscountPercent As Double = 0
+            Public Property UnitDiscountForeign As Double = 0
+            Public Property TotalDiscountForeign As Double = 0
+            Public Property Note As String = ""
+
+            ''' <summary>
+            ''' Line for a catalog item. Supplier and branch come from the document, and the VAT
+            ''' rate comes from the catalog item for that branch.
+            ''' </summary>
+            Public Sub New(ByVal IDDocument As Integer,
+                           ByVal Qty As Double,
+                           ByVal IDCatalogItem As Integer,
+                           ByVal ItemCode As String,
+                           ByVal ItemBrand As String,
+                           ByVal ItemText As String)
+
+                Me.ItemType = DocumentItemType.CatalogItem
+                Me.IDDocument = IDDocument
+                Me.Qty = Qty
+                Me.IDSupplier = Invoice.IDSupplier(IDDocument)
+                ' The branch must be known before the VAT lookup below, because rates are resolved
+                ' per branch.
+                Me.IDBranch = Invoices.Invoice(Of Invoice, ReceivedInvoiceAmount, ReceivedInvoiceItem).IDBranch(IDDocument)
+
+                Me.IDCatalogItem = IDCatalogItem
+                Me.SupplierItemCode = ItemCode
+                Me.SupplierItemBrand = ItemBrand
+                Me.SupplierItemText = ItemText
+
+                ' The VAT rate and its value are read-only and fixed here, so setting VATFree
+                ' later does not recompute them.
+                If Me.VATFree = False Then
+                    Me.IDVATRate = CatalogItem.VAT(Me.IDCatalogItem, Me.IDBranch).IDSazba
+                    Me.VATRate = Accounting.VATRate.GetDPHValue(Me.IDVATRate, Me.IDBranch)
+                Else
+                    Me.IDVATRate = Accounting.VATRate.GetDPHIDByValue(0, Me.IDBranch)
+                    Me.VATRate = 0
+                End If
+
+            End Sub
+
+            ''' <summary>
+            ''' Line without a catalog item. IDCatalogItem is -1, the supplier code and brand are
+            ''' empty, and VAT uses the configured default product rate for the branch.
+            ''' </summary>
+            Public Sub New(ByVal IDDocument As Integer,
+               ByVal Qty As Double,
+               ByVal ItemText As String, ByVal ItemType As DocumentItemType)
+
+
+                Me.ItemType = ItemType
+                Me.IDDocument = IDDocument
+                Me.Qty = Qty
+                Me.IDSupplier = Invoice.IDSupplier(IDDocument)
+                Me.IDBranch = Invoices.Invoice(Of Invoice, ReceivedInvoiceAmount, ReceivedInvoiceItem).IDBranch(IDDocument)
+
+                Me.IDCatalogItem = -1
+                Me.SupplierItemCode = ""
+                Me.SupplierItemBrand = ""
+                Me.SupplierItemText = ItemText
+
+                If Me.VATFree = False Then
+                    Me.IDVATRate = Config.Configuration(Of Config.[Global].Products.General).O.KartaProduktuDPHSazba
+                    Me.VATRate = Accounting.VATRate.GetDPHValue(Me.IDVATRate, Me.IDBranch)
+                Else
+                    Me.IDVATRate = Accounting.VATRate.GetDPHIDByValue(0, Me.IDBranch)
+                    Me.VATRate = 0
+                End If
+
+            End Sub
+
+        End Class
+
+        Public Class CreateResult
+            ''' <summary>
+            ''' -1 means no item was created.
+            ''' </summary>
+            Public Property ID As Integer = -1
+        End Class
+
+        Public Class LoadParams
+
+        End Class
+
+    End Class
+End Namespace

@@ -1,0 +1,28 @@
+Imports Ixleza.ElvaLia.Documents
+
+Namespace Documents.SystemBasket
+
+    Public Class SystemBasket
+        Inherits ERP.Documents.Document(Of SystemBasket, SystemBasketAmount, SystemBasketItem)
+        Implements ISystemBasket
+
+
+#Region " Constructors "
+
+#Region " New "
+
+        ''' <summary>
+        ''' A new basket always starts with ID -1.
+        ''' </summary>
+        Public Sub New()
+            MyBase.New(-1)
+        End Sub
+
+#End Region
+
+#End Region
+
+    End Class
+
+
+End Namespace
