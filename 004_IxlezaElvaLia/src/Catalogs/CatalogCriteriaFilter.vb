@@ -305,6 +305,7 @@ End Namespace
 
 Namespace Catalogs
     Public Module IArticleExtension
+        <Runtime.CompilerServices.Extension>
         Function GetUnifiedName(Value As Catalogs.IArticle) As String
             ' NameUnified is used only when it holds something other than whitespace. Otherwise
             ' the plain Name is returned.

@@ -66,6 +66,7 @@ Namespace Culture
         ShortTime
         LongDateTime
         ShortDateTime
+        DateTime = LongDateTime
     End Enum
 
     Public Enum GroupingNumbersTypes

@@ -47,15 +47,15 @@ Namespace Logistics
                     'Check if all targets in the list are User Points or higher priority (Bigger Numbers)
                     For Each currentTarget As Target In _colTarget
                         'When the point type is different than UserPoint
-                        If target.PointType <> Documents.Behaviours.Scheduling.Planning.PlanPointType.UserPoint Then
+                        If target.PointType <> PlanPointType.UserPoint Then
                             'If the value passed to the method has a bigger number
                             'This means that the priority is lower
-                            If currentTarget.Priority > 0 And currentTarget.Priority < target.Priority Or currentTarget.PointType = Documents.Behaviours.Scheduling.Planning.PlanPointType.UserPoint Then
+                            If currentTarget.Priority > 0 And currentTarget.Priority < target.Priority Or currentTarget.PointType = PlanPointType.UserPoint Then
                                 isUserPointOrHasBiggerPrio = 1
                             End If
                         Else
                             'User points order will be the same that you add even if the list contains targets with different priority
-                            If currentTarget.PointType = Documents.Behaviours.Scheduling.Planning.PlanPointType.UserPoint Then
+                            If currentTarget.PointType = PlanPointType.UserPoint Then
                                 isUserPointOrHasBiggerPrio = 1
                             End If
                         End If

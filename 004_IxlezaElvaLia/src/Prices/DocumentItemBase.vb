@@ -101,7 +101,7 @@ Public MustInherit Class DocumentItemBase
     End Sub
 
     Public MustOverride Sub LoadDefaults()
-    Public MustOverride Sub LoadDefaults(Data As DocumentItemBaseData)
+    Public MustOverride Sub LoadDefaults(Data As Documents.DocumentItemData)
 
     ''' <summary>
     ''' While True, every calculating setter exits at once and does not store the value. It is set

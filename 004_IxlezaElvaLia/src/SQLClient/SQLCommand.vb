@@ -18,7 +18,7 @@ Namespace SQLClient
         ''' A single command object is reused for every execution. Only its text, parameters and
         ''' transaction change between runs.
         ''' </summary>
-        Private _cm As New SqlCommand
+        Private _cm As New Microsoft.Data.SqlClient.SqlCommand
         ''' <summary>
         ''' For Internal Use Only
         ''' </summary>
@@ -204,12 +204,12 @@ Namespace SQLClient
                     End If
 
                 End If
-                ' Duration comes from the DateTime.Now tick difference and covers only the execute
+                ' Duration comes from the Date.Now tick difference and covers only the execute
                 ' call.
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     rowCount = _cm.ExecuteNonQuery()
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                 Else
                     rowCount = _cm.ExecuteNonQuery()
@@ -239,15 +239,15 @@ Namespace SQLClient
             Dim b As Byte() = DirectCast(ExecuteScalar(3), Byte())
             Return b
         End Function
-        Public Function ScalarDate() As DateTime
+        Public Function ScalarDate() As Date
             Return ScalarDate(Nothing)
         End Function
-        Public Function ScalarDate(DefaultValue As DateTime) As DateTime
+        Public Function ScalarDate(DefaultValue As Date) As Date
             ' Scalar reads with a default use 5 attempts, which means up to six runs. ScalarInt32
             ' and ExecInt64 use 3.
             Dim obj As Object = ExecuteScalar(5)
             If obj Is DBNull.Value Then Return DefaultValue
-            Return DirectCast(obj, DateTime)
+            Return DirectCast(obj, Date)
         End Function
         Public Function ScalarString() As String
             Return ScalarString("")
@@ -348,9 +348,9 @@ Namespace SQLClient
 
                 Dim obj As Object = Nothing
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     obj = _cm.ExecuteScalar()
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                 Else
                     obj = _cm.ExecuteScalar()
@@ -384,10 +384,10 @@ Namespace SQLClient
                     _cm.Transaction = tr
                     Dim obj As Object = Nothing
                     If Debugger.Enabled = True Then
-                        Dim msStart As DateTime = DateTime.Now
+                        Dim msStart As Date = Date.Now
                         obj = _cm.ExecuteScalar()
                         tr.Commit()
-                        Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                        Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                         RaiseSQLEvent(t)
                     Else
                         obj = _cm.ExecuteScalar()
@@ -442,9 +442,9 @@ Namespace SQLClient
             Try
                 CheckConnection()
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     ExecuteScalarResult = _cm.ExecuteScalar()
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                 Else
                     ExecuteScalarResult = _cm.ExecuteScalar()
@@ -623,9 +623,9 @@ Namespace SQLClient
                 CheckConnection()
 
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     Dim tDR As SqlDataReader = _cm.ExecuteReader
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                     Return tDR
                 Else
@@ -643,9 +643,9 @@ Namespace SQLClient
                 CheckConnection()
 
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     Dim tDR As SqlDataReader = _cm.ExecuteReader(Behavior)
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                     Return tDR
                 Else
@@ -685,9 +685,9 @@ Namespace SQLClient
             Try
                 CheckConnection()
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     ExecuteReaderResult = _cm.ExecuteReader()
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                 Else
                     ExecuteReaderResult = _cm.ExecuteReader()
@@ -717,11 +717,11 @@ Namespace SQLClient
                 ' Here the timing covers the whole read loop. In ExecuteReader it stops as soon as
                 ' the reader is returned.
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     Do While Read()
                         rValues.Add(Reader(Column, -1).ToString.ToInt32)
                     Loop
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                 Else
                     Do While Read()
@@ -748,9 +748,9 @@ Namespace SQLClient
                 CheckConnection()
 
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     rValue = ExecuteTableInternal(TableName)
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                 Else
                     rValue = ExecuteTableInternal(TableName)
@@ -771,9 +771,9 @@ Namespace SQLClient
             Try
                 CheckConnection()
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     ReloadTableInternal(Table)
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                 Else
                     ReloadTableInternal(Table)
@@ -882,9 +882,9 @@ Namespace SQLClient
                 End If
 
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     Dim dr As SqlDataReader = _cm.ExecuteReader()
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                     Return dr
                 Else
@@ -1236,9 +1236,9 @@ Namespace SQLClient
 
                 End If
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     RowCount = Await _cm.ExecuteNonQueryAsync()
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                 Else
                     RowCount = Await _cm.ExecuteNonQueryAsync()
@@ -1297,9 +1297,9 @@ Namespace SQLClient
                 CheckConnection()
                 Dim obj As Object = Nothing
                 If Debugger.Enabled = True Then
-                    Dim msStart As DateTime = DateTime.Now
+                    Dim msStart As Date = Date.Now
                     obj = Await _cm.ExecuteScalarAsync()
-                    Dim t As New TimeSpan(DateTime.Now.Ticks - msStart.Ticks)
+                    Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                 Else
                     obj = _cm.ExecuteScalar()

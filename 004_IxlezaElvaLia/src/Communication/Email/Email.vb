@@ -128,7 +128,7 @@ Public MustInherit Class Email
                         If pFile.Length > 0 Then
                             ' Paths that do not exist are skipped without error and are not
                             ' counted in NumberOfAttachments.
-                            If IO.File.Exists(pFile) Then
+                            If System.IO.File.Exists(pFile) Then
                                 bodyBuilder.Attachments.Add(pFile)
                                 If SentInfo IsNot Nothing Then
                                     SentInfo.NumberOfAttachments += 1

@@ -5,7 +5,7 @@ Namespace Logistics.VehicleRouting
 Public Class MatrixBuilderSetting
     Public Property SourceService() As MatrixBuilderSourceDataService
     Public Property DepartureTime() As DateTime
-    Public Property CalcType() As MatrixBuilderCalculationType
+    Public Property CalcType() As External.Google.CalcTimeType
     Public Property ParallelConnectionLimit() As Integer
     Public Property AvoidTypeTolls() As Boolean
     Public Property AvoidTypeHighways() As Boolean
@@ -15,7 +15,7 @@ Public Class MatrixBuilderSetting
         ' DateTime.MinValue is the default, so code that reads this setting must handle that
         ' value.
         DepartureTime = DateTime.MinValue
-        CalcType = MatrixBuilderCalculationType.BestGuess
+        CalcType = External.Google.CalcTimeType._BestGuess
         ParallelConnectionLimit = 10
         AvoidTypeTolls = False
         AvoidTypeHighways = False

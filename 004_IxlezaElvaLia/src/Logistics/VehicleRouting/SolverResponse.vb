@@ -9,14 +9,14 @@ Public Class SolverResponse
     Public Property Solution() As List(Of List(Of Integer))
     Public Property VehicleDurations() As List(Of Long)
     Public Property UsedSetting() As SolverSetting
-    Public Property UsedAlgorithm() As Algorithm
+    Public Property UsedAlgorithm() As External.Google.AlgorithmSource
     ''' <summary>
     ''' Leaves the lists and UsedSetting Nothing. Only the other constructor creates the empty
     ''' lists.
     ''' </summary>
     Public Sub New()
     End Sub
-    Public Sub New(setting As SolverSetting, algorithm As Algorithm)
+    Public Sub New(setting As SolverSetting, algorithm As External.Google.AlgorithmSource)
         Status = SolverResponseStatusType.NotSet
         StatusMessage = ""
         ElapsedTime = 0
