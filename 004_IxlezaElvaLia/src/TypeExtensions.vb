@@ -179,6 +179,7 @@ Public Module TypeExtensions
     ''' <summary>
     ''' Same rules as ToInt32, except that unparsable text returns DefaultValue.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Function ToInt32(ByVal value As String, DefaultValue As Integer) As Integer
 
         If value Is Nothing Then Return DefaultValue

@@ -10,6 +10,10 @@ Namespace Catalogs
         IxlezaWebService = 2
         <Description("Binnary document from internal ERP source")>
         InternalBinnary = 9
+        File = InternalBinnary
+        IXLEZA = IxlezaWebService
+        <Description("Document from the TecDoc catalogue")>
+        TecDOC = 3
     End Enum
 
     ''' <summary>
@@ -23,6 +27,13 @@ Namespace Catalogs
         Image3DSpin = 12
         Document = 2
         VideoFile = 4
+        Image = ImageFullSize
+        Images = ImageFullSize
+        GalleryMain = ImageFullSize
+        Thumbnail = ImageThumbnail
+        GalleryThumb = ImageThumbnail
+        Video = VideoFile
+        None = -1
     End Enum
 
     Public Enum AttributeType As Integer
@@ -33,6 +44,7 @@ Namespace Catalogs
         DateValue = 4
         Key = 5
         WithoutValue = 9
+        General = Alphanumeric
 
     End Enum
 

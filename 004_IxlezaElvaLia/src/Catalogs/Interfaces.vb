@@ -1,6 +1,7 @@
 Namespace Catalogs
     Public Interface IArticleList
         ReadOnly Property Articles As IEnumerable(Of IArticle)
+        Property CriteriaFilter As CriteriaFilter
     End Interface
 
     ''' <summary>

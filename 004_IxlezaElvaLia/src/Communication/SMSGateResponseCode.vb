@@ -18,5 +18,10 @@ Namespace Communication
         SysErr = 3
         <Description("Chyba inicializace SMS brány")>
         InitErr = 4
+        <Description("Předáno k odeslání")>
+        Submitted = 5
+        Sent = Success
+        [Error] = SysErr
+        ServiceError = APIErr
     End Enum
 End Namespace

@@ -5,5 +5,11 @@ Namespace Culture
     Public Enum Charsets
         Latin = 0
         Cyrillic = 1
+        Cyrilic = Cyrillic
+        ''' <summary>
+        ''' Text in a Latin charset is searched normalized (NxNormalize), Cyrillic text as written.
+        ''' </summary>
+        Normalized = Latin
+        CaseSensitive = Cyrillic
     End Enum
 End Namespace

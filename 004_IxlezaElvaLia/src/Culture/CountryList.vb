@@ -56,6 +56,8 @@ Public MustInherit Class CountryList
                     If Not c = Primary And Not Accessible.Contains(c) Then Continue For
                 Case CountryListOptions.Primary_Accessible_Neighbours
                     If Not c = Primary And Not Accessible.Contains(c) And Not PrimaryCountry.Neighbours.Contains(c) Then Continue For
+                Case CountryListOptions.behalvezelf
+                    If c = Primary Then Continue For
             End Select
             Dim DoubleCountry As Boolean = False
             Dim info As CountryInfo = InternalList.Item(c)

@@ -279,6 +279,14 @@ Namespace Culture
         Primary_Accessible_Neighbours
         All
         Empty
+        ''' <summary>
+        ''' Every country except the primary one.
+        ''' </summary>
+        behalvezelf
+        ''' <summary>
+        ''' The primary country and the accessible list only.
+        ''' </summary>
+        FromListOnly = Primary_Accessible
     End Enum
 
     ''' <summary>

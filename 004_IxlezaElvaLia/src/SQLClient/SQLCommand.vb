@@ -11,7 +11,7 @@ Namespace SQLClient
     ''' Wraps one SqlCommand together with the SQLConnection it owns. An instance holds one reader
     ''' and one worker thread at a time, so it should run one query at a time.
     ''' </summary>
-    Public NotInheritable Class SQLCommand
+    Partial Public NotInheritable Class SQLCommand
         Implements IDisposable
 
         ''' <summary>
@@ -185,8 +185,8 @@ Namespace SQLClient
         Public Function ExecuteNonQuery() As Integer
             Return ExecuteNonQuery(3)
         End Function
-        Public Function ExecuteNonQuery(Attempts As Integer) As Integer
-            Return ExecuteNonQuery(Attempts, 1)
+        Public Function ExecuteNonQuery(Retry As Integer) As Integer
+            Return ExecuteNonQuery(Retry, 1)
         End Function
         Protected Function ExecuteNonQuery(Attempts As Integer, Attempt As Integer) As Integer
             iIsExecuting = True
@@ -332,8 +332,8 @@ Namespace SQLClient
             Return rValue
         End Function
 
-        Public Function ExecuteScalar(Attempts As Integer) As Object
-            Return ExecuteScalar(Attempts, 1)
+        Public Function ExecuteScalar(Retry As Integer) As Object
+            Return ExecuteScalar(Retry, 1)
         End Function
         Public Function ExecuteScalar() As Object
             Return ExecuteScalar(3, 1)

@@ -22,6 +22,9 @@ Namespace Catalogs.TecDOC
         Replaced = 5
         EAN = 6
         [Any] = 10
+        Complete = [Any]
+        FullNumber = Article
+        DirectNumber = 11
     End Enum
 
 
@@ -55,6 +58,17 @@ Namespace Catalogs.TecDOC
         K = 5 ' - karoserie nákladního automobilu
         <EnumMember>
         H = 6 ' - brzdy nákladního automobilu 
+        ''' <summary>
+        ''' Names sent as text (ToString) to the catalogue, so each keeps its own value.
+        ''' </summary>
+        <EnumMember> PKW = 101
+        <EnumMember> LKW = 102
+        <EnumMember> EnginePkw = 103
+        <EnumMember> Axle = 104
+        <EnumMember> VGL = 105
+        <EnumMember> vehicles = 106
+        <EnumMember> engines = 107
+        <EnumMember> CarsAndTrucks = 108
     End Enum
 
     ''' <summary>

@@ -3,5 +3,7 @@ Namespace Catalogs.Vehicles
         none = -1
         ByProvider = 1
         ByCustomer = 2
+        All = ByProvider
+        Customer = ByCustomer
     End Enum
 End Namespace

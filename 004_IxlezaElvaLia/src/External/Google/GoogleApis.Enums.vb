@@ -19,5 +19,6 @@ Namespace External.Google
         <Description("Optimalizovaný")> _BestGuess = -1
         <Description("Pesimistický")> Pessimistic = 0
         <Description("Optimistický")> Optimistic = 1
+        NONE = _BestGuess
     End Enum
 End Namespace

@@ -19,3 +19,29 @@ Namespace General.Confirmation
         OutOfDefinedRange404 = 11
     End Enum
 End Namespace
+
+Namespace General.Confirmation
+    ''' <summary>
+    ''' What a confirmation is about.
+    ''' </summary>
+    Public Enum ConfirmationType
+        DriveOrder = 1
+        Voyage = 2
+        VoyageTarget = 3
+        VoyageItem = 4
+        Document_Custom_Item = 5
+        DocumentRelatedConfirmation = 6
+    End Enum
+
+    ''' <summary>
+    ''' State of a confirmation.
+    ''' </summary>
+    Public Enum ConfirmationState
+        Unknown = 0
+        Create = 1
+        Accepted = 2
+        Rejected = 3
+        Cancel = 4
+        CompleteDelete = 5
+    End Enum
+End Namespace
