@@ -8,7 +8,7 @@ Imports Newtonsoft.Json.Serialization
 ''' from changing how these objects look in JSON.
 ''' </summary>
 <TypeConverter(GetType(ExpandableObjectConverter))>
-<JsonConverter(GetType(NoTypeConverterJsonConverter(Of APIObject)))>
+<JsonConverter(GetType(APIObject.NoTypeConverterJsonConverter(Of APIObject)))>
 Public MustInherit Class APIObject
 
     Friend Class NoTypeConverterJsonConverter(Of T) : Inherits JsonConverter

@@ -5,7 +5,7 @@ Public MustInherit Class Request
 
     Protected Sub New()
         Token = ""
-        Language = ElvaLia.Culture.Languages.Unknown
+        Language = ElvaLia.Culture.Languages._NA
     End Sub
 
     ''' <summary>

@@ -128,7 +128,7 @@ Namespace Catalogs
         ''' <summary>
         ''' Unknown until set, so an unfilled price names no currency.
         ''' </summary>
-        Property Currency As Currencies = Currencies.Unknown
+        Property Currency As Currencies = Currencies._unknown
 
     End Class
 

@@ -52,7 +52,7 @@ Namespace Partners.Info
         Inherits APIObject
 
         ''' <summary>
-        ''' Strings start empty and Country starts as Unknown, so no field is Nothing after
+        ''' Strings start empty and Country starts as _notset, so no field is Nothing after
         ''' construction.
         ''' </summary>
         Public Sub New()
@@ -63,7 +63,7 @@ Namespace Partners.Info
             District = ""
             Region = ""
             PostalCode = ""
-            Country = Countries.Unknown
+            Country = Countries._notset
             Phone = ""
             Mobil = ""
             Email = ""
