@@ -1,7 +1,6 @@
 Namespace Catalogs
     Public Interface IArticleList
         ReadOnly Property Articles As IEnumerable(Of IArticle)
-        Property CriteriaFilter As CriteriaFilter
     End Interface
 
     ''' <summary>

@@ -1,23 +1,24 @@
 Namespace Transportation
     ''' <summary>
-    ''' Data format of a carrier's shipment export or API.
+    ''' Data format of a carrier's shipment export or API; OLD to NESTLE are the database FormatType
+    ''' codes.
     ''' </summary>
     Public Enum DopravciDataFormat
-        OLD = 0
-        UD = 1
-        TOPTRANS = 2
-        GEODIS = 3
-        ALWAYSOR = 4
-        SCHENKER_12 = 5
-        NESTLE = 6
-        CzechPost_DR = 7
-        CzechPost_EMS = 8
-        DPD_GeoAPI = 9
-        GEIS_EDI = 10
-        GLS_API = 11
-        PPL_MyAPI = 12
-        ParcelCelz = 13
-        zasilkovna = 14
+        OLD = 1
+        UD = 2
+        TOPTRANS = 3
+        GEODIS = 4
+        ALWAYSOR = 5
+        SCHENKER_12 = 6
+        NESTLE = 7
+        CzechPost_DR = 8
+        CzechPost_EMS = 9
+        DPD_GeoAPI = 10
+        GEIS_EDI = 11
+        GLS_API = 12
+        PPL_MyAPI = 13
+        ParcelCelz = 14
+        zasilkovna = 15
     End Enum
 
     ''' <summary>
