@@ -1,0 +1,27 @@
+Imports System.ComponentModel.DataAnnotations
+Imports Ixleza.ElvaLia.Culture
+Imports Newtonsoft.Json
+
+Public Class ApiRequestTests
+    Private Shared Function Errors(o As Object) As List(Of String)
+        Dim results As New List(Of ValidationResult)
+        Validator.TryValidateObject(o, New ValidationContext(o), results, True)
+        Return results.SelectMany(Function(r) r.MemberNames).ToList
+    End Function
+
+    <Fact>
+    Public Sub RequestWithoutTokenFailsValidationAndGoesToJsonAsAnObject()
+        Dim request As New Ixleza.Core.API.Partners.Credit.Request
+        Assert.Equal({"Token"}, Errors(request))
+
+        request.Token = "abc"
+        request.Language = Languages.pl
+        Assert.Empty(Errors(request))
+
+        Dim json = JsonConvert.SerializeObject(request)
+        Assert.Equal("{""Token"":""abc"",""Language"":1}", json)
+        Dim back = JsonConvert.DeserializeObject(Of Ixleza.Core.API.Partners.Credit.Request)(json)
+        Assert.Equal("abc", back.Token)
+        Assert.Equal(Languages.pl, back.Language)
+    End Sub
+End Class

@@ -1,0 +1,24 @@
+Imports Ixleza.ElvaLia.SQLClient
+
+Public Class SQLConfigurationTests
+    <Fact>
+    Public Sub ConnectionStringComesFromTheConfigurationOfTheSource()
+        SQLConfiguration.ApplicationName = "ERP"
+        SQLConfiguration.ApplicationVersion = "1.2"
+        SQLConfiguration.ApplicationMachine = "PC1"
+        SQLConfiguration.Configuration(DataSourceType.Primary) = New SQLConfiguration("db.local", "Ixleza", "erp", "heslo")
+        Try
+            Dim expected = " server=tcp:db.local;Database=Ixleza;User ID=erp;password=heslo;Connection Timeout=5;Pooling=true;Min Pool Size=0;Max Pool Size=10;Application name=ERP.1.2 (user not logged in  - PC1)"
+            Assert.Equal(expected, SQLConfiguration.ConnectionString(DataSourceType.Primary))
+            ' Sources without a configuration of their own use the primary one.
+            Assert.Equal(expected, SQLConfiguration.ConnectionString(DataSourceType.Internal))
+
+            SQLConfiguration.Configuration(DataSourceType.Secondary) = New SQLConfiguration("db2", "Archiv", "erp", "x") With {.Pooling = False}
+            Assert.Equal(" server=tcp:db2;Database=Archiv;User ID=erp;password=x;Connection Timeout=5;Pooling=false;Application name=ERP.1.2 (user not logged in  - PC1)",
+                         SQLConfiguration.ConnectionString(DataSourceType.Secondary))
+        Finally
+            SQLConfiguration.Configuration(DataSourceType.Primary) = Nothing
+            SQLConfiguration.Configuration(DataSourceType.Secondary) = Nothing
+        End Try
+    End Sub
+End Class
