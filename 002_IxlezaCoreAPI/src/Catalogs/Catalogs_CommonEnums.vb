@@ -4,6 +4,7 @@ Namespace Catalogs
         service = 1
 
         rounding = 999
+        Product = goods
     End Enum
 
 
@@ -24,12 +25,14 @@ Namespace Catalogs
         Kilogram = 402
 
         Package = 501
+        Cu = Piece
     End Enum
 
 
     Public Enum DepositTypes
         NonGoods = 0
         Goods = 1
+        Zboží = Goods
 
     End Enum
 
@@ -47,6 +50,8 @@ Namespace Catalogs
         NoInformation = -1
         PriceIsConstant = 0
         PriceMayVary = 1
+        OK = PriceIsConstant
+        NotReliable = PriceMayVary
     End Enum
 
 End Namespace
