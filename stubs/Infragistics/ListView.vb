@@ -261,12 +261,12 @@ Namespace Infragistics.Win.UltraWinListView
             owner.Sync()
         End Sub
         Public Sub Remove(item As UltraListViewItem)
-            owner.SelectedItems.Remove(item)
+            If owner.SelectedItems.Contains(item) Then owner.SelectedItems.Remove(item)
             If List.Remove(item) Then item.Owner = Nothing
             owner.Sync()
         End Sub
         Public Sub Clear()
-            owner.SelectedItems.Clear()
+            owner.SelectedItems.List.Clear()
             List.Clear()
             owner.Sync()
         End Sub
@@ -379,50 +379,45 @@ Namespace Infragistics.Win.UltraWinListView
             End Get
         End Property
     End Class
-    ''' <summary>The selected items; changing them selects the items in the list.</summary>
+    ''' <summary>The selected items; changing them selects the items in the list and raises ItemSelectionChanged.</summary>
     Public Class UltraListViewSelectedItemsCollection
         Implements IEnumerable(Of UltraListViewItem)
         Private ReadOnly owner As UltraListView
+        Friend ReadOnly List As New List(Of UltraListViewItem)
         Friend Sub New(owner As UltraListView)
             Me.owner = owner
         End Sub
-        Private ReadOnly Property Current As List(Of UltraListViewItem)
-            Get
-                Return owner.Inner.SelectedItems.Cast(Of ListViewItem).Select(Function(i) DirectCast(i.Tag, UltraListViewItem)).ToList
-            End Get
-        End Property
         Public ReadOnly Property Count As Integer
             Get
-                Return owner.Inner.SelectedItems.Count
+                Return List.Count
             End Get
         End Property
         Default Public ReadOnly Property Item(index As Integer) As UltraListViewItem
             Get
-                Return Current(index)
+                Return List(index)
             End Get
         End Property
         Public Function Contains(item As UltraListViewItem) As Boolean
-            Return Current.Contains(item)
+            Return List.Contains(item)
         End Function
         Public Sub Add(item As UltraListViewItem)
             Add(item, owner.ItemSettings.SelectionType = SelectionType.Single)
         End Sub
         Public Sub Add(item As UltraListViewItem, clearExistingSelection As Boolean)
-            If clearExistingSelection Then Clear()
-            Dim lvi = owner.ViewItemOf(item)
-            If lvi IsNot Nothing Then lvi.Selected = True : lvi.EnsureVisible()
+            If clearExistingSelection Then List.Clear()
+            If item IsNot Nothing AndAlso Not List.Contains(item) Then List.Add(item)
+            owner.SelectionChanged(True)
         End Sub
         Public Sub Remove(item As UltraListViewItem)
-            Dim lvi = owner.ViewItemOf(item)
-            If lvi IsNot Nothing Then lvi.Selected = False
+            If List.Remove(item) Then owner.SelectionChanged(True)
         End Sub
         Public Sub Clear()
-            For Each lvi As ListViewItem In owner.Inner.SelectedItems.Cast(Of ListViewItem).ToList
-                lvi.Selected = False
-            Next
+            If List.Count = 0 Then Return
+            List.Clear()
+            owner.SelectionChanged(True)
         End Sub
         Public Function GetEnumerator() As IEnumerator(Of UltraListViewItem) Implements IEnumerable(Of UltraListViewItem).GetEnumerator
-            Return Current.GetEnumerator
+            Return List.ToList.GetEnumerator
         End Function
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
             Return GetEnumerator()
@@ -499,7 +494,10 @@ Namespace Infragistics.Win.UltraWinListView
             AddHandler Inner.DrawItem, Sub(s, e) e.DrawDefault = Inner.View <> View.Details
             AddHandler Inner.DrawSubItem, AddressOf DrawSubItem
             AddHandler Inner.SelectedIndexChanged, Sub(s, e)
-                                                       If Not syncing Then RaiseEvent ItemSelectionChanged(Me, New ItemSelectionChangedEventArgs(SelectedItems))
+                                                       If syncing Then Return
+                                                       SelectedItems.List.Clear()
+                                                       SelectedItems.List.AddRange(Inner.SelectedItems.Cast(Of ListViewItem).Select(Function(l) DirectCast(l.Tag, UltraListViewItem)))
+                                                       SelectionChanged(False)
                                                    End Sub
             AddHandler Inner.MouseDoubleClick, Sub(s, e)
                                                    Dim i = ItemFromPoint(e.Location)
@@ -570,6 +568,18 @@ Namespace Infragistics.Win.UltraWinListView
             Sync()
         End Sub
 
+        ''' <summary>Shows the selection in the ListView when it came from code, and raises ItemSelectionChanged.</summary>
+        Friend Sub SelectionChanged(fromCode As Boolean)
+            If fromCode AndAlso Not syncing Then
+                syncing = True
+                For Each lvi As ListViewItem In Inner.Items
+                    lvi.Selected = SelectedItems.List.Contains(DirectCast(lvi.Tag, UltraListViewItem))
+                    If lvi.Selected Then lvi.EnsureVisible()
+                Next
+                syncing = False
+            End If
+            RaiseEvent ItemSelectionChanged(Me, New ItemSelectionChangedEventArgs(SelectedItems))
+        End Sub
         Friend Function ViewItemOf(item As UltraListViewItem) As ListViewItem
             If item Is Nothing Then Return Nothing
             Return Inner.Items.Cast(Of ListViewItem).FirstOrDefault(Function(l) l.Tag Is item)
@@ -593,7 +603,7 @@ Namespace Infragistics.Win.UltraWinListView
             If updating > 0 OrElse syncing Then Return
             syncing = True
             Try
-                Dim selected = Inner.SelectedItems.Cast(Of ListViewItem).Select(Function(l) l.Tag).ToList
+                Dim selected = SelectedItems.List
                 Inner.BeginUpdate()
                 Inner.Items.Clear()
                 Inner.Groups.Clear()

@@ -149,6 +149,13 @@ Namespace Infragistics.Win.Misc
         Public Property UseAppStyling As Boolean = True
     End Class
 
+    ''' <summary>A splitter resizing the docked control before it; RestoreExtent is the size it returns to.</summary>
+    Public Class UltraSplitter
+        Inherits Splitter
+        Public Property RestoreExtent As Integer
+        Public Property UseHotTracking As DefaultableBoolean
+    End Class
+
     ''' <summary>The area of an UltraPanel that holds its controls.</summary>
     Public Class UltraPanelClientArea
         Inherits Panel
