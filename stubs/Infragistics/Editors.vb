@@ -368,6 +368,9 @@ Namespace Infragistics.Win.UltraWinEditors
         Public Sub SelectAll()
             Box.SelectAll()
         End Sub
+        Public Sub Clear()
+            Box.Clear()
+        End Sub
         Public Sub Undo()
             Box.Undo()
         End Sub
@@ -540,12 +543,30 @@ Namespace Infragistics.Win.UltraWinEditors
                 Return False
             End Get
         End Property
+        Public Property ButtonAppearance As New Appearance
+        Public Sub Undo()
+        End Sub
+        Public Sub Cut()
+            If Combo.SelectionLength > 0 Then Clipboard.SetText(Combo.SelectedText) : Combo.SelectedText = ""
+        End Sub
+        Public Sub Copy()
+            If Combo.SelectionLength > 0 Then Clipboard.SetText(Combo.SelectedText)
+        End Sub
+        Public Sub Paste()
+            If Clipboard.ContainsText AndAlso Combo.DropDownStyle <> ComboBoxStyle.DropDownList Then Combo.SelectedText = Clipboard.GetText
+        End Sub
+        Public Sub Clear()
+            If Combo.DropDownStyle = ComboBoxStyle.DropDownList Then Combo.SelectedIndex = -1 Else Combo.Text = ""
+        End Sub
+        Public Sub SelectAll()
+            If Combo.DropDownStyle <> ComboBoxStyle.DropDownList Then Combo.SelectAll()
+        End Sub
     End Class
     Public Class ValueListItemsCollection
         Inherits System.Collections.ObjectModel.Collection(Of ValueListItem)
-        Private ReadOnly combo As ComboBox
-        Friend Sub New(combo As ComboBox)
-            Me.combo = combo
+        Private ReadOnly combo As ComboBox, changed As Action
+        Friend Sub New(combo As ComboBox, Optional changed As Action = Nothing)
+            Me.combo = combo : Me.changed = changed
         End Sub
         Public Overloads Function Add(dataValue As Object, displayText As String) As ValueListItem
             Dim item As New ValueListItem(dataValue, displayText)
@@ -554,19 +575,23 @@ Namespace Infragistics.Win.UltraWinEditors
         End Function
         Protected Overrides Sub InsertItem(index As Integer, item As ValueListItem)
             MyBase.InsertItem(index, item)
-            combo.Items.Insert(index, item)
+            combo?.Items.Insert(index, item)
+            changed?.Invoke()
         End Sub
         Protected Overrides Sub RemoveItem(index As Integer)
             MyBase.RemoveItem(index)
-            combo.Items.RemoveAt(index)
+            combo?.Items.RemoveAt(index)
+            changed?.Invoke()
         End Sub
         Protected Overrides Sub ClearItems()
             MyBase.ClearItems()
-            combo.Items.Clear()
+            combo?.Items.Clear()
+            changed?.Invoke()
         End Sub
         Protected Overrides Sub SetItem(index As Integer, item As ValueListItem)
             MyBase.SetItem(index, item)
-            combo.Items(index) = item
+            If combo IsNot Nothing Then combo.Items(index) = item
+            changed?.Invoke()
         End Sub
     End Class
 
@@ -759,6 +784,14 @@ Namespace Infragistics.Win.UltraWinEditors
             End Get
             Set(value As Integer)
                 bar.LargeChange = value
+            End Set
+        End Property
+        Public Shadows Property Padding As Size
+            Get
+                Return New Size(MyBase.Padding.Left, MyBase.Padding.Top)
+            End Get
+            Set(value As Size)
+                MyBase.Padding = New Padding(value.Width, value.Height, value.Width, value.Height)
             End Set
         End Property
         Public Property TrackClickAction As TrackClickAction

@@ -151,6 +151,10 @@ Namespace Infragistics.Win.UltraWinListView
         Friend Sub Changed()
             Owner?.Sync()
         End Sub
+        ''' <summary>Makes this the active item of its list.</summary>
+        Public Sub Activate()
+            If Owner IsNot Nothing Then Owner.ActiveItem = Me
+        End Sub
     End Class
 
     Public Class UltraListViewGroup
@@ -428,7 +432,7 @@ Namespace Infragistics.Win.UltraWinListView
         Public Property FullRowSelect As Boolean = True
         Public Property AutoFitColumns As AutoFitColumns
         Public Property ColumnHeaderBorderStyle As UIElementBorderStyle
-        Public ReadOnly Property ColumnHeaderAppearance As New Appearance
+        Public Property ColumnHeaderAppearance As New Appearance
         Public Property ColumnHeaderStyle As HeaderStyle
         Public Property AllowColumnSorting As Boolean
         Public Property AllowColumnSizing As Boolean = True
@@ -524,6 +528,12 @@ Namespace Infragistics.Win.UltraWinListView
         Public ReadOnly Property ItemSettings As New UltraListViewItemSettings
         Public ReadOnly Property ScrollBarLook As New UltraListViewScrollBarLook
         Public Property GroupAppearance As New Appearance
+        Public Property AutoKeyboardSearch As Boolean = True
+        Public Property GesturesEnabled As DefaultableBoolean
+        Public Property ShowGroups As Boolean = True
+        Public Sub ResetActiveItem()
+            ActiveItem = Nothing
+        End Sub
         Private iView As UltraListViewStyle = UltraListViewStyle.Icons, iGroupHeaders As Boolean = True
         Public Property View As UltraListViewStyle
             Get
@@ -613,7 +623,7 @@ Namespace Infragistics.Win.UltraWinListView
                 Inner.MultiSelect = ItemSettings.SelectionType <> SelectionType.Single
                 Inner.HideSelection = ItemSettings.HideSelection
                 Inner.HotTracking = False
-                Inner.ShowGroups = iGroupHeaders AndAlso Groups.Count > 0
+                Inner.ShowGroups = iGroupHeaders AndAlso Groups.Count > 0 AndAlso ShowGroups
                 Dim cols = VisibleColumns()
                 Inner.Columns.Add(MainColumn.Text, MainColumn.Width)
                 For Each c In cols

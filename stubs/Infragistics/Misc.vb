@@ -25,6 +25,20 @@ Namespace Infragistics.Win.Misc
         Public Property InnerBorderPadding As Size
         Public Property UseHotTracking As DefaultableBoolean
         Public Property WrapText As Boolean = True
+        ''' <summary>Space between the border and the text, the same on both sides of each axis.</summary>
+        Public Shadows Property Padding As Size
+            Get
+                Return New Size(MyBase.Padding.Left, MyBase.Padding.Top)
+            End Get
+            Set(value As Size)
+                MyBase.Padding = New Padding(value.Width, value.Height, value.Width, value.Height)
+                Invalidate()
+            End Set
+        End Property
+        Public Overrides Function GetPreferredSize(proposedSize As Size) As Size
+            Dim s = TextRenderer.MeasureText(Text, Appearance.FontData.Apply(Font), New Size(If(Dock = DockStyle.Top OrElse Dock = DockStyle.Bottom OrElse Dock = DockStyle.Fill, Math.Max(Width - MyBase.Padding.Horizontal - 2, 1), Integer.MaxValue), Integer.MaxValue), If(WrapText, TextFormatFlags.WordBreak, TextFormatFlags.SingleLine))
+            Return New Size(s.Width + MyBase.Padding.Horizontal + 2 + 2 * InnerBorderPadding.Width, s.Height + MyBase.Padding.Vertical + 2 + 2 * InnerBorderPadding.Height)
+        End Function
         Public ReadOnly Property HotTrackAppearance As New Appearance
         Protected Overrides Sub OnTextChanged(e As EventArgs)
             MyBase.OnTextChanged(e)
@@ -41,8 +55,9 @@ Namespace Infragistics.Win.Misc
         Friend Overrides Function CreateElements() As UIElement
             Dim root = MyBase.CreateElements()
             Dim r = ClientRectangle
+            r = Rectangle.FromLTRB(r.Left + MyBase.Padding.Left, r.Top + MyBase.Padding.Top, r.Right - MyBase.Padding.Right, r.Bottom - MyBase.Padding.Bottom)
             r.Inflate(-1 - InnerBorderPadding.Width, -1 - InnerBorderPadding.Height)
-            Dim t As New TextUIElement(root, r, Me)
+            Dim t As New TextUIElement(root, r, Me) With {.WrapText = WrapText}
             Return root
         End Function
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
@@ -147,6 +162,56 @@ Namespace Infragistics.Win.Misc
         Public Property ContentAreaAppearance As New Appearance
         Public Property UseOsThemes As DefaultableBoolean
         Public Property UseAppStyling As Boolean = True
+    End Class
+
+    ''' <summary>A set of option buttons, one per item; CheckedItem is the item whose button is checked.</summary>
+    Public Class UltraOptionSet
+        Inherits UltraControlBase
+        Private ReadOnly panel As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown, .BackColor = Color.Transparent}
+        Public Event ValueChanged As EventHandler
+        Public Sub New()
+            Controls.Add(panel)
+            Items = New UltraWinEditors.ValueListItemsCollection(Nothing, AddressOf Rebuild)
+        End Sub
+        Public ReadOnly Property Items As UltraWinEditors.ValueListItemsCollection
+        Private iChecked As ValueListItem
+        Public Property CheckedItem As ValueListItem
+            Get
+                Return iChecked
+            End Get
+            Set(value As ValueListItem)
+                If value Is iChecked Then Return
+                iChecked = value
+                For Each rb In panel.Controls.OfType(Of RadioButton)
+                    rb.Checked = rb.Tag Is value
+                Next
+                RaiseEvent ValueChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+        Public Property CheckedIndex As Integer
+            Get
+                Return Items.IndexOf(iChecked)
+            End Get
+            Set(value As Integer)
+                CheckedItem = If(value >= 0 AndAlso value < Items.Count, Items(value), Nothing)
+            End Set
+        End Property
+        Public Property Value As Object
+            Get
+                Return iChecked?.DataValue
+            End Get
+            Set(value As Object)
+                CheckedItem = Items.FirstOrDefault(Function(i) Object.Equals(i.DataValue, value))
+            End Set
+        End Property
+        Private Sub Rebuild()
+            panel.Controls.Clear()
+            For Each item In Items
+                Dim rb As New RadioButton With {.Text = item.DisplayText, .Tag = item, .AutoSize = True, .Checked = item Is iChecked}
+                AddHandler rb.CheckedChanged, Sub(s, e) If rb.Checked Then CheckedItem = DirectCast(rb.Tag, ValueListItem)
+                panel.Controls.Add(rb)
+            Next
+        End Sub
     End Class
 
     ''' <summary>A splitter resizing the docked control before it; RestoreExtent is the size it returns to.</summary>

@@ -104,6 +104,9 @@ Namespace Infragistics.Win.UltraWinSchedule
                 DirectCast(Inner, TextBox).SelectedText = value
             End Set
         End Property
+        Public Sub SelectAll()
+            DirectCast(Inner, TextBox).SelectAll()
+        End Sub
         Private Sub ShowValue()
             Inner.Text = If(iValue Is Nothing, "", CDate(iValue).ToString(If(String.IsNullOrEmpty(iFormat), "d", iFormat)))
         End Sub

@@ -418,6 +418,7 @@ Namespace Infragistics.Win.UltraWinToolbars
         Inherits Control
         Private iManager As UltraToolbarsManager
         Public Property DockedPosition As DockedPosition
+        Public Property UseAppStyling As Boolean = True
         Public Property ToolbarsManager As UltraToolbarsManager
             Get
                 Return iManager
@@ -778,6 +779,9 @@ Namespace Infragistics.Win.UltraWinToolbars
         End Sub
         Public Sub ShowPopup(key As String, owner As Control)
             ShowPopup(key, Cursor.Position, owner)
+        End Sub
+        Public Sub ShowPopup(key As String, owner As Control, screenPoint As Point)
+            ShowPopup(key, screenPoint, owner)
         End Sub
         Public Sub ShowPopup(key As String, screenPoint As Point)
             ShowPopup(key, screenPoint, Nothing)

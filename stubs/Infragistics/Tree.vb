@@ -263,6 +263,11 @@ Namespace Infragistics.Win.UltraWinTree
         Public Sub ResetDataSource()
             DataSource = Nothing
         End Sub
+        ''' <summary>Puts the look settings back to their defaults.</summary>
+        Public Sub ResetComponentSettings()
+            Override.NodeStyle = NodeStyle.Default
+            Appearance = New Appearance
+        End Sub
         Public Sub BeginUpdate()
             Inner.BeginUpdate()
         End Sub
@@ -333,7 +338,20 @@ Namespace Infragistics.Win.UltraWinExplorerBar
     End Class
 
     Public Class UltraExplorerBarItem
-        Friend Group As UltraExplorerBarGroup
+        Private iGroup As UltraExplorerBarGroup
+        Public Property Group As UltraExplorerBarGroup
+            Get
+                Return iGroup
+            End Get
+            Friend Set(value As UltraExplorerBarGroup)
+                iGroup = value
+            End Set
+        End Property
+        Public ReadOnly Property Index As Integer
+            Get
+                Return If(iGroup Is Nothing, -1, iGroup.Items.IndexOf(Me))
+            End Get
+        End Property
         Public Sub New()
         End Sub
         Public Sub New(key As String)
@@ -394,6 +412,11 @@ Namespace Infragistics.Win.UltraWinExplorerBar
             Me.Key = key
         End Sub
         Public Property Key As String = ""
+        Public ReadOnly Property Index As Integer
+            Get
+                Return If(Owner Is Nothing, -1, Owner.Groups.IndexOf(Me))
+            End Get
+        End Property
         Public ReadOnly Property Items As UltraExplorerBarItemsCollection
         Private iText As String = "", iVisible As Boolean = True, iExpanded As Boolean = True
         Public Property Text As String

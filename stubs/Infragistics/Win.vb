@@ -111,6 +111,9 @@ Namespace Infragistics.Win
                 Return v.GetValueOrDefault
             End Get
         End Property
+        Public Shared Widening Operator CType(value As Integer) As DefaultableInteger
+            Return New DefaultableInteger(value)
+        End Operator
     End Structure
 
     Friend Module DB
@@ -516,6 +519,8 @@ Namespace Infragistics.Win
         ''' Paints this element: back colour, borders, image and text in that order, handing each
         ''' phase the filter asked for to the filter first; a Before phase it answers True is skipped.
         ''' </summary>
+        ''' <summary>Whether Paint wraps the element's text over several lines.</summary>
+        Friend WrapText As Boolean
         Friend Sub Paint(g As Graphics, filter As IUIElementDrawFilter, data As AppearanceData, Optional borderStyle As UIElementBorderStyle = UIElementBorderStyle.None, Optional text As String = Nothing, Optional font As Font = Nothing, Optional paintBack As Boolean = True, Optional back As Action(Of UIElementDrawParams) = Nothing, Optional image As Action(Of UIElementDrawParams) = Nothing)
             Dim p As New UIElementDrawParams(Me, g, data, font)
             Dim phases = If(filter Is Nothing, DrawPhase.None, filter.GetPhasesToFilter(p))
@@ -542,7 +547,7 @@ Namespace Infragistics.Win
             If Not String.IsNullOrEmpty(text) AndAlso Not ask(DrawPhase.BeforeDrawForeground) Then
                 Dim r = RectInsideBorders
                 If p.AppearanceData.Image IsNot Nothing AndAlso data.ImageHAlign <> HAlign.Center AndAlso data.ImageHAlign <> HAlign.Right Then r = Rectangle.FromLTRB(r.X + p.AppearanceData.Image.Width + 4, r.Y, r.Right, r.Bottom)
-                p.DrawString(r, text, False, False)
+                p.DrawString(r, text, WrapText, WrapText)
             End If
             ask(DrawPhase.AfterDrawElement)
         End Sub
