@@ -4,8 +4,8 @@ Imports System.Xml.Serialization
 Namespace Proxy
 
     ''' <summary>
-    ''' Base of every request body. The bodies below carry only the fields the library sets; the
-    ''' bodies of operations the library never calls carry none.
+    ''' Base of the request bodies. A body carries only the fields the library sets; the bodies of
+    ''' operations the library does not call carry none.
     ''' </summary>
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public MustInherit Class requestData
@@ -74,9 +74,9 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class languagesRequest
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
     End Class
 
@@ -88,7 +88,7 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class languagesResponse
         Inherits languagesResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As languagesRecord()
     End Class
 
@@ -185,15 +185,15 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleIdsByKTypeNumberRequest
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property carType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property countriesCarSelection As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property typeNumber As Integer
     End Class
 
@@ -205,7 +205,7 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleIdsByKTypeNumberResponse
         Inherits vehicleIdsByKTypeNumberResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As vehicleIdsByKTypeNumberRecord()
     End Class
 
@@ -257,17 +257,17 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleIdsByKeyNumberPlates3Request
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property countriesCarSelection As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property keySystemNumber As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property keySystemType As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
     End Class
 
@@ -279,7 +279,7 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleIdsByKeyNumberPlates3Response
         Inherits vehicleIdsByKeyNumberPlates3ResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As vehicleIdsByKeyNumberPlates3Record()
     End Class
 
@@ -466,19 +466,19 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class shortCuts2Request
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linked As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetId As Long
         <XmlIgnore()>
         Public Property linkingTargetIdSpecified As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
     End Class
 
@@ -490,30 +490,30 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class shortCuts2Response
         Inherits shortCuts2ResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As shortCuts2Record()
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class childNodesAllLinkingTarget2Request
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property childNodes As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linked As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetId As Long
         <XmlIgnore()>
         Public Property linkingTargetIdSpecified As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=7)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property shortCutId As Long
         <XmlIgnore()>
         Public Property shortCutIdSpecified As Boolean
@@ -527,7 +527,7 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class childNodesAllLinkingTarget2Response
         Inherits childNodesAllLinkingTarget2ResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As childNodesAllLinkingTarget2Record()
     End Class
 
@@ -609,13 +609,13 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleLinkedAllLinkingTargetManufacturerRequest
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
     End Class
 
@@ -627,7 +627,7 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleLinkedAllLinkingTargetManufacturerResponse
         Inherits articleLinkedAllLinkingTargetManufacturerResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As articleLinkedAllLinkingTargetManufacturerRecord()
     End Class
 
@@ -709,37 +709,37 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleByIds4Request
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property axles As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property cabs As Boolean
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=3), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified, IsNullable:=True)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified, IsNullable:=True)>
         Public Property carIds As Integer?()
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property countriesCarSelection As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property country As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property countryGroupFlag As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=7)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property kbaData As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=8)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=9)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property motorCodes As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=10)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property numberplateType As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=11)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property protoTypes As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=12)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=13)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property registrationInfo As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=14)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property secondaryTypes As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=15)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property wheelbases As Boolean
     End Class
 
@@ -751,28 +751,28 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleByIds4Response
         Inherits vehicleByIds4ResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As vehicleByIds4Record()
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehiclesByKeyNumberPlatesRequest
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property country As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property endCustomerPassword As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property endCustomerUsername As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property keySystemNumber As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property keySystemType As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=7)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
     End Class
 
@@ -784,32 +784,32 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehiclesByKeyNumberPlatesResponse
         Inherits vehiclesByKeyNumberPlatesResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As vehiclesByKeyNumberPlatesRecord()
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleIdsWithStateRequest
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property assemblyGroupNodeId As Long
         <XmlIgnore()>
         Public Property assemblyGroupNodeIdSpecified As Boolean
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=2), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified, IsNullable:=True)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified, IsNullable:=True)>
         Public Property genericArticleId As Integer?()
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetId As Long
         <XmlIgnore()>
         Public Property linkingTargetIdSpecified As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=7)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property sort As Integer
     End Class
 
@@ -821,9 +821,9 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleIdsWithStateResponse
         Inherits articleIdsWithStateResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As articleIdsWithStateRecord()
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property status As Integer
     End Class
 
@@ -845,27 +845,27 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleDirectSearchAllNumbersWithStateRequest
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleNumber As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property brandId As Long
         <XmlIgnore()>
         Public Property brandIdSpecified As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property genericArticleId As Long
         <XmlIgnore()>
         Public Property genericArticleIdSpecified As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property numberType As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=7)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property searchExact As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=8)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property sortType As Integer
     End Class
 
@@ -877,9 +877,9 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleDirectSearchAllNumbersWithStateResponse
         Inherits articleDirectSearchAllNumbersWithStateResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As articleDirectSearchAllNumbersWithStateRecord()
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property status As Integer
     End Class
 
@@ -891,21 +891,21 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class criteriaDialogAttributsRequest
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=1), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property articleIds As articleIdPair()
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property genericArticleId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetId As Long
         <XmlIgnore()>
         Public Property linkingTargetIdSpecified As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
     End Class
 
@@ -917,24 +917,24 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class criteriaDialogAttributsResponse
         Inherits criteriaDialogAttributsResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As criteriaDialogAttributsRecord()
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleLinkedAllLinkingTarget3Request
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetManuId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
     End Class
 
@@ -946,7 +946,7 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleLinkedAllLinkingTarget3Response
         Inherits articleLinkedAllLinkingTarget3ResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As articleLinkedAllLinkingTarget3Record()
     End Class
 
@@ -968,17 +968,17 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleLinkedAllLinkingTargetsByIds3Request
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=3), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property linkedArticlePairs As linkedArticlePair()
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
     End Class
 
@@ -990,7 +990,7 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleLinkedAllLinkingTargetsByIds3Response
         Inherits articleLinkedAllLinkingTargetsByIds3ResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As articleLinkedAllLinkingTargetsByIds3Record()
     End Class
 
@@ -1027,7 +1027,7 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class modelSeriesResponse
         Inherits modelSeriesResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As modelSeriesRecord()
     End Class
 
@@ -1049,7 +1049,7 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleIdsByCriteriaResponse
         Inherits vehicleIdsByCriteriaResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As vehicleIdsByCriteriaRecord()
     End Class
 
@@ -1061,9 +1061,9 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articlePartListResponse
         Inherits articlePartListResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As articlePartListRecord()
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property status As Integer
     End Class
 
@@ -1095,51 +1095,51 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class assignedArticlesByIds7Request
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=1), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property articleIdPairs As articleIdPair()
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property attributs As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property basicData As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property documents As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property immediateAttributs As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property immediateInfo As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=7)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property info As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=8)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=9)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetId As Long
         <XmlIgnore()>
         Public Property linkingTargetIdSpecified As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=10)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=11)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property mainArticles As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=12)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property manuId As Long
         <XmlIgnore()>
         Public Property manuIdSpecified As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=13)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property modId As Long
         <XmlIgnore()>
         Public Property modIdSpecified As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=14)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property oeNumbers As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=15)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=16)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property replacedByNumbers As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=17)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property replacedNumbers As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=18)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property thumbnails As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=19)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property usageNumbers As Boolean
     End Class
 
@@ -1151,9 +1151,9 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articlesByIds7Response
         Inherits articlesByIds7ResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As articlesByIds7Record()
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property status As Integer
     End Class
 
@@ -1165,37 +1165,37 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class directArticlesByIds7Request
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleCountry As String
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=1), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified, IsNullable:=True)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified, IsNullable:=True)>
         Public Property articleId As Integer?()
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property attributs As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property basicData As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property documents As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property immediateAttributs As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property immediateInfo As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=7)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property info As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=8)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=9)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property mainArticles As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=10)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property oeNumbers As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=11)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=12)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property replacedByNumbers As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=13)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property replacedNumbers As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=14)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property thumbnails As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=15)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property usageNumbers As Boolean
     End Class
 
@@ -1217,13 +1217,13 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class manufacturersRequest
         Inherits requestData
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property country As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property lang As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property provider As Integer
     End Class
 
@@ -1235,7 +1235,7 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class manufacturersResponse
         Inherits manufacturersResponseSrc
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property data As manufacturersRecord()
     End Class
 

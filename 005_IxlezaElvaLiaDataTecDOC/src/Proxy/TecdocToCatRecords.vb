@@ -5,21 +5,21 @@ Namespace Proxy
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class languagesRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property languageCode As String
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class modelSeriesRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property modelId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property modelname As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property yearOfConstrFrom As Integer
         <XmlIgnore()>
         Public Property yearOfConstrFromSpecified As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property yearOfConstrTo As Integer
         <XmlIgnore()>
         Public Property yearOfConstrToSpecified As Boolean
@@ -27,31 +27,31 @@ Namespace Proxy
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleIdsByCriteriaRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property carId As Long
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehiclesByKeyNumberPlatesRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property carId As Long
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleByIds4Record
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property axles As vehicleAxlesRecord()
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=1), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property cabs As vehicleCabsRecord()
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=2), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property kbaNumbers As vehicleKbaNumbersRecord()
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=3), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property motorCodes As vehicleMotorCodesRecord()
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property vehicleDetails As vehicleDetails
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property vehicleDocId As String
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=6), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property wheelBases As vehicleWheelBasesRecord()
     End Class
 
@@ -61,19 +61,19 @@ Namespace Proxy
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleCabsRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property cabName As String
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleKbaNumbersRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property kbaNo As String
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleMotorCodesRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property motorCode As String
     End Class
 
@@ -84,189 +84,189 @@ Namespace Proxy
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class vehicleDetails
         Inherits vehicleDetailsSrc
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property brakeSystem As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property carId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property constructionType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property cylinder As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property cylinderCapacityCcm As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property cylinderCapacityLiter As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property fuelType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=7)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property fuelTypeProcess As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=8)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property impulsionType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=9)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property manuId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=10)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property manuName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=11)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property modId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=12)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property modelName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=13)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property powerHpFrom As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=14)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property powerKwFrom As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=15)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property typeName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=16)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property typeNumber As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=17)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property valves As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=18)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property yearOfConstrFrom As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=19)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property yearOfConstrTo As Integer
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleDirectSearchAllNumbersWithStateRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleNo As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleStateId As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property brandName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property brandNo As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property genericArticleId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=7)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property numberType As Integer
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class criteriaDialogAttributsRecord
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property attributeValues As criteriaDialogAttributeValuesRecord()
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class criteriaDialogAttributeValuesRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property attributeId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property keyValue As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property keyValueText As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property type As String
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articlePartListRecord
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property csgDocumentData As csgDocumentDataByArticleId2Record()
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=1), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property partlistInfo As articlePartList3Record()
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleLinkedAllLinkingTargetManufacturerRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property manuId As Long
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleLinkedAllLinkingTarget3Record
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property articleLinkages As articleLinkagesRecord()
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleLinkagesRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleLinkId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetId As Long
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleLinkedAllLinkingTargetsByIds3Record
-        <XmlArray(Form:=XmlSchemaForm.Unqualified, Order:=0), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
+        <XmlArray(Form:=XmlSchemaForm.Unqualified), XmlArrayItem("array", Form:=XmlSchemaForm.Unqualified)>
         Public Property linkedVehicles As linkedVehiclesRecord()
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class linkedVehiclesRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property carDesc As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property carId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property manuDesc As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property manuId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property modelDesc As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property modelId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property powerHpFrom As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=7)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property powerKwFrom As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=8)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property yearOfConstructionFrom As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=9)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property yearOfConstructionTo As Integer
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleIdPair
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleLinkId As Long
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class linkedArticlePair
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleLinkId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property linkingTargetId As Long
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleDirectSearchById4Record
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleAddName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleNo As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleState As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property articleStateName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=6)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property brandName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=7)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property brandNo As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=8)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property genericArticleId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=9)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property hasCsGraphics As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=10)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property hasPartList As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=11)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property hasSecurityInfo As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=12)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property hasUsage As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=13)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property quantityPerPackingUnit As Integer
         <XmlIgnore()>
         Public Property quantityPerPackingUnitSpecified As Boolean
@@ -274,65 +274,65 @@ Namespace Proxy
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class assignedArticleInfosRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property infoId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property infoText As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property infoType As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property infoTypeName As String
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class immediateInfosRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property infoId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property infoText As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property infoTypeId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property infoTypeName As String
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class immediateAttributs2Record
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property attrId As Long
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property attrIsInterval As Boolean
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property attrName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property attrType As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property attrUnit As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=5)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property attrValue As String
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class thumbnailByArticleIdRecord
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property thumbDocId As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property thumbFileName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property thumbTypeId As Integer
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class articleDocuments2Record
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=0)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property docFileName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=1)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property docId As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=2)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property docTypeId As Integer
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=3)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property docTypeName As String
-        <XmlElement(Form:=XmlSchemaForm.Unqualified, Order:=4)>
+        <XmlElement(Form:=XmlSchemaForm.Unqualified)>
         Public Property docUrl As String
     End Class
 
