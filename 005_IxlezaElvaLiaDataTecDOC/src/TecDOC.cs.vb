@@ -8,9 +8,20 @@ Imports System.ServiceModel
 <System.ComponentModel.TypeConverter(GetType(System.ComponentModel.ExpandableObjectConverter))>
 Public Class Client
 
+    ''' <summary>
+    ''' The catalogue web service's address in production. InitializeCloud takes the address to
+    ''' use, so a run can point the client elsewhere.
+    ''' </summary>
+    Public Const DefaultServiceAddress As String = "http://webservice.tecalliance.services/pegasus-3-0/services/TecdocToCatDLB.soapEndpoint"
+
     Public ReadOnly Property Source As TecDocDataSource
 
     Public ReadOnly Property SOAPProvider As Integer
+    ''' <summary>
+    ''' Base of the document and image URLs: the documents folder beside the service's folder, for
+    ''' example http://host/pegasus-3-0/documents/ for http://host/pegasus-3-0/services/X.soapEndpoint.
+    ''' </summary>
+    Public ReadOnly Property SOAPDocumentsAddress As String = ""
     Public ReadOnly Property SOAPCountry As String
     Public ReadOnly Property SOAPCountryGroup As String
     Public ReadOnly Property SupportedLanguages As New List(Of Languages)
@@ -24,11 +35,12 @@ Public Class Client
     ''' The SOAP proxy is built before LoadLanguages, because loading the online languages calls
     ''' it.
     ''' </summary>
-    Public Sub New(Provider As Integer, Country As String, CountryGroup As String, DefaultLanguage As Languages, EndUserName As String, EndUserPwd As String)
+    Public Sub New(ServiceAddress As String, Provider As Integer, Country As String, CountryGroup As String, DefaultLanguage As Languages, EndUserName As String, EndUserPwd As String)
         Try
             _Source = TecDocDataSource.OnLineCloud
 
             _SOAPProvider = Provider
+            _SOAPDocumentsAddress = New Uri(New Uri(ServiceAddress), "../documents/").ToString
             _SOAPCountry = Country
             _SOAPCountryGroup = CountryGroup
             _DefaultLanguage = DefaultLanguage
@@ -50,7 +62,7 @@ Public Class Client
             End With
 
             Dim myEndPoint As EndpointAddress
-            myEndPoint = New EndpointAddress("http://webservice.tecalliance.services/pegasus-3-0/services/TecdocToCatDLB.soapEndpoint")
+            myEndPoint = New EndpointAddress(ServiceAddress)
             _SOAP = New Proxy.TecdocToCatClient(myHttpBind, myEndPoint)
 
             ' Failures here go to ErrMessage and are not thrown, so construction succeeds with

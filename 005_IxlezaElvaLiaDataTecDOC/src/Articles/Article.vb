@@ -28,11 +28,11 @@ Namespace Articles
     ''' </summary>
     Public Property ID As Integer = -1
 
-    Public Property Name As String = String.Empty
+    Public Property Name As String = String.Empty Implements Catalogs.IArticle.Name
 
-    Public Property NameUnified As String = ""
+    Public Property NameUnified As String = "" Implements Catalogs.IArticle.NameUnified
 
-    Public Property BrandName As String = ""
+    Public Property BrandName As String = "" Implements Catalogs.IArticle.BrandName
 
     Private _Code As String = String.Empty
 
@@ -140,7 +140,7 @@ Namespace Articles
     End Property
     Public Property UsageNumber As String = ""
     Public Property Partslist As Data.TecDOC.Articles.ArticlePartsList = Nothing
-    Public Property Attributes As New Catalogs.ArticleAttributeList
+    Public Property Attributes As New Catalogs.ArticleAttributeList Implements Catalogs.IArticle.Attributes
     Public Property Documents As New List(Of ArticleDocument)
     ''' <summary>
     ''' This overload of Documents returns a new list on each read, empty when no document has the
@@ -178,11 +178,11 @@ Namespace Articles
     ''' <summary>
     ''' Indicates if the article can be purchased.
     ''' </summary>
-    Public Property HiddenByAvailability As Boolean = False
+    Public Property HiddenByAvailability As Boolean = False Implements Catalogs.IArticle.HiddenByAvailability
     ''' <summary>
     ''' Indicates if the article is sold only under special conditions.
     ''' </summary>
-    Public Property HiddenByConditions As Boolean = False
+    Public Property HiddenByConditions As Boolean = False Implements Catalogs.IArticle.HiddenByConditions
     ''' <summary>
     ''' This always returns True and does not read HiddenByAvailability.
     ''' </summary>

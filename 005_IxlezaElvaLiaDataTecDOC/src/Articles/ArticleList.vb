@@ -1,7 +1,7 @@
 Imports System.Collections.Concurrent
 Imports Ixleza.ElvaLia.Data.TecDOC.Common
 Imports Ixleza.ElvaLia.Data.TecDOC.Vehicles
-Imports System.Data.SqlClient
+Imports DateTime = System.DateTime
 Imports Ixleza.ElvaLia.Culture
 Imports Ixleza.ElvaLia.Catalogs
 Imports Ixleza.ElvaLia.Catalogs.TecDOC
@@ -20,11 +20,11 @@ Namespace Articles
             End Get
         End Property
 
-        Property CriteriaFilter As New Catalogs.CriteriaFilter(Me) Implements IArticleList.CriteriaFilter
+        Property CriteriaFilter As New Catalogs.CriteriaFilter(Me)
 
         Friend ValueKeyInfoList As New List(Of ValueKeyInfo)
 
-        ReadOnly Property GenericArticles As SortedList(Of Integer, String) Implements IArticleList.GenericArticles
+        ReadOnly Property GenericArticles As SortedList(Of Integer, String)
             Get
                 Dim List As New SortedList(Of Integer, String)
                 For Each I In Values
@@ -36,10 +36,10 @@ Namespace Articles
             End Get
         End Property
 
-        ReadOnly Property ItemsWithCSG As List(Of Article) Implements IArticleList.ItemsWithCSG
+        ReadOnly Property ItemsWithCSG As List(Of Article)
             Get
                 Dim List As New List(Of Article)
-                For Each Item In Values
+                For Each Item As Article In Values
                     If Item.HasCsGraphics And Item.HasPartsList Then
                         List.Add(Item)
                     End If
@@ -137,7 +137,7 @@ Namespace Articles
                             '-----------------------------------------------------------------------
                             If .Replacements Then
                                 Dim List As New List(Of String)
-                                For Each Item In Result.data
+                                For Each Item As articlesByIds7Record In Result.data
                                     If List.Contains(Item.directArticle.articleNo) = False Then
                                         List.Add(Item.directArticle.articleNo)
                                         If .ReplacementsByOE Then
@@ -159,11 +159,11 @@ Namespace Articles
                             '-----------------------------------------------------------------------
                             If .GetDetails Then
                                 If .Engine Is Nothing Then
-                                    For Each IDs In Keys.ToList.NullableList.NxDivide(25)
+                                    For Each IDs As List(Of Integer?) In Keys.ToList.NullableList.NxDivide(25)
                                         AddAction(Sub() LoadDetails(IDs), "LoadDetails")
                                     Next
                                 Else
-                                    For Each IDs In ArticlePairs.NxDivide(25)
+                                    For Each IDs As List(Of articleIdPair) In ArticlePairs.NxDivide(25)
                                         AddAction(Sub() LoadDetails(IDs, .Engine), "LoadDetails")
                                     Next
                                 End If
@@ -263,7 +263,7 @@ Namespace Articles
                                         AddAction(Sub() LoadDetails(Pairs, .Article.Vehicle), "LoadDetails")
                                     Next
                                 Else
-                                    For Each IDs In Keys.ToList.NullableList.NxDivide(25)
+                                    For Each IDs As List(Of Integer?) In Keys.ToList.NullableList.NxDivide(25)
                                         AddAction(Sub() LoadDetails(IDs), "LoadDetails")
                                     Next
                                 End If
@@ -320,7 +320,7 @@ Namespace Articles
             Next
             RunActions()
             If Options.GetDetails Then
-                For Each IDs In Keys.ToList.NullableList.NxDivide(25)
+                For Each IDs As List(Of Integer?) In Keys.ToList.NullableList.NxDivide(25)
                     AddAction(Sub() LoadDetails(IDs), "LoadDetails")
                 Next
                 For Each I In GenericArticles.Keys
@@ -451,7 +451,7 @@ Namespace Articles
                         End If
                         AddProcessingTime(New TimeSpan(Date.Now.Ticks - T.Ticks), "Main data")
                         If Options.GetDetails Then
-                            For Each IDs In Keys.ToList.NullableList.NxDivide(25)
+                            For Each IDs As List(Of Integer?) In Keys.ToList.NullableList.NxDivide(25)
                                 AddAction(Sub() LoadDetails(IDs), "LoadDetails")
                             Next
                             For Each I In GenericArticles.Keys
@@ -620,7 +620,7 @@ Namespace Articles
                             End Select
                             AddProcessingTime(New TimeSpan(Date.Now.Ticks - T.Ticks), "Main data")
                             If .GetDetails Then
-                                For Each IDs In ArticlePairs.NxDivide(25)
+                                For Each IDs As List(Of articleIdPair) In ArticlePairs.NxDivide(25)
                                     AddAction(Sub() LoadDetails(IDs, .Engine), "LoadDetails")
                                 Next
                                 For Each I In GenericArticles.Keys
@@ -718,16 +718,16 @@ Namespace Articles
                                             .QtyPerPackingUnit = 1
                                         End If
                                         If DA.articleInfo IsNot Nothing Then
-                                            For Each Item In DA.articleInfo
+                                            For Each Item As assignedArticleInfosRecord In DA.articleInfo
                                                 .Info.Add(New ArticleInfo(Item.infoId, Item.infoType, Item.infoTypeName, Item.infoText))
                                             Next
                                         ElseIf DA.immediateInfo IsNot Nothing Then
-                                            For Each Item In DA.immediateInfo
+                                            For Each Item As immediateInfosRecord In DA.immediateInfo
                                                 .Info.Add(New ArticleInfo(Item.infoId, Item.infoTypeId, Item.infoTypeName, Item.infoText))
                                             Next
                                         End If
                                         If DA.articleAttributes IsNot Nothing Then
-                                            For Each Item In DA.articleAttributes
+                                            For Each Item As assignedArticleAttributs2Record In DA.articleAttributes
                                                 Dim Row As New ArticleAttribute(Item.attrName, Item.attrValue, Item.attrUnit, Item.attrType, Item.attrIsInterval)
                                                 .Attributes.Add(Row)
                                                 If Item.attrId = 33 Then ' engine codes
@@ -737,7 +737,7 @@ Namespace Articles
                                                 End If
                                             Next
                                         ElseIf DA.immediateAttributs IsNot Nothing Then
-                                            For Each Item In DA.immediateAttributs
+                                            For Each Item As immediateAttributs2Record In DA.immediateAttributs
                                                 Dim Row As New ArticleAttribute(Item.attrName, Item.attrValue, Item.attrUnit, Item.attrType, Item.attrIsInterval)
                                                 .Attributes.Add(Row)
                                                 If Item.attrId = 33 Then ' engine codes
@@ -780,7 +780,7 @@ Namespace Articles
                                                 With T
                                                     .BrandID = DA.directArticle.brandNo
                                                     .Text = Thumbnail.thumbFileName
-                                                    .URL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & Thumbnail.thumbDocId & "/1"
+                                                    .URL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & Thumbnail.thumbDocId & "/1"
                                                 End With
                                                 DestRow.Documents.Add(T)
                                                 Dim T2 As New ArticleDocument(Thumbnail.thumbDocId, "Thumbnail", DocumentSource.TecDOC,
@@ -788,7 +788,7 @@ Namespace Articles
                                                 With T2
                                                     .BrandID = DA.directArticle.brandNo
                                                     .Text = Thumbnail.thumbFileName
-                                                    .URL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & Thumbnail.thumbDocId & "/0"
+                                                    .URL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & Thumbnail.thumbDocId & "/0"
                                                 End With
                                                 DestRow.Documents.Add(T2)
                                                 AddedThumb.Add(Thumbnail.thumbDocId)
@@ -885,16 +885,16 @@ Namespace Articles
                                             .QtyPerPackingUnit = 1
                                         End If
                                         If DA.articleInfo IsNot Nothing Then
-                                            For Each Item In DA.articleInfo
+                                            For Each Item As assignedArticleInfosRecord In DA.articleInfo
                                                 .Info.Add(New ArticleInfo(Item.infoId, Item.infoType, Item.infoTypeName, Item.infoText))
                                             Next
                                         ElseIf DA.immediateInfo IsNot Nothing Then
-                                            For Each Item In DA.immediateInfo
+                                            For Each Item As immediateInfosRecord In DA.immediateInfo
                                                 .Info.Add(New ArticleInfo(Item.infoId, Item.infoTypeId, Item.infoTypeName, Item.infoText))
                                             Next
                                         End If
                                         If DA.articleAttributes IsNot Nothing Then
-                                            For Each Item In DA.articleAttributes
+                                            For Each Item As assignedArticleAttributs2Record In DA.articleAttributes
                                                 Dim Row As New ArticleAttribute(Item.attrName, Item.attrValue, Item.attrUnit, Item.attrType, Item.attrIsInterval)
                                                 .Attributes.Add(Row)
                                                 If Item.attrId = 33 Then ' engine codes
@@ -905,7 +905,7 @@ Namespace Articles
 
                                             Next
                                         ElseIf DA.immediateAttributs IsNot Nothing Then
-                                            For Each Item In DA.immediateAttributs
+                                            For Each Item As immediateAttributs2Record In DA.immediateAttributs
                                                 Dim Row As New ArticleAttribute(Item.attrName, Item.attrValue, Item.attrUnit, Item.attrType, Item.attrIsInterval)
                                                 .Attributes.Add(Row)
                                                 If Item.attrId = 33 Then ' engine codes
@@ -948,7 +948,7 @@ Namespace Articles
                                                 With T
                                                     .BrandID = DA.assignedArticle.brandNo
                                                     .Text = Thumbnail.thumbFileName
-                                                    .URL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & Thumbnail.thumbDocId & "/1"
+                                                    .URL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & Thumbnail.thumbDocId & "/1"
                                                 End With
                                                 DestRow.Documents.Add(T)
                                                 Dim T2 As New ArticleDocument(Thumbnail.thumbDocId, "Thumbnail", DocumentSource.TecDOC,
@@ -956,7 +956,7 @@ Namespace Articles
                                                 With T2
                                                     .BrandID = DA.assignedArticle.brandNo
                                                     .Text = Thumbnail.thumbFileName
-                                                    .URL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & Thumbnail.thumbDocId & "/0"
+                                                    .URL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & Thumbnail.thumbDocId & "/0"
                                                 End With
                                                 DestRow.Documents.Add(T2)
                                                 AddedThumb.Add(Thumbnail.thumbDocId)
@@ -1001,7 +1001,7 @@ Namespace Articles
                 With ArtDocument
                     .BrandID = Item.IDBrand
                     .Text = Doc.docFileName
-                    .URL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
+                    .URL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
                     If .Text Is Nothing OrElse .Text.Trim.Length = 0 Then
                         .Text = "(untitled document)"
                     End If
@@ -1013,7 +1013,7 @@ Namespace Articles
                 With ArtDocument
                     .BrandID = Item.IDBrand
                     .Text = Doc.docFileName
-                    .URL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
+                    .URL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
                     If .Text Is Nothing OrElse .Text.Trim.Length = 0 Then
                         .Text = "(untitled video)"
                     End If
@@ -1026,7 +1026,7 @@ Namespace Articles
                     With ArtDocument
                         .BrandID = Item.IDBrand
                         .Text = Doc.docFileName
-                        .URL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
+                        .URL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
                         If .Text Is Nothing OrElse .Text.Trim.Length = 0 Then
                             .Text = "(untitled document)"
                         End If
@@ -1038,7 +1038,7 @@ Namespace Articles
                     With ArtDocument
                         .BrandID = Item.IDBrand
                         .Text = Doc.docFileName
-                        .URL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
+                        .URL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
                         If .Text Is Nothing OrElse .Text.Trim.Length = 0 Then
                             .Text = "(untitled image)"
                         End If
@@ -1050,7 +1050,7 @@ Namespace Articles
                     With ArtDocument2
                         .BrandID = Item.IDBrand
                         .Text = Doc.docFileName
-                        .URL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & Doc.docId & "/" & "0"
+                        .URL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & Doc.docId & "/" & "0"
                         If .Text Is Nothing OrElse .Text.Trim.Length = 0 Then
                             .Text = "(untitled image)"
                         End If
@@ -1062,7 +1062,7 @@ Namespace Articles
                     With ArtDocument
                         .BrandID = Item.IDBrand
                         .Text = Doc.docFileName
-                        .URL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
+                        .URL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
                         If .Text Is Nothing OrElse .Text.Trim.Length = 0 Then
                             .Text = "(untitled video)"
                         End If
@@ -1074,7 +1074,7 @@ Namespace Articles
                     With ArtDocument
                         .BrandID = Item.IDBrand
                         .Text = Doc.docFileName
-                        .URL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
+                        .URL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & Doc.docId & "/" & "1"
                         If .Text Is Nothing OrElse .Text.Trim.Length = 0 Then
                             .Text = "(unknown file)"
                         End If
@@ -1086,7 +1086,7 @@ Namespace Articles
 
 
         Private Sub ValueKeysAppend()
-            For Each Item In ValueKeyInfoList
+            For Each Item As ValueKeyInfo In ValueKeyInfoList
                 For Each Row In Values
                     For Each Att As ArticleAttribute In Row.Attributes
                         With Att
@@ -1257,7 +1257,7 @@ Namespace Articles
             Select Case Client.Source
                 Case TecDocDataSource.OnLineCloud
                     Using myClient As New System.Net.WebClient
-                        Result = New IO.MemoryStream(myClient.DownloadData("http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & ID & "/" & "0"))
+                        Result = New IO.MemoryStream(myClient.DownloadData(Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & ID & "/" & "0"))
                     End Using
                 Case TecDocDataSource.OffLine
 

@@ -52,7 +52,7 @@ Namespace Vehicles
 		Private Sub ProcessModel(Options As ParamsByModel)
 			Try
 				Select Case Client.Source
-					Case ElvaLia.TecDOC.TecDocDataSource.OnLineCloud
+					Case ElvaLia.Data.TecDOC.TecDocDataSource.OnLineCloud
 						Dim p As New Ixleza.ElvaLia.Data.TecDOC.Proxy.vehicleIdsByCriteriaRequest() With {
 							.provider = Client.SOAPProvider,
 							.lang = Options.Language.ToString(),
@@ -82,7 +82,7 @@ Namespace Vehicles
 						Next
 						' No engines exist in the list until the queued actions have run.
 						RunActions()
-					Case ElvaLia.TecDOC.TecDocDataSource.OffLine
+					Case ElvaLia.Data.TecDOC.TecDocDataSource.OffLine
 						Using cmd As New ElvaLia.SQLClient.SQLCommand(Client.SQLConnection)
 							' An unknown language ISO code yields -1, so every description join
 							' finds nothing and name columns come back null. The LEFT JOINs still
@@ -142,7 +142,7 @@ Namespace Vehicles
 		Private Sub ProcessNumberPlate(Options As ParamsByNumberPlate)
 			Try
 				Select Case Client.Source
-					Case ElvaLia.TecDOC.TecDocDataSource.OnLineCloud
+					Case ElvaLia.Data.TecDOC.TecDocDataSource.OnLineCloud
 						Dim tmp As New List(Of Integer?)
 						' French plates use a separate call that needs end-customer credentials, a
 						' fixed FR country and a lowercase language. All other systems use the
@@ -195,7 +195,7 @@ Namespace Vehicles
 							AddAction(Sub() LoadEnginesInternal(i), "LoadEnginesInternal")
 						Next
 						RunActions()
-					Case ElvaLia.TecDOC.TecDocDataSource.OffLine
+					Case ElvaLia.Data.TecDOC.TecDocDataSource.OffLine
 
 				End Select
 			Catch ex As Exception
@@ -205,7 +205,7 @@ Namespace Vehicles
 		Private Sub ProcessKType(Options As ParamsByKType)
 			Try
 				Select Case Client.Source
-					Case ElvaLia.TecDOC.TecDocDataSource.OnLineCloud
+					Case ElvaLia.Data.TecDOC.TecDocDataSource.OnLineCloud
 						Dim p As New Proxy.vehicleIdsByKTypeNumberRequest
 						Dim r As Proxy.vehicleIdsByKTypeNumberResponse
 						With p
@@ -230,7 +230,7 @@ Namespace Vehicles
 							AddAction(Sub() LoadEnginesInternal(i), "LoadEnginesInternal")
 						Next
 						RunActions()
-					Case ElvaLia.TecDOC.TecDocDataSource.OffLine
+					Case ElvaLia.Data.TecDOC.TecDocDataSource.OffLine
 
 				End Select
 			Catch ex As Exception
@@ -243,7 +243,7 @@ Namespace Vehicles
 		''' </summary>
 		Private Sub LoadEnginesInternal(CarIDs As List(Of Integer?))
 			Select Case Client.Source
-				Case ElvaLia.TecDOC.TecDocDataSource.OnLineCloud
+				Case ElvaLia.Data.TecDOC.TecDocDataSource.OnLineCloud
 					Dim p As New Proxy.vehicleByIds4Request
 					With p
 						.provider = Client.SOAPProvider
@@ -322,7 +322,7 @@ Namespace Vehicles
 											End If
 
 											.PictureID = i.vehicleDocId
-											.PictureURL = "http://webservice.tecalliance.services/pegasus-3-0/documents/" & Client.SOAPProvider & "/" & i.vehicleDocId & "/0"
+											.PictureURL = Client.SOAPDocumentsAddress & Client.SOAPProvider & "/" & i.vehicleDocId & "/0"
 										End With
 										TryAdd(e.ID, e)
 									End If
@@ -330,7 +330,7 @@ Namespace Vehicles
 							End If
 						Next
 					End With
-				Case ElvaLia.TecDOC.TecDocDataSource.OffLine
+				Case ElvaLia.Data.TecDOC.TecDocDataSource.OffLine
 			End Select
 		End Sub
 
@@ -414,7 +414,7 @@ Namespace Vehicles
 
 	Public Class ManufacturerList
 
-		Inherits ElvaLia.Data.TecDOC.ManufacturerList(Of Params)
+		Inherits ElvaLia.Data.TecDOC.Vehicles.ManufacturerList(Of Params)
 
 		Public Sub New(Options As Params)
 			MyBase.New(Options)

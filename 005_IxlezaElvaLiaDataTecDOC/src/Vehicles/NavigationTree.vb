@@ -135,7 +135,7 @@ Namespace Vehicles
                         'Make request and process response
                         Dim ChildNodesResponse As Proxy.childNodesAllLinkingTarget2Response = Client.SOAP.getChildNodesAllLinkingTarget2(ChildNodesRequest)
                         If ChildNodesResponse.data IsNot Nothing Then
-                            For Each item In ChildNodesResponse.data
+                            For Each item As Proxy.childNodesAllLinkingTarget2Record In ChildNodesResponse.data
                                 ' Parent IDs below 1 become -1 so Root treats the node as top
                                 ' level.
                                 Dim TreeBranch As NavigationTreeNode = New NavigationTreeNode(Me, item.assemblyGroupNodeId, If(item.parentNodeId < 1, -1, item.parentNodeId), item.assemblyGroupName)

@@ -66,7 +66,7 @@ Namespace Articles.Applications
                                 ' Pairs from every returned record are flattened into one list for
                                 ' this maker.
                                 For Each record In Response2.data
-                                    For Each Item In record.articleLinkages
+                                    For Each Item As Proxy.articleLinkagesRecord In record.articleLinkages
                                         Dim Pair As New Proxy.linkedArticlePair
                                         Pair.articleLinkId = Item.articleLinkId
                                         Pair.linkingTargetId = Item.linkingTargetId
@@ -192,7 +192,7 @@ Namespace Articles.Applications
             Request.linkedArticlePairs = Pairs.ToArray
             Response = Client.SOAP.getArticleLinkedAllLinkingTargetsByIds3(Request)
 
-            For Each item In Response.data
+            For Each item As Proxy.articleLinkedAllLinkingTargetsByIds3Record In Response.data
                 For Each brand In item.linkedVehicles
 
                     Dim RItem As New Application
