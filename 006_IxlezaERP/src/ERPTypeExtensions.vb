@@ -10,30 +10,37 @@ Public Module ERPTypeExtensions
     ''' The Extended overloads look up SQLTable.SQLColumn by ID for values outside the enum, instead
     ''' of showing a fixed label.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension()>
     Public Function SQLAppendEnumExtended(Of Enumeration)(Value As String, Field As String, SQLTable As String, SQLColumn As String) As String
         Return Value & vbCrLf & SQLField(Of Enumeration)(Field, "", Session.Info.Language, SQLTable, SQLColumn)
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function SQLAppendEnumExtended(Of Enumeration)(Value As String, Field As String, FieldAlias As String, SQLTable As String, SQLColumn As String) As String
         Return Value & vbCrLf & SQLField(Of Enumeration)(Field, FieldAlias, Session.Info.Language, SQLTable, SQLColumn)
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function SQLAppendEnumExtended(Of Enumeration)(Value As String, Field As String, FieldAlias As String, Lang As ElvaLia.Culture.Languages, SQLTable As String, SQLColumn As String) As String
         Return Value & vbCrLf & SQLField(Of Enumeration)(Field, FieldAlias, Lang, SQLTable, SQLColumn)
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function SQLAppendEnum(Of Enumeration)(Value As String, Field As String) As String
         Return Value & vbCrLf & SQLField(Of Enumeration)(Field)
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function SQLAppendEnum(Of Enumeration)(Value As String, Field As String, FieldAlias As String) As String
         Return Value & vbCrLf & SQLField(Of Enumeration)(Field, FieldAlias)
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function SQLAppendEnum(Of Enumeration)(Value As String, Field As String, Lang As ElvaLia.Culture.Languages) As String
         Return Value & vbCrLf & SQLField(Of Enumeration)(Field, "", Lang)
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function SQLAppendEnum(Of Enumeration)(Value As String, Field As String, FieldAlias As String, Lang As ElvaLia.Culture.Languages) As String
         Return Value & vbCrLf & SQLField(Of Enumeration)(Field, FieldAlias, Lang)
     End Function

@@ -583,5 +583,6 @@ Namespace Config
 		''' gets 8111033.
 		''' </summary>
 		ShowBankInformationsInRegistrationForm
+		B2CDefaultTransportService
 	End Enum
 End Namespace

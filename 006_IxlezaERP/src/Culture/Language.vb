@@ -22,21 +22,21 @@ Public Class Language
             Dim CImage() As Byte = Nothing
 
 
-            If l = Languages.Czech Then : CImage = My.Resources.Resources.cz
-            ElseIf l = Languages.Slovak Then : CImage = My.Resources.Resources.sk
-            ElseIf l = Languages.Polish Then : CImage = My.Resources.Resources.pl
-            ElseIf l = Languages.English Then : CImage = My.Resources.Resources.us
-            ElseIf l = Languages.German Then : CImage = My.Resources.Resources.de
-            ElseIf l = Languages.Hungarian Then : CImage = My.Resources.Resources.hu
-            ElseIf l = Languages.Arabian Then : CImage = My.Resources.Resources.ar
-            ElseIf l = Languages.Bulgarian Then : CImage = My.Resources.Resources.bg
-            ElseIf l = Languages.Slovenian Then : CImage = My.Resources.Resources.si
-            ElseIf l = Languages.Serbian Then : CImage = My.Resources.Resources.sr
-            ElseIf l = Languages.French Then : CImage = My.Resources.Resources.fr
-            ElseIf l = Languages.Russian Then : CImage = My.Resources.Resources.ru
-            ElseIf l = Languages.Latvian Then : CImage = My.Resources.Resources.lv
-            ElseIf l = Languages.Lithuian Then : CImage = My.Resources.Resources.lt
-            ElseIf l = Languages.Croatian Then : CImage = My.Resources.Resources.hr
+            If l = Languages.cs Then : CImage = My.Resources.Resources.cz
+            ElseIf l = Languages.sk Then : CImage = My.Resources.Resources.sk
+            ElseIf l = Languages.pl Then : CImage = My.Resources.Resources.pl
+            ElseIf l = Languages.en Then : CImage = My.Resources.Resources.us
+            ElseIf l = Languages.de Then : CImage = My.Resources.Resources.de
+            ElseIf l = Languages.hu Then : CImage = My.Resources.Resources.hu
+            ElseIf l = Languages.ar Then : CImage = My.Resources.Resources.ar
+            ElseIf l = Languages.bg Then : CImage = My.Resources.Resources.bg
+            ElseIf l = Languages.sl Then : CImage = My.Resources.Resources.si
+            ElseIf l = Languages.sr Then : CImage = My.Resources.Resources.sr
+            ElseIf l = Languages.fr Then : CImage = My.Resources.Resources.fr
+            ElseIf l = Languages.ru Then : CImage = My.Resources.Resources.ru
+            ElseIf l = Languages.lv Then : CImage = My.Resources.Resources.lv
+            ElseIf l = Languages.lt Then : CImage = My.Resources.Resources.lt
+            ElseIf l = Languages.hr Then : CImage = My.Resources.Resources.hr
             Else : CImage = Nothing
             End If
             If CImage Is Nothing Then Return Nothing

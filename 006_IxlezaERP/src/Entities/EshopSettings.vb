@@ -1,6 +1,6 @@
-Imports Ixleza.ERP.Orders
+Imports Ixleza.ERP.Entities.Orders
 Imports Ixleza.ERP.Payments
-Imports Ixleza.ERP.Search
+Imports Ixleza.ERP.Entities.Search
 Imports Ixleza.ERP.Config
 Imports Ixleza.ERP.Entities.Seo
 Imports Ixleza.ElvaLia.Culture
@@ -503,7 +503,7 @@ Namespace Entities
         ''' <summary>
         ''' Not set by the constructor, so it holds the default value of its type until configured.
         ''' </summary>
-        Property DeliveryTimeView As UISetting.DeliveryTimeViews
+        Property DeliveryTimeView As UserSettings.DeliveryTimeViews
 
         Property SmartSearchWSUrlAddress As String
         ''' <summary>

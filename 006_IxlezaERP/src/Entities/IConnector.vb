@@ -301,11 +301,11 @@ Namespace Entities
         ''' engineID, parentalNodeID and shortcutID are Long, while customerID and generalProfileID
         ''' are Integer.
         ''' </summary>
-        Function GetConstructionGroups(customerID As Integer, isLogged As Boolean, language As ElvaLia.Culture.Languages, generalProfileID As Integer, engineID As Long, searchPhrase As String, parentalNodeID As Long, shortcutID As Long, fullCategoryIDsPath As String, targetType As Catalogs.TecDOC.TecDocTargetType) As Categories
+        Function GetConstructionGroups(customerID As Integer, isLogged As Boolean, language As ElvaLia.Culture.Languages, generalProfileID As Integer, engineID As Long, searchPhrase As String, parentalNodeID As Long, shortcutID As Long, fullCategoryIDsPath As String, targetType As ElvaLia.Catalogs.TecDOC.TecDocTargetType) As Categories
         ''' <summary>
         ''' engineID is Long here as well. parentID defaults to -1.
         ''' </summary>
-        Function GetCustomConstructionGroups(treeProfileID As Integer, engineID As Long, targetType As Catalogs.TecDOC.TecDocTargetType, Optional parentID As Integer = -1) As Categories
+        Function GetCustomConstructionGroups(treeProfileID As Integer, engineID As Long, targetType As ElvaLia.Catalogs.TecDOC.TecDocTargetType, Optional parentID As Integer = -1) As Categories
         Function GetDeliveryTimesToBranch(type As DeliveryTimesToBranch.Type) As DeliveryTimesToBranch
         Sub UpdateCustomerAfterFirstOrder(customerID As Integer, billingInformation As BillingInformation, branchID As Integer, userSettings As UserSettings, isShippingAddressDifferent As Boolean, transportMethodID As Integer, personalPickBranchID As Integer, sendOrderConfirmation As Boolean, orderConfirmationEmail As String, googleID As String)
         ''' <summary>

@@ -1,6 +1,6 @@
 Imports Ixleza.ERP.Documents.Orders
 Imports Ixleza.ERP.Entities.XsltDataSources
-Imports Ixleza.ERP.Orders
+Imports Ixleza.ERP.Entities.Orders
 Imports Ixleza.ERP.Payments
 
 Namespace Entities

@@ -9,7 +9,7 @@ Public Class TranslationItem
     Public Property Key As String
     Public Property OriginalText As String
     Public Property Text As String
-    Public Property Language As Culture.Languages
+    Public Property Language As ElvaLia.Culture.Languages
 
 #End Region
 
@@ -19,7 +19,7 @@ Public Class TranslationItem
     ''' OriginalText stays Nothing here. Use the other constructor when the untranslated text has to
     ''' travel with the entry.
     ''' </summary>
-    Public Sub New(id As Integer, key As String, text As String, language As Culture.Languages)
+    Public Sub New(id As Integer, key As String, text As String, language As ElvaLia.Culture.Languages)
         Me.ID = id
         Me.Key = key
         Me.Text = text

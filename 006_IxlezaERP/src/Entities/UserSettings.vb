@@ -1,5 +1,5 @@
 Imports System
-Imports Ixleza.ERP.Orders
+Imports Ixleza.ERP.Entities.Orders
 Imports System.Runtime.Serialization
 Imports Ixleza.ElvaLia
 Imports Ixleza.ElvaLia.Culture
@@ -79,8 +79,8 @@ Public Class UserSettings
   Public Property Branch As Branch = New Branch()
   Public Property Branches As Branches
   Public Property DefaultManufacturersView As DefaultManufacturersViews
-  Public Property DefaultProductSorting As Catalog.CatalogResult.Sorting = Catalog.CatalogResult.Sorting._NA
-  Public Property DefaultProductViewMode As Catalog.CatalogResult.ViewModes = Catalog.CatalogResult.ViewModes._NA
+  Public Property DefaultProductSorting As CatalogResult.Sorting = CatalogResult.Sorting._NA
+  Public Property DefaultProductViewMode As CatalogResult.ViewModes = CatalogResult.ViewModes._NA
   Public Property AreOtherTecDocNumbersUsed As Boolean
   Public Property IsOnStockOnlyVisible As Boolean
   Public Property IsPurchasePricePriorizedToDisplay As Boolean

@@ -10,7 +10,7 @@ Namespace Config.Global
     ''' </summary>
     Public Shared Sub ResetConfigurationCache(ConfigurationID As ConfigurationID)
       Try
-        Using cmd As New SQLCommand
+        Using cmd As New ElvaLia.SQLClient.SQLCommand
           cmd.CommandText = $" 
 	DECLARE @ConfigurationID INT = {CInt(ConfigurationID)} 
 	
@@ -25,7 +25,7 @@ Namespace Config.Global
           cmd.ExecuteNonQuery(3)
         End Using
       Catch ex As Exception
-        Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod())
+        Errors.Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod())
       End Try
     End Sub
 
@@ -40,7 +40,7 @@ Namespace Config.Global
         ' query.
         If LastLoaded = Nothing Then Return True
 
-        Using cmd As New SQLCommand
+        Using cmd As New ElvaLia.SQLClient.SQLCommand
           cmd.CommandText = $" 
 	DECLARE @ConfigurationID INT = {CInt(ConfigurationID)} 
 	
@@ -60,7 +60,7 @@ Namespace Config.Global
         End Using
 
       Catch ex As Exception
-        Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod())
+        Errors.Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod())
         ' On error the cached configuration is treated as still current.
         Return False
       End Try

@@ -2,7 +2,7 @@ Imports Ixleza.ERP.Culture
 
 Namespace Culture.Maintenance
 Public Class CountrySynchronizer
-    Inherits Processing.b
+    Inherits Processing.ProcessAsyncEx
 
     Public Sub New()
         MyBase.New(True, "Country snychornizing", False, Processing.PerformanceImpact.low)

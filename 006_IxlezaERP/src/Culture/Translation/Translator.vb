@@ -160,28 +160,28 @@ Public Class Translator
     ''' Default texts passed in by callers are in this language. Lookups for it return that text
     ''' without touching any file.
     ''' </summary>
-    Public Shared ReadOnly Property BasicLanguage As Languages = Languages.cs_CZ
+    Public Shared ReadOnly Property BasicLanguage As Languages = Languages.cs
 
     Public Shared Function GetV8Language(ByVal lang As Languages) As LanguagesV8
         Select Case lang
-            Case Languages.cs_CZ : Return LanguagesV8.CZ
-            Case Languages.pl_PL : Return LanguagesV8.PL
-            Case Languages.sk_SK : Return LanguagesV8.SK
-            Case Languages.en_US : Return LanguagesV8.EN
-            Case Languages.nl_NL : Return LanguagesV8.NL
-            Case Languages.de_DE : Return LanguagesV8.DE
-            Case Languages.hu_HU : Return LanguagesV8.HU
-            Case Languages.ru_RU : Return LanguagesV8.RU
-            Case Languages.et_EE : Return LanguagesV8.ET
-            Case Languages.lv_LV : Return LanguagesV8.LV
-            Case Languages.lt_LT : Return LanguagesV8.LT
-            Case Languages.ar_AR : Return LanguagesV8.AR
-            Case Languages.fr_CA : Return LanguagesV8.FR
-            Case Languages.it_IT : Return LanguagesV8.IT
-            Case Languages.pt_PT : Return LanguagesV8.PT
-            Case Languages.ro_RO : Return LanguagesV8.RO
-            Case Languages.es_ES : Return LanguagesV8.ES
-            Case Languages.tr_TR : Return LanguagesV8.TR
+            Case Languages.cs : Return LanguagesV8.CZ
+            Case Languages.pl : Return LanguagesV8.PL
+            Case Languages.sk : Return LanguagesV8.SK
+            Case Languages.en : Return LanguagesV8.EN
+            Case Languages.nl : Return LanguagesV8.NL
+            Case Languages.de : Return LanguagesV8.DE
+            Case Languages.hu : Return LanguagesV8.HU
+            Case Languages.ru : Return LanguagesV8.RU
+            Case Languages.et : Return LanguagesV8.ET
+            Case Languages.lv : Return LanguagesV8.LV
+            Case Languages.lt : Return LanguagesV8.LT
+            Case Languages.ar : Return LanguagesV8.AR
+            Case Languages.fr : Return LanguagesV8.FR
+            Case Languages.it : Return LanguagesV8.IT
+            Case Languages.pt : Return LanguagesV8.PT
+            Case Languages.ro : Return LanguagesV8.RO
+            Case Languages.es : Return LanguagesV8.ES
+            Case Languages.tr : Return LanguagesV8.TR
             Case Else : Return LanguagesV8._NA
         End Select
     End Function
@@ -566,11 +566,11 @@ Public Class Translator
 
     Public Shared ReadOnly Property LastUsedLanguage As Languages
         Get
-            ' When no UI is set, this falls back to cs_CZ.
+            ' When no UI is set, this falls back to cs.
             If UI IsNot Nothing Then
                 Return UI.LastUsedLanguage
             Else
-                Return Languages.cs_CZ
+                Return Languages.cs
             End If
         End Get
     End Property

@@ -9,7 +9,7 @@ Namespace Database.Maintenance
     ''' and the next one runs.
     ''' </summary>
     Public Class Engine
-        Inherits Processing.b
+        Inherits Processing.ProcessAsyncEx
         ''' <summary>
         ''' Process reads Config without a check, so the constructor must receive a non-Nothing
         ''' configuration.

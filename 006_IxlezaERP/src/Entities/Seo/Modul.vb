@@ -137,8 +137,8 @@ Namespace Entities.Seo
                 'Pokud je text prázdný, zkusíme jej hledat v globalií locializaci
                 If String.IsNullOrWhiteSpace(result) Then
                     'Zkusíme najít globální mutaci
-                    If text.ContainsKey(Languages.None) Then
-                        result = text.First(Function(x) x.Key = Languages.None).Value
+                    If text.ContainsKey(Languages._NA) Then
+                        result = text.First(Function(x) x.Key = Languages._NA).Value
                     End If
                 End If
             End If
@@ -429,7 +429,7 @@ Namespace Entities.Seo
         ''' <param name="isIndexable"></param>
         ''' <returns></returns>
         Public Function GetMetaRobots(isPremium As Boolean, isFollow As Boolean, isIndexable As Boolean, currentLanguage As Languages, defaultLanguage As Languages) As String
-            If isPremium And (currentLanguage = defaultLanguage Or currentLanguage = Languages.None) Then
+            If isPremium And (currentLanguage = defaultLanguage Or currentLanguage = Languages._NA) Then
                 Dim nofollow As String = "nofollow"
                 Dim noindex As String = "noindex"
                 If isFollow Then
@@ -568,7 +568,7 @@ Namespace Entities.Seo
             Return result.ToString
         End Function
 
-        Public Function GetSchemaBreadcrumbList(breadcrumbList As Entities.Pages.Breadcrumbs, url As System.Uri) As String
+        Public Function GetSchemaBreadcrumbList(breadcrumbList As Entities.Breadcrumbs, url As System.Uri) As String
             Dim result As New System.Text.StringBuilder
             result.Append("""@type"": ""BreadcrumbList"",")
             result.Append("""itemListElement"":[")
@@ -1722,7 +1722,7 @@ Namespace Entities.Seo
                     result.Add(template.Key, template.Value)
                 Next
                 'Kontrola, zda existují doplňky z Defaultu
-                If Not result.ContainsKey(Languages.None) Then
+                If Not result.ContainsKey(Languages._NA) Then
                     For Each template In defaultSeoTagTemplate
                         result.Add(template.Key, template.Value)
                     Next

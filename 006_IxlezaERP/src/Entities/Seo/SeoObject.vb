@@ -12,19 +12,19 @@ Namespace Entities.Seo
         End Sub
 
         ''' <summary>
-        ''' Stores each text only under the Languages.All key, while ContentTitle,
+        ''' Stores each text only under the Languages._NA key, while ContentTitle,
         ''' ContentTitleTecDoc, Perex and ImgTitle stay Nothing. Each list is new, so Add cannot
         ''' meet a duplicate key.
         ''' </summary>
         Public Sub New(title As String, description As String, thumbURL As String, fbTitle As String, fbDescription As String, fbThumbURL As String)
             Me.Title = New SortedList(Of ElvaLia.Culture.Languages, String)
-            Me.Title.Add(ElvaLia.Culture.Languages.All, title)
+            Me.Title.Add(ElvaLia.Culture.Languages._NA, title)
             Me.Description = New SortedList(Of ElvaLia.Culture.Languages, String)
-            Me.Description.Add(ElvaLia.Culture.Languages.All, description)
+            Me.Description.Add(ElvaLia.Culture.Languages._NA, description)
             Me.FBTitle = New SortedList(Of ElvaLia.Culture.Languages, String)
-            Me.FBTitle.Add(ElvaLia.Culture.Languages.All, fbTitle)
+            Me.FBTitle.Add(ElvaLia.Culture.Languages._NA, fbTitle)
             Me.FBDescription = New SortedList(Of ElvaLia.Culture.Languages, String)
-            Me.FBDescription.Add(ElvaLia.Culture.Languages.All, fbDescription)
+            Me.FBDescription.Add(ElvaLia.Culture.Languages._NA, fbDescription)
             ' Thumbnail URLs are single strings, not per-language lists.
             Me.ThumbURL = thumbURL
             Me.FBThumbURL = fbThumbURL

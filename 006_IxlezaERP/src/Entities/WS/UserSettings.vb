@@ -25,7 +25,7 @@ Namespace Entities.WS
 		<DataMember()>
 		Public Property CompanyName As String
 		<DataMember()>
-		Public Property PreferredLanguage As Languages = Languages.Default
+		Public Property PreferredLanguage As Languages = Languages._NA
 		<DataMember()>
 		Public Property CurrencyID As Integer
 		<DataMember()>

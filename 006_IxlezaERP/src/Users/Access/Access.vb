@@ -98,7 +98,7 @@ Namespace Users.Access
             If Not IgnoreInterfaceMode Then
                 If Session.Info.User.IsSupervisor Or Session.Info.User.InterfaceType = InterfaceTypes.Server Then Return True
             Else
-                If Ixleza.ERP.UserAccount.Supervisor(IDUcetUzivatele) Then Return True
+                If Ixleza.ERP.Users.UserAccount.Supervisor(IDUcetUzivatele) Then Return True
             End If
 
             Try
@@ -111,7 +111,7 @@ Namespace Users.Access
 
                     ' With (nolock), rows from uncommitted transactions are read, so a right being
                     ' granted or revoked at that moment may already count.
-                    B.CommandText = "SELECT * from  UZIVATELE_Opravneni with (nolock) WHERE          ID_Uzivatel=" & Ixleza.ERP.UserAccount.IDGroup(IDUcetUzivatele) & " AND                ID_Opravneni=" & IDOpravneni
+                    B.CommandText = "SELECT * from  UZIVATELE_Opravneni with (nolock) WHERE          ID_Uzivatel=" & Ixleza.ERP.Users.UserAccount.IDGroup(IDUcetUzivatele) & " AND                ID_Opravneni=" & IDOpravneni
                     R = B.ExecuteReader
                     If R.Read Then
                         Res = True

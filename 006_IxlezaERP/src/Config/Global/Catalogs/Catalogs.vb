@@ -77,9 +77,9 @@ Namespace Config.Global.Catalogs
         <Category("")>
         <Description("Služba inteligentního rozpoznávání vzorů hledání")>
         <CustomConverter(CustomConverters.ExpandableClassConverter)>
-        Public ReadOnly Property SmartSearch As Config.[Global].Basic.SmartSearch
+        Public ReadOnly Property SmartSearch As Config.[Global].Catalogs.SmartSearch
             Get
-                Return Configuration(Of Config.[Global].Basic.SmartSearch).Inherit(Me)
+                Return Configuration(Of Config.[Global].Catalogs.SmartSearch).Inherit(Me)
             End Get
         End Property
 

@@ -41,14 +41,14 @@ Namespace Config.Global.Catalogs
         <DisplayName("Výchozí jazyk")>
         <Category("Uživatelské rozhraní")>
         <Description("Volba 'Výchozí jazyk' = použije se aktuální jazyk systému")>
-        Public Property DefaultLanguage() As Culture.Languages
+        Public Property DefaultLanguage() As ElvaLia.Culture.Languages
             Get
                 ' Returns -1 when nothing is stored. Per the description, the "Výchozí jazyk"
                 ' choice means the current system language is used. The setter stores the enum as
                 ' its integer value.
                 Return GetValueInteger(700101002, -1)
             End Get
-            Set(ByVal value As Culture.Languages)
+            Set(ByVal value As ElvaLia.Culture.Languages)
                 SetValueInteger(700101002, value)
             End Set
         End Property

@@ -70,11 +70,11 @@ Namespace Config.Global.Currencies
         <Category("")>
         <Description("POZOR: Základní menu systému již za provozou nelze měnit. Taková změna by vedla k nekonzistenci již pořízených dat v systému.")>
         <CustomConverter(CustomConverters.EnumDescConverter)>
-        Public Property SystemCurrrency As Culture.Currencies
+        Public Property SystemCurrrency As ElvaLia.Culture.Currencies
             Get
-                Return GetValueInteger(8, Culture.Currencies._NA)
+                Return GetValueInteger(8, ElvaLia.Culture.Currencies._notset)
             End Get
-            Set(value As Culture.Currencies)
+            Set(value As ElvaLia.Culture.Currencies)
                 SetValueInteger(8, value)
             End Set
         End Property
@@ -84,9 +84,9 @@ Namespace Config.Global.Currencies
         ''' value's text form is converted to Int32 before it becomes the enum.
         ''' </summary>
         <Browsable(False)>
-        Public ReadOnly Property SystemCurrrencyDynamicLoad As Culture.Currencies
+        Public ReadOnly Property SystemCurrrencyDynamicLoad As ElvaLia.Culture.Currencies
             Get
-                Return LoadValueSpecific(8, Culture.Currencies._NA).Value.ToString.ToInt32
+                Return LoadValueSpecific(8, ElvaLia.Culture.Currencies._notset).Value.ToString.ToInt32
             End Get
         End Property
 
@@ -115,9 +115,9 @@ Namespace Config.Global.Currencies
         <Description("")>
         Property ObdobiKurzu() As Perioda
             Get
-                Dim iResult As Integer = GetValueInteger(19900119, Perioda.Mesicne)
+                Dim iResult As Integer = GetValueInteger(19900119, Perioda.Mesic)
                 ' Any stored value of 0 or below, e.g. unset or -1, reads as Mesicne.
-                Return If(iResult > 0, CType(iResult, Perioda), Perioda.Mesicne)
+                Return If(iResult > 0, CType(iResult, Perioda), Perioda.Mesic)
             End Get
             Set(ByVal e As Perioda)
                 SetValueInteger(19900119, e)

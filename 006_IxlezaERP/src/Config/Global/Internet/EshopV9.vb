@@ -492,13 +492,13 @@ ConfigurableByBranch()>
     <Description("")>
     <CustomEditor(CustomEditors.XMLEditorLocalizable),
      CustomConverter(CustomConverters.XMLConverterLocalizable)>
-    Public Property OrderConfirmationPageXSLT As CMS.HTMLPage
+    Public Property OrderConfirmationPageXSLT As Config.HTMLPage
         Get
             ' The template is stored per branch by passing IDBranch explicitly, so every branch
             ' keeps its own template under the same key.
             Return GetValueHTML(8110760, IDBranch)
         End Get
-        Set(value As CMS.HTMLPage)
+        Set(value As Config.HTMLPage)
             SetValueHTML(8110760, value, IDBranch)
         End Set
     End Property
@@ -510,12 +510,12 @@ ConfigurableByBranch()>
     <Description("")>
     <CustomEditor(CustomEditors.XMLEditorLocalizable),
      CustomConverter(CustomConverters.XMLConverterLocalizable)>
-    Public Property OrderConfirmationEmailXSLT As CMS.HTMLPage
+    Public Property OrderConfirmationEmailXSLT As Config.HTMLPage
         Get
             ' Per-branch template via IDBranch, separate from the page template above by its key.
             Return GetValueHTML(8110761, IDBranch)
         End Get
-        Set(value As CMS.HTMLPage)
+        Set(value As Config.HTMLPage)
             SetValueHTML(8110761, value, IDBranch)
         End Set
     End Property
@@ -527,12 +527,12 @@ ConfigurableByBranch()>
     <Description("")>
     <CustomEditor(CustomEditors.XMLEditorLocalizable),
      CustomConverter(CustomConverters.XMLConverterLocalizable)>
-    Public Property PaymentGatewayConfirmationEmailXSLT As CMS.HTMLPage
+    Public Property PaymentGatewayConfirmationEmailXSLT As Config.HTMLPage
         Get
             ' Per-branch template, read and written with IDBranch like the other XSLT settings.
             Return GetValueHTML(8110826, IDBranch)
         End Get
-        Set(value As CMS.HTMLPage)
+        Set(value As Config.HTMLPage)
             SetValueHTML(8110826, value, IDBranch)
         End Set
     End Property
@@ -2458,12 +2458,12 @@ ConfigurableByBranch()>
     <Description("")>
     <CustomEditor(CustomEditors.XMLEditorLocalizable),
      CustomConverter(CustomConverters.XMLConverterLocalizable)>
-    Public Property ForgottenPasswordEmailXSLT As CMS.HTMLPage
+    Public Property ForgottenPasswordEmailXSLT As Config.HTMLPage
         Get
             ' Per-branch template passed with IDBranch.
             Return GetValueHTML(8110837, IDBranch)
         End Get
-        Set(value As CMS.HTMLPage)
+        Set(value As Config.HTMLPage)
             SetValueHTML(8110837, value, IDBranch)
         End Set
     End Property
@@ -2475,12 +2475,12 @@ ConfigurableByBranch()>
     <Description("")>
     <CustomEditor(CustomEditors.XMLEditorLocalizable),
      CustomConverter(CustomConverters.XMLConverterLocalizable)>
-    Public Property RegistrationEmailXSLT As CMS.HTMLPage
+    Public Property RegistrationEmailXSLT As Config.HTMLPage
         Get
             ' Per-branch template passed with IDBranch.
             Return GetValueHTML(8110838, IDBranch)
         End Get
-        Set(value As CMS.HTMLPage)
+        Set(value As Config.HTMLPage)
             SetValueHTML(8110838, value, IDBranch)
         End Set
     End Property
@@ -2492,12 +2492,12 @@ ConfigurableByBranch()>
     <Description("")>
     <CustomEditor(CustomEditors.XMLEditorLocalizable),
      CustomConverter(CustomConverters.XMLConverterLocalizable)>
-    Public Property SubscriptionEmailXSLT As CMS.HTMLPage
+    Public Property SubscriptionEmailXSLT As Config.HTMLPage
         Get
             ' Per-branch template passed with IDBranch.
             Return GetValueHTML(8111022, IDBranch)
         End Get
-        Set(value As CMS.HTMLPage)
+        Set(value As Config.HTMLPage)
             SetValueHTML(8111022, value, IDBranch)
         End Set
     End Property
@@ -2537,12 +2537,12 @@ ConfigurableByBranch()>
     <Category("Uživatelské prostředí")>
     <Description("")>
     <CustomConverter(CustomConverters.EnumDescConverter)>
-    Public Property DeliveryTimeViews As DeliveryTimeViews
+    Public Property DeliveryTimeViews As UserSettings.DeliveryTimeViews
         Get
             ' Integer-backed enum with 1 as the unset default rather than 0.
             Return GetValueInteger(8111019, 1)
         End Get
-        Set(value As DeliveryTimeViews)
+        Set(value As UserSettings.DeliveryTimeViews)
             SetValueInteger(8111019, value)
         End Set
     End Property
@@ -3057,13 +3057,13 @@ ConfigurableByBranch()>
     <Description("")>
     <CustomEditor(CustomEditors.FileSystemEditor),
      CustomConverter(CustomConverters.FileSystemConverter)>
-    Public Property GeneralTermsFiles As ElvaLia.Misc.File
+    Public Property GeneralTermsFiles As Config.File
         Get
             ' The file is stored per branch by passing IDBranch explicitly, in addition to the
             ' key.
             Return GetValueFile(8110543, IDBranch)
         End Get
-        Set(value As ElvaLia.Misc.File)
+        Set(value As Config.File)
             SetValueFile(8110543, value, IDBranch)
         End Set
     End Property

@@ -1013,7 +1013,7 @@ Namespace Config.Global.Localization
         ''' The getter ignores the Currency argument. Every currency reads the general
         ''' CurrencyDigits value, including its fallback to 2.
         ''' </summary>
-        Public Property CurrencyDigits(Currency As Currencies) As Integer
+        Public Property CurrencyDigits(Currency As ElvaLia.Culture.Currencies) As Integer
             Get
                 Return CurrencyDigits
             End Get

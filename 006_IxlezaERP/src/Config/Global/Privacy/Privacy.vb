@@ -15,13 +15,13 @@ Public Class Privacy : Inherits Configuration(Of Privacy)
     <System.ComponentModel.Description("Dokument, vysvětlující způsob využívání cookies.")>
     <CustomEditor(CustomEditors.HTMLEditorLocalizable)>
     <CustomConverter(CustomConverters.HTMLConverterLocalizable)>
-    Public Property GDPRCookies As Ixleza.ElvaLia.Culture.HTMLPage
+    Public Property GDPRCookies As Config.HTMLPage
         Get
             ' Each document has its own fixed key, shared by its getter and setter. Changing a key
             ' leaves the text already saved under the old key unreachable.
             Return ConfigurationRepository.GetValueHTML(108110088L, IDBranch)
         End Get
-        Set(value As Ixleza.ElvaLia.Culture.HTMLPage)
+        Set(value As Config.HTMLPage)
             ConfigurationRepository.SetValueHTML(108110088L, value, IDBranch)
         End Set
     End Property
@@ -33,13 +33,13 @@ Public Class Privacy : Inherits Configuration(Of Privacy)
     <System.ComponentModel.Description("Celé znění informačního memoranda o ochraně osobních údajů dle nařízení GDPR.")>
     <CustomEditor(CustomEditors.HTMLEditorLocalizable)>
     <CustomConverter(CustomConverters.HTMLConverterLocalizable)>
-    Public Property GDPRPrivacyPolicy As Ixleza.ElvaLia.Culture.HTMLPage
+    Public Property GDPRPrivacyPolicy As Config.HTMLPage
         Get
             ' This key must stay different from the cookie and consent keys, or two documents
             ' would overwrite each other.
             Return ConfigurationRepository.GetValueHTML(108110089L, IDBranch)
         End Get
-        Set(value As Ixleza.ElvaLia.Culture.HTMLPage)
+        Set(value As Config.HTMLPage)
             ConfigurationRepository.SetValueHTML(108110089L, value, IDBranch)
         End Set
     End Property
@@ -51,11 +51,11 @@ Public Class Privacy : Inherits Configuration(Of Privacy)
     <System.ComponentModel.Description("Celé znění souhlasu se zpracováním údajů pro marketingové účely dle nařízení GDPR.")>
     <CustomEditor(CustomEditors.HTMLEditorLocalizable)>
     <CustomConverter(CustomConverters.HTMLConverterLocalizable)>
-    Public Property GDPRMarketingConsent As Ixleza.ElvaLia.Culture.HTMLPage
+    Public Property GDPRMarketingConsent As Config.HTMLPage
         Get
             Return ConfigurationRepository.GetValueHTML(108110090L, IDBranch)
         End Get
-        Set(value As Ixleza.ElvaLia.Culture.HTMLPage)
+        Set(value As Config.HTMLPage)
             ConfigurationRepository.SetValueHTML(108110090L, value, IDBranch)
         End Set
     End Property

@@ -133,13 +133,12 @@ Namespace Config.Global.Products
         End Enum
 
         ''' <summary>
-        ''' Declared Default, so indexing this settings object with one Integer reads this
-        ''' per-warehouse value. The parameterless LocationSystem below is the global value it falls
-        ''' back to.
+        ''' The per-warehouse value, an overload of the parameterless LocationSystem below, which
+        ''' is the global value it falls back to.
         ''' </summary>
         <DisplayName("Poziční systém")> <Category("WMS (poziční systém)")>
         <Description("Typ pozičního systému, používaného v systému (nastavení lze upravit pro každý sklad samostatně v dialogu nastavení skladu).")> <CustomConverter(CustomConverters.EnumDescConverter)>
-        Default Public ReadOnly Property LocationSystem(IDSklad As Integer) As WhsLocationSystem
+        Public ReadOnly Property LocationSystem(IDSklad As Integer) As WhsLocationSystem
             Get
                 ' isnull turns a NULL WhsLocationSystem column into -2. -2 is used because -1 is
                 ' the valid _NA member and must stay distinct from "not set for this warehouse".

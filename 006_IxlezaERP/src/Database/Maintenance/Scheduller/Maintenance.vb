@@ -24,7 +24,7 @@ Namespace Database.Maintenance.Scheduller
             End Get
         End Property
 
-        Public Overrides Function GetProcess() As Processing.Listener
+        Protected Overrides Function GetProcess() As Processing.ProcessAsyncEx
 
             ' A new configuration is filled from XML on every call, so each run gets its own
             ' Engine built from the current XML.
@@ -47,11 +47,11 @@ Namespace Database.Maintenance.Scheduller
             MyBase.New(19987502, "Synchronizace seznamů", "SERVIS")
         End Sub
 
-        Public Overrides Function GetProcess() As Processing.Listener
+        Protected Overrides Function GetProcess() As Processing.ProcessAsyncEx
             Dim CFG As TableSynchronizerConfig
             CFG = Config
 
-            Dim LST As Processing.Listener
+            Dim LST As Processing.ProcessAsyncEx
 
             ' A new CountrySynchronizer is created on every call.
             LST = New Culture.Maintenance.CountrySynchronizer

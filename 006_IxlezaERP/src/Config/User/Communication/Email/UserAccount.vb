@@ -32,13 +32,13 @@ Namespace Config.User.Communication.Email
 				' VerifySetID runs first with the same key and its default. 9_099_103_01 equals
 				' 909910301 in the SQL, and the two must be kept in step.
 				VerifySetID(9_099_103_01, IDuser, "")
-				Using cmd As New SQLCommand()
+				Using cmd As New ElvaLia.SQLClient.SQLCommand()
 					cmd.CommandText = $"UPDATE GLOBAL_Setting_User SET SET_VALUE={cmd.AddParameter("SetValue", SqlDbType.NVarChar, If(value, ""))} where SET_ID=909910301 AND SET_IDUser={IDuser}"
 					cmd.ExecuteNonQuery()
 				End Using
 			End Set
 			Get
-				Using cmd As New SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910301 AND SET_IDUser=" & IDuser)
+				Using cmd As New ElvaLia.SQLClient.SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910301 AND SET_IDUser=" & IDuser)
 					Return cmd.ScalarString.Trim
 				End Using
 			End Get
@@ -51,12 +51,12 @@ Namespace Config.User.Communication.Email
 				' The port is written as text and read back with ScalarInt32. The default passed
 				' here is "25".
 				VerifySetID(9_099_103_02, IDuser, "25")
-				Using cmd As New SQLCommand("UPDATE GLOBAL_Setting_User SET SET_VALUE='" & value & "' where SET_ID=909910302 AND SET_IDUser=" & IDuser)
+				Using cmd As New ElvaLia.SQLClient.SQLCommand("UPDATE GLOBAL_Setting_User SET SET_VALUE='" & value & "' where SET_ID=909910302 AND SET_IDUser=" & IDuser)
 					cmd.ExecuteNonQuery()
 				End Using
 			End Set
 			Get
-				Using cmd As New SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910302 AND SET_IDUser=" & IDuser)
+				Using cmd As New ElvaLia.SQLClient.SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910302 AND SET_IDUser=" & IDuser)
 					' This getter has no Try, unlike the SSL and StartTLS getters, so errors reach
 					' the caller.
 					Return cmd.ScalarInt32()
@@ -69,13 +69,13 @@ Namespace Config.User.Communication.Email
 		Public Overrides Property SMTPServerLogin As String
 			Set(value As String)
 				VerifySetID(9_099_103_03, IDuser, "")
-				Using cmd As New SQLCommand()
+				Using cmd As New ElvaLia.SQLClient.SQLCommand()
 					cmd.CommandText = $"UPDATE GLOBAL_Setting_User SET SET_VALUE={cmd.AddParameter("SetValue", SqlDbType.NVarChar, If(value, ""))} where SET_ID=909910303 AND SET_IDUser={IDuser}"
 					cmd.ExecuteNonQuery()
 				End Using
 			End Set
 			Get
-				Using cmd As New SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910303 AND SET_IDUser=" & IDuser)
+				Using cmd As New ElvaLia.SQLClient.SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910303 AND SET_IDUser=" & IDuser)
 					Return cmd.ScalarString.Trim
 				End Using
 			End Get
@@ -85,13 +85,13 @@ Namespace Config.User.Communication.Email
 		''' </summary>
 		Public Overrides Property SMTPServerPass As String
 			Get
-				Using cmd As New SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910304 AND SET_IDUser=" & IDuser)
+				Using cmd As New ElvaLia.SQLClient.SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910304 AND SET_IDUser=" & IDuser)
 					Return cmd.ScalarString.Trim()
 				End Using
 			End Get
 			Set(value As String)
 				VerifySetID(9_099_103_04, IDuser, "")
-				Using cmd As New SQLCommand()
+				Using cmd As New ElvaLia.SQLClient.SQLCommand()
 					cmd.CommandText = $"UPDATE GLOBAL_Setting_User SET SET_VALUE={cmd.AddParameter("SetValue", SqlDbType.NVarChar, If(value, ""))} where SET_ID=909910304 AND SET_IDUser={IDuser}"
 					cmd.ExecuteNonQuery()
 				End Using
@@ -103,13 +103,13 @@ Namespace Config.User.Communication.Email
 		Public Overrides Property SMTPServerMailFrom As String
 			Set(value As String)
 				VerifySetID(9_099_103_05, IDuser, "")
-				Using cmd As New SQLCommand()
+				Using cmd As New ElvaLia.SQLClient.SQLCommand()
 					cmd.CommandText = $"UPDATE GLOBAL_Setting_User SET SET_VALUE={cmd.AddParameter("SetValue", SqlDbType.NVarChar, If(value, ""))} where SET_ID=909910305 AND SET_IDUser={IDuser}"
 					cmd.ExecuteNonQuery()
 				End Using
 			End Set
 			Get
-				Using cmd As New SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910305 AND SET_IDUser=" & IDuser)
+				Using cmd As New ElvaLia.SQLClient.SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910305 AND SET_IDUser=" & IDuser)
 					Return cmd.ScalarString.Trim
 				End Using
 			End Get
@@ -121,13 +121,13 @@ Namespace Config.User.Communication.Email
 			Set(value As Boolean)
 				' Stored as '1' or '0', and the getter treats only 1 as True.
 				VerifySetID(9_099_103_06, IDuser, "0")
-				Using cmd As New SQLCommand("UPDATE GLOBAL_Setting_User SET SET_VALUE='" & If(value, 1, 0) & "' where SET_ID=909910306 AND SET_IDUser=" & IDuser)
+				Using cmd As New ElvaLia.SQLClient.SQLCommand("UPDATE GLOBAL_Setting_User SET SET_VALUE='" & If(value, 1, 0) & "' where SET_ID=909910306 AND SET_IDUser=" & IDuser)
 					cmd.ExecuteNonQuery()
 				End Using
 			End Set
 			Get
 				Try
-					Using cmd As New SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910306  AND SET_IDUser=" & IDuser)
+					Using cmd As New ElvaLia.SQLClient.SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910306  AND SET_IDUser=" & IDuser)
 						Return cmd.ScalarInt32() = 1
 					End Using
 				Catch ex As Exception
@@ -144,13 +144,13 @@ Namespace Config.User.Communication.Email
 			Set(value As Boolean)
 				' The key is 909910308; 909910307 is not used in this class.
 				VerifySetID(9_099_103_08, IDuser, "0")
-				Using cmd As New SQLCommand("UPDATE GLOBAL_Setting_User SET SET_VALUE='" & If(value, 1, 0) & "' where SET_ID=909910308 AND SET_IDUser=" & IDuser)
+				Using cmd As New ElvaLia.SQLClient.SQLCommand("UPDATE GLOBAL_Setting_User SET SET_VALUE='" & If(value, 1, 0) & "' where SET_ID=909910308 AND SET_IDUser=" & IDuser)
 					cmd.ExecuteNonQuery()
 				End Using
 			End Set
 			Get
 				Try
-					Using cmd As New SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910308  AND SET_IDUser=" & IDuser)
+					Using cmd As New ElvaLia.SQLClient.SQLCommand("SELECT SET_VALUE from GLOBAL_Setting_User with (nolock) where SET_ID=909910308  AND SET_IDUser=" & IDuser)
 						Return cmd.ScalarInt32() = 1
 					End Using
 				Catch ex As Exception
@@ -168,7 +168,7 @@ Namespace Config.User.Communication.Email
 				' Keyed by account ID. A user with no rows gets an empty dictionary.
 				Dim out As New Dictionary(Of Integer, UserAccountAdditional)
 				Try
-					Using cmd As New SQLCommand()
+					Using cmd As New ElvaLia.SQLClient.SQLCommand()
 						Dim sdrID As SqlDataReader = Nothing
 						cmd.CommandText = "SELECT ID,Nazev FROM UZIVATELE_EmailoveUcty WITH (NOLOCK) WHERE IDUzivatel=" & IDuser
 						sdrID = cmd.ExecuteReader()
@@ -218,7 +218,7 @@ Namespace Config.User.Communication.Email
 			Me.IDEmailAccount = IDEmailAccount
 
 			Try
-				Using cmd As New SQLCommand
+				Using cmd As New ElvaLia.SQLClient.SQLCommand
 
 					Dim sdr As SqlDataReader = Nothing
 					cmd.CommandText = "SELECT * FROM UZIVATELE_EmailoveUcty with (nolock) WHERE ID=" & IDEmailAccount
