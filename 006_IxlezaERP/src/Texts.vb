@@ -1742,7 +1742,7 @@ Public Enum Texts
     <Description("Import do databáze")> ImportIntoDatabase = 1519
     <Description("Neexistuje přímá konverze mezi těmito dvěma MJ! Nastavte konverzi na kartě produktové skupiny.")> CatalogItem_NotDirectConversionMJ = 1520
     ''' <summary>
-    ''' This is the highest code in use; the next new member takes 1531.
+    ''' The next new member after Link takes 1535.
     ''' </summary>
     <Description("Název nového profilu:")> New_Profile_Name = 1521
     <Description("Nový profil EDI")> EDI_New_Profile = 1522
@@ -1754,4 +1754,8 @@ Public Enum Texts
     <Description("Zpracování nákladového listu ID")> TrackingURL_Processing_ConsNoteID = 1528
     <Description("Aktualizace čísla balíku v systému Tyre24 pro objednávku ID")> TrackingURL_UpdateTrackingInfoForOrderID = 1529
     <Description("Data odeslány do tiskárny, probíhá tisk")> PrintingInProgress = 1530
+    <Description("Zpracovávám…")> ProgressBarText = 1531
+    <Description("Spustit")> ButtonStart = 1532
+    <Description("Pozastavit")> ButtonPause = 1533
+    <Description("Odkaz")> Link = 1534
 End Enum
