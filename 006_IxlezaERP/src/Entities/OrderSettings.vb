@@ -149,7 +149,7 @@ Namespace Entities
         ''' Not set by the full constructor, unlike PaymentSubType, so it stays at the enum's zero
         ''' value unless assigned separately.
         ''' </summary>
-        Public Property PaymentType As PaymentTypes
+        Public Property PaymentType As Orders.PaymentTypes
         Public Property PaymentTypeName As String
         Public Property SeparateOnSingleDocument As Boolean
         Public Property PaymentSubType As PaymentMethods
