@@ -183,7 +183,7 @@ Public Class Licence
                         ' Empty pieces are skipped. Each kept piece is converted to Integer for
                         ' Contains and Add, so one non-numeric piece makes the whole load return
                         ' False.
-                        For Each val In SupportUserIDsList.NxSplit(",")
+                        For Each val As String In SupportUserIDsList.NxSplit(",")
                             If val.ToString.Trim.Length > 0 Then
                                 If Not SupportUserIDsCollection.Contains(val) Then SupportUserIDsCollection.Add(val)
                             End If

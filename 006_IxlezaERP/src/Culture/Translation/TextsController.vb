@@ -35,7 +35,7 @@ Public Class TextsController
                 Dim values As Array = [Enum].GetValues(T)
                 Dim names As New List(Of String)
 
-                For Each val In values
+                For Each val As Object In values
                     CheckEnumItem(CType(val, [Enum]))
                 Next
             End If
