@@ -5,7 +5,7 @@ Namespace Accounting
     ''' config.
     ''' </summary>
     Public Class Buffer
-        Inherits Ixleza.ERP.Processing.LongTermAction
+        Inherits Ixleza.ERP.Processing.ProcessAsyncEx
 
         Public ReadOnly Property IDConfig As Integer = -1
         Public Sub New(IDConfig As Integer)

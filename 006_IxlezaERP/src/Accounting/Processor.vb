@@ -11,7 +11,7 @@ Namespace Accounting
     ''' Rebuilds the bookkeeping of one period. Each section enabled in Options selects document IDs
     ''' and posts them again one by one through Book.
     ''' </summary>
-    Public Class Processor : Inherits Process
+    Public Class Processor : Inherits ProcessAsyncEx
 
         Public Sub New()
 
@@ -57,7 +57,7 @@ Namespace Accounting
                         Query &= "FROM    DOKLADY_Prijemky with (nolock) "
                         ' Values are joined into the SQL text as numbers, so the period and branch
                         ' must be set before Process starts.
-                        Query &= "WHERE   ID_Typ=" & DocumentTypes.DeliveryNote & "  "
+                        Query &= "WHERE   ID_Typ=" & Documents.DruhPohybu.Prijem & "  "
                         Query &= "        And Year(Datum)=" & Options.PeriodYear & " "
                         ' When PeriodMonthdEnabled is 0 the whole PeriodYear is taken, otherwise
                         ' only PeriodMonth of that year.
@@ -123,7 +123,7 @@ Namespace Accounting
                         ' Goods issues are read from the same table as receipts and differ only by
                         ' ID_Typ.
                         Query &= "FROM    DOKLADY_Prijemky with (nolock) "
-                        Query &= "WHERE   ID_Typ=" & DocumentTypes.DeliveryNote_Exp & "  "
+                        Query &= "WHERE   ID_Typ=" & Documents.DruhPohybu.Vydej & "  "
                         Query &= "       And  Year(Datum)=" & Options.PeriodYear & " "
                         Query &= If(Options.PeriodMonthdEnabled <> 0, " And Month(Datum)=" & Options.PeriodMonth, "")
                         Query &= If(Options.IDBranch > 0, " And ID_Stredisko=" & Options.IDBranch, "")
@@ -172,7 +172,7 @@ Namespace Accounting
                         ' Received, issued and other documents share DOKLADY and are told apart by
                         ' ID_TypDokladu.
                         Query &= "FROM    DOKLADY with (nolock) "
-                        Query &= "WHERE   ID_TypDokladu=" & DocumentTypes.Received & "  "
+                        Query &= "WHERE   ID_TypDokladu=" & Documents.DocumentPosition.Received & "  "
                         Query &= "        And Year(Datum)=" & Options.PeriodYear & " "
                         Query &= If(Options.PeriodMonthdEnabled <> 0, " And Month(Datum)=" & Options.PeriodMonth, "")
                         Query &= If(Options.IDBranch > 0, " And ID_Stredisko=" & Options.IDBranch, "")
@@ -218,7 +218,7 @@ Namespace Accounting
                         Query = "SELECT   ID "
 
                         Query &= "FROM    DOKLADY with (nolock) "
-                        Query &= "WHERE   ID_TypDokladu=" & DocumentTypes.Issued & " "
+                        Query &= "WHERE   ID_TypDokladu=" & Documents.DocumentPosition.Issued & " "
                         Query &= "        And Year(Datum)=" & Options.PeriodYear & "  "
                         Query &= If(Options.PeriodMonthdEnabled <> 0, " And Month(Datum)=" & Options.PeriodMonth, "")
                         Query &= If(Options.IDBranch > 0, " And ID_Stredisko=" & Options.IDBranch, "")
@@ -266,7 +266,7 @@ Namespace Accounting
                         Query = "SELECT   ID "
 
                         Query &= "FROM    DOKLADY with (nolock) "
-                        Query &= "WHERE   ID_TypDokladu=" & DocumentTypes.Other & " "
+                        Query &= "WHERE   ID_TypDokladu=" & Documents.DocumentPosition.Neutral & " "
                         Query &= "        And Year(Datum)=" & Options.PeriodYear & "  "
                         Query &= If(Options.PeriodMonthdEnabled <> 0, " And Month(Datum)=" & Options.PeriodMonth, "")
                         Query &= If(Options.IDBranch > 0, " And ID_Stredisko=" & Options.IDBranch, "")

@@ -53,9 +53,9 @@ Namespace Banking
 
                             ' Other printing options leave CisloUctuProTisk unchanged.
                             Select Case I.VolbyTisku
-                                Case ElvaLia.Banking.BankAccountPrintingOptions.AccountExtended
+                                Case ElvaLia.Banking.BankAccountPrintingOptions.TisknoutUcet
                                     I.CisloUctuProTisk = I.Ucet_Kompletni
-                                Case ElvaLia.Banking.BankAccountPrintingOptions.IBAN_Swift
+                                Case ElvaLia.Banking.BankAccountPrintingOptions.TisknoutIBAN
                                     I.CisloUctuProTisk = I.num_IBAN
                             End Select
 

@@ -39,7 +39,7 @@ Namespace Commissions
             _Dashboard = Dashboard
             ' This reads Me.Dashboard, so _Dashboard has to be assigned first. The rate is taken
             ' for day 1 of the given month.
-            _ExRate = ERP.Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.company, Me.Dashboard.CurrencyForeign.ID, New Date(Year, Month, 1), Dashboard.IDBeneficiary)
+            _ExRate = ERP.Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes._base, Me.Dashboard.CurrencyForeign.ID, New Date(Year, Month, 1), Dashboard.IDBeneficiary)
             _Year = Year
             _Month = Month
         End Sub

@@ -94,7 +94,7 @@ Namespace Documents
             ' -1, -1 asks for the price type with no partner and no branch.
             Me.PriceType = Customer.IDTypCeny(-1, -1)
             ' The selling rate is used, with -1 for no partner.
-            Me.ExRate = CDec(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.FromCurrencyToCurrency, CInt(Me.CurrencyForeignID), -1).exRateSell)
+            Me.ExRate = CDec(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes._base, CInt(Me.CurrencyForeignID), -1).exRateSell)
         End Sub
 
         ''' <summary>
@@ -114,7 +114,7 @@ Namespace Documents
                     Me.RoundingStyle = Culture.CurrencyRounding.GetRoundStyle(Me.CurrencyForeignID)
                     Me.RoundingType = Culture.CurrencyRounding.GetRoundType(Me.CurrencyForeignID)
                     Me.PriceType = Customer.IDTypCeny(PartnerID, PartnerBranchID)
-                    Me.ExRate = CDec(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.FromCurrencyToCurrency, CInt(Me.CurrencyForeignID), PartnerID).exRateSell)
+                    Me.ExRate = CDec(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes._base, CInt(Me.CurrencyForeignID), PartnerID).exRateSell)
                 End If
 
 

@@ -315,9 +315,9 @@ Namespace Documents
                     ' Rows are matched to entries by ID. A document without a row keeps its
                     ' constructed values.
                     Dim documentAmount As TDocumentAmount = Me.Item(sortCommand.ReadInt32("ID"))
-                    documentAmount.PriceType = CType(sortCommand.ReadInt32("PriceType", CInt(TypCeny.StandardPrice)), TypCeny)
-                    documentAmount.RoundingStyle = CType(sortCommand.ReadInt32("RoundingStyle", CInt(RoundStyle.Commercial)), RoundStyle)
-                    documentAmount.RoundingType = CType(sortCommand.ReadInt32("RoundingType", CInt(ElvaLia.Documents.RoundType.beforeVAT)), ElvaLia.Documents.RoundType)
+                    documentAmount.PriceType = CType(sortCommand.ReadInt32("PriceType", CInt(TypCeny.VcetneDPH)), TypCeny)
+                    documentAmount.RoundingStyle = CType(sortCommand.ReadInt32("RoundingStyle", CInt(RoundStyle.Nezaokrouhlovat)), RoundStyle)
+                    documentAmount.RoundingType = CType(sortCommand.ReadInt32("RoundingType", CInt(ElvaLia.Documents.RoundType.Math)), ElvaLia.Documents.RoundType)
                     ' These three settings come from the current global configuration, not from
                     ' the document. For documents with a snapshot, GetUnifiedAmounts replaces them
                     ' with the stored values.
@@ -476,13 +476,13 @@ Namespace Documents
                             Exit Do
                     End Select
 
-                    documentAmount.PriceType = CType(sortCommand.ReadInt32("PriceType", CInt(TypCeny.StandardPrice)), TypCeny)
+                    documentAmount.PriceType = CType(sortCommand.ReadInt32("PriceType", CInt(TypCeny.VcetneDPH)), TypCeny)
                     documentAmount.VATSource = CType(sortCommand.ReadInt32("VATSource", CInt(Ixleza.ERP.Config.Configuration(Of Ixleza.ERP.Config.Global.Accounting.VAT).O.VATSource)), VATSources)
                     documentAmount.FinalDocumentType = CType(sortCommand.ReadInt32("FinalDocumentType", -1), ElvaLia.Documents.DocumentType)
                     documentAmount.ForeignVATCalculationType = CType(sortCommand.ReadInt32("ForeignVATCalculationType", CInt(Ixleza.ERP.Config.Configuration(Of Ixleza.ERP.Config.Global.Accounting.VAT).O.VATCalculationForeign)), ForeignVATCalculationTypes)
                     documentAmount.RoundingDigitsVAT = sortCommand.ReadInt32("RoundingDigitsVAT", Ixleza.ERP.Config.Configuration(Of Ixleza.ERP.Config.Global.Localization.Rounding).O.RoundingDigitsVAT)
-                    documentAmount.RoundingStyle = CType(sortCommand.ReadInt32("RoundingStyle", CInt(RoundStyle.Commercial)), RoundStyle)
-                    documentAmount.RoundingType = CType(sortCommand.ReadInt32("RoundingType", CInt(ElvaLia.Documents.RoundType.beforeVAT)), ElvaLia.Documents.RoundType)
+                    documentAmount.RoundingStyle = CType(sortCommand.ReadInt32("RoundingStyle", CInt(RoundStyle.Nezaokrouhlovat)), RoundStyle)
+                    documentAmount.RoundingType = CType(sortCommand.ReadInt32("RoundingType", CInt(ElvaLia.Documents.RoundType.Math)), ElvaLia.Documents.RoundType)
                     documentAmount.SplitRoundingItemsInVATOverview = sortCommand.ReadBoolean("SplitRoundingItemsInVATOverview", Ixleza.ERP.Config.Configuration(Of Ixleza.ERP.Config.Global.Accounting.VAT).O.SplitRoundingByVATRates)
                     documentAmount.MergeVATOverviewItemByVATRate = sortCommand.ReadBoolean("MergeVATOverviewItemByVATRate", Ixleza.ERP.Config.Configuration(Of Ixleza.ERP.Config.Global.Accounting.VAT).O.MergeRoundingItemsAndRegularItemsInVATOverview)
                     documentAmount.CurrencyID = CType(sortCommand.ReadInt32("CurrencyID"), ElvaLia.Culture.Currencies)

@@ -5,7 +5,7 @@ Namespace Documents
 ''' Binds the item type once, so callers load and save without naming it. The ID and price level set
 ''' by the constructor select the stored amount.
 ''' </summary>
-Public Class DocumentItemAmount(Of DocumentItem)
+Partial Public Class DocumentItemAmount(Of DocumentItem)
     Inherits DocumentItemAmount
     ' ----------------------------------------------------------------
     ' ----------------------------------------------------------------

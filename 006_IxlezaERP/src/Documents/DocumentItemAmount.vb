@@ -17,7 +17,7 @@ Namespace Documents
     ''' exists, the older item table is the source. On save, both the detail row and the older item
     ''' table are written.
     ''' </summary>
-    Public Class DocumentItemAmount
+    Partial Public Class DocumentItemAmount
         Inherits Ixleza.ElvaLia.Documents.DocumentItemAmount
         Implements IDocumentItemAmount
 

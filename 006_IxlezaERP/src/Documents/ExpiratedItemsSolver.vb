@@ -95,11 +95,11 @@ Public Class ExpiratedItemsSolver
             Q.AppendEnum(Of Status)("DOKLADY_Polozky_ExpiratedItemsSolver.Status", "StatusText").Comma()
             Q.Append("				DOKLADY_Polozky_ExpiratedItemsSolver.Note			Note, ")
             Q.Append("				DOKLADY_Polozky.ExpirationTo						ExpirationDate, ")
-            ' CatalogItemID is the parent product for Code items and the product itself for Part
+            ' CatalogItemID is the parent product for Zbozi items and the product itself for Sluzba
             ' items. It is -1 for other types or when there is no product.
             Q.Append("				CASE v_DOKLADY_Polozky_Vydej.ID_Typ ")
-            Q.Append("					WHEN " & CInt(DocumentItemType.Code) & " THEN isnull(SKLAD_Produkty.ID_Parent, -1) ")
-            Q.Append("					WHEN " & CInt(DocumentItemType.Part) & " THEN isnull(SKLAD_Produkty.ID, -1) ")
+            Q.Append("					WHEN " & CInt(DocumentItemType.Zbozi) & " THEN isnull(SKLAD_Produkty.ID_Parent, -1) ")
+            Q.Append("					WHEN " & CInt(DocumentItemType.Sluzba) & " THEN isnull(SKLAD_Produkty.ID, -1) ")
             Q.Append("					ELSE -1	END										CatalogItemID, ")
             Q.Append("				v_DOKLADY_Polozky_Vydej.ID_Typ						TypeID, ")
             Q.AppendEnum(Of Ixleza.ElvaLia.Documents.DocumentItemType)("v_DOKLADY_Polozky_Vydej.ID_Typ", "TypeText").Comma()
@@ -272,7 +272,7 @@ Public Class ExpiratedItemsSolver
                     TempString &= SingleItem.CustomerName & If(SingleItem.CustomerName <> SingleItem.CustomerBranchName, " (" & SingleItem.CustomerBranchName & ")", "") & ", "
 
                     '--- 2.3. Dodané zboží
-                    If SingleItem.TypeID = DocumentItemType.Code Then
+                    If SingleItem.TypeID = DocumentItemType.Zbozi Then
                         TempString &= SingleItem.TypeText & ": " & SingleItem.Qty & "x " & SingleItem.BrandName & " " & SingleItem.Code & " " & SingleItem.Name
                     Else
                         TempString &= SingleItem.TypeText & ": " & SingleItem.Qty & "x " & SingleItem.Name
@@ -351,7 +351,7 @@ Public Class ExpiratedItemsSolver
         Public Property Note As String = ""
         Public Property ExpirationDate As Date = Nothing
         Public Property CatalogItemID As Integer = -1
-        Public Property TypeID As DocumentItemType = DocumentItemType.Code
+        Public Property TypeID As DocumentItemType = DocumentItemType.Zbozi
         Public Property TypeText As String = ""
         Public Property Code As String = ""
         Public Property BrandName As String = ""

@@ -74,7 +74,7 @@ Namespace Partners
                 If LoadData.ContainsKey(ID) Then
                     Return LoadData.Item(ID)
                 Else
-                    Throw New ElvaLia.NxLoadException(ElvaLia.LoadException.NotFound)
+                    Throw New ElvaLia.NxLoadException(ElvaLia.LoadException.RecordNotFound)
                 End If
             End Using
         End Function

@@ -1181,12 +1181,12 @@ Namespace Partners
         End Property
 
         Public Shared Function IDTypCeny(PartnerID As Integer, PartnerBranchID As Integer) As ElvaLia.Documents.TypCeny
-            If PartnerID <= 0 Then Return ElvaLia.Documents.TypCeny.S_DPH
+            If PartnerID <= 0 Then Return ElvaLia.Documents.TypCeny.VcetneDPH
             If PartnerBranchID <= 0 Then PartnerBranchID = PartnerID
-            Dim PriceType As ElvaLia.Documents.TypCeny = ElvaLia.Documents.TypCeny.S_DPH
-            If Partner.Region(PartnerID).IDRegion <> ElvaLia.Culture.Regions.SK Then
+            Dim PriceType As ElvaLia.Documents.TypCeny = ElvaLia.Documents.TypCeny.VcetneDPH
+            If Partner.Region(PartnerID).IDRegion <> ElvaLia.Culture.Regions.Tuzemsko Then
                 If Partner.PlatceDPH(PartnerID) Then
-                    If Partner.Region(PartnerBranchID).IDRegion <> ElvaLia.Culture.Regions.SK Then PriceType = ElvaLia.Documents.TypCeny.Bez_DPH
+                    If Partner.Region(PartnerBranchID).IDRegion <> ElvaLia.Culture.Regions.Tuzemsko Then PriceType = ElvaLia.Documents.TypCeny.BezDPH
                 End If
             End If
             Return PriceType
@@ -1464,7 +1464,7 @@ Namespace Partners
                     End Using
 
                     ' tak tady budeme tahat rate vuci KORUNE
-                    Dim ExRate As Culture.ExRates.ExchangeRate = Culture.ExRates.ExchangeRate.GetExRate(ExRatePurposes.ToCustomer, Partner.IDCurrency(IDPartner), IDPartner)
+                    Dim ExRate As Culture.ExRates.ExchangeRate = Culture.ExRates.ExchangeRate.GetExRate(ExRatePurposes.SellInvoice, Partner.IDCurrency(IDPartner), IDPartner)
 
                     Dim CustomerCreditTotal As Double = KreditPredSplatnosti(IDPartner)
                     Dim CustomerCreditAfter As Double = KreditPoSplatnosti(IDPartner)
@@ -1678,7 +1678,7 @@ Namespace Partners
                             .AllowSendORder = m.ReadBoolean("WsImportOrders")
                         End With
                     Else
-                        Throw New NxLoadException(LoadException.NotFound)
+                        Throw New NxLoadException(LoadException.RecordNotFound)
                     End If
                 End Using
                 Return a

@@ -145,7 +145,7 @@ Namespace Partners
             If Partner.ContainsKey(ID) Then
                 Return Partner(Key:=ID)
             Else
-                Throw New NxLoadException(LoadException.ContactDoNotExist)
+                Throw New NxLoadException(LoadException.RecordNotFound)
             End If
         End Function
 
@@ -850,7 +850,7 @@ Namespace Partners
         ''' stored ID_Mena 0 give the system currency. Unlike IDCurrency, this does not write the
         ''' fallback back to the row. A missing row or an error returns an empty BillingInformation.
         ''' </summary>
-        Public Shared ReadOnly Property GetBillingInformation(PartnerID As Integer, Optional CurrencyID As Currencies = Currencies._NA) As Entities.BillingInformation
+        Public Shared ReadOnly Property GetBillingInformation(PartnerID As Integer, Optional CurrencyID As Currencies = Currencies._notset) As Entities.BillingInformation
             Get
                 Dim R As New Entities.BillingInformation
                 Using cmd As New SQLClient.SQLCommand

@@ -19,7 +19,7 @@ Imports Ixleza.ElvaLia.Culture
 
 Namespace Payments
 
-    Public Class Payment
+    Partial Public Class Payment
         Inherits ElvaLia.Payments.Payment(Of Payment, IPayment, Payment.CreateParams, Payment.CreateResult, Payment.LoadParams)
 
         ''' <summary>
@@ -134,7 +134,7 @@ Namespace Payments
                     If p.IDMenaCizi = CType(Configuration(Of Currency).O.SystemCurrrency, ElvaLia.Culture.Currencies) Then
                         misc2 = 1
                     Else
-                        misc2 = CType(ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.TemeritDenni, CType(p.IDMenaCizi, Integer), p.Datum, -1), ExchangeRate).exRate
+                        misc2 = CType(ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(p.IDMenaCizi, Integer), p.Datum, -1), ExchangeRate).exRate
                     End If
 
                     ' Any iKurz other than the -1 sentinel overrides the looked-up rate. That
@@ -257,7 +257,7 @@ Namespace Payments
                     If IDMenaCizi = Configuration(Of Currency).O.SystemCurrrency Then
                         misc2 = 1
                     Else
-                        misc2 = CType(ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.TemeritDenni, IDMenaCizi, Datum, -1), ExchangeRate).exRate
+                        misc2 = CType(ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, IDMenaCizi, Datum, -1), ExchangeRate).exRate
                     End If
 
                     If iKurz <> -1 Then misc2 = iKurz
@@ -587,7 +587,7 @@ Namespace Payments
                     If ExRate <> 0 Then
                         misc = ExRate
                     ElseIf ExRate = 0 Then
-                        misc = ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.TemeritDenni, CType(AmountDocument.CurrencyForeignID, Integer), Datum, -1).exRate
+                        misc = ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(AmountDocument.CurrencyForeignID, Integer), Datum, -1).exRate
                     End If
                     Dim KurzovlastKorekce As Double = 0
                     If Configuration(Of Currency).O.RateDivide Then

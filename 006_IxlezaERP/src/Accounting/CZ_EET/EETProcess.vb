@@ -77,29 +77,29 @@ Namespace Accounting.CZ_EET
                 FileLoggerActive = ERP.Config.Configuration(Of Global.Ixleza.ERP.Config.Global.EET.EETSettings).O.EETLogging
 
                 ' When EETAppActive is off, nothing is sent. The result is made to look like
-                ' DocReady with print allowed.
+                ' NotInEET with print allowed.
                 If Configuration(Of Global.Ixleza.ERP.Config.Global.EET.EETSettings).O.EETAppActive = True Then
                     'pokud neni vypnuto ve vlastnostech globalne - probiha vzdy
                     Result = UI.SendTaxDocSingle(DOCRequest, ForceEETDisable)
                 Else
-                    Result.StatusCode = ElvaLia.CashRegister.CZ_EET.EET_SendStatus.DocReady
+                    Result.StatusCode = ElvaLia.CashRegister.CZ_EET.EET_SendStatus.NotInEET
                     Result.PrintAllowed = True
                 End If
 
-                ' DocReady and ReceiptIsPartOfSentTaxDoc skip all status handling, retries and the
+                ' NotInEET and TaxDocWithEETPD skip all status handling, retries and the
                 ' database update, and go straight to allowing print. A disabled EET app also ends
                 ' up here, so nothing is written to the database for it.
-                If Result.StatusCode <> ElvaLia.CashRegister.CZ_EET.EET_SendStatus.DocReady And Result.StatusCode <> ElvaLia.CashRegister.CZ_EET.EET_SendStatus.ReceiptIsPartOfSentTaxDoc Then
+                If Result.StatusCode <> ElvaLia.CashRegister.CZ_EET.EET_SendStatus.NotInEET And Result.StatusCode <> ElvaLia.CashRegister.CZ_EET.EET_SendStatus.TaxDocWithEETPD Then
                     Select Case Result.StatusCode
                         ' These statuses always block printing. Any status not listed here or
-                        ' under RecivedFIK allows it.
-                        Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.ObjectNotFound, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.CertificatVerifyError, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.VATaxpayerError, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.CrossMatchError, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.OrgIDNotFound, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.BillingDeviceIDNotFound, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.ValueIsZero, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.UnknownError
+                        ' under FIKNotReceived allows it.
+                        Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.DocInfoProblem, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.CertProblem, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.VATProblem, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.AllowedCreateTimeExp, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.EETBranchIDProblem, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.EETCashboxIDProblem, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.TaxDocSumZero, ElvaLia.CashRegister.CZ_EET.EET_SendStatus.EETSystemError
                             If UIActive Then RaiseEvent ShowMessage("EET Status", Enums.MessageType.ERR, Translator.EnumItem(Result.StatusCode))
                             Result.PrintAllowed = False
                             If FileLoggerActive Then UI.EETFileLogger(DOCRequest.IDDoc, "CORE: SendTaxDocSingle", "Response status", Translator.EnumItem(Result.StatusCode))
 
 
-                        Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.RecivedFIK
+                        Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.FIKNotReceived
                             If Result.EETEnabled = True Then
                                 ' With EET enabled, printing needs both BKP and PKP to be
                                 ' non-empty, whatever the attempt number.
@@ -130,12 +130,12 @@ Namespace Accounting.CZ_EET
                             If FileLoggerActive Then UI.EETFileLogger(DOCRequest.IDDoc, "CORE: SendTaxDocSingle", "Response status", "Tisk povolen 2")
                     End Select
 
-                    ' Retries run only while the status stays RecivedFIK and the counter is below
+                    ' Retries run only while the status stays FIKNotReceived and the counter is below
                     ' EETRepeatCount. A caller passing 0 turns them off. For example, with
                     ' EETRepeatCount 3 and a start of 1, nested calls run with 2 and 3, and only
                     ' the call with 3 shows the message.
                     If RepeatCounter > 0 Then
-                        If Result.StatusCode = ElvaLia.CashRegister.CZ_EET.EET_SendStatus.RecivedFIK And RepeatCounter < Configuration(Of Global.Ixleza.ERP.Config.Global.EET.EETSettings).O.EETRepeatCount Then
+                        If Result.StatusCode = ElvaLia.CashRegister.CZ_EET.EET_SendStatus.FIKNotReceived And RepeatCounter < Configuration(Of Global.Ixleza.ERP.Config.Global.EET.EETSettings).O.EETRepeatCount Then
                             'opakování pokusu o odeslání - tichý režim
                             If FileLoggerActive Then UI.EETFileLogger(DOCRequest.IDDoc, "CORE: SendTaxDocSingle", "Opakované odeslání", RepeatCounter)
                             RepeatCounter += 1
@@ -190,33 +190,33 @@ Namespace Accounting.CZ_EET
                 EETResult = SendTaxDocSingleBase(EETRequest, False, False, RepeatCounter)
 
                 Select Case EETResult.StatusCode
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.CrossMatchError
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.AllowedCreateTimeExp
                         ' nelze odeslat +" kontrola\logovat
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._warning, "EET: Doklad ID " & EETRequest.IDDoc & " nelze zpracovat. Expirovala doba k odeslání dokladu.")
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.CertificatVerifyError
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.CertProblem
                         ' nelze odeslat +" kontrola\logovat
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._warning, "EET: Doklad ID " & EETRequest.IDDoc & " nelze zpracovat. Problém s EET certifikátem.")
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.CommunicationErrorTO
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.ConnProblem
                         ' nelze odeslat +" kontrola\logovat
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._warning, "EET: Doklad ID " & EETRequest.IDDoc & " nelze zpracovat. Problém s připojením na webovou službu.")
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.ObjectNotFound
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.DocInfoProblem
                         ' nelze odeslat +" kontrola\logovat
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._warning, "EET: Doklad ID " & EETRequest.IDDoc & " nelze zpracovat. Nebylo možné načíst potřebné informace z odesílaného dokladu.")
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.OrgIDNotFound
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.EETBranchIDProblem
                         ' nelze odeslat +" kontrola\logovat
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._warning, "EET: Doklad ID " & EETRequest.IDDoc & " nelze zpracovat. Nebylo možné načíst ID provozovny, přidělené finanční správou.")
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.BillingDeviceIDNotFound
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.EETCashboxIDProblem
                         ' nelze odeslat +" kontrola\logovat
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._warning, "EET: Doklad ID " & EETRequest.IDDoc & " nelze zpracovat. Nebylo možné načíst ID pokladny.")
                     ' This is a preliminary state, so no event is written.
                     Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.RecivedBKP
                         ' neni to stav pro logovat je to prerekvizita
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.UnknownError
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.EETSystemError
                         ' nelze odeslat +" kontrola\logovat
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._warning, "EET: Doklad ID " & EETRequest.IDDoc & " nelze zpracovat. Systémová chyba.")
-                    ' RecivedFIK with EET enabled is always logged as a warning. The text depends
+                    ' FIKNotReceived with EET enabled is always logged as a warning. The text depends
                     ' on whether BKP and PKP were produced.
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.RecivedFIK
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.FIKNotReceived
                         If EETResult.EETEnabled = True Then
                             If EETResult.BKP.Length > 0 And EETResult.PKP.Length > 0 Then
                                 Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._warning, "EET: Doklad ID " & EETRequest.IDDoc & " nebyl zpracován úspěšně. Nebyl přijat kód FIK.")
@@ -227,20 +227,20 @@ Namespace Accounting.CZ_EET
                             'neposila se do EET
                         End If
 
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.DocReady
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.NotInEET
                         ' neni to stav pro logovat posunu se dal
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.ReceiptIsPartOfSentTaxDoc
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.TaxDocWithEETPD
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._warning, "EET: Na Doklad s ID " & EETRequest.IDDoc & " je navázán nejméně jeden pokladní doklad, který již byl odeslaný do EET!")
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.SentDoc
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.SendSuccess
                         ' OK pohoda
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._textinfo, "EET: Doklad ID " & EETRequest.IDDoc & " úspěšně odeslán.")
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.SentDocAlready
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.SendWasAlreadySuccess
                         ' uz drive uspesne odeslana logovat
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._warning, "EET: Doklad ID " & EETRequest.IDDoc & " byl již dříve úspěšně odeslán.")
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.ValueIsZero
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.TaxDocSumZero
                         ' nelze odeslat +" kontrola\logovat
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._warning, "EET: Doklad ID " & EETRequest.IDDoc & " nelze zpracovat, neboť částka dokladu je nulová.")
-                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.VATaxpayerError
+                    Case ElvaLia.CashRegister.CZ_EET.EET_SendStatus.VATProblem
                         Beacon.Controler.UIPrivate.AddEvent(EventsPrivate._errinfo, "EET: Doklad ID " & EETRequest.IDDoc & " nelze zpracovat. DIČ certifikátu neodpovídá DIČ provozovny.")
                     ' Any other status writes no event.
                     Case Else

@@ -15,7 +15,7 @@ Namespace Accounting.Scheduller
             MyBase.New(90_001_001, "Zpracování účetní mezipaměti", "Účetnictví")
         End Sub
 
-        Public Overrides Function GetProcess() As ERP.Processing.Process
+        Protected Overrides Function GetProcess() As ERP.Processing.ProcessAsyncEx
             ' DirectCast needs Config to be a ProcessBufferConfig, which the Config override below
             ' provides. Any other type throws InvalidCastException.
             Dim bufferConfig = DirectCast(Me.Config, ProcessBufferConfig)

@@ -154,9 +154,9 @@ Namespace Commissions.Dashboards
                     Sql_command &= vbNewLine & "WHERE	Doklady.Datum >= " & SQLClient.Utils.DateTime.ToSQLDate(New Date(ValidFromDate.Year, ValidFromDate.Month, 1), True) & "  and  "
                     ' Only commissions assigned directly to this user, on documents of type
                     ' prodejka.
-                    Sql_command &= vbNewLine & "		Commissions.IDBeneficiaryType = " & BeneficiaryTypes.User & " and  "
+                    Sql_command &= vbNewLine & "		Commissions.IDBeneficiaryType = " & BeneficiaryTypes.InternalDirect & " and  "
                     Sql_command &= vbNewLine & "		Commissions.IDBeneficiary = " & Me.IDBeneficiary & " and   "
-                    Sql_command &= vbNewLine & "		Doklady.ID_TypDokladu = " & Enums.DocumentTypes.prodejka & "   "
+                    Sql_command &= vbNewLine & "		Doklady.ID_TypDokladu = " & Documents.DocumentPosition.Issued & "   "
                     SQL.CommandText = Sql_command
                     SQLRet = SQL.ExecuteReader
                     While SQLRet.Read
@@ -217,9 +217,9 @@ Namespace Commissions.Dashboards
                     Sql_command &= vbNewLine & "		JOIN  "
                     Sql_command &= vbNewLine & "		UZIVATELE_Commissions_Teams_Members TeamMembers ON TeamMembers.IDTeam=Teams.ID "
                     Sql_command &= vbNewLine & "WHERE	Doklady.Datum >= " & SQLClient.Utils.DateTime.ToSQLDate(New Date(ValidFromDate.Year, ValidFromDate.Month, 1), True) & " and  "
-                    Sql_command &= vbNewLine & "		Commissions.IDBeneficiaryType = " & BeneficiaryTypes.UserTeam & " and  "
+                    Sql_command &= vbNewLine & "		Commissions.IDBeneficiaryType = " & BeneficiaryTypes.InternalTeam & " and  "
                     Sql_command &= vbNewLine & "		TeamMembers.IDUser = " & Me.IDBeneficiary & " and   "
-                    Sql_command &= vbNewLine & "		Doklady.ID_TypDokladu = " & Enums.DocumentTypes.prodejka & "   "
+                    Sql_command &= vbNewLine & "		Doklady.ID_TypDokladu = " & Documents.DocumentPosition.Issued & "   "
                     SQL.CommandText = Sql_command
                     SQLRet = SQL.ExecuteReader
                     While SQLRet.Read
@@ -391,9 +391,9 @@ Namespace Commissions.Dashboards
                     Sql_command &= vbNewLine & "WHERE	Doklady.Datum >= " & SQLClient.Utils.DateTime.ToSQLDate(New Date(ValidFromDate.Year, ValidFromDate.Month, 1), True) & "  and  "
                     ' Only commissions whose beneficiary is this partner, on documents of type
                     ' prodejka.
-                    Sql_command &= vbNewLine & "		Commissions.IDBeneficiaryType = " & BeneficiaryTypes.Partner & " and  "
+                    Sql_command &= vbNewLine & "		Commissions.IDBeneficiaryType = " & BeneficiaryTypes.External & " and  "
                     Sql_command &= vbNewLine & "		Commissions.IDBeneficiary = " & Me.IDBeneficiary & " and   "
-                    Sql_command &= vbNewLine & "		Doklady.ID_TypDokladu = " & Enums.DocumentTypes.prodejka & "   "
+                    Sql_command &= vbNewLine & "		Doklady.ID_TypDokladu = " & Documents.DocumentPosition.Issued & "   "
                     SQL.CommandText = Sql_command
                     SQLRet = SQL.ExecuteReader
                     While SQLRet.Read

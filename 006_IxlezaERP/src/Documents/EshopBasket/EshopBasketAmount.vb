@@ -15,7 +15,7 @@ Namespace Documents.EshopBasket
         ''' item.
         ''' </summary>
         Public Sub New(PriceLevel As PriceLevels)
-            MyBase.New(-1, If(PriceLevel = PriceLevels.Customer, PriceDetailItemType.CustomerItem, PriceDetailItemType.SubcustomerItem))
+            MyBase.New(-1, If(PriceLevel = PriceLevels.Customer, PriceDetailItemType.EshopBasket, PriceDetailItemType.EshopBasketSubcustomer))
         End Sub
 
         ''' <summary>

@@ -12,7 +12,7 @@ Namespace Documents.Internal
         Inherits DocumentAmount
         Implements IFactoringAmount
         Sub New(FactoringID As Integer)
-            MyBase.New(FactoringID, State.PriceDetailItemType.Factoring)
+            MyBase.New(FactoringID, PriceDetailItemType.Factoring)
 
         End Sub
 

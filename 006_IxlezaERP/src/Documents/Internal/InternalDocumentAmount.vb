@@ -46,7 +46,7 @@ Namespace Documents.Internal
         ''' Offsetting amounts, which pass their own types.
         ''' </summary>
         Sub New(InternalDocumentID As Integer)
-            MyBase.New(InternalDocumentID, State.PriceDetailItemType.InternalDocument)
+            MyBase.New(InternalDocumentID, PriceDetailItemType.InternalDocument)
         End Sub
 
     End Class

@@ -11,7 +11,7 @@ Namespace Documents.Internal
         Inherits DocumentAmount
 
         Sub New(OffsettingID As Integer)
-            MyBase.New(OffsettingID, State.PriceDetailItemType.Offsetting)
+            MyBase.New(OffsettingID, PriceDetailItemType.Offsetting)
         End Sub
 
 

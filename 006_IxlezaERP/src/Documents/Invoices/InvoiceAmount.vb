@@ -92,9 +92,9 @@ Namespace Documents.Invoices
 
         Protected Overrides Sub RecalculateAmount_SaveRoundingItems(Items As List(Of VATOverviewItem))
             Try
-                ' With RoundStyle.None no rounding items are written. SaveRoundingItem logs its
+                ' With RoundStyle.Nezaokrouhlovat no rounding items are written. SaveRoundingItem logs its
                 ' own failures, so one failing item does not stop the rest.
-                If RoundingStyle = RoundStyle.None Then Return
+                If RoundingStyle = RoundStyle.Nezaokrouhlovat Then Return
                 For Each Item In Items
                     SaveRoundingItem(Item)
                 Next
@@ -112,7 +112,7 @@ Namespace Documents.Invoices
                     ' up from the rate value and IDBranch. The name is translated at save time.
                     c.CommandText = "
 	UPDATE	DOKLADY_Polozky 
-	SET		ID_Typ=" & Core.API.PriceItem.Types.ADMIN & ", 
+	SET		ID_Typ=" & CInt(DocumentItemType.Rounding) & ", 
 			Je_Zaokrouhleni=" & 1 & ", 
 			Cena_MJ=" & Numeric.ToSQLFormat(Item.PriceWithoutVAT) & ", 
 			Cena_Celkem=" & Numeric.ToSQLFormat(Item.PriceWithoutVAT) & ", 

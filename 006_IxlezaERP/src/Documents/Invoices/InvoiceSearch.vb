@@ -56,7 +56,7 @@ Namespace Documents.Invoices
                 q.Append("SELECT      ID ")
                 q.Append("FROM        DOKLADY with (nolock) ")
                 q.Append("WHERE       DOKLADY.ID != 0 ")
-                q.Append("And         ID_TypDokladu=" & CInt(DocumentAssignments.IssuedInvoice))
+                q.Append("And         ID_TypDokladu=" & CInt(DocumentPosition.Issued))
 
                 With Me.Params
                     ' -1 is the default and means any document kind.

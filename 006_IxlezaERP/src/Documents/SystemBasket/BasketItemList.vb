@@ -89,7 +89,7 @@ Namespace Documents.SystemBasket
                         ' skipped here.
                         If ID > 0 AndAlso Me.ContainsKey(ID) Then
                             With Me(ID)
-                                .TypeID = SQL.ReadEnum("TypeID", DocumentItemType.MaterialItem)
+                                .TypeID = SQL.ReadEnum("TypeID", DocumentItemType.Material)
                                 .CatalogSubItemID = SQL.ReadInt32("CatalogSubItemID", -1)
                                 .CatalogItemID = SQL.ReadInt32("CatalogItemID", -1)
                                 .CatalogItemBrandName = SQL.ReadString("CatalogItemBrandName")

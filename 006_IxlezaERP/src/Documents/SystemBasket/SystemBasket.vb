@@ -6,6 +6,15 @@ Namespace Documents.SystemBasket
         Inherits ERP.Documents.Document(Of SystemBasket, SystemBasketAmount, SystemBasketItem)
         Implements ISystemBasket
 
+        ''' <summary>
+        ''' This library holds no print form for the system basket; reading this property always throws.
+        ''' </summary>
+        Public Overrides ReadOnly Property PrintableForm As IO.MemoryStream
+            Get
+                Throw New NotImplementedException()
+            End Get
+        End Property
+
 
 #Region " Constructors "
 

@@ -12,7 +12,7 @@ Namespace Documents.SystemBasket
         Public Sub New(ByVal PriceLevel As PriceLevels)
             ' Only Customer maps to the customer detail type. Every other price level, not just
             ' Subcustomer, maps to the subcustomer type.
-            MyBase.New(-1, If(PriceLevel = PriceLevels.Customer, PriceDetailItemType.SystemBasketCustomerAmount, PriceDetailItemType.SystemBasketSubcustomerAmount))
+            MyBase.New(-1, If(PriceLevel = PriceLevels.Customer, PriceDetailItemType.SystemBasket, PriceDetailItemType.SystemBasketSubcustomer))
         End Sub
 
 #End Region

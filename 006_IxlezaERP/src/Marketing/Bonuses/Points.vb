@@ -352,7 +352,7 @@ WHERE   ID_DocumentItem = " & DocumentItemID
             End If
 
             'Pokud je systén nastaven 
-            If BonusSystemAkce <> ERP.Partners.BonusPointsTypes.None Then
+            If BonusSystemAkce <> ERP.Partners.BonusPointsTypes.Disabled Then
 
               'Hodnota bodu prodej
               Dim BonusHodnotaFaktura As Double = Config.Configuration(Of Config.[Global].BonusPoints.BonusPoints).O.PointValueForSell

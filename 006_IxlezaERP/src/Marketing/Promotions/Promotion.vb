@@ -160,7 +160,7 @@ Namespace Marketing.Promotions
                                 If pi.IDProdukt > 0 Then
                                     Dim pc As ElvaLia.Culture.Currencies = Documents.Orders.Order(Of Order, CustomerOrderAmount, OrderItem).ForeignCurrencyID(IDOrder)
                                     Dim pp As Integer = Documents.Orders.Order(Of Order, CustomerOrderAmount, OrderItem).PartnerID(IDOrder)
-                                    Dim e = ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Default, pc, pp)
+                                    Dim e = ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes._base, pc, pp)
                                     Dim ci As New CreateItemParams(IDOrder, pi.IDProdukt, qty, r.Price.CustomerPriceForeign, r.Price.CustomerPriceForeign) With {
                                         .DoNotOrder = pi.QTYAvailable >= qty
                                     }

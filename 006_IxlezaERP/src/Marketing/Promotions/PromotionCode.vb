@@ -20,7 +20,7 @@ Namespace Marketing.Promotions
             Public ReadOnly Property IDBranch As Integer = -1
 
 
-            Public Sub New(Code As String, IDPartner As Integer, IDBranch As Integer, ForeignCurrency As Culture.Currencies)
+            Public Sub New(Code As String, IDPartner As Integer, IDBranch As Integer, ForeignCurrency As ElvaLia.Culture.Currencies)
                 MyBase.New(IDPartner, ForeignCurrency)
                 Me._Code = Code
                 Me._IDBranch = IDBranch

@@ -108,13 +108,13 @@ Public Class Promotions
 
             iCurrencyBase = Culture.Currency.Info
             iCurrencyForeign = Culture.Currency.Info(Partners.Partner.IDCurrency(Params.IDPartner))
-            iExRate = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Sell, CurrencyForeign.ID, Params.IDPartner)
+            iExRate = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.SellPriceCalculation, CurrencyForeign.ID, Params.IDPartner)
 
         Else
 
             iCurrencyBase = Culture.Currency.Info
             iCurrencyForeign = Culture.Currency.Info
-            iExRate = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Sell, CurrencyForeign.ID, Params.IDPartner)
+            iExRate = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.SellPriceCalculation, CurrencyForeign.ID, Params.IDPartner)
 
         End If
 

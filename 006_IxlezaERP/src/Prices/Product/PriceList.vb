@@ -86,9 +86,9 @@ Namespace Prices.Product
                     ' Otherwise the default-constructed ExchangeRate goes into both the SQL and
                     ' every Price.
                     If PartnerPriceConfiguration.IDCurrencyDefault <> PartnerPriceConfiguration.IDCurrencyPartner Then
-                        ExRate = Culture.ExRates.ExchangeRate.GetExRate(Culture.ExRates.ExRatePurposes.CustomersBasic, PartnerPriceConfiguration.IDCurrencyPartner, PartnerPriceConfiguration.IDPartner)
+                        ExRate = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.SellPriceCalculation, PartnerPriceConfiguration.IDCurrencyPartner, PartnerPriceConfiguration.IDPartner)
                     Else
-                        If PartnerPriceConfiguration.IDCurrencyAlternative > 0 Then ForeignExRate = Culture.ExRates.ExchangeRate.GetExRate(Culture.ExRates.ExRatePurposes.CustomersBasic, PartnerPriceConfiguration.IDCurrencyAlternative, -1)
+                        If PartnerPriceConfiguration.IDCurrencyAlternative > 0 Then ForeignExRate = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.SellPriceCalculation, PartnerPriceConfiguration.IDCurrencyAlternative, -1)
                     End If
 
                     ' The ID list is committed as a bulk table before any SQL runs. Both batches

@@ -6,6 +6,15 @@ Namespace Documents.DeliveryNotes.Issued
 		Inherits DeliveryNote(Of DeliveryNote, IssuedDeliveryNoteAmount, DeliveryNoteItem)
 		Implements IIssuedDeliveryNote
 
+		''' <summary>
+		''' This library holds no print form for an issued delivery note; reading this property always throws.
+		''' </summary>
+		Public Overrides ReadOnly Property PrintableForm As IO.MemoryStream
+			Get
+				Throw New NotImplementedException()
+			End Get
+		End Property
+
 #Region "Properties"
 
 		''' <summary>
@@ -200,7 +209,7 @@ Namespace Documents.DeliveryNotes.Issued
   FROM            DOKLADY_Polozky with (nolock) 
   LEFT JOIN       DOKLADY_Polozky_CustomInfo with (nolock) ON DOKLADY_Polozky_CustomInfo.ID_Polozka = DOKLADY_Polozky.ID 
   WHERE           DOKLADY_Polozky.ID_Prijemka=" & IDVydejka & " 
-              AND DOKLADY_Polozky.ID_Typ=" & CInt(ElvaLia.Catalogs.Products.TypKarty.Stock) & " 
+              AND DOKLADY_Polozky.ID_Typ=" & CInt(ElvaLia.Catalogs.Products.TypKarty.Produkt) & " 
               AND ISNULL(DOKLADY_Polozky_CustomInfo.AlreadyAddedChainedItems, 0) = 0 "
 					While q.Read()
 						If AddChainedItem(CSI, IDVydejka, ElvaLia.TypeExtensions.ToInt32(q.Reader("ID").ToString, -1), ZapsatZbozi, ChainedItemsWithDiffPrice) > 0 Then
@@ -255,7 +264,7 @@ Namespace Documents.DeliveryNotes.Issued
 					Dim Karty = Catalogs.Products.CatalogItemBase.ChainedItems(IDProdukt, False, IDPrijemce, False)
 					For Each kvp As Catalogs.Products.ChainedItem In Karty.Values
 						Select Case kvp.IDTyp
-							Case ElvaLia.Catalogs.Products.TypKarty.Service
+							Case ElvaLia.Catalogs.Products.TypKarty.Sluzba
 								' Overrides are keyed by the chained product ID, not by the parent
 								' product.
 								If ChainedItemsWithDiffPrice.ContainsKey(kvp.IDProdukt) Then
@@ -265,7 +274,7 @@ Namespace Documents.DeliveryNotes.Issued
 									' Služba s původní cenou
 									DeliveryNoteItem.CreateItemService(IDVydejka, kvp.IDProdukt, IDPolozka, Mnozstvi * kvp.Mnozstvi, False, False, 0.0, 0.0, -1, 0.0, -1, -1)
 								End If
-							Case ElvaLia.Catalogs.Products.TypKarty.Stock
+							Case ElvaLia.Catalogs.Products.TypKarty.Produkt
 								Dim IDProduct As Integer = kvp.IDProdukt
 								' The supplier is taken for the parent product (IDProdukt), while
 								' the card is resolved for the chained product (IDProduct). The
@@ -341,7 +350,7 @@ Namespace Documents.DeliveryNotes.Issued
 
 				Try
 					' Billing information is requested with currency _NA.
-					Dim I As Entities.BillingInformation = Partners.Partner.GetBillingInformation(IDOdberatel, ElvaLia.Culture.Currencies._NA)
+					Dim I As Entities.BillingInformation = Partners.Partner.GetBillingInformation(IDOdberatel, ElvaLia.Culture.Currencies._notset)
 
 					Dim qa As New Database.Query
 					qa.Append("	UPDATE	DOKLADY_Prijemky ")
@@ -461,10 +470,10 @@ Namespace Documents.DeliveryNotes.Issued
 					' The default is the customer's currency and its sell rate. With the
 					' TrueGlobal model and an origin document, both are replaced by that invoice's
 					' foreign currency and rate, so the note matches the invoice.
-					Dim Kurz As Double = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.InvoiceAndWarehouseDocuments, IDMena, IDOdberatel).exRateSell
+					Dim Kurz As Double = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.SellInvoice, IDMena, IDOdberatel).exRateSell
 
 					Select Case Config.Configuration(Of Config.[Global].Localization.CountryOptions).O().DocumentsCountryModel
-						Case ElvaLia.Culture.CountryModels.TrueGlobal
+						Case ElvaLia.Culture.CountryModels._Custom_
 							' 2018-01-02 zmena, ktera se tyka velke firmy, aby meny a kurzy vychazely z vazne faktury
 							If Opt.IDOriginDocument > 0 Then
 								IDMena = Documents.Invoices.Issued.Invoice.IDMenaCizi(Opt.IDOriginDocument)

@@ -288,7 +288,7 @@ Namespace Documents.DeliveryNotes.Issued
                         ' A price in another currency is first converted to the note's currency
                         ' with that currency's document rate, in the same RateDivide direction.
                         ' Only then is it converted with the note's rate.
-                        Dim NakupniCenaKurzCizi As Double = Culture.ExRates.ExchangeRate.GetExRate(ExRatePurposes.Document, IDMenaCeny, -1).exRate
+                        Dim NakupniCenaKurzCizi As Double = Culture.ExRates.ExchangeRate.GetExRate(ExRatePurposes.BuyPriceCalculation, IDMenaCeny, -1).exRate
 
                         NUM_PC = If(Not _dpo, PC * NakupniCenaKurzCizi, PC / NakupniCenaKurzCizi)
                         NUM_MOC = If(Not _dpo, MOC * NakupniCenaKurzCizi, MOC / NakupniCenaKurzCizi)
@@ -319,7 +319,7 @@ Namespace Documents.DeliveryNotes.Issued
 
                     Else
 
-                        Dim NakupniCenaKurzCizi As Double = Culture.ExRates.ExchangeRate.GetExRate(ExRatePurposes.Document, IDMenaCeny, -1).exRate
+                        Dim NakupniCenaKurzCizi As Double = Culture.ExRates.ExchangeRate.GetExRate(ExRatePurposes.BuyPriceCalculation, IDMenaCeny, -1).exRate
 
                         NUM_PC = If(Not _dpo, PC * NakupniCenaKurzCizi, PC / NakupniCenaKurzCizi)
                         NUM_MOC = If(Not _dpo, MOC * NakupniCenaKurzCizi, MOC / NakupniCenaKurzCizi)
@@ -385,7 +385,7 @@ Namespace Documents.DeliveryNotes.Issued
                     ' currency digits before VAT is computed from them. The Czech model keeps them
                     ' unrounded. Math.Round with no mode rounds a midpoint to the even digit.
                     Select Case Config.Configuration(Of Config.Global.Localization.CountryOptions).O.DocumentsCountryModel
-                        Case ElvaLia.Culture.CountryModels.Czech
+                        Case ElvaLia.Culture.CountryModels.CzechRepublic
 
                         Case Else
 
@@ -456,7 +456,7 @@ Namespace Documents.DeliveryNotes.Issued
                     ' comes out at 0.1234 and on three units at 0.3702, with 2 currency digits the
                     ' Czech total is 0.37 and the other total is 0.36.
                     Select Case Config.Configuration(Of Config.Global.Localization.CountryOptions).O.DocumentsCountryModel
-                        Case ElvaLia.Culture.CountryModels.Czech
+                        Case ElvaLia.Culture.CountryModels.CzechRepublic
 
                             DPHCastka = Math.Round(NUMERIC_DPH_Vypocet(NUM_PC, CInt(_vat.Sazba)).DPHCastka, Configuration(Of Config.Global.Localization.Rounding).O.CurrencyDigits)
                             DPHCastkaCelkem = Math.Round(NUMERIC_DPH_Vypocet(NUM_PC * Mnozstvi, CInt(_vat.Sazba)).DPHCastka, Configuration(Of Config.Global.Localization.Rounding).O.CurrencyDigits)

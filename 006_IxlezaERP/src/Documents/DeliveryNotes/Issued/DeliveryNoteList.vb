@@ -172,7 +172,7 @@ Namespace Documents.DeliveryNotes.Issued
                                 .DateOfInvoicing = SQL.ReadDateTime("DateOfInvoicing")
                                 ' Only the value 1 marks a cancelled note. Any other value,
                                 ' including the reader's default, counts as active.
-                                .Status = If(SQL.ReadInt32("IsCancelled") = 1, DocumentStatus.Canceled, DocumentStatus.Active)
+                                .Status = If(SQL.ReadInt32("IsCancelled") = 1, DocumentStatus.Cancelled, DocumentStatus.Active)
                                 .SystemBranchID = SQL.ReadInt32("IDBranch", -1)
                                 .PartnerID = SQL.ReadInt32("IDPartner", -1)
                                 .PartnerBranchID = SQL.ReadInt32("IDPartnerBranch", -1)
@@ -237,7 +237,7 @@ Namespace Documents.DeliveryNotes.Issued
                 ' invoicing level when PriceLevel is Subcustomer and at the invoicing level
                 ' otherwise.
                 If Options.IncludeItems Then GetItems()
-                GetAmounts(If(Options.PriceLevel = PriceLevels.Subcustomer, PriceDetailItemType.SubcustomerInvoicing, PriceDetailItemType.Invoicing), True)
+                GetAmounts(If(Options.PriceLevel = PriceLevels.Subcustomer, PriceDetailItemType.IssuedDeliveryNoteSubcustomer, PriceDetailItemType.IssuedDeliveryNote), True)
 
             Catch ex As Exception
                 Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
@@ -280,30 +280,30 @@ Namespace Documents.DeliveryNotes.Issued
                         ' For catalog items the code comes from the parent product (CatalogItems
                         ' via ID_Parent) and the subcode from the product the item points at.
                         ' Services take their code straight from the product.
-                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Catalog).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Zbozi).Append("THEN")
                         .Append("                   isnull(CatalogItems.Kod_Zbozi,'') ")
-                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Service).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Sluzba).Append("THEN")
                         .Append("                   isnull(CatalogServices.Kod_Zbozi,'') ")
                         .Append("           ELSE '' END ")
                         .Append("           as ItemCode").Comma()
                         .Append("           CASE                    ")
-                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Catalog).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Zbozi).Append("THEN")
                         .Append("                   isnull(CatalogSubitems.Kod_Zbozi,'') ")
-                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Service).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Sluzba).Append("THEN")
                         .Append("                   '' ")
                         .Append("           ELSE '' END ")
                         .Append("           as ItemSubcode").Comma()
                         .Append("           CASE                    ")
-                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Catalog).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Zbozi).Append("THEN")
                         .Append("                   isnull(CatalogItems.TecDoc_BrandName,'') ")
                         .Append("           ELSE '' END ")
                         .Append("           as ItemBrand").Comma()
                         .Append("           CASE                    ")
-                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Catalog).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Zbozi).Append("THEN")
                         ' Only the left side is trimmed. With no base name, ' X' becomes 'X'. With
                         ' no second part, the base name keeps its trailing space.
                         .Append("                   ltrim(isnull(CatalogNames.Nazev,'') + ' ' + isnull(CatalogItems.Nazev_2,'')) ")
-                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Service).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Sluzba).Append("THEN")
                         .Append("                   isnull(CatalogServices.Nazev_2,'') ")
                         .Append("               WHEN Items.ID_Typ=" & DocumentItemType.Rounding).Append("THEN")
                         ' The translated rounding text is inlined as a SQL literal. Doubling
@@ -374,14 +374,14 @@ Namespace Documents.DeliveryNotes.Issued
                             .SearchInfoText = SQL.ReadString("SearchInfoText")
                             .SearchInfoVehicle = SQL.ReadString("SearchInfoVehicle")
                             Select Case .TypeID
-                                Case DocumentItemType.Catalog
+                                Case DocumentItemType.Zbozi
                                     .IDCatalogItem = SQL.ReadInt32("IDCatalogItem", -1)
                                     .IDCatalogSubitem = SQL.ReadInt32("IDCatalogSubitem", -1)
                                     ' Only parents of catalog items are sent to the catalogue
                                     ' load. Each parent is listed once, however many of its
                                     ' variants appear.
                                     If Not CatalogItemIDs.Contains(.IDCatalogItem) Then CatalogItemIDs.Add(.IDCatalogItem)
-                                Case DocumentItemType.Service
+                                Case DocumentItemType.Sluzba
                                     .IDCatalogItem = SQL.ReadInt32("IDServiceItem", -1)
                                     ' A service has no parent and child, so both IDs take the
                                     ' service product's ID.

@@ -19,7 +19,7 @@ Namespace Documents.DeliveryNotes.Issued
                        ByVal PriceLevel As PriceLevels)
             ' Only the Subcustomer level selects the subcustomer price item type; every other
             ' price level falls back to the plain issued delivery note type.
-            MyBase.New(IssuedDeliveryNoteID, If(PriceLevel = PriceLevels.Subcustomer, PriceDetailItemType.IssuedDeliveryNote_Subcustomer, PriceDetailItemType.IssuedDeliveryNote))
+            MyBase.New(IssuedDeliveryNoteID, If(PriceLevel = PriceLevels.Subcustomer, PriceDetailItemType.IssuedDeliveryNoteSubcustomer, PriceDetailItemType.IssuedDeliveryNote))
         End Sub
 
         Protected Overrides Sub RecalculateAmount_ReloadInAdvance()

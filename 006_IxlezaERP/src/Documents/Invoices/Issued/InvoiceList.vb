@@ -200,7 +200,7 @@ Namespace Documents.Invoices.Issued
                                 .DateOfMaturity = e.ReadDateTime("DateOfMaturity")
                                 .DateOfTaxation = e.ReadDateTime("DateOfTaxation")
                                 ' Any value other than 1 maps to Regular.
-                                .Status = If(e.ReadInt32("IsCancelled") = 1, DocumentStatus.Cancelled, DocumentStatus.Regular)
+                                .Status = If(e.ReadInt32("IsCancelled") = 1, DocumentStatus.Cancelled, DocumentStatus.Active)
                                 ' -1 marks a missing reference in these four IDs.
                                 .SystemBranchID = e.ReadInt32("IDBranch", -1)
                                 .PartnerID = e.ReadInt32("IDPartner", -1)
@@ -269,7 +269,7 @@ Namespace Documents.Invoices.Issued
                 End If
 
                 'totals
-                GetAmounts(If(Options.PriceLevel = PriceLevels.Subcustomer, PriceDetailItemType.Subcustomer, PriceDetailItemType.Customer), Options.PaymentIncludeTemporary)
+                GetAmounts(If(Options.PriceLevel = PriceLevels.Subcustomer, PriceDetailItemType.IssuedInvoiceSubcustomer, PriceDetailItemType.IssuedInvoice), Options.PaymentIncludeTemporary)
 
             Catch ex As Exception
                 ' Errors end the load without being rethrown.
@@ -319,36 +319,36 @@ Namespace Documents.Invoices.Issued
                         .Append("           CatalogServices.ID          as IDServiceItem").Comma()
                         'primary code
                         .Append("           CASE                    ")
-                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.CatalogItem)).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Zbozi)).Append("THEN")
                         ' For catalog items, the primary code comes from the parent item and the
                         ' subcode at 281 comes from the product itself.
                         .Append("                   isnull(CatalogItems.Kod_Zbozi,'') ")
-                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.ServiceItem)).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Sluzba)).Append("THEN")
                         .Append("                   isnull(CatalogServices.Kod_Zbozi,'') ")
                         .Append("           ELSE '' END ")
                         .Append("           as ItemCode").Comma()
                         'secondary code
                         .Append("           CASE                    ")
-                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.CatalogItem)).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Zbozi)).Append("THEN")
                         .Append("                   isnull(CatalogSubitems.Kod_Zbozi,'') ")
-                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.ServiceItem)).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Sluzba)).Append("THEN")
                         .Append("                   '' ")
                         .Append("           ELSE '' END ")
                         .Append("           as ItemSubcode").Comma()
                         'item brand
                         .Append("           CASE                    ")
-                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.CatalogItem)).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Zbozi)).Append("THEN")
                         .Append("                   isnull(CatalogItems.TecDoc_BrandName,'') ")
                         .Append("           ELSE '' END ")
                         .Append("           as ItemBrand").Comma()
                         'item text
                         .Append("           CASE                    ")
-                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.CatalogItem)).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Zbozi)).Append("THEN")
                         ' ltrim drops the separating space when the name is missing. For example,
                         ' NULL + ' ' + 'X' becomes 'X'. A missing Nazev_2 still leaves a trailing
                         ' space.
                         .Append("                   ltrim(isnull(CatalogNames.Nazev,'') + ' ' + isnull(CatalogItems.Nazev_2,'')) ")
-                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.ServiceItem)).Append("THEN")
+                        .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Sluzba)).Append("THEN")
                         .Append("                   isnull(CatalogServices.Nazev_2,'') ")
                         .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Rounding)).Append("THEN")
                         .Append("                   '" & Texts.Rounding.Translate(Options.Lang) & "' ")
@@ -417,7 +417,7 @@ Namespace Documents.Invoices.Issued
                             .Note = e.ReadString("Note")
 
                             Select Case .TypeID
-                                Case ElvaLia.Documents.DocumentItemType.CatalogItem
+                                Case ElvaLia.Documents.DocumentItemType.Zbozi
                                     .IDCatalogItem = e.ReadInt32("IDCatalogItem", -1)
                                     .IDCatalogSubitem = e.ReadInt32("IDCatalogSubitem", -1)
 
@@ -428,7 +428,7 @@ Namespace Documents.Invoices.Issued
                                         IDsCatalogItems.Add(.IDCatalogItem)
                                     End If
 
-                                Case ElvaLia.Documents.DocumentItemType.ServiceItem
+                                Case ElvaLia.Documents.DocumentItemType.Sluzba
                                     .IDCatalogItem = e.ReadInt32("IDServiceItem", -1)
                                     ' Both IDs of a service line hold the same service product ID,
                                     ' because a service has no parent/child split.

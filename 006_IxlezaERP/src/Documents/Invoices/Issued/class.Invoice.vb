@@ -16,6 +16,15 @@ Namespace Documents.Invoices.Issued
     Public Class Invoice
         Inherits Invoice(Of Invoice, IssuedInvoiceAmount, InvoiceItem)
 
+        ''' <summary>
+        ''' This library holds no print form for an issued invoice; reading this property always throws.
+        ''' </summary>
+        Public Overrides ReadOnly Property PrintableForm As IO.MemoryStream
+            Get
+                Throw New NotImplementedException()
+            End Get
+        End Property
+
 #Region "Structs"
 
         ''' <summary>
@@ -40,7 +49,7 @@ Namespace Documents.Invoices.Issued
             ''' <summary>
             ''' verze textu - doklad byl generován v db verzi X s lang verzí Y (tisk, email, odkaz na dokument v db app, ...)
             ''' </summary>
-            Public Property Lang As Culture.Languages = Culture.Languages._NA
+            Public Property Lang As ElvaLia.Culture.Languages = ElvaLia.Culture.Languages._NA
 
             ''' <summary>
             ''' The language is taken from the session when the params object is created, not when
@@ -370,10 +379,10 @@ Namespace Documents.Invoices.Issued
                 ' Only issued FA, DM and ZF documents are touched. For other types the
                 ' split-payment flags are left as they are.
                 Select Case Invoices.Invoice.Druh(DocumentID)
-                    Case DocumentType.VydanyDokladFA, DocumentType.VydanyDokladDM, DocumentType.VydanyDokladZF
+                    Case DocumentType.Invoice, DocumentType.CreditNote, DocumentType.ProformaInvoice
                         Dim SplitActive As Boolean = Config.Configuration(Of Config.Global.Localization.CountryOptions).O.SplitPaymentActive
                         Dim SplitPrice As Integer = Config.Configuration(Of Config.Global.Localization.CountryOptions).O.SplitPaymentPriceCond
-                        Dim IsVATPayer As Boolean = Partners.Partner.Region(Invoice.IDCustomer(DocumentID)).IDRegion = Culture.Regions._VATCountry_PlatceDPH
+                        Dim IsVATPayer As Boolean = Partners.Partner.Region(Invoice.IDCustomer(DocumentID)).IDRegion = ElvaLia.Culture.Regions.Tuzemsko
                         ' The amount is compared by absolute value, so negative totals qualify
                         ' too. With a limit of 15000, a total of -15000.01 qualifies but exactly
                         ' 15000 does not. Because And does not short-circuit, the invoice is
@@ -414,14 +423,14 @@ Namespace Documents.Invoices.Issued
                 amount.RecalculateAmount()
                 CheckSplitPayment(DocumentID)
 
-                If Config.Configuration(Of Config.Global.Localization.CountryOptions).O.DocumentsCountryModel = Culture.CountryModels._CZ_PL Then
+                If Config.Configuration(Of Config.Global.Localization.CountryOptions).O.DocumentsCountryModel = ElvaLia.Culture.CountryModels.Poland Then
                     ' GTU codes are rebuilt from the items only under the CZ_PL country model.
                     PL_SpecialCodes.GTUCodes.SetGTUCodes(DocumentID) = PL_SpecialCodes.GTUCodes.GetGTUCodesFromItems(DocumentID)
                 End If
                 Bonuses.Points.RecountPoints(DocumentID)
 
                 ' Origin links are refreshed only for DM documents.
-                If Invoices.Invoice.Druh(DocumentID) = DocumentType.VydanyDokladDM Then
+                If Invoices.Invoice.Druh(DocumentID) = DocumentType.CreditNote Then
                     UpdateOriginConnection(DocumentID)
                 End If
             Catch ex As Exception

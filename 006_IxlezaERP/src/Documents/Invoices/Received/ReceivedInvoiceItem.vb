@@ -76,7 +76,7 @@ Namespace Documents.Invoices.Received
                            ByVal ItemBrand As String,
                            ByVal ItemText As String)
 
-                Me.ItemType = DocumentItemType.CatalogItem
+                Me.ItemType = DocumentItemType.Zbozi
                 Me.IDDocument = IDDocument
                 Me.Qty = Qty
                 Me.IDSupplier = Invoice.IDSupplier(IDDocument)

@@ -138,9 +138,9 @@ Namespace Documents.Orders.Customer
 					DB.Append("	LEFT JOIN	SKLAD_Produkty		ServiceItem			with (nolock)	ON	ServiceItem.ID = OBJEDNAVKY_Polozky.ID_Produkt ")
 					' The enum is concatenated as its numeric value, which must equal the type
 					' code stored in ID_TypPolozky.
-					DB.Append("																	AND	OBJEDNAVKY_Polozky.ID_TypPolozky = " & DocumentItemType.Service & " ")
+					DB.Append("																	AND	OBJEDNAVKY_Polozky.ID_TypPolozky = " & DocumentItemType.Sluzba & " ")
 					DB.Append("	LEFT JOIN	SKLAD_Produkty		CatalogSubItem		with (nolock)	ON	CatalogSubItem.ID = OBJEDNAVKY_Polozky.ID_Produkt ")
-					DB.Append("																	AND	OBJEDNAVKY_Polozky.ID_TypPolozky = " & DocumentItemType.CatalogSubItem & " ")
+					DB.Append("																	AND	OBJEDNAVKY_Polozky.ID_TypPolozky = " & DocumentItemType.Zbozi & " ")
 					DB.Append("	LEFT JOIN	SKLAD_Produkty		CatalogItem			with (nolock)	ON	CatalogItem.ID = CatalogSubItem.ID_Parent ")
 					DB.Append("	LEFT JOIN	SKLAD_CIS_Nazvy							with (nolock)	ON	SKLAD_CIS_Nazvy.ID = CatalogItem.ID_Nazev ")
 

@@ -41,6 +41,15 @@ Public Class Order
 	Inherits Order(Of Order, CustomerOrderAmount, OrderItem)
 	Implements ICustomerOrder
 
+	''' <summary>
+	''' This library holds no print form for a customer order; reading this property always throws.
+	''' </summary>
+	Public Overrides ReadOnly Property PrintableForm As IO.MemoryStream
+		Get
+			Throw New NotImplementedException()
+		End Get
+	End Property
+
 	Public Sub New()
 	End Sub
 
@@ -953,7 +962,7 @@ Public Class Order
 
 			Select Case Item.TypeID
 
-				Case DocumentItemType.Product
+				Case DocumentItemType.Zbozi
 
 					Dim Splitter As New AutoSplitter(Item.IDCatalogSubItem, WarehouseID, Quantity, AutoSplitter.NotAvailableBehaviaor.ExcludeNotAvailableQty, False, StockLimitation, Item.FilteredAlternativeProductIDs)
 
@@ -1038,7 +1047,7 @@ Public Class Order
 
 				' Comment lines go into the header for this routing target without splitting. They
 				' never order or reserve stock and do not change Quantity.
-				Case DocumentItemType.Comment
+				Case DocumentItemType.Ostatni
 
 					Dim NewOrder As CreateParams = DetailedResult.GetExistingOrderOrCreateNewOne(SystemBranchID, WarehouseID, TransportID, TransportBranchID, CreateParams)
 					If NewOrder.ID > 0 Then

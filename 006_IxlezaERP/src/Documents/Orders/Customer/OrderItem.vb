@@ -265,7 +265,7 @@ Namespace Documents.Orders.Customer
                         ' For goods the ID is a product sub-item, so the unit comes from its
                         ' catalog item. For other types, including chained services, the ID itself
                         ' is used as the catalog item.
-                        If Params.TypeID = DocumentItemType.Item Then
+                        If Params.TypeID = DocumentItemType.Zbozi Then
                             IDMJ = CatalogItem.IDUnitBase(CatalogItemProduct.IDCatalogItem(Params.IDCatalogSubItem))
                         Else
                             IDMJ = CatalogItem.IDUnitBase(Params.IDCatalogSubItem)
@@ -401,8 +401,8 @@ Namespace Documents.Orders.Customer
                         ' Chained children are created with ParentID set to this item and with
                         ' chaining switched off, so the ParentID <= 0 test stops them from
                         ' chaining again and keeps AddChainedItems from recursing. Only goods
-                        ' lines (DocumentItemType.Item) get chained lines.
-                        If Params.TypeID = DocumentItemType.Item And (Params.AddChainedGoods Or Params.AddChainedServices) And Params.ParentID <= 0 Then
+                        ' lines (DocumentItemType.Zbozi) get chained lines.
+                        If Params.TypeID = DocumentItemType.Zbozi And (Params.AddChainedGoods Or Params.AddChainedServices) And Params.ParentID <= 0 Then
                             result.ChainedItems = AddChainedItems(result.ID, Params.IDOrder, Params.IDCatalogSubItem, Params.Qty, Params.QtyCanceled, Params.ItemAmount.ExRate, Params.AddChainedServices, Params.AddChainedGoods)
                         End If
 
@@ -474,14 +474,14 @@ Namespace Documents.Orders.Customer
                         Select Case chainItem.IDTyp
                             Case TypKarty.Sluzba
                                 If AddChainedServices Then
-                                    Dim itm As New CreateItemParams(ParentOrderID, chainItem.IDProdukt, ordered, canceled, chainedItemPriceForeign, chainedItemPriceForeign, -1, ParentOrderItemID, DocumentItemType.Service, False, False) With {.DoNotOrder = True} 'parent order item id must be set BEFORE customer amounts are calculated => and BEFORE the item is saved into the DB
+                                    Dim itm As New CreateItemParams(ParentOrderID, chainItem.IDProdukt, ordered, canceled, chainedItemPriceForeign, chainedItemPriceForeign, -1, ParentOrderItemID, DocumentItemType.Sluzba, False, False) With {.DoNotOrder = True} 'parent order item id must be set BEFORE customer amounts are calculated => and BEFORE the item is saved into the DB
                                     Dim IDOrderItem As Integer = CreateItem(itm).ID
                                     ' Only children that were really created enter the result,
                                     ' keyed by the new item ID, with the ordered quantity as
                                     ' value.
                                     If IDOrderItem > 0 Then result.Add(IDOrderItem, ordered)
                                 End If
-                            Case TypKarty.Zbozi
+                            Case TypKarty.Produkt
                                 If AddChainedGoods Then
                                     Dim IDGoodToOrder As Integer = chainItem.IDProdukt
                                     Dim IDPreferredSupplier As Integer = -1
@@ -508,7 +508,7 @@ Namespace Documents.Orders.Customer
                                     ' unit price. No ItemAmount is passed, so CreateItem builds
                                     ' both price levels from the order's stored rate. DoNotOrder
                                     ' is set on every chained child.
-                                    Dim itm As New CreateItemParams(ParentOrderID, IDPreferredSupplier, ordered, canceled, chainedItemPriceForeign, chainedItemPriceForeign, -1, ParentOrderItemID, DocumentItemType.Item, False, False) With {.DoNotOrder = True}
+                                    Dim itm As New CreateItemParams(ParentOrderID, IDPreferredSupplier, ordered, canceled, chainedItemPriceForeign, chainedItemPriceForeign, -1, ParentOrderItemID, DocumentItemType.Zbozi, False, False) With {.DoNotOrder = True}
                                     Dim IDOrderItem As Integer = CreateItem(itm).ID
                                     If IDOrderItem > 0 Then result.Add(IDOrderItem, ordered)
 
@@ -754,7 +754,7 @@ Namespace Documents.Orders.Customer
         Public Class CreateServiceParams : Inherits CreateParams
 
             Public Sub New(ByVal IDOrder As Integer, ByVal IDService As Integer, ByVal Qty As Double, ByVal UnitPriceRetail As Double, ByVal UnitPriceCustomer As Double, ByVal UnitPriceCurrency As Currencies)
-                MyBase.New(DocumentItemType.Service)
+                MyBase.New(DocumentItemType.Sluzba)
                 Me.IDOrder = IDOrder
                 Me.IDService = IDService
                 Me.Qty = Qty
@@ -788,11 +788,11 @@ Namespace Documents.Orders.Customer
 					ByVal UnitPriceCustomer As Double
     )
                 ' Goods line with nothing canceled, no customer item, no parent and chaining on.
-                Me.New(IDOrder, IDCatalogSubItem, Qty, 0, UnitPriceRetail, UnitPriceCustomer, -1, -1, DocumentItemType.Item, True, True)
+                Me.New(IDOrder, IDCatalogSubItem, Qty, 0, UnitPriceRetail, UnitPriceCustomer, -1, -1, DocumentItemType.Zbozi, True, True)
             End Sub
 
             Public Sub New(ByVal IDOrder As Integer, ByVal IDCatalogSubItem As Integer, ByVal Qty As Double, ByVal UnitPriceRetail As Double, ByVal UnitPriceCustomer As Double, ByVal CustomerOrderItemID As Integer)
-                Me.New(IDOrder, IDCatalogSubItem, Qty, 0, UnitPriceRetail, UnitPriceCustomer, CustomerOrderItemID, -1, DocumentItemType.Item, True, True)
+                Me.New(IDOrder, IDCatalogSubItem, Qty, 0, UnitPriceRetail, UnitPriceCustomer, CustomerOrderItemID, -1, DocumentItemType.Zbozi, True, True)
             End Sub
 
             Public Sub New(

@@ -29,7 +29,7 @@ Namespace Documents.Orders.Customer
 				Lang = Session.Info.Language
 			End Sub
 
-			Public Property Lang As Culture.Languages = -1
+			Public Property Lang As ElvaLia.Culture.Languages = -1
 		End Class
 
 #End Region

@@ -165,7 +165,7 @@ Namespace Documents.Orders.Customer
                 ' nactu polozky
                 If Options.IncludeItems Then GetItems()
                 ' nactu soucty
-                GetAmounts(If(Options.PriceLevel = PriceLevels.Subcustomer, PriceDetailItemType.SubcustomerPriceDetailItem, PriceDetailItemType.CustomerPriceDetailItem), Options.PaymentIncludeTemporary)
+                GetAmounts(If(Options.PriceLevel = PriceLevels.Subcustomer, PriceDetailItemType.CustomerOrderSubcustomer, PriceDetailItemType.CustomerOrder), Options.PaymentIncludeTemporary)
             Catch ex As Exception
                 Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
             End Try

@@ -155,5 +155,13 @@ Public Enum PaymentGatewayStatus
   ''' </summary>
   <Description("Vytvoření transakce vypršelo.")> PayOut_Expired
 
+  <Description("Platba selhala.")> PayOut_Failed
+
+  <Description("Platba zrušena.")> PayOut_Cancelled
+
+  <Description("Platba založena.")> Przelewy24_Created
+
+  <Description("Platba nedokončena.")> Przelewy24_NotComplete
+
 End Enum
 End Namespace

@@ -419,7 +419,7 @@ Public Class PaymentInfo
     ''' </summary>
     Public Overrides Function ToString() As String
         If ReceivedDate Is Nothing Then Return ""
-        Return PaidInAdvanceStatusText & " (" & ElvaLia.Culture.DateTime.Format(ReceivedDate, ElvaLia.Culture.DateTimeFormat.DateTime) & ")"
+        Return PaidInAdvanceStatusText & " (" & ElvaLia.Culture.DateTime.Format(ReceivedDate, ElvaLia.Culture.DateTimeFormat.ShortDateTime) & ")"
     End Function
     ''' <summary>
     ''' The state is chosen by the same precedence as StateIntegerValue. Voucher, DeliveryCash and

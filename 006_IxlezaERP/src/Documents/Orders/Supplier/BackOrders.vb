@@ -91,7 +91,7 @@ Namespace Documents.Orders.Supplier
     End Class
 
     Public Class BackOrders
-        Inherits Processing.Process
+        Inherits Processing.ProcessAsyncEx
 
         Private Config As BackOrdersConfiguration
 

@@ -56,7 +56,7 @@ Namespace Documents.Orders.Customer.OrderRequest
     Private Function Validate() As List(Of ValidatedItem)
       Dim result As New List(Of ValidatedItem)
       Dim customerCurrency = Ixleza.ERP.Partners.Partner.Currency(OrderRequest.CustomerID).ID
-      Dim customerExRate = Ixleza.ERP.Culture.ExRates.ExchangeRate.GetExRate(Ixleza.ElvaLia.Culture.ExRates.ExRatePurposes.DocumentWithForeignCurrency, customerCurrency, OrderRequest.CustomerID).exRate
+      Dim customerExRate = Ixleza.ERP.Culture.ExRates.ExchangeRate.GetExRate(Ixleza.ElvaLia.Culture.ExRates.ExRatePurposes.SellInvoice, customerCurrency, OrderRequest.CustomerID).exRate
 
       Dim searchPairOpts As New SearchPairParams(CatalogItemSearchScopes.CodeMain)
       Dim searchPairItems As New List(Of SearchPairItem)
@@ -117,12 +117,12 @@ Namespace Documents.Orders.Customer.OrderRequest
             Dim catalogItemGoods As CatalogItem = CType(it.CatalogItem, CatalogItem)
             itemParams.CatalogSubItemID = catalogItemGoods.ProductPriorized.ID
             itemParams.CatalogItemID = catalogItemGoods.ID
-            itemParams.TypeID = Ixleza.ElvaLia.Documents.DocumentItemType.Goods
+            itemParams.TypeID = Ixleza.ElvaLia.Documents.DocumentItemType.Zbozi
             UnitQty = catalogItemGoods.QtyMultiply
           Case CatalogItemTypes.Service
             Dim catalogItemService As CatalogItemService = CType(it.CatalogItem, CatalogItemService)
             itemParams.CatalogSubItemID = catalogItemService.ID
-            itemParams.TypeID = Ixleza.ElvaLia.Documents.DocumentItemType.Service
+            itemParams.TypeID = Ixleza.ElvaLia.Documents.DocumentItemType.Sluzba
         End Select
         If UnitQty <= 0 Then UnitQty = 1
 

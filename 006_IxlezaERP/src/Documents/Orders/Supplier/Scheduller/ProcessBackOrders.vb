@@ -27,7 +27,7 @@ Namespace Documents.Orders.Supplier.Scheduller
             End Get
         End Property
 
-        Public Overrides Function GetProcess() As Ixleza.ERP.Processing.Process
+        Protected Overrides Function GetProcess() As Ixleza.ERP.Processing.ProcessAsyncEx
             Return New Ixleza.ERP.Documents.Orders.Supplier.BackOrders(GetConfig(Of BackOrdersConfiguration))
         End Function
     End Class

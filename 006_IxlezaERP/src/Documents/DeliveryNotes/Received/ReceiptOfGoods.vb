@@ -1,0 +1,165 @@
+Imports Ixleza.ElvaLia.SQLClient
+
+Namespace Documents.DeliveryNotes.Received
+
+    ''' <summary>
+    ''' Received delivery note (příjemka): a DOKLADY_Prijemky row of type Prijem, the supplier in
+    ''' ID_Dodavatel, its lines in DOKLADY_Polozky.
+    ''' </summary>
+    Public Class ReceiptOfGoods
+        Inherits DeliveryNote(Of ReceiptOfGoods, ReceiptOfGoodsAmount, ReceiptOfGoodsItem)
+
+        Public Sub New()
+            MyBase.New()
+        End Sub
+
+        Public Sub New(ID As Integer)
+            MyBase.New(ID)
+        End Sub
+
+        ''' <summary>
+        ''' This library holds no print form for a receipt; reading this property always throws.
+        ''' </summary>
+        Public Overrides ReadOnly Property PrintableForm As IO.MemoryStream
+            Get
+                Throw New NotImplementedException()
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Příjemka - ID dodavatele. Reads return -1 when no value is found.
+        ''' </summary>
+        Public Shared Property IDDodavatel(ByVal ID As Integer) As Integer
+            Get
+                Return Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Prijemky, "ID_Dodavatel", -1, False)
+            End Get
+            Set(ByVal value As Integer)
+                Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Prijemky, "ID_Dodavatel", CInt(0), False) = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Creates the header of a receipt from IDDodavatel into the session's warehouse and branch,
+        ''' numbered from the SD_Prijemka series, and returns its ID, or -1 when the series gives no
+        ''' number or the write fails.
+        ''' </summary>
+        Public Shared Function Create(ByVal CSI As Session, ByVal IDDodavatel As Integer, ByVal IDObjednavka As Integer, ByVal IDDruhPrijmu As DruhPrijmu, ByVal Datum As Date) As Integer
+            Using q As New SQLCommand
+                Try
+                    Dim Cislo As Serie = Series.GetFinal(CSI, SeriesDocuments.SD_Prijemka, IDDodavatel)
+                    If Not Cislo.Valid Then Return -1
+
+                    Dim ID As Integer = CInt(Database.Table.AddRow("DOKLADY_Prijemky"))
+                    Dim IDMena As Integer = CInt(Partners.Partner.IDCurrency(IDDodavatel))
+                    Dim Kurz As Double = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.BuyInvoice, IDMena, IDDodavatel).exRate
+
+                    q.CommandText = "UPDATE DOKLADY_Prijemky SET ID_Typ=" & CInt(DruhPohybu.Prijem) &
+                        ", Je_Interni=0" &
+                        ", Cislo=" & q.AddParameter("Cislo", SqlDbType.NVarChar, Cislo.Number) &
+                        ", ID_Doklad=-1" &
+                        ", ID_DruhPrijmu=" & CInt(IDDruhPrijmu) &
+                        ", ID_DruhVydeje=-1" &
+                        ", ID_Sklad=" & CSI.IDSklad &
+                        ", ID_Stredisko=" & CSI.IDStredisko &
+                        ", ID_Dodavatel=" & IDDodavatel &
+                        ", ID_Mena=" & CInt(Culture.Currency.Info.ID) &
+                        ", ID_Mena_Cizi=" & IDMena &
+                        ", Kurz=" & q.AddParameter("Kurz", SqlDbType.Float, Kurz) &
+                        ", Datum=" & q.AddParameter("Datum", SqlDbType.DateTime, Datum) &
+                        ", ID_Uzivatel=" & Session.Info.User.ID &
+                        ", ID_Objednavka=" & IDObjednavka &
+                        " WHERE ID=" & ID
+                    q.ExecuteNonQuery()
+                    Return ID
+                Catch ex As Exception
+                    Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+                    Return -1
+                End Try
+            End Using
+        End Function
+
+        ''' <summary>
+        ''' Adds one goods line to the receipt IDPrijemka and returns its ID, or -1 on error. The
+        ''' prices are unit prices in the home currency; the foreign ones follow from the receipt's
+        ''' rate.
+        ''' </summary>
+        Public Shared Function CreateItem(ByVal IDPrijemka As Integer, ByVal IDProdukt As Integer, ByVal IDSkladKarta As Integer, ByVal IDMJednotka As Integer, ByVal Mnozstvi As Double, ByVal Poznamka As String, ByVal CenaMJ As Double, ByVal CenaMJPoSleve As Double, ByVal SlevaProcenta As Double) As Integer
+            Using q As New SQLCommand
+                Try
+                    Dim Kurz As Double = Database.Values.DBValue_Double(IDPrijemka, Database.TablesForValues.DOKLADY_Prijemky, "Kurz", 1.0, False)
+                    If Kurz = 0.0 Then Kurz = 1.0
+                    Dim Divide As Boolean = Config.Configuration(Of Config.Global.Currencies.Currency).O.RateDivide
+                    Dim ToForeign = Function(v As Double) If(Divide, v * Kurz, v / Kurz)
+
+                    Dim ID As Integer = CInt(Database.Table.AddRow("DOKLADY_Polozky"))
+                    q.CommandText = "UPDATE DOKLADY_Polozky SET ID_Produkt=" & IDProdukt &
+                        ", ID_Prijemka=" & IDPrijemka &
+                        ", ID_DruhPohybu=" & CInt(DruhPohybu.Prijem) &
+                        ", ID_SkladKarta=" & IDSkladKarta &
+                        ", ID_MJednotka=" & IDMJednotka &
+                        ", ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Zbozi) &
+                        ", Mnozstvi_Prijem=" & q.AddParameter("Mnozstvi", SqlDbType.Float, Mnozstvi) &
+                        ", Cena_MJ=" & q.AddParameter("Cena_MJ", SqlDbType.Float, CenaMJ) &
+                        ", Cena_MJ_Cizi=" & q.AddParameter("Cena_MJ_Cizi", SqlDbType.Float, ToForeign(CenaMJ)) &
+                        ", Cena_MJ_PoSleve=" & q.AddParameter("Cena_MJ_PoSleve", SqlDbType.Float, CenaMJPoSleve) &
+                        ", Cena_MJ_PoSleve_Cizi=" & q.AddParameter("Cena_MJ_PoSleve_Cizi", SqlDbType.Float, ToForeign(CenaMJPoSleve)) &
+                        ", Cena_Celkem=" & q.AddParameter("Cena_Celkem", SqlDbType.Float, CenaMJ * Mnozstvi) &
+                        ", Cena_Celkem_PoSleve=" & q.AddParameter("Cena_Celkem_PoSleve", SqlDbType.Float, CenaMJPoSleve * Mnozstvi) &
+                        ", Sleva_Procenta=" & q.AddParameter("Sleva_Procenta", SqlDbType.Float, SlevaProcenta) &
+                        ", Cena_MJ_Nakupni=" & q.AddParameter("Cena_MJ_Nakupni", SqlDbType.Float, CenaMJPoSleve) &
+                        ", Kurz=" & q.AddParameter("Kurz", SqlDbType.Float, Kurz) &
+                        ", Poznamka=" & q.AddParameter("Poznamka", SqlDbType.NVarChar, Poznamka) &
+                        " WHERE ID=" & ID
+                    q.ExecuteNonQuery()
+                    Return ID
+                Catch ex As Exception
+                    Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+                    Return -1
+                End Try
+            End Using
+        End Function
+
+    End Class
+
+    Public Class ReceiptOfGoodsAmount
+        Inherits DeliveryNoteAmount
+
+        Public Sub New(ReceiptOfGoodsID As Integer)
+            MyBase.New(ReceiptOfGoodsID, PriceDetailItemType.ReceiptOfGoods)
+        End Sub
+
+        ' A receipt keeps no rounding lines, header roundings or VAT overview of its own: like an
+        ' issued delivery note, these steps are left out of its recalculation.
+        Protected Overrides Sub RecalculateAmount_ReloadInAdvance()
+        End Sub
+
+        Protected Overrides Sub RecalculateAmount_ClearRoundingItems()
+        End Sub
+
+        Protected Overrides Sub RecalculateAmount_ClearRoundingsInHeader()
+        End Sub
+
+        Protected Overrides Sub RecalculateAmount_ClearVATOverview()
+        End Sub
+
+        Protected Overrides Sub RecalculateAmount_SaveRoundingItems(ByVal Items As List(Of ElvaLia.Documents.VATOverviewItem))
+        End Sub
+
+        Protected Overrides Sub RecalculateAmount_SaveVATOverviewItems(ByVal Items As List(Of ElvaLia.Documents.VATOverviewItem))
+        End Sub
+
+        Protected Overrides Sub RecalculateAmount_SaveAmounts()
+        End Sub
+
+    End Class
+
+    Public Class ReceiptOfGoodsItem
+        Inherits DeliveryNoteItem
+
+        Public Sub New(ID As Integer)
+            MyBase.New(ID)
+        End Sub
+
+    End Class
+
+End Namespace
