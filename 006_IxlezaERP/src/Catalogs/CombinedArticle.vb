@@ -27,7 +27,7 @@ Namespace Catalogs
 		Private AttributePrefference As InformationSourcePrefference = InformationSourcePrefference.Combined
 		Public Property Source As ArticleSource = ArticleSource.Unknown
 
-		Private CatalogItem As CatalogItem = Nothing
+		Private CatalogItem As Products.CatalogItem = Nothing
 		Private TecDocItem As Article = Nothing
 		Private OEMItem As OEMArticle = Nothing
 		Private TecDocItemIsBackward As Boolean = False
@@ -213,7 +213,7 @@ Namespace Catalogs
 
 #End Region
 
-		Public ReadOnly Property ArticleInternal As CatalogItem
+		Public ReadOnly Property ArticleInternal As Products.CatalogItem
 			Get
 				Return CatalogItem
 			End Get
@@ -245,7 +245,7 @@ Namespace Catalogs
 			TecDocItemIsBackward = Backward
 		End Sub
 
-		Public Sub SetItemInternal(ByVal Item As CatalogItem)
+		Public Sub SetItemInternal(ByVal Item As Products.CatalogItem)
 			CatalogItem = Item
 		End Sub
 

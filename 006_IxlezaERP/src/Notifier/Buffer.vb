@@ -5,7 +5,7 @@ Imports Ixleza.ERP.Errors
 Namespace Notifier
     ''' <summary> Proces pro sestavování notifikací </summary>
     Public Class Buffer
-        Inherits Processing.JournalFileLogged
+        Inherits Processing.ProcessAsyncEx
 
         ' Definice jména procesu
         Public Sub New()

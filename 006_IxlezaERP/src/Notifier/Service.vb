@@ -18,7 +18,7 @@ Namespace Notifier
 ''' applies the filters of one notification profile and marks each row Skipped or Notified.
 ''' </summary>
 Public Class Service
-    Inherits Processing.Process
+    Inherits Processing.ProcessAsyncEx
     Public ReadOnly Property Configuration As ServiceParams
     Dim Profile As Profile = Nothing
     Sub New(p As ServiceParams)

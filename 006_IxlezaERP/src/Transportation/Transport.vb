@@ -32,16 +32,16 @@ Namespace Transportation
 
         Property Country As Countries = -1
 
-        Property DefaultPaymentCash As PaymentMethods = PaymentMethods._NA
-        Property DefaultPaymentWireTransfer As PaymentMethods = PaymentMethods._NA
+        Property DefaultPaymentCash As Payments.PaymentMethods = Payments.PaymentMethods._NA
+        Property DefaultPaymentWireTransfer As Payments.PaymentMethods = Payments.PaymentMethods._NA
 
         ''' <summary>
         ''' Keyed by payment method, so each method can appear only once. CostFree and
         ''' CostFreeTreshold are derived from these values on every read.
         ''' </summary>
-        Property SupportedPayments As SortedList(Of PaymentMethods, TransportServicePayment) = New SortedList(Of PaymentMethods, TransportServicePayment)
+        Property SupportedPayments As SortedList(Of Payments.PaymentMethods, TransportServicePayment) = New SortedList(Of Payments.PaymentMethods, TransportServicePayment)
 
-        Property CustomerDefaultPayment As PaymentMethods = PaymentMethods._NA
+        Property CustomerDefaultPayment As Payments.PaymentMethods = Payments.PaymentMethods._NA
 
 
         Property PickupType As TransportMethodItem.Types = TransportMethodItem.Types.Standard

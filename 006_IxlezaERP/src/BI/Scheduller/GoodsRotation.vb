@@ -21,7 +21,7 @@ Namespace BI.Scheduller
 
 		End Sub
 
-		Public Overrides Function GetProcess() As Processing.b
+		Public Overrides Function GetProcess() As Processing.ProcessAsyncEx
 			Dim c As GoodsRotationConfig
 			' This narrowing assignment only succeeds because Config returns a
 			' GoodsRotationConfig; any other configuration type would fail here at run time.
@@ -45,7 +45,7 @@ Namespace BI.Scheduller
 	End Class
 
 	Public Class GoodsRotationProcessor
-		Inherits Processing.b
+		Inherits Processing.ProcessAsyncEx
 
 		Public Sub New(ByVal c As GoodsRotationConfig)
 			MyBase.New(True, "BI-Goods rotation processor", False, Processing.PerformanceImpact.high)

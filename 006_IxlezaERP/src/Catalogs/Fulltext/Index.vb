@@ -16,7 +16,7 @@ Namespace Catalogs.Fulltext
     ''' GLOBAL_FullTextIndex, which binds product IDs to catalog IDs. It either rebuilds both or
     ''' applies the entries queued in GLOBAL_FullTextChangeTrack.
     ''' </summary>
-    Public Class Index : Inherits Processing.b
+    Public Class Index : Inherits Processing.ProcessAsyncEx
 
         Public Enum TrackingModes
 

@@ -119,7 +119,7 @@ Namespace Catalogs.Products
         ''' Vrací priotizovanou variantu vůči zadaného pravidla
         ''' </summary>
         ''' <param name="Rule">Plvaidlo dle kterého se zvolí nejvyšší priorita</param>
-        Default Public ReadOnly Property ProductPriorized(ByVal Rule As CatalogItemProductPriorityRule) As CatalogItemProduct
+        Public ReadOnly Property ProductPriorized(ByVal Rule As CatalogItemProductPriorityRule) As CatalogItemProduct
             Get
                 Select Case Rule
                     Case Annotations.CatalogItemProductPriorityRule._default

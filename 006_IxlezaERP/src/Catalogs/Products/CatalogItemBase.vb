@@ -109,7 +109,7 @@ Public MustInherit Class CatalogItemBase
 	''' <summary>
 	''' Builds a new list on each call; it is empty when no document has the category.
 	''' </summary>
-	Default Public ReadOnly Property Documents(Category As DocumentCategory) As List(Of ElvaLia.Catalogs.ArticleDocument)
+	Public ReadOnly Property Documents(Category As DocumentCategory) As List(Of ElvaLia.Catalogs.ArticleDocument)
 		Get
 			Dim L As New List(Of ElvaLia.Catalogs.ArticleDocument)
 			For Each D In Documents

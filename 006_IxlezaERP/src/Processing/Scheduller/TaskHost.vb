@@ -8,7 +8,7 @@ Namespace Processing.Scheduller
   ''' </summary>
   Public MustInherit Class TaskHost
     Inherits TaskBase
-    MustOverride Function GetProcess(Of TProcess As ProcessBase)() As TProcess
+    MustOverride Function GetProcess() As ProcessAsyncEx
     Sub New(Key As Integer, Name As String)
       ' The translation key is built from Key, so key 12 looks up TI_ITEM_12, and its category
       ' looks up TI_ITEM_CATEGORY_12.
@@ -44,11 +44,11 @@ Namespace Processing.Scheduller
     ''' disposes p on every path.
     ''' </summary>
     Public Overloads Overrides Sub Run(Total As Integer, Current As Integer)
-      Dim p As ERP.Processing.ProcessBase = Nothing
+      Dim p As ERP.Processing.ProcessAsyncEx = Nothing
       Try
         Me.TaskCount = Total
         Me.TaskCurrent = Current
-        p = GetProcess(Of ERP.Processing.ProcessBase)()
+        p = GetProcess()
         If p IsNot Nothing Then
           ' OnStart fires before the STARTED line. OnFinish fires only after the FINISHED line and
           ' carries the cancel flag.
@@ -72,11 +72,11 @@ Namespace Processing.Scheduller
     ''' Same flow as Run(Total, Current), with both counters reset to 0.
     ''' </summary>
     Public Overloads Overrides Sub Run()
-      Dim p As ERP.Processing.ProcessBase = Nothing
+      Dim p As ERP.Processing.ProcessAsyncEx = Nothing
       Try
         Me.TaskCount = 0
         Me.TaskCurrent = 0
-        p = GetProcess(Of ERP.Processing.ProcessBase)()
+        p = GetProcess()
         If p IsNot Nothing Then
           RaiseEvent OnStart()
           Me.AppendLog(Me.Name & " - STARTED")

@@ -317,16 +317,6 @@ Partial Public Class PackingLabel
 		End Using
 	End Function
 
-	''' <summary>
-	''' Carrier settings read by GetDopravaInfo.
-	''' </summary>
-	Private Structure DopravaInfo
-		Dim CarovyKodStatic As String
-		Dim DataFormatType As Ixleza.ElvaLia.Transportation.DopravciDataFormat
-		Dim PickupPlaceName As String
-	End Structure
-
-
 	Private Shared Function GetDopravaInfo(IDDoprava As Integer, IDPoddoprava As Integer) As DopravaInfo
 		Using SQL As New SQLClient.SQLCommand
 			Try
@@ -363,7 +353,7 @@ Partial Public Class PackingLabel
 
 					Ret.PickupPlaceName = TransportService.PickupPlaceName(CType(SQL.Reader("PickupTypeID").ToString.ToInt32(1), TransportMethodItem.Types), IDPoddoprava)
 				End If
-				' An unknown carrier ID returns the structure with default fields, the same as a
+				' An unknown carrier ID returns a DopravaInfo with default values, the same as a
 				' failure.
 				Return Ret
 			Catch ex As Exception

@@ -116,7 +116,7 @@ Public Class ExtendedLocation
     ''' <returns>Text umístění.</returns>
     Public Shared Function LocationText(IDSkupina As Integer, IDSklad As Integer) As String
         Try
-            Dim TablePositions As String = Ixleza.ERP.Position.TablePositionsWithPattern
+            Dim TablePositions As String = Ixleza.ERP.Warehouse.Locations.Position.TablePositionsWithPattern
             ' Only active assignments of the card in the given warehouse are listed. The inner
             ' join to PROVOZOVNY_CIS_Sklady drops positions whose warehouse has no row there.
             ' There is no ORDER BY, so the names come in the order the server returns them.

@@ -50,7 +50,7 @@ Public Class ExtendedSupplierLocation
 
         Try
             Dim TablePositions As String =
-                Ixleza.ERP.Position.TablePositionsWithPattern
+                Ixleza.ERP.Warehouse.Locations.Position.TablePositionsWithPattern
             ' Lists the card's active positions in every warehouse, since there is no warehouse
             ' filter. The result is joined with ", " and is empty when there are no rows or an
             ' error occurs.

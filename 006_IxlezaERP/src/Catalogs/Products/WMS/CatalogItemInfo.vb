@@ -108,7 +108,7 @@ Namespace Catalogs.Products.WMS
         ''' For CustomText, CustomString is a String.Format template; every other value returns one
         ''' detail as text and ignores CustomString. Unknown values return "".
         ''' </summary>
-        Public Function GetInformation(CatalogItemInformation As WMS.CatalogItemInformationType, CustomString As String) As String
+        Public Function GetInformation(CatalogItemInformation As CatalogItemInformationType, CustomString As String) As String
             ' Returns formated information of this item
             Select Case CatalogItemInformation
                 Case CatalogItemInformationType.CustomText

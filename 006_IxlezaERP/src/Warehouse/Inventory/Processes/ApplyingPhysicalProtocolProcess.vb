@@ -13,7 +13,7 @@ Namespace Warehouse.Inventory.Processes
 ''' Aplikování fyzických rozdílů z protokolu
 ''' </summary>
 Public Class ApplyingPhysicalProtocolProcess
-	Inherits b
+	Inherits ProcessAsyncEx
 
 	Public ProtocolID As Integer = -1
 	Public WarehouseID As Integer = -1

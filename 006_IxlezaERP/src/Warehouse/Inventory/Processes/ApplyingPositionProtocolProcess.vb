@@ -4,7 +4,7 @@ Imports Ixleza.ERP.Processing
 Namespace Warehouse.Inventory.Processes
 
 Public Class ApplyingPositionProtocolProcess
-	Inherits b
+	Inherits ProcessAsyncEx
 
 	Public ProtocolID As Integer = -1
 

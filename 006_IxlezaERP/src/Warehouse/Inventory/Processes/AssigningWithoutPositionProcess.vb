@@ -9,7 +9,7 @@ Namespace Warehouse.Inventory.Processes
 ''' Zápis zboží bez pozice na pozici
 ''' </summary>
 Public Class AssigningWithoutPositionProcess
-	Inherits b
+	Inherits ProcessAsyncEx
 
 	Public InventoryID As Integer = -1
 	Public WarehouseID As Integer = -1

@@ -15,7 +15,7 @@ Namespace Warehouse.Inventory.Processes
     ''' no SQL run.
     ''' </summary>
     Public Class ChangingLocationSystemProcess
-        Inherits DProcess
+        Inherits ProcessAsyncEx
         ''' <summary>
         ''' -1 means no warehouse is set. Process stops before any SQL when the value is zero or
         ''' below.

@@ -9,7 +9,7 @@ Namespace Warehouse.Inventory.Processes
     ''' marks the positions that got an order as blocked.
     ''' </summary>
     Public Class CreatingPositionOrdersProcess
-        Inherits DProcess
+        Inherits ProcessAsyncEx
         Public InventoryID As Integer = -1
         Public PositionIDs As New List(Of Integer)
         Public OrderIDs As New List(Of Integer)

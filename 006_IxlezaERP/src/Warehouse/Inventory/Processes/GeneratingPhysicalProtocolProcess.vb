@@ -9,7 +9,7 @@ Namespace Warehouse.Inventory.Processes
     ''' protocol for them and inserts its items, 20 statements per round trip.
     ''' </summary>
     Public Class GeneratingPhysicalProtocolProcess
-        Inherits DProcess
+        Inherits ProcessAsyncEx
         Public Inventory As DynamicInventory = Nothing
         Public OrderIDs As New List(Of Integer)
         Public PositionIDs As New List(Of Integer)

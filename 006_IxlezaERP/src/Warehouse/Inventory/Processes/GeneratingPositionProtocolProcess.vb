@@ -9,7 +9,7 @@ Namespace Warehouse.Inventory.Processes
     ''' PositionCorrections protocol and inserts its items, 20 statements per round trip.
     ''' </summary>
     Public Class GeneratingPositionProtocolProcess
-        Inherits DProcess
+        Inherits ProcessAsyncEx
         Public InventoryID As Integer = -1
         Public OrderIDs As New List(Of Integer)
         Public WarehouseID As Integer = -1

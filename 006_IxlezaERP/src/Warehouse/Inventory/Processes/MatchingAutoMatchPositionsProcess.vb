@@ -13,7 +13,7 @@ Namespace Warehouse.Inventory.Processes
 	''' </summary>
 	''' <remarks></remarks>
 	Public Class MatchingAutoMatchPositionsProcess
-		Inherits Processing.Process
+		Inherits Processing.ProcessAsyncEx
 
 		''' <summary>
 		''' Process takes no parameters, so Run stores its arguments in the fields below before

@@ -9,7 +9,7 @@ Namespace Warehouse.Inventory.Processes
 	''' Obsahuje proces pro zapsání změn budoucího stavu protokolu pro danou skupinu zboží z konvertoru
 	''' </summary>
 	Public Class PresetChangesProcess
-		Inherits Processing.Process
+		Inherits Processing.ProcessAsyncEx
 
 
 		''' <summary>

@@ -188,13 +188,13 @@ Namespace Warehouse.Locations.MinimumsAtSectors
         ''' Returns the sectors that can supply the given target, each with its number of source
         ''' locations, ordered by sector name.
         ''' </summary>
-        Public Shared Function GetSourceSectors(WarehouseID As Integer, TargetType As MinimumsAtSectorsTargetTypes, TargetID As Integer, OnlyFillable As Boolean) As Dictionary(Of Warehouse.Sectors.Sector, Integer)
+        Public Shared Function GetSourceSectors(WarehouseID As Integer, TargetType As MinimumsAtSectorsTargetTypes, TargetID As Integer, OnlyFillable As Boolean) As Dictionary(Of Locations.Sectors.Sector, Integer)
             Try
 
                 Dim MinimumInfos As SortedList(Of Integer, MinimumInfo) = Nothing
                 MinimumInfos = GetMinimumInfos(WarehouseID, TargetType, TargetID, -1, New List(Of Integer), OnlyFillable)
 
-                Dim SortedSectors As New SortedList(Of Integer, Warehouse.Sectors.Sector)
+                Dim SortedSectors As New SortedList(Of Integer, Locations.Sectors.Sector)
                 Dim Counts As New SortedList(Of Integer, Integer)
 
                 ' This counts source locations, not minimums. A sector is counted once for each of
@@ -212,15 +212,15 @@ Namespace Warehouse.Locations.MinimumsAtSectors
                 Next
 
 
-                Dim ResortedSectors As New SortedList(Of String, Warehouse.Sectors.Sector)
-                For Each Sector As Warehouse.Sectors.Sector In SortedSectors.Values
+                Dim ResortedSectors As New SortedList(Of String, Locations.Sectors.Sector)
+                For Each Sector As Locations.Sectors.Sector In SortedSectors.Values
                     ' Name and ID together order sectors by name while keeping sectors with equal
                     ' names apart.
                     ResortedSectors.Add(Sector.Name & "_" & Sector.ID, Sector)
                 Next
 
 
-                Dim SectorsDictionary As New Dictionary(Of Warehouse.Sectors.Sector, Integer)
+                Dim SectorsDictionary As New Dictionary(Of Locations.Sectors.Sector, Integer)
                 For Each Sector In ResortedSectors.Values
                     SectorsDictionary.Add(SortedSectors(Sector.ID), Counts(Sector.ID))
                 Next
@@ -244,7 +244,7 @@ Namespace Warehouse.Locations.MinimumsAtSectors
 
                 ' Sector groups are loaded once per call and used to expand group targets into
                 ' their member sectors.
-                Dim SectorGroups As SortedList(Of Integer, Warehouse.Sectors.SectorGroup) = Sectors.SectorGroup.LoadByWarehouse(WarehouseID, True)
+                Dim SectorGroups As SortedList(Of Integer, Locations.Sectors.SectorGroup) = Sectors.SectorGroup.LoadByWarehouse(WarehouseID, True)
                 Dim PositionsQuery As String = Position.TablePositionsWithPattern
 
                 Using Command As New Ixleza.ElvaLia.SQLClient.SQLCommand

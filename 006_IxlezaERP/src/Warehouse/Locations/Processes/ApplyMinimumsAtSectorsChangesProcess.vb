@@ -5,7 +5,7 @@ Imports Ixleza.ERP.Errors
 Namespace Warehouse.Locations.Processes
 
     Public Class ApplyMinimumsAtSectorsChangesProcess
-        Inherits AProcess
+        Inherits ProcessAsyncEx
 
         Private Changes As List(Of MinimumsAtSectorsChange)
 

@@ -5,7 +5,7 @@ Imports Ixleza.ERP.Errors
 Namespace Warehouse.Locations.Processes
 
     Public Class GenerateMovesFromMinimumsAtSectorsProcess
-        Inherits AProcess
+        Inherits ProcessAsyncEx
 
         Private WarehouseID As Integer = -1
         Private TargetType As MinimumsAtSectorsTargetTypes = MinimumsAtSectorsTargetTypes.Sector

@@ -11,7 +11,7 @@ Namespace Warehouse.OrderPicking.Processes
     ''' from the public properties afterwards.
     ''' </summary>
     Public Class LoadOrderPickingProgressPanelDataProcess
-        Inherits Ixleza.ERP.Processing.Process
+        Inherits Ixleza.ERP.Processing.ProcessAsyncEx
 
         Private WarehouseID As Integer = -1
         Private Reload As Boolean = False
