@@ -4,6 +4,7 @@ Imports Ixleza.ERP.Processing.Scheduller
 Imports Ixleza.ElvaLia
 Imports Ixleza.ElvaLia.SQLClient
 Imports Ixleza.ERP.Beacon
+Imports Ixleza.ERP.Beacon.Controler
 
 Namespace Processing
 

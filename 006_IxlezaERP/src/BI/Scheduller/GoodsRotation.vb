@@ -21,7 +21,7 @@ Namespace BI.Scheduller
 
 		End Sub
 
-		Public Overrides Function GetProcess() As Processing.ProcessAsyncEx
+		Protected Overrides Function GetProcess() As Processing.ProcessAsyncEx
 			Dim c As GoodsRotationConfig
 			' This narrowing assignment only succeeds because Config returns a
 			' GoodsRotationConfig; any other configuration type would fail here at run time.

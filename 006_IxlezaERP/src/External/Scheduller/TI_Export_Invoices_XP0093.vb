@@ -140,7 +140,7 @@ Namespace External.Scheduller
                 If PartnerIDList.Count > 0 Then
 
                     Dim LocalPath As String = Cfg.LocalTempFolder
-                    If Not LocalPath.EndsWith("\") Then LocalPath += "\"
+                    If Not LocalPath.EndsWith(System.IO.Path.DirectorySeparatorChar) Then LocalPath &= System.IO.Path.DirectorySeparatorChar
 
                     Dim NewFiles As Dictionary(Of Integer, String) = New Dictionary(Of Integer, String)
 
@@ -484,9 +484,9 @@ Namespace External.Scheduller
 
                 End Using
 
-                ' The caller already passes a path ending in "\", so this branch only applies when
-                ' the function is called with a bare folder.
-                If Not LocalFolder.EndsWith("\") Then LocalFolder = LocalFolder.Trim + "\"
+                ' The caller already passes a path ending in the directory separator, so this branch
+                ' only applies when the function is called with a bare folder.
+                If Not LocalFolder.EndsWith(System.IO.Path.DirectorySeparatorChar) Then LocalFolder = LocalFolder.Trim & System.IO.Path.DirectorySeparatorChar
                 xmlDoc.Save(LocalFolder & LocalFileName)
                 Return LocalFolder & LocalFileName
 

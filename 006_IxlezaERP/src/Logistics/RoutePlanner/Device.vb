@@ -36,7 +36,7 @@ Namespace Logistics.RoutePlanner
         ''' <summary>
         ''' Typ optimalizace jakým se bude plánování provádět
         ''' </summary>
-        Public Property CalcTimeMode As CalcTimeType = CalcTimeType.NONE
+        Public Property CalcTimeMode As CalcTimeType = CalcTimeType._BestGuess
         ''' <summary>
         ''' ID vozidla, které se má dopravit
         ''' </summary>

@@ -23,7 +23,7 @@ Public Class ProcessBuffer
     ''' <summary>
     ''' Buffer takes no settings. ProcessBufferConfig adds nothing to TaskInfoConfiguration.
     ''' </summary>
-    Public Overrides Function GetProcess() As Processing.ProcessAsyncEx
+    Protected Overrides Function GetProcess() As Processing.ProcessAsyncEx
         Dim Params As ProcessBufferConfig = Config
         Return New Buffer()
     End Function

@@ -14,7 +14,7 @@ Public Class ProcessNotifications
         MyBase.New(8810001, "Odeslání notifikací", "Notifikace")
     End Sub
 
-    Public Overrides Function GetProcess() As Processing.ProcessAsyncEx
+    Protected Overrides Function GetProcess() As Processing.ProcessAsyncEx
         ' This cast works only because Config returns GetConfig(Of ServiceParams). Change the two
         ' together.
         Dim Params As ServiceParams = Config

@@ -379,7 +379,7 @@ Namespace Printing.VirtualPrint
 
       ' Mappings are written in the enumeration order of ahr. Only the values are written; keys
       ' are not stored.
-      For Each Item As KeyValuePair(Of String, VirtualPrint.Mapping) In MappingsData.ahr
+      For Each Item As KeyValuePair(Of String, VirtualPrint.Mapping) In MappingsData.Items
         Dim PrintMappingItem As XmlElement = XmlDoc.CreateElement("Mapping")
 
         NodeAttribute = XmlDoc.CreateAttribute("IDReport")
@@ -458,6 +458,10 @@ Namespace Printing.VirtualPrint
         NodeAttribute = XmlDoc.CreateAttribute("TargetTray")
         NodeAttribute.Value = Item.Value.TargetTray
         PrintMappingItem.Attributes.Append(NodeAttribute)
+
+        NodeAttribute = XmlDoc.CreateAttribute("ChangeTargetTray")
+        NodeAttribute.Value = Item.Value.ChangeTargetTray
+        PrintMappingItem.Attributes.Append(NodeAttribute)
         XmlNode.AppendChild(PrintMappingItem)
 
       Next
@@ -492,7 +496,7 @@ Namespace Printing.VirtualPrint
       XmlNode.Attributes.Append(NodeAttribute)
 
 
-      For Each Item As KeyValuePair(Of String, VirtualPrint.Mapping) In MappingsData.ahr
+      For Each Item As KeyValuePair(Of String, VirtualPrint.Mapping) In MappingsData.Items
         Dim PrintMappingItem As XmlElement = XmlDoc.CreateElement("Mapping")
 
         NodeAttribute = XmlDoc.CreateAttribute("IDReport")
@@ -565,6 +569,10 @@ Namespace Printing.VirtualPrint
 
         NodeAttribute = XmlDoc.CreateAttribute("TargetTray")
         NodeAttribute.Value = Item.Value.TargetTray
+        PrintMappingItem.Attributes.Append(NodeAttribute)
+
+        NodeAttribute = XmlDoc.CreateAttribute("ChangeTargetTray")
+        NodeAttribute.Value = Item.Value.ChangeTargetTray
         PrintMappingItem.Attributes.Append(NodeAttribute)
         XmlNode.AppendChild(PrintMappingItem)
 
@@ -599,7 +607,7 @@ Namespace Printing.VirtualPrint
       NodeAttribute.Value = MapDate
       XmlNode.Attributes.Append(NodeAttribute)
 
-      For Each Item As KeyValuePair(Of String, VirtualPrint.Mapping) In MappingsData.ahr
+      For Each Item As KeyValuePair(Of String, VirtualPrint.Mapping) In MappingsData.Items
         Dim PrintMappingItem As XmlElement = XmlDoc.CreateElement("Mapping")
 
         NodeAttribute = XmlDoc.CreateAttribute("IDReport")
@@ -672,6 +680,10 @@ Namespace Printing.VirtualPrint
 
         NodeAttribute = XmlDoc.CreateAttribute("TargetTray")
         NodeAttribute.Value = Item.Value.TargetTray
+        PrintMappingItem.Attributes.Append(NodeAttribute)
+
+        NodeAttribute = XmlDoc.CreateAttribute("ChangeTargetTray")
+        NodeAttribute.Value = Item.Value.ChangeTargetTray
         PrintMappingItem.Attributes.Append(NodeAttribute)
         XmlNode.AppendChild(PrintMappingItem)
 

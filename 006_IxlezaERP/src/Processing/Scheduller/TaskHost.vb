@@ -8,7 +8,7 @@ Namespace Processing.Scheduller
   ''' </summary>
   Public MustInherit Class TaskHost
     Inherits TaskBase
-    MustOverride Function GetProcess() As ProcessAsyncEx
+    Protected MustOverride Function GetProcess() As ProcessAsyncEx
     Sub New(Key As Integer, Name As String)
       ' The translation key is built from Key, so key 12 looks up TI_ITEM_12, and its category
       ' looks up TI_ITEM_CATEGORY_12.

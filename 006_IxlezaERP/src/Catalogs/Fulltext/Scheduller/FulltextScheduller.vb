@@ -75,7 +75,7 @@ Namespace Catalogs.Fulltext.Scheduller
 		End Property
 
 
-		Public Overloads Overrides Function GetProcess() As Ixleza.ERP.Processing.ProcessAsyncEx
+		Protected Overloads Overrides Function GetProcess() As Ixleza.ERP.Processing.ProcessAsyncEx
 			' Config always comes from GetConfig of this type, so this narrowing assignment holds.
 			Dim _config As ProcessIndexConfiguration = Config
 
