@@ -6,7 +6,7 @@ Imports Ixleza.ERP.Config.[Global].Localization
 
 Namespace Company
 	Public Class Headquarters
-		Inherits Ixleza.ERP.Address.Address
+		Inherits Ixleza.ERP.Company.Address
 
 		Public Property CompanyName As String = ""
 		Public Property CompanyTaxID As String = ""

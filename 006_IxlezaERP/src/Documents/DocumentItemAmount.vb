@@ -3,7 +3,7 @@ Imports Ixleza.ERP.Config
 Imports Ixleza.ERP.Config.Global.Currencies
 Imports Ixleza.ERP.Config.Global.Localization
 Imports Ixleza.ERP.Prices.Product
-Imports Ixleza.ERP.Prices.Product.PriceDetailItemType
+Imports Ixleza.ERP.Documents.PriceDetailItemType
 Imports Ixleza.ElvaLia.Culture
 Imports Ixleza.ElvaLia
 Imports Ixleza.ElvaLia.SQLClient.Utils
@@ -132,36 +132,36 @@ Namespace Documents
         ''' its elements are filled in place.
         ''' </summary>
         Protected Shared Sub FillItemsInternal(Of DocumentItem)(ByRef Items As List(Of DocumentItemAmount), PriceLevel As PriceLevels)
-            Dim PriceItemType As New Prices.Product.PriceDetailItemType
-            PriceItemType = Prices.Product.PriceDetailItemType.unknown
+            Dim PriceItemType As New Documents.PriceDetailItemType
+            PriceItemType = Documents.PriceDetailItemType.unknown
             Select Case PriceLevel
                 Case PriceLevels.Customer
                     Select Case GetType(DocumentItem)
                         Case GetType(Orders.Customer.OrderItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.CustomerOrder
+                            PriceItemType = Documents.PriceDetailItemType.CustomerOrder
                         Case GetType(DeliveryNotes.Issued.DeliveryNoteItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.IssuedDeliveryNote
+                            PriceItemType = Documents.PriceDetailItemType.IssuedDeliveryNote
                         Case GetType(Invoices.Issued.InvoiceItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.IssuedInvoice
+                            PriceItemType = Documents.PriceDetailItemType.IssuedInvoice
                         Case GetType(SystemBasket.SystemBasketItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.SystemBasket
+                            PriceItemType = Documents.PriceDetailItemType.SystemBasket
                         Case GetType(EshopBasket.EshopBasketItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.EshopBasket
+                            PriceItemType = Documents.PriceDetailItemType.EshopBasket
                         Case Else
                             Throw New Exception("Invalid object type")
                     End Select
                 Case PriceLevels.Subcustomer
                     Select Case GetType(DocumentItem)
                         Case GetType(Orders.Customer.OrderItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.CustomerOrderSubcustomer
+                            PriceItemType = Documents.PriceDetailItemType.CustomerOrderSubcustomer
                         Case GetType(DeliveryNotes.Issued.DeliveryNoteItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
+                            PriceItemType = Documents.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
                         Case GetType(Invoices.Issued.InvoiceItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.IssuedInvoiceSubcustomer
+                            PriceItemType = Documents.PriceDetailItemType.IssuedInvoiceSubcustomer
                         Case GetType(SystemBasket.SystemBasketItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.SystemBasketSubcustomer
+                            PriceItemType = Documents.PriceDetailItemType.SystemBasketSubcustomer
                         Case GetType(EshopBasket.EshopBasketItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.EshopBasketSubcustomer
+                            PriceItemType = Documents.PriceDetailItemType.EshopBasketSubcustomer
                         Case Else
                             Throw New Exception("Invalid object type")
                     End Select
@@ -198,7 +198,7 @@ Namespace Documents
                     ' keep whatever state they had on entry.
                     With New Database.Query
                         Select Case PriceItemType
-                            Case Prices.Product.PriceDetailItemType.CustomerOrder, Prices.Product.PriceDetailItemType.CustomerOrderSubcustomer
+                            Case Documents.PriceDetailItemType.CustomerOrder, Documents.PriceDetailItemType.CustomerOrderSubcustomer
                                 With .Append("SELECT     Items.ID                    as ID").Comma
                                     .Append("           Orders.ID_MenaCizi          as IDCurrencyForeign").Comma
                                     .Append("           Orders.Kurz                 as ExchangeRate")
@@ -230,7 +230,7 @@ Namespace Documents
                             ' two: Kurz2 in DOKLADY and Kurz in DOKLADY_Prijemky. A missing
                             ' currency comes back as -1 and a missing rate as 1.0000. There is no
                             ' join, so every item present in DOKLADY_Polozky returns a row.
-                            Case Prices.Product.PriceDetailItemType.IssuedDeliveryNote, Prices.Product.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
+                            Case Documents.PriceDetailItemType.IssuedDeliveryNote, Documents.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
                                 With .Append("SELECT     Items.ID                    as ID").Comma
                                     .Append("           CASE")
                                     .Append("           WHEN isnull(ID_Doklad,-1) != -1 THEN")
@@ -261,7 +261,7 @@ Namespace Documents
                             ' An invoice item takes its currency and rate (Kurz2) from DOKLADY
                             ' through an inner JOIN on ID_Doklad. An item without a matching
                             ' document row is skipped in this pass.
-                            Case Prices.Product.PriceDetailItemType.IssuedInvoice, Prices.Product.PriceDetailItemType.IssuedInvoiceSubcustomer
+                            Case Documents.PriceDetailItemType.IssuedInvoice, Documents.PriceDetailItemType.IssuedInvoiceSubcustomer
                                 With .Append("SELECT     Items.ID                    as ID").Comma
                                     .Append("           Documents.ID_Mena_Cizi      as IDCurrencyForeign").Comma
                                     .Append("           Documents.Kurz2             as ExchangeRate")
@@ -283,7 +283,7 @@ Namespace Documents
                                 End While
                             ' The warehouse basket keeps currency and rate on the basket row
                             ' itself, so no parent lookup is needed.
-                            Case Prices.Product.PriceDetailItemType.SystemBasket, Prices.Product.PriceDetailItemType.SystemBasketSubcustomer
+                            Case Documents.PriceDetailItemType.SystemBasket, Documents.PriceDetailItemType.SystemBasketSubcustomer
                                 With .Append("	SELECT	Items.ID					as ID").Comma
                                     .Append("			Items.ID_Mena				as IDCurrencyForeign").Comma
                                     .Append("			Items.Kurz					as ExchangeRate")
@@ -301,7 +301,7 @@ Namespace Documents
                                         .iRoundDigitsForeign = Configuration(Of Config.Global.Localization.Rounding).O()(.iIDCurrencyForeign)
                                     End With
                                 End While
-                            Case Prices.Product.PriceDetailItemType.EshopBasket, Prices.Product.PriceDetailItemType.EshopBasketSubcustomer
+                            Case Documents.PriceDetailItemType.EshopBasket, Documents.PriceDetailItemType.EshopBasketSubcustomer
                                 With .Append("	SELECT		Items.ID													as ID").Comma
                                     .Append("				Items.ID_Mena_Cizi											as IDCurrencyForeign").Comma
                                     .Append("				isnull(Materska.ID_Mena, CentralaNeboPodrizeny.ID_Mena)		as IDCurrencyForeignCustomer").Comma
@@ -395,7 +395,7 @@ Namespace Documents
                             .Append("        ItemsNew.IDLastField			").Comma
                             .Append("        ItemsNew.IDLastColumn			").Comma
                             Select Case PriceItemType
-                                Case Prices.Product.PriceDetailItemType.CustomerOrder
+                                Case Documents.PriceDetailItemType.CustomerOrder
                                     ' Orders have no per-item VAT rate in the older table.
                                     ' o_VATRate is the literal value of
                                     ' Accounting.VATRate.DPHSazbaZakladni at the time the query is
@@ -449,7 +449,7 @@ Namespace Documents
                                 ' The subcustomer level of an order reads the "2" columns of the
                                 ' same order item row. Discount percent and all VAT amounts are
                                 ' 0.00 because that row has no subcustomer counterpart for them.
-                                Case Prices.Product.PriceDetailItemType.CustomerOrderSubcustomer
+                                Case Documents.PriceDetailItemType.CustomerOrderSubcustomer
                                     .Append("        isnull(ItemsOld.Mnozstvi,0.0000)					As o_QtyA,")
                                     .Append("        0.0000												As o_QtyB,")
                                     .Append("        isnull(ItemsOld.Mnozstvi_Zruseno,0.0000)			As o_QtyCanceled,")
@@ -497,7 +497,7 @@ Namespace Documents
                                 ' Invoices and delivery notes share DOKLADY_Polozky. The quantity
                                 ' comes from Mnozstvi_Vydej, and the purchase price from the
                                 ' item's own Cena_MJ_Nakupni, not from the product.
-                                Case Prices.Product.PriceDetailItemType.IssuedInvoice, Prices.Product.PriceDetailItemType.IssuedDeliveryNote
+                                Case Documents.PriceDetailItemType.IssuedInvoice, Documents.PriceDetailItemType.IssuedDeliveryNote
                                     .Append("        isnull(ItemsOld.Mnozstvi_Vydej,0.0000)				As o_QtyA,")
                                     .Append("        0.0000												As o_QtyB,")
                                     .Append("        0.0000												As o_QtyCanceled,")
@@ -548,7 +548,7 @@ Namespace Documents
                                 ' likewise writes nothing to DOKLADY_Polozky for these two types,
                                 ' so their subcustomer prices exist only in
                                 ' PRICES_ItemPriceDetails.
-                                Case Prices.Product.PriceDetailItemType.IssuedInvoiceSubcustomer, Prices.Product.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
+                                Case Documents.PriceDetailItemType.IssuedInvoiceSubcustomer, Documents.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
                                     .Append("        isnull(ItemsOld.Mnozstvi_Vydej,0.0000)				As o_QtyA,")
                                     .Append("        0.0000												As o_QtyB,")
                                     .Append("        0.0000												As o_QtyCanceled,")
@@ -597,7 +597,7 @@ Namespace Documents
                                 ' Mnozstvi_Pozadavek and o_QtyB from Mnozstvi_Objednavka. The VAT
                                 ' rate comes from the joined VATRateTable, not from the basket
                                 ' row. The unit comes from Mnozstvi_Skladem_MJID.
-                                Case Prices.Product.PriceDetailItemType.SystemBasket
+                                Case Documents.PriceDetailItemType.SystemBasket
                                     .Append("		isnull(ItemsOld.Mnozstvi_Pozadavek,0.0000)			As o_QtyA,")
                                     .Append("		isnull(ItemsOld.Mnozstvi_Objednavka,0.0000)			As o_QtyB,")
                                     .Append("		0.0000												As o_QtyCanceled,")
@@ -645,7 +645,7 @@ Namespace Documents
                                 ' At subcustomer level the warehouse basket row holds no prices.
                                 ' Only quantities, VAT rate, exchange rate, purchase price and
                                 ' unit are read, and all amounts are 0.00.
-                                Case Prices.Product.PriceDetailItemType.SystemBasketSubcustomer
+                                Case Documents.PriceDetailItemType.SystemBasketSubcustomer
                                     .Append("		isnull(ItemsOld.Mnozstvi_Pozadavek,0.0000)			As o_QtyA,")
                                     .Append("		isnull(ItemsOld.Mnozstvi_Objednavka,0.0000)			As o_QtyB,")
                                     .Append("		0.0000												As o_QtyCanceled,")
@@ -693,7 +693,7 @@ Namespace Documents
                                 ' The e-shop basket VAT rate defaults to 1.0000 when DPHSazba is
                                 ' null. The unit comes from the parent catalog item, or from the
                                 ' service when the line is a service.
-                                Case Prices.Product.PriceDetailItemType.EshopBasket
+                                Case Documents.PriceDetailItemType.EshopBasket
                                     .Append("		isnull(ItemsOld.MJ_Objednano, 0.0000)				As o_QtyA,")
                                     .Append("		0.0000												As o_QtyB,")
                                     .Append("		0.0000												As o_QtyCanceled,")
@@ -751,7 +751,7 @@ Namespace Documents
                                 ' MJ_Objednano 3 and Cena_MJ_PoSleve 10.00 give
                                 ' o_TotalPriceCustomer 30.00. Retail totals and the discount total
                                 ' are 0.00.
-                                Case Prices.Product.PriceDetailItemType.EshopBasketSubcustomer
+                                Case Documents.PriceDetailItemType.EshopBasketSubcustomer
                                     .Append("		isnull(ItemsOld.MJ_Objednano, 0.0000)				As o_QtyA,")
                                     .Append("		0.0000												As o_QtyB,")
                                     .Append("		0.0000												As o_QtyCanceled,")
@@ -807,16 +807,16 @@ Namespace Documents
                             .Append("        PRICES_ItemPriceDetails ItemsNew With (nolock) On ItemsNew.IDItem=" & cmd.Bulk("Items").TableAlias & ".ID And IDType=" & CInt(PriceItemType))
 
                             Select Case PriceItemType
-                                Case Prices.Product.PriceDetailItemType.CustomerOrder, Prices.Product.PriceDetailItemType.CustomerOrderSubcustomer
+                                Case Documents.PriceDetailItemType.CustomerOrder, Documents.PriceDetailItemType.CustomerOrderSubcustomer
                                     '---------------  z DB stavajíc? položky  ---------------
                                     .Append("	LEFT JOIN	OBJEDNAVKY_Polozky	ItemsOld	With (nolock)	On	ItemsOld.ID=" & cmd.Bulk("Items").TableAlias & ".ID")
                                     '---------------  Nákupní cena  ---------------
                                     .Append("	LEFT JOIN	SKLAD_Produkty		Produkty	With (nolock)	On	Produkty.ID=ItemsOld.ID_Produkt ")
-                                Case Prices.Product.PriceDetailItemType.IssuedInvoice, Prices.Product.PriceDetailItemType.IssuedInvoiceSubcustomer,
-                                        Prices.Product.PriceDetailItemType.IssuedDeliveryNote, Prices.Product.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
+                                Case Documents.PriceDetailItemType.IssuedInvoice, Documents.PriceDetailItemType.IssuedInvoiceSubcustomer,
+                                        Documents.PriceDetailItemType.IssuedDeliveryNote, Documents.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
                                     '---------------  z DB stavajíc? položky  ---------------
                                     .Append("	LEFT JOIN	DOKLADY_Polozky		ItemsOld	With (nolock)	On	ItemsOld.ID=" & cmd.Bulk("Items").TableAlias & ".ID")
-                                Case Prices.Product.PriceDetailItemType.SystemBasket, Prices.Product.PriceDetailItemType.SystemBasketSubcustomer
+                                Case Documents.PriceDetailItemType.SystemBasket, Documents.PriceDetailItemType.SystemBasketSubcustomer
                                     '---------------  z DB stavajíc? položky  ---------------
                                     .Append("	LEFT JOIN	SKLAD_Kosik			ItemsOld		With (nolock)	On	ItemsOld.ID = " & cmd.Bulk("Items").TableAlias & ".ID")
                                     ' ServiceItem matches only when the basket line type is
@@ -826,20 +826,20 @@ Namespace Documents
                                     ' taken from the parent item, then the service, then the fixed
                                     ' ID in the join below.
                                     .Append("	LEFT JOIN	SKLAD_Produkty		ServiceItem		With (nolock)	On	ServiceItem.ID = ItemsOld.ID_Produkt   ")
-                                    .Append("																	AND	ItemsOld.ID_Typ = " & CInt(CatalogItemType.Service) & " ")
+                                    .Append("																	AND	ItemsOld.ID_Typ = " & CInt(Catalogs.Products.CatalogItemTypes.Service) & " ")
                                     .Append("	LEFT JOIN	SKLAD_Produkty		CatalogSubItem	With (nolock)	On	CatalogSubItem.ID = ItemsOld.ID_Produkt ")
-                                    .Append("																	AND	ItemsOld.ID_Typ IN (0, " & CInt(CatalogItemType.Item) & ") ")
+                                    .Append("																	AND	ItemsOld.ID_Typ IN (0, " & CInt(Catalogs.Products.CatalogItemTypes.Goods) & ") ")
                                     .Append("	LEFT JOIN	SKLAD_Produkty		CatalogItem		With (nolock)	On	CatalogItem.ID = CatalogSubItem.ID_Parent ")
                                     ' When neither the catalog item nor the service has a VAT rate
                                     ' ID, the join falls back to the fixed ID inlined here.
                                     .Append("	LEFT JOIN	(" & SQLVat.VATRateVirtualTable(Nothing) & ") VATRateTable	On	VATRateTable.ID = isnull(CatalogItem.ID_SazbaDPH, isnull(ServiceItem.ID_SazbaDPH, " & 16028 & ")) ")
-                                Case Prices.Product.PriceDetailItemType.EshopBasket, Prices.Product.PriceDetailItemType.EshopBasketSubcustomer
+                                Case Documents.PriceDetailItemType.EshopBasket, Documents.PriceDetailItemType.EshopBasketSubcustomer
                                     '---------------  z DB stavajíc? položky  ---------------
                                     .Append("	LEFT JOIN	SHOP_Basket			ItemsOld		With (nolock)	On	ItemsOld.ID = " & cmd.Bulk("Items").TableAlias & ".ID")
                                     .Append("	LEFT JOIN	SKLAD_Produkty		ServiceItem		With (nolock)	On	ServiceItem.ID = ItemsOld.ID_Produkt   ")
-                                    .Append("																	AND	ItemsOld.ID_TypPolozky = " & CInt(CatalogItemType.Service) & " ")
+                                    .Append("																	AND	ItemsOld.ID_TypPolozky = " & CInt(Catalogs.Products.CatalogItemTypes.Service) & " ")
                                     .Append("	LEFT JOIN	SKLAD_Produkty		CatalogSubItem	With (nolock)	On	CatalogSubItem.ID = ItemsOld.ID_Produkt ")
-                                    .Append("																	AND	ItemsOld.ID_TypPolozky IN (0, " & CInt(CatalogItemType.Item) & ") ")
+                                    .Append("																	AND	ItemsOld.ID_TypPolozky IN (0, " & CInt(Catalogs.Products.CatalogItemTypes.Goods) & ") ")
                                     .Append("	LEFT JOIN	SKLAD_Produkty		CatalogItem		With (nolock)	On	CatalogItem.ID = CatalogSubItem.ID_Parent ")
                                     .Append("	LEFT JOIN	(" & SQLVat.VATRateVirtualTable(Nothing) & ") VATRateTable	On	VATRateTable.ID = isnull(CatalogItem.ID_SazbaDPH, isnull(ServiceItem.ID_SazbaDPH, " & 16028 & ")) ")
                             End Select
@@ -878,7 +878,7 @@ Namespace Documents
                                         .iIDMeasurementUnit = CInt(cmd.ReadDouble("IDMeasurmentUnit"))
                                         .iVATRate = cmd.ReadDouble("VATRate")
                                         Select Case PriceItemType
-                                            Case Prices.Product.PriceDetailItemType.CustomerOrder, Prices.Product.PriceDetailItemType.CustomerOrderSubcustomer
+                                            Case Documents.PriceDetailItemType.CustomerOrder, Documents.PriceDetailItemType.CustomerOrderSubcustomer
                                                 ' Orders keep the exchange rate read from the order
                                                 ' header in the first pass. The ExRate column of the
                                                 ' detail row is not used for them, while every other
@@ -1022,36 +1022,36 @@ Namespace Documents
             If Me.ID = -1 Then
                 Throw New Exception("Can't save an item unless the item ID is pecified.")
             End If
-            Dim PriceItemType As New Prices.Product.PriceDetailItemType
-            PriceItemType = Prices.Product.PriceDetailItemType.unknown
+            Dim PriceItemType As New Documents.PriceDetailItemType
+            PriceItemType = Documents.PriceDetailItemType.unknown
             Select Case PriceLevel
                 Case PriceLevels.Customer
                     Select Case GetType(DocumentItem)
                         Case GetType(Orders.Customer.OrderItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.CustomerOrder
+                            PriceItemType = Documents.PriceDetailItemType.CustomerOrder
                         Case GetType(DeliveryNotes.Issued.DeliveryNoteItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.IssuedDeliveryNote
+                            PriceItemType = Documents.PriceDetailItemType.IssuedDeliveryNote
                         Case GetType(Invoices.Issued.InvoiceItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.IssuedInvoice
+                            PriceItemType = Documents.PriceDetailItemType.IssuedInvoice
                         Case GetType(SystemBasket.SystemBasketItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.SystemBasket
+                            PriceItemType = Documents.PriceDetailItemType.SystemBasket
                         Case GetType(EshopBasket.EshopBasketItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.EshopBasket
+                            PriceItemType = Documents.PriceDetailItemType.EshopBasket
                         Case Else
                             Throw New Exception("Invalid object type")
                     End Select
                 Case PriceLevels.Subcustomer
                     Select Case GetType(DocumentItem)
                         Case GetType(Orders.Customer.OrderItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.CustomerOrderSubcustomer
+                            PriceItemType = Documents.PriceDetailItemType.CustomerOrderSubcustomer
                         Case GetType(DeliveryNotes.Issued.DeliveryNoteItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
+                            PriceItemType = Documents.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
                         Case GetType(Invoices.Issued.InvoiceItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.IssuedInvoiceSubcustomer
+                            PriceItemType = Documents.PriceDetailItemType.IssuedInvoiceSubcustomer
                         Case GetType(SystemBasket.SystemBasketItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.SystemBasketSubcustomer
+                            PriceItemType = Documents.PriceDetailItemType.SystemBasketSubcustomer
                         Case GetType(EshopBasket.EshopBasketItem)
-                            PriceItemType = Prices.Product.PriceDetailItemType.EshopBasketSubcustomer
+                            PriceItemType = Documents.PriceDetailItemType.EshopBasketSubcustomer
                         Case Else
                             Throw New Exception("Invalid object type")
                     End Select
@@ -1060,7 +1060,7 @@ Namespace Documents
                 Using cmd As New SQLClient.SQLCommand
                     Dim rda As Microsoft.Data.SqlClient.SqlDataReader = Nothing
                     Select Case PriceItemType
-                        Case Prices.Product.PriceDetailItemType.CustomerOrder, Prices.Product.PriceDetailItemType.CustomerOrderSubcustomer
+                        Case Documents.PriceDetailItemType.CustomerOrder, Documents.PriceDetailItemType.CustomerOrderSubcustomer
                             ' This appends to the command text, which is still empty at this
                             ' point. A document without a currency returns -1, which never equals
                             ' a real currency and so throws. The same check follows for every
@@ -1070,7 +1070,7 @@ Namespace Documents
                             If i_tmp <> IDCurrencyForeign Then
                                 Throw New Exception("The target document currency does not equal to the item currency")
                             End If
-                        Case Prices.Product.PriceDetailItemType.IssuedDeliveryNote, Prices.Product.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
+                        Case Documents.PriceDetailItemType.IssuedDeliveryNote, Documents.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
                             ' For delivery notes the currency is checked against DOKLADY_Prijemky,
                             ' reached through the item's ID_Prijemka.
                             cmd.CommandText += vbNewLine & "SELECT  isnull(ID_Mena_Cizi,-1) FROM DOKLADY_Prijemky with (nolock) WHERE ID=(SELECT ID_Prijemka FROM DOKLADY_Polozky with (nolock) WHERE ID=" & ID & ") "
@@ -1078,19 +1078,19 @@ Namespace Documents
                             If i_tmp <> IDCurrencyForeign Then
                                 Throw New Exception("The target document currency does not equal to the item currency")
                             End If
-                        Case Prices.Product.PriceDetailItemType.IssuedInvoice, Prices.Product.PriceDetailItemType.IssuedInvoiceSubcustomer
+                        Case Documents.PriceDetailItemType.IssuedInvoice, Documents.PriceDetailItemType.IssuedInvoiceSubcustomer
                             cmd.CommandText += vbNewLine & "SELECT  isnull(ID_Mena_Cizi,-1) FROM DOKLADY with (nolock) WHERE ID=(SELECT ID_Doklad FROM DOKLADY_Polozky with (nolock) WHERE ID=" & ID & ") "
                             Dim i_tmp As Integer = cmd.ScalarInt32
                             If i_tmp <> IDCurrencyForeign Then
                                 Throw New Exception("The target document currency does not equal to the item currency")
                             End If
-                        Case Prices.Product.PriceDetailItemType.SystemBasket, Prices.Product.PriceDetailItemType.SystemBasketSubcustomer
+                        Case Documents.PriceDetailItemType.SystemBasket, Documents.PriceDetailItemType.SystemBasketSubcustomer
                             cmd.CommandText += vbNewLine & "SELECT  isnull(ID_Mena,-1) FROM SKLAD_Kosik with (nolock) WHERE ID=" & ID & " "
                             Dim i_tmp As Integer = cmd.ScalarInt32
                             If i_tmp <> IDCurrencyForeign Then
                                 Throw New Exception("The target document currency does not equal to the item currency")
                             End If
-                        Case Prices.Product.PriceDetailItemType.EshopBasket, Prices.Product.PriceDetailItemType.EshopBasketSubcustomer
+                        Case Documents.PriceDetailItemType.EshopBasket, Documents.PriceDetailItemType.EshopBasketSubcustomer
                             cmd.CommandText += "
 	SELECT		CASE	WHEN SHOP_Basket.ID_Mena_Cizi > 0 
 							THEN SHOP_Basket.ID_Mena_Cizi 
@@ -1121,7 +1121,7 @@ Namespace Documents
                         ' unchanged.
                         Dim exRateDB As Double = 1.0
                         Select Case PriceItemType
-                            Case Prices.Product.PriceDetailItemType.CustomerOrder, Prices.Product.PriceDetailItemType.CustomerOrderSubcustomer
+                            Case Documents.PriceDetailItemType.CustomerOrder, Documents.PriceDetailItemType.CustomerOrderSubcustomer
                                 cmd.CommandText = "SELECT  isnull(ID_Objednavka,-1) as IDDocument FROM OBJEDNAVKY_Polozky with (nolock) WHERE ID=" & ID
 
                                 ' Orders need two lookups: first the order ID of the item, then
@@ -1135,7 +1135,7 @@ Namespace Documents
                                     exRateDB = rda("Kurz")
                                 End If
                                 rda.Close()
-                            Case Prices.Product.PriceDetailItemType.IssuedDeliveryNote, Prices.Product.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
+                            Case Documents.PriceDetailItemType.IssuedDeliveryNote, Documents.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
 
                                 cmd.CommandText = "SELECT  isnull(ID_Doklad,-1) as IDDocument FROM DOKLADY_Polozky with (nolock) WHERE ID=" & ID
 
@@ -1162,7 +1162,7 @@ Namespace Documents
                                     rda.Close()
                                 End If
 
-                            Case Prices.Product.PriceDetailItemType.IssuedInvoice, Prices.Product.PriceDetailItemType.IssuedInvoiceSubcustomer
+                            Case Documents.PriceDetailItemType.IssuedInvoice, Documents.PriceDetailItemType.IssuedInvoiceSubcustomer
 
                                 cmd.CommandText = "SELECT  isnull(ID_Doklad,-1) as IDDocument FROM DOKLADY_Polozky with (nolock) WHERE ID=" & ID
 
@@ -1175,11 +1175,11 @@ Namespace Documents
                                     exRateDB = rda("Kurz")
                                 End If
                                 rda.Close()
-                            Case Prices.Product.PriceDetailItemType.SystemBasket, Prices.Product.PriceDetailItemType.SystemBasketSubcustomer
+                            Case Documents.PriceDetailItemType.SystemBasket, Documents.PriceDetailItemType.SystemBasketSubcustomer
                                 cmd.CommandText = "SELECT  isnull(Kurz,1.00) FROM SKLAD_Kosik with (nolock) WHERE ID=" & Me.ID
                                 ' A missing basket rate reads as 1.00.
                                 exRateDB = cmd.ExecuteScalar(2)
-                            Case Prices.Product.PriceDetailItemType.EshopBasket, Prices.Product.PriceDetailItemType.EshopBasketSubcustomer
+                            Case Documents.PriceDetailItemType.EshopBasket, Documents.PriceDetailItemType.EshopBasketSubcustomer
                                 cmd.CommandText = "SELECT  isnull(ExRate, 1.00) FROM SHOP_Basket with (nolock) WHERE ID=" & Me.ID
                                 exRateDB = cmd.ExecuteScalar(2)
                         End Select
@@ -1249,7 +1249,7 @@ Namespace Documents
                     ' DOKLADY_Polozky UPDATE further down writes Cena_MJ_Nakupni only for a
                     ' negative quantity, so the value copied here is the one already in that
                     ' table.
-                    If QuantityNegative Or (PriceItemType <> Prices.Product.PriceDetailItemType.IssuedDeliveryNote And PriceItemType <> Prices.Product.PriceDetailItemType.IssuedInvoice) Then
+                    If QuantityNegative Or (PriceItemType <> Documents.PriceDetailItemType.IssuedDeliveryNote And PriceItemType <> Documents.PriceDetailItemType.IssuedInvoice) Then
                         'ukládá záporné nákupní ceny
                         cmd.CommandText += vbNewLine & "    , UnitPurchasePrice=" & Numeric.ToSQLFormat(Math.Abs(iUnitPurchasePrice)) & "  "
                     Else
@@ -1266,7 +1266,7 @@ Namespace Documents
                     ' current type. It is part of the same batch and transaction as the detail
                     ' UPDATE above.
                     Select Case PriceItemType
-                        Case Prices.Product.PriceDetailItemType.CustomerOrder
+                        Case Documents.PriceDetailItemType.CustomerOrder
                             cmd.CommandText += vbNewLine & "UPDATE      OBJEDNAVKY_Polozky "
                             cmd.CommandText += vbNewLine & "SET         Sleva_Procenta=" & Numeric.ToSQLFormat(Me.iDiscountPercent) & ", "
                             cmd.CommandText += vbNewLine & "            Mnozstvi=" & Numeric.ToSQLFormat(Me.QuantityA) & ", "
@@ -1292,7 +1292,7 @@ Namespace Documents
                         ' The subcustomer level writes only the "2" price columns. Quantity and
                         ' discount percent of the order item are written only by the
                         ' customer-level save.
-                        Case Prices.Product.PriceDetailItemType.CustomerOrderSubcustomer
+                        Case Documents.PriceDetailItemType.CustomerOrderSubcustomer
                             cmd.CommandText += vbNewLine & "UPDATE      OBJEDNAVKY_Polozky "
                             cmd.CommandText += vbNewLine & "SET         Cena_MJ2=" & Numeric.ToSQLFormat(Me.iUnitPriceRetail * If(iQuantityNegative, -1, 1)) & ", "
                             cmd.CommandText += vbNewLine & "            Cena_MJ_Cizi2=" & Numeric.ToSQLFormat(Me.iUnitPriceRetailForeign * If(iQuantityNegative, -1, 1)) & ", "
@@ -1309,7 +1309,7 @@ Namespace Documents
 
                             cmd.CommandText += vbNewLine & "WHERE       ID=" & Me.ID
 
-                        Case Prices.Product.PriceDetailItemType.IssuedDeliveryNote
+                        Case Documents.PriceDetailItemType.IssuedDeliveryNote
                             'UPDATE POLOZEK JINÝCH DOKLADU------------------------------
                             cmd.CommandText += vbNewLine & "UPDATE      DOKLADY_Polozky "
                             ' The VAT ID is derived from the rate value, using the CountryModelV2
@@ -1352,9 +1352,9 @@ Namespace Documents
 
                             cmd.CommandText += vbNewLine & "WHERE       ID=" & Me.ID
 
-                        Case Prices.Product.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
+                        Case Documents.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
 
-                        Case Prices.Product.PriceDetailItemType.IssuedInvoice
+                        Case Documents.PriceDetailItemType.IssuedInvoice
                             'UPDATE POLOZEK JINÝCH DOKLADU------------------------------
                             cmd.CommandText += vbNewLine & "UPDATE      DOKLADY_Polozky "
                             cmd.CommandText += vbNewLine & "SET         ID_DPH=" & Accounting.VATRate.GetDPHIDByValue(VATRate, CountryModelV2) & ", "
@@ -1389,11 +1389,11 @@ Namespace Documents
 
                             cmd.CommandText += vbNewLine & "WHERE       ID=" & Me.ID
 
-                        Case Prices.Product.PriceDetailItemType.IssuedInvoiceSubcustomer
+                        Case Documents.PriceDetailItemType.IssuedInvoiceSubcustomer
 
                         ' The warehouse basket row is written with the in-memory values as they
                         ' are, without the sign factor used for the detail row.
-                        Case Prices.Product.PriceDetailItemType.SystemBasket
+                        Case Documents.PriceDetailItemType.SystemBasket
 
                             cmd.CommandText += vbNewLine & "UPDATE      SKLAD_Kosik "
                             cmd.CommandText += vbNewLine & "SET         Mnozstvi_Pozadavek=" & Numeric.ToSQLFormat(Me.QuantityA) & ", "
@@ -1420,11 +1420,11 @@ Namespace Documents
 
                             cmd.CommandText += vbNewLine & "WHERE       ID=" & Me.ID
 
-                        Case Prices.Product.PriceDetailItemType.SystemBasketSubcustomer
+                        Case Documents.PriceDetailItemType.SystemBasketSubcustomer
 
                         ' This is written with SQL parameters rather than formatted literals. It
                         ' uses the public properties rather than the backing fields.
-                        Case Prices.Product.PriceDetailItemType.EshopBasket
+                        Case Documents.PriceDetailItemType.EshopBasket
 
                             cmd.CommandText += vbNewLine & "	UPDATE	SHOP_Basket "
                             ' The quantity is written with its sign, as in the detail row.
@@ -1457,7 +1457,7 @@ Namespace Documents
                             cmd.CommandText += vbNewLine & "			Sleva_Castka_Cizi = " & cmd.AddParameter("Sleva_Castka_Cizi", SqlDbType.Decimal, TotalDiscountValueForeign * -1) & " "
                             cmd.CommandText += vbNewLine & "WHERE       ID=" & Me.ID
 
-                        Case Prices.Product.PriceDetailItemType.EshopBasketSubcustomer
+                        Case Documents.PriceDetailItemType.EshopBasketSubcustomer
 
                             cmd.CommandText += vbNewLine & "	UPDATE	SHOP_Basket "
                             ' The parameter name reads Cena_MJ_Cizi while the column is

@@ -9,7 +9,7 @@ Public Interface IDocument(Of TDocument As IDocument(Of TDocument, TDocumentAmou
                              TDocumentAmount As IDocumentAmount,
                              TDocumentItem As IDocumentItem)
 
-  Inherits ElvaLia.IDocument(Of TDocumentAmount, TDocumentItem, DocumentItemAmount)
+  Inherits Ixleza.ElvaLia.Documents.IDocument(Of TDocumentAmount, TDocumentItem, DocumentItemAmount)
 
   Property ID As Integer
   Property Number As String

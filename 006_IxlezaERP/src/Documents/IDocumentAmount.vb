@@ -2,7 +2,7 @@ Imports System.Collections.Generic
 Imports ElvaLia = Ixleza.ElvaLia.Documents
 Namespace Documents
 Public Interface IDocumentAmount
-  Inherits ElvaLia.IDocumentAmount
+  Inherits Ixleza.ElvaLia.Documents.IDocumentAmount
 
   Property DocumentID As Integer
   Property IsUnified As Boolean

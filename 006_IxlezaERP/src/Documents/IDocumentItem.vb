@@ -5,7 +5,7 @@ Namespace Documents
 ''' ElvaLia.
 ''' </summary>
 Public Interface IDocumentItem
-  Inherits ElvaLia.IDocumentItem(Of DocumentItemAmount)
+  Inherits Ixleza.ElvaLia.Documents.IDocumentItem(Of DocumentItemAmount)
 
   Property ID As Integer
   Property IDDocument As Integer

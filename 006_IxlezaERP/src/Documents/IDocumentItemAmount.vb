@@ -1,7 +1,7 @@
 Imports ElvaLia = Ixleza.ElvaLia.Documents
 Namespace Documents
 Public Interface IDocumentItemAmount
-  Inherits ElvaLia.IDocumentItemAmount
+  Inherits Ixleza.ElvaLia.Documents.IDocumentItemAmount
 
   Property ID As Integer
   ''' <summary>

@@ -12,27 +12,27 @@ Namespace Documents
         ''' Preview only. The counter is read but never advanced, so the same number can be shown
         ''' again or issued to someone else.
         ''' </summary>
-        Public Shared Function GetTemp(CSI As Sessions.Session, DocType As SeriesDocuments) As Serie
+        Public Shared Function GetTemp(CSI As Session, DocType As SeriesDocuments) As Serie
             Return GetSerie(True, CSI, DocType, -1, Date.Now)
         End Function
         ''' <summary>
         ''' Issues a number and advances the counter. The partner is -1, so the special partner mode
         ''' never applies here.
         ''' </summary>
-        Public Shared Function GetFinal(CSI As Sessions.Session, DocType As SeriesDocuments) As Serie
+        Public Shared Function GetFinal(CSI As Session, DocType As SeriesDocuments) As Serie
             Return GetSerie(False, CSI, DocType, -1, Now)
         End Function
         ''' <summary>
         ''' The only entry point that passes a partner, and so the only one that can switch to the
         ''' partner-specific series.
         ''' </summary>
-        Public Shared Function GetFinal(CSI As Sessions.Session, DocType As SeriesDocuments, IDPartner As Integer) As Serie
+        Public Shared Function GetFinal(CSI As Session, DocType As SeriesDocuments, IDPartner As Integer) As Serie
             Return GetSerie(False, CSI, DocType, IDPartner, Now)
         End Function
         ''' <summary>
         ''' The date chooses which series is valid. It does not change the year placeholders.
         ''' </summary>
-        Public Shared Function GetFinal(CSI As Sessions.Session, DocType As SeriesDocuments, RequestedDate As Date) As Serie
+        Public Shared Function GetFinal(CSI As Session, DocType As SeriesDocuments, RequestedDate As Date) As Serie
             Return GetSerie(False, CSI, DocType, -1, RequestedDate)
         End Function
         ''' <summary>
@@ -40,7 +40,7 @@ Namespace Documents
         ''' with ID_Stredisko -1. Exceptions are logged, not thrown, and the result then has Valid
         ''' False.
         ''' </summary>
-        Private Shared Function GetSerie(Temp As Boolean, CSI As Sessions.Session, DocType As SeriesDocuments, IDPartner As Integer, RequestedDate As Date) As Serie
+        Private Shared Function GetSerie(Temp As Boolean, CSI As Session, DocType As SeriesDocuments, IDPartner As Integer, RequestedDate As Date) As Serie
             Dim Serie As New Serie
             Dim IDSerie As Integer = -1
             Dim rows As Integer = 0
@@ -301,7 +301,7 @@ RETRY_SEARCH:
         ''' Restarts every matching series at 1 for this session's branch. Series with ID_Stredisko
         ''' -1 are left unchanged.
         ''' </summary>
-        Public Shared Sub Reset(CSI As Sessions.Session, DruhDokladuID As SeriesDocuments, Datum As Date)
+        Public Shared Sub Reset(CSI As Session, DruhDokladuID As SeriesDocuments, Datum As Date)
             Try
                 Using Sql As New SQLCommand
                     ' The bounds select every series whose validity overlaps any part of the given

@@ -60,7 +60,7 @@ Namespace Partners
             Me._CredentialsHash = CredentialsHash
         End Sub
 
-        Shared Function Authenticate(Credentials As ERP.Credentials) As Authentication
+        Shared Function Authenticate(Credentials As Partners.Credentials) As Authentication
             Try
 
                 If Credentials.Type <> ElvaLia.Security.AuthenticationMethod.UsernamePassword Then
@@ -128,7 +128,7 @@ Namespace Partners
             End Try
         End Function
 
-        Shared Async Function AuthenticateAsync(Credentials As ERP.Credentials) As Task(Of Ixleza.ERP.Partners.Authentication)
+        Shared Async Function AuthenticateAsync(Credentials As Partners.Credentials) As Task(Of Ixleza.ERP.Partners.Authentication)
             Try
 
                 If Credentials.Type <> ElvaLia.Security.AuthenticationMethod.UsernamePassword Then

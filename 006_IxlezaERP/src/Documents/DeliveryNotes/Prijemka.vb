@@ -76,7 +76,7 @@ Namespace Documents.DeliveryNotes
         ''' <summary>
         ''' Sposob zaplatenia
         ''' </summary>
-        Public Property PaymentMethod As PaymentMethods = PaymentMethods._NA Implements IDeliveryNote(Of TDeliveryNote, TDeliveryNoteAmount, TDeliveryNoteItem).PaymentMethod
+        Public Property PaymentMethod As Payments.PaymentMethods = Payments.PaymentMethods._NA Implements IDeliveryNote(Of TDeliveryNote, TDeliveryNoteAmount, TDeliveryNoteItem).PaymentMethod
 
         ''' <summary>
         ''' Starts as a new instance, so it is never Nothing unless set to Nothing.
@@ -239,7 +239,7 @@ Namespace Documents.DeliveryNotes
         ''' with -1 rather than ID, and PriceLevel is ignored. Any other position returns Nothing,
         ''' so callers must handle a null result.
         ''' </summary>
-        Public Shared Function GetAmount(ID As Integer, PriceLevel As Documents.PriceDetails.PriceLevels) As DeliveryNoteAmount
+        Public Shared Function GetAmount(ID As Integer, PriceLevel As Documents.PriceLevels) As DeliveryNoteAmount
             Select Case DeliveryNote(Of TDeliveryNote, TDeliveryNoteAmount, TDeliveryNoteItem).Position(ID)
                 Case Documents.DocumentPosition.Issued
                     Return Issued.DeliveryNote.GetAmount(ID, PriceLevel)

@@ -8,7 +8,7 @@ Partial Public Class Reclamation
   ''' columns SQLStore writes. A new record (ID of zero or below) keeps its defaults. Errors are
   ''' logged and leave _Loaded False.
   ''' </summary>
-  Private Sub SQLLoad()
+  Private Sub SQLLoad() Implements iReclamation.SQLLoad
     _Loaded = False
     If _ID <= 0 Then Exit Sub
     Try

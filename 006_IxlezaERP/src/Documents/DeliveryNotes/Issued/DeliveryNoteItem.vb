@@ -36,7 +36,7 @@ Namespace Documents.DeliveryNotes.Issued
         Public Property SearchInfoText As String = "" Implements IIssuedDeliveryNoteItem.SearchInfoText
         Public Property SourceDocumentID As Integer = -1 Implements IIssuedDeliveryNoteItem.SourceDocumentID
         Public Property SourceDocumentNumber As String = "" Implements IIssuedDeliveryNoteItem.SourceDocumentNumber
-        Public Property SourceDocumentPaymentMethod As PaymentMethods = PaymentMethods._NA Implements IIssuedDeliveryNoteItem.SourceDocumentPaymentMethod
+        Public Property SourceDocumentPaymentMethod As Payments.PaymentMethods = Payments.PaymentMethods._NA Implements IIssuedDeliveryNoteItem.SourceDocumentPaymentMethod
 
         Public Sub New(ID As Integer)
             MyBase.New(ID)

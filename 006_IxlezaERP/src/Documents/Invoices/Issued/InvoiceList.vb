@@ -88,7 +88,7 @@ Namespace Documents.Invoices.Issued
                         .Append("	        ID_Prijemce                 as IDPartnerBranch, ")
                         .Append("	        ID_Doprava                  as IDTransport, ")
                         .Append("	        ID_FormaUhrady              as IDPayment, ")
-                        .AppendEnum(Of PaymentMethods)("DOKLADY.ID_FormaUhrady", "PaymentName", Options.Lang).Comma()
+                        .AppendEnum(Of Payments.PaymentMethods)("DOKLADY.ID_FormaUhrady", "PaymentName", Options.Lang).Comma()
                         .Append("           Transports.NazevDopravy     as TransportName").Comma()
                         .Append("           VariabilniSymbol            as DocumentPaymentNo").Comma()
 
@@ -207,7 +207,7 @@ Namespace Documents.Invoices.Issued
                                 .PartnerBranchID = e.ReadInt32("IDPartnerBranch", -1)
                                 .TransportID = e.ReadInt32("IDTransport", -1)
                                 ' A missing payment method becomes _NA.
-                                .PaymentMethod = e.ReadEnum(Of PaymentMethods)("IDPayment", PaymentMethods._NA)
+                                .PaymentMethod = e.ReadEnum(Of Payments.PaymentMethods)("IDPayment", Payments.PaymentMethods._NA)
                                 .TransportName = e.ReadString("TransportName")
                                 .Note = e.ReadString("Note")
 

@@ -129,7 +129,7 @@ Public Class Order
 		Public Property TransportID As Integer
 		Public Property TransportBranchID As Integer
 		Public Property PaymentType As PaymentTypes
-		Public Property PaymentMethod As PaymentMethods
+		Public Property PaymentMethod As Payments.PaymentMethods
 		''' <summary>
 		''' Taken from the current culture when the params are built and not settable afterwards.
 		''' </summary>
@@ -215,7 +215,7 @@ Public Class Order
 			TransportID = -1
 			TransportBranchID = -1
 			PaymentType = PaymentTypes._NA
-			PaymentMethod = PaymentMethods._NA
+			PaymentMethod = Payments.PaymentMethods._NA
 			CurrencyForeignID = -1
 			ExRate = 1
 			SubcustomerInfo = Nothing
@@ -276,7 +276,7 @@ Public Class Order
 			BusinessCaseID = IDBusinessCase
 		End Sub
 
-		Public Sub New(Session As Session, PartnerID As Integer, PartnerBranchID As Integer, TransportID As Integer, IDBusinessCase As Integer, Note As String, Expedition As OrderExpeditionStart, CustomerOrderNumber As String, PaymentMethod As PaymentMethods)
+		Public Sub New(Session As Session, PartnerID As Integer, PartnerBranchID As Integer, TransportID As Integer, IDBusinessCase As Integer, Note As String, Expedition As OrderExpeditionStart, CustomerOrderNumber As String, PaymentMethod As Payments.PaymentMethods)
 			Me.New()
 
 			Me.Session = Session
@@ -725,10 +725,10 @@ Public Class Order
 
 			' NotSetCashOnly is treated as unset and replaced by the customer's payment type.
 			If p.PaymentType = PaymentTypes._NA Or p.PaymentType = PaymentTypes.NotSetCashOnly Then p.PaymentType = Partners.Customer.PaymentType(p.PartnerID)
-			If p.PaymentMethod = PaymentMethods._NA And p.TransportID > 0 Then
+			If p.PaymentMethod = Payments.PaymentMethods._NA And p.TransportID > 0 Then
 				' The default payment method comes from the transport configuration only when this
 				' compatibility option is on; otherwise it stays _NA.
-				If Configuration(Of Config.Global.Development.Options).O.Compatibility.WritePrefferedPaymentToOrder Then p.PaymentMethod = TransportService.TransportConfiguration(p.TransportID, p.PaymentType = PaymentTypes.Wiretransfer, PaymentMethods._NA).CustomerDefaultPayment
+				If Configuration(Of Config.Global.Development.Options).O.Compatibility.WritePrefferedPaymentToOrder Then p.PaymentMethod = TransportService.TransportConfiguration(p.TransportID, p.PaymentType = PaymentTypes.Wiretransfer, Payments.PaymentMethods._NA).CustomerDefaultPayment
 			End If
 
 			If p.Number = "" Then
@@ -1324,7 +1324,7 @@ Public Class Order
 
 	''' <summary>Aktualizuje polozky do objednavky pri zmene meny nebo kurzu.</summary>
 	''' <param name="ID">ID polozky objednavky.</param>
-	Private Shared Function UpdateItemPrice(ID As Integer) As Price
+	Private Shared Function UpdateItemPrice(ID As Integer) As Prices.Product.Price
 		' Recomputes the item's prices from the current prices for the order's customer and
 		' recipient, and writes them with the price's currency and rate. Unit prices are rounded
 		' to the configured currency digits before totals are multiplied.
@@ -1339,7 +1339,7 @@ Public Class Order
 			Dim NewCenaMJPoSleve As Double = 0, NewCenaMJPoSleve_Cizi As Double = 0
 
 			Dim PriceParams As New PriceParams(ProdukID, IDOdberatel, IDPrijemce)
-			Dim oPriceCalc As New Price(PriceParams)
+			Dim oPriceCalc As New Prices.Product.Price(PriceParams)
 			Dim SystemBranchID As Integer = IDStredisko(OrderID)
 			Dim VATRate As VATRate = CatalogItem.VAT(CatalogItemProduct.IDCatalogItem(ProdukID), SystemBranchID)
 
@@ -1391,7 +1391,7 @@ Public Class Order
 		Catch ex As Exception
 
 			Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
-			Return New Price
+			Return New Prices.Product.Price
 		End Try
 	End Function
 
@@ -1417,7 +1417,7 @@ Public Class Order
 
 					If itemID > 0 Then
 
-						Dim InvoiceItemPrice As Price = UpdateItemPrice(itemID)
+						Dim InvoiceItemPrice As Prices.Product.Price = UpdateItemPrice(itemID)
 						If InvoiceItemPrice.IDCurrencyForeign <> MenaZalohovehoListu Then MenaZakaznika = InvoiceItemPrice.IDCurrencyForeign
 						If KurzZL <> InvoiceItemPrice.ExRate Then KurzZakaznika = InvoiceItemPrice.ExRate
 
@@ -1480,13 +1480,13 @@ Public Class Order
 	''' <summary>
 	''' Zpusob proplaceni uhrady k objednavce. 
 	''' </summary>
-	Public Shared Property PaymentMethod(ID As Integer) As PaymentMethods
+	Public Shared Property PaymentMethod(ID As Integer) As Payments.PaymentMethods
 		Get
 			' Column PaymentType holds the PaymentMethods value; the PaymentTypes value is stored
 			' in ID_FormaUhrady.
-			Return CType(Database.Values.DBValue_Integer(ID, TablesForValues.OBJEDNAVKY, "PaymentType", -1, True), PaymentMethods)
+			Return CType(Database.Values.DBValue_Integer(ID, TablesForValues.OBJEDNAVKY, "PaymentType", -1, True), Payments.PaymentMethods)
 		End Get
-		Set(value As PaymentMethods)
+		Set(value As Payments.PaymentMethods)
 			Database.Values.DBValue_Integer(ID, TablesForValues.OBJEDNAVKY, "PaymentType", 0, False) = CInt(value)
 		End Set
 	End Property
@@ -1561,22 +1561,22 @@ Public Class Order
 
 	''' <summary>Vrati zalohovy list k dane objednavce.</summary>
 	''' <param name="OrderID">ID objednavky.</param>
-	Public Shared Function GetProformaInvoice(OrderID As Integer) As Invoice
+	Public Shared Function GetProformaInvoice(OrderID As Integer) As Invoices.Issued.Invoice
 		Try
 
 			' Returns Invoice(-1) when the order has no proforma link or on error.
 			Dim ProformaID As Integer = IDProformaInvoice(OrderID)
 			If ProformaID > 0 Then
-				Dim ProformaList As New InvoiceList(New List(Of Integer) From {ProformaID}, New Invoice.LoadParams)
+				Dim ProformaList As New InvoiceList(New List(Of Integer) From {ProformaID}, New Invoices.Issued.Invoice.LoadParams)
 				ProformaList.Process()
 				Return ProformaList(ProformaID)
 			Else
-				Return New Invoice(-1)
+				Return New Invoices.Issued.Invoice(-1)
 			End If
 
 		Catch ex As Exception
 			Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
-			Return New Invoice(-1)
+			Return New Invoices.Issued.Invoice(-1)
 		End Try
 	End Function
 

@@ -13,7 +13,7 @@ Public Class PaymentInfo
             Return PaymentGatewayID.Length > 0
         End Get
     End Property
-    Public Property PaymentSubType As Payments.PaymentMethods = PaymentMethods._NA
+    Public Property PaymentSubType As Payments.PaymentMethods = Payments.PaymentMethods._NA
     Public Property ReceivedDate As Date? = Nothing
     Public Property ProformaInvoice As ProformaInvoiceClass = Nothing
     ''' <summary>
@@ -36,7 +36,7 @@ Public Class PaymentInfo
     End Property
     Public Property StateGoPay As GoPayPaymentState = GoPayPaymentState._NA
     Public Property StateBaselinker As BaselinkerPaymentState = BaselinkerPaymentState._NA
-    Public Property StatePayout As Payment.Status = Payment.Status._NA
+    Public Property StatePayout As Entities.PayoutGateway.Payment.Status = Entities.PayoutGateway.Payment.Status._NA
     Public Property StateIxlezaAgregator As PaymentGatewayStatus = PaymentGatewayStatus._NA
     ''' <summary>
     ''' Returns the underlying integer of whichever enum applies. Aggregator mode always wins.
@@ -48,16 +48,16 @@ Public Class PaymentInfo
                 Return StateIxlezaAgregator
             Else
                 Select Case PaymentSubType
-                    Case PaymentMethods.Before
+                    Case Payments.PaymentMethods.Before
                         Return StateBefore
-                    Case PaymentMethods.GoPay
+                    Case Payments.PaymentMethods.GoPay
                         Return StateGoPay
-                    Case PaymentMethods.Payout
+                    Case Payments.PaymentMethods.Payout
                         Return StatePayout
-                    Case PaymentMethods.Baselinker
+                    Case Payments.PaymentMethods.Baselinker
                         Return StateBaselinker
-                    Case PaymentMethods.Voucher
-                    Case PaymentMethods.DeliveryCash
+                    Case Payments.PaymentMethods.Voucher
+                    Case Payments.PaymentMethods.DeliveryCash
                 End Select
                 Return -1
             End If
@@ -71,7 +71,7 @@ Public Class PaymentInfo
     ReadOnly Property SimpleState As SimpleGlobalState
         Get
             Select Case PaymentSubType
-                Case PaymentMethods.Before
+                Case Payments.PaymentMethods.Before
                     Select Case StateBefore
                         Case PayBeforePaymentState.ProformaInvoiceCreated
                             Return SimpleGlobalState.NotPaid
@@ -80,7 +80,7 @@ Public Class PaymentInfo
                         Case Else
                             Return SimpleGlobalState.Other
                     End Select
-                Case PaymentMethods.GoPay
+                Case Payments.PaymentMethods.GoPay
                     ' The same payment method can be tracked either through the aggregator or
                     ' directly, and each path has its own state enum.
                     If IsIxlezaAgregator Then
@@ -108,7 +108,7 @@ Public Class PaymentInfo
                                 Return SimpleGlobalState.Other
                         End Select
                     End If
-                Case PaymentMethods.Payout
+                Case Payments.PaymentMethods.Payout
                     If IsIxlezaAgregator Then
                         Select Case StateIxlezaAgregator
                             Case PaymentGatewayStatus._NA,
@@ -123,15 +123,15 @@ Public Class PaymentInfo
                     Else
                         Select Case StatePayout
                             ' Three spellings of success are all accepted as Paid.
-                            Case Payment.Status.successed, Payment.Status.successfull, Payment.Status.succeeded
+                            Case Entities.PayoutGateway.Payment.Status.successed, Entities.PayoutGateway.Payment.Status.successfull, Entities.PayoutGateway.Payment.Status.succeeded
                                 Return SimpleGlobalState.Paid
-                            Case Payment.Status.failed
+                            Case Entities.PayoutGateway.Payment.Status.failed
                                 Return SimpleGlobalState.NotPaid
                             Case Else
                                 Return SimpleGlobalState.Other
                         End Select
                     End If
-                Case PaymentMethods.Przelewy24
+                Case Payments.PaymentMethods.Przelewy24
                     Select Case StateIxlezaAgregator
                         Case PaymentGatewayStatus._NA,
                              PaymentGatewayStatus.Przelewy24_Created,
@@ -142,7 +142,7 @@ Public Class PaymentInfo
                         Case Else
                             Return SimpleGlobalState.Other
                     End Select
-                Case PaymentMethods.Klarna
+                Case Payments.PaymentMethods.Klarna
                     Select Case StateIxlezaAgregator
                         Case PaymentGatewayStatus._NA,
                              PaymentGatewayStatus.Klarna_Incomplete
@@ -152,7 +152,7 @@ Public Class PaymentInfo
                         Case Else
                             Return SimpleGlobalState.Other
                     End Select
-                Case PaymentMethods.Stripe
+                Case Payments.PaymentMethods.Stripe
                     Select Case StateIxlezaAgregator
                         Case PaymentGatewayStatus._NA,
                              PaymentGatewayStatus.Stripe_NoPaimentRequired
@@ -162,7 +162,7 @@ Public Class PaymentInfo
                         Case Else
                             Return SimpleGlobalState.Other
                     End Select
-                Case PaymentMethods.PayPal
+                Case Payments.PaymentMethods.PayPal
                     Select Case StateIxlezaAgregator
                         Case PaymentGatewayStatus._NA,
                              PaymentGatewayStatus.PayPal_Created,
@@ -174,7 +174,7 @@ Public Class PaymentInfo
                         Case Else
                             Return SimpleGlobalState.Other
                     End Select
-                Case PaymentMethods.Baselinker
+                Case Payments.PaymentMethods.Baselinker
                     Select Case StateBaselinker
                         Case BaselinkerPaymentState.Paid
                             Return SimpleGlobalState.Paid
@@ -186,7 +186,7 @@ Public Class PaymentInfo
                         Case Else
                             Return SimpleGlobalState.NotPaid
                     End Select
-                Case PaymentMethods.KlarnaPayments
+                Case Payments.PaymentMethods.KlarnaPayments
                     Select Case StateIxlezaAgregator
                         Case PaymentGatewayStatus._NA,
                              PaymentGatewayStatus.Klarna_Incomplete
@@ -231,18 +231,18 @@ Public Class PaymentInfo
                                                SQLCmd.ReadInt32("PaymentGatewayState"))
                     Else
                         Select Case SQLCmd.ReadInt32("PaymentSubType")
-                            Case PaymentMethods.Before
+                            Case Payments.PaymentMethods.Before
                                 InitForBefore(SQLCmd.ReadInt32("ProformaInvoiceID"))
                                 ' This is the only branch that stores this instance through
                                 ' Order.PaymentInfo.
                                 Order.PaymentInfo(OrderID) = Me
-                            Case PaymentMethods.GoPay
+                            Case Payments.PaymentMethods.GoPay
                                 InitForGoPay(If(SQLCmd.ReadBoolean("IsPaymentGatewayReceivedDate"), SQLCmd.Reader("PaymentGatewayReceivedDate"), Nothing),
                                              SQLCmd.ReadInt32("PaymentGatewayState"))
-                            Case PaymentMethods.Baselinker
+                            Case Payments.PaymentMethods.Baselinker
                                 InitForBaselinker(If(SQLCmd.ReadBoolean("IsPaymentGatewayReceivedDate"), SQLCmd.Reader("PaymentGatewayReceivedDate"), Nothing),
                                              SQLCmd.ReadInt32("PaymentGatewayState"))
-                            Case PaymentMethods.Payout
+                            Case Payments.PaymentMethods.Payout
                                 InitForPayout(If(SQLCmd.ReadBoolean("IsPaymentGatewayReceivedDate"), SQLCmd.Reader("PaymentGatewayReceivedDate"), Nothing),
                                               SQLCmd.ReadInt32("PaymentGatewayState"))
                             Case Else
@@ -251,7 +251,7 @@ Public Class PaymentInfo
                                 ProformaInvoice = Nothing
                                 StateGoPay = GoPayPaymentState._NA
                                 StateBaselinker = BaselinkerPaymentState._NA
-                                StatePayout = Payment.Status._NA
+                                StatePayout = Entities.PayoutGateway.Payment.Status._NA
                         End Select
                     End If
                 End If
@@ -261,7 +261,7 @@ Public Class PaymentInfo
                 ProformaInvoice = Nothing
                 StateGoPay = GoPayPaymentState._NA
                 StateBaselinker = BaselinkerPaymentState._NA
-                StatePayout = Payment.Status._NA
+                StatePayout = Entities.PayoutGateway.Payment.Status._NA
                 Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
             End Try
         End Using
@@ -289,7 +289,7 @@ Public Class PaymentInfo
 	LEFT JOIN	std_Uhrady		with (nolock)	ON	std_Uhrady.ID_Doklad = DOKLADY.ID 
 	WHERE		DOKLADY.ID = {ProformaInvoiceID}"
                 If SQLCmd.Read Then
-                    PaymentSubType = PaymentMethods.Before
+                    PaymentSubType = Payments.PaymentMethods.Before
                     Me.ProformaInvoice = New ProformaInvoiceClass
                     Me.ProformaInvoice.ID = SQLCmd.ReadInt32("ID")
                     Me.ProformaInvoice.Number = SQLCmd.ReadString("Number")
@@ -301,7 +301,7 @@ Public Class PaymentInfo
                     ' is False and ToString returns "".
                     ReceivedDate = Me.ProformaInvoice.DateCreated
                 Else
-                    PaymentSubType = PaymentMethods.Before
+                    PaymentSubType = Payments.PaymentMethods.Before
                     ReceivedDate = Nothing
                     ProformaInvoice = Nothing
                 End If
@@ -321,7 +321,7 @@ Public Class PaymentInfo
     ''' </summary>
     Public Sub InitForBaselinker(ReceivedDate As Date?, State As BaselinkerPaymentState)
         PaymentGatewayID = ""
-        PaymentSubType = PaymentMethods.Baselinker
+        PaymentSubType = Payments.PaymentMethods.Baselinker
         Me.ReceivedDate = ReceivedDate
         Me.StateBaselinker = State
     End Sub
@@ -332,7 +332,7 @@ Public Class PaymentInfo
     ''' </summary>
     Public Sub InitForGoPay(ReceivedDate As Date?, State As GoPayPaymentState)
         PaymentGatewayID = ""
-        PaymentSubType = PaymentMethods.GoPay
+        PaymentSubType = Payments.PaymentMethods.GoPay
         Me.ReceivedDate = ReceivedDate
         Me.StateGoPay = State
     End Sub
@@ -341,14 +341,14 @@ Public Class PaymentInfo
     ''' Clearing the gateway ID makes StateIntegerValue and the status text read StatePayout instead
     ''' of the aggregator state.
     ''' </summary>
-    Public Sub InitForPayout(ReceivedDate As Date?, State As Payment.Status)
+    Public Sub InitForPayout(ReceivedDate As Date?, State As Entities.PayoutGateway.Payment.Status)
         PaymentGatewayID = ""
-        PaymentSubType = PaymentMethods.Payout
+        PaymentSubType = Payments.PaymentMethods.Payout
         Me.ReceivedDate = ReceivedDate
         Me.StatePayout = State
     End Sub
 
-    Public Sub InitForIxlezaAgregator(PaymentGatewayID As String, ReceivedDate As Date?, PaymentMethod As PaymentMethods, State As PaymentGatewayStatus)
+    Public Sub InitForIxlezaAgregator(PaymentGatewayID As String, ReceivedDate As Date?, PaymentMethod As Payments.PaymentMethods, State As PaymentGatewayStatus)
         ' An empty ID is replaced by "Manually" so that IsIxlezaAgregator stays True and the
         ' aggregator state is still the one that gets read.
         Me.PaymentGatewayID = If(PaymentGatewayID.Length = 0, "Manually", PaymentGatewayID)
@@ -366,11 +366,11 @@ Public Class PaymentInfo
         ProformaInvoice = Nothing
         StateGoPay = GoPayPaymentState._NA
         StateBaselinker = BaselinkerPaymentState._NA
-        StatePayout = Payment.Status._NA
+        StatePayout = Entities.PayoutGateway.Payment.Status._NA
         StateIxlezaAgregator = PaymentGatewayStatus._NA
     End Sub
 
-    Public Sub ResetPaymentInfo(PaymentSubType As PaymentMethods)
+    Public Sub ResetPaymentInfo(PaymentSubType As Payments.PaymentMethods)
         Me.PaymentSubType = PaymentSubType
         ResetPaymentInfo()
     End Sub
@@ -382,9 +382,9 @@ Public Class PaymentInfo
     ReadOnly Property ShouldBePaidInAdvance As Boolean
         Get
             Select Case PaymentSubType
-                Case PaymentMethods.Before, PaymentMethods.GoPay, PaymentMethods.Payout, PaymentMethods.Przelewy24,
-                     PaymentMethods.Klarna, PaymentMethods.Stripe, PaymentMethods.PayPal, PaymentMethods.Baselinker,
-                     PaymentMethods.KlarnaPayments
+                Case Payments.PaymentMethods.Before, Payments.PaymentMethods.GoPay, Payments.PaymentMethods.Payout, Payments.PaymentMethods.Przelewy24,
+                     Payments.PaymentMethods.Klarna, Payments.PaymentMethods.Stripe, Payments.PaymentMethods.PayPal, Payments.PaymentMethods.Baselinker,
+                     Payments.PaymentMethods.KlarnaPayments
                     Return True
                 Case Else
                     Return False
@@ -431,16 +431,16 @@ Public Class PaymentInfo
                 Return Translation.Translator.EnumItem(StateIxlezaAgregator)
             Else
                 Select Case PaymentSubType
-                    Case PaymentMethods.Before
+                    Case Payments.PaymentMethods.Before
                         Return Translation.Translator.EnumItem(StateBefore)
-                    Case PaymentMethods.Baselinker
+                    Case Payments.PaymentMethods.Baselinker
                         Return Translation.Translator.EnumItem(StateBaselinker)
-                    Case PaymentMethods.GoPay
+                    Case Payments.PaymentMethods.GoPay
                         Return Translation.Translator.EnumItem(StateGoPay)
-                    Case PaymentMethods.Payout
+                    Case Payments.PaymentMethods.Payout
                         Return Translation.Translator.EnumItem(StatePayout)
-                    Case PaymentMethods.Voucher
-                    Case PaymentMethods.DeliveryCash
+                    Case Payments.PaymentMethods.Voucher
+                    Case Payments.PaymentMethods.DeliveryCash
                 End Select
                 Return ""
             End If
