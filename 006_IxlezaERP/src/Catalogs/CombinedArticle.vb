@@ -430,7 +430,7 @@ Namespace Catalogs
 				Return list
 			End Get
 		End Property
-		Public ReadOnly Property Documents(ByVal Category As DocumentCategory) As List(Of ArticleDocument) Implements IArticle.Documents
+		Public ReadOnly Property Documents(ByVal Category As DocumentCategory) As List(Of ArticleDocument)
 			Get
                 Dim list As New List(Of ArticleDocument)
 				If CatalogItem IsNot Nothing Then
@@ -494,7 +494,7 @@ Namespace Catalogs
 			End Get
 		End Property
 
-		Public ReadOnly Property Key As String Implements IArticle.Key
+		Public ReadOnly Property Key As String
 			Get
 				Return _Key
 			End Get
@@ -509,7 +509,7 @@ Namespace Catalogs
 		''' Precedence is catalogue item, then OEM, then parts database. This is the reverse of
 		''' Name, so code and brand come from the company's own catalogue whenever it is loaded.
 		''' </summary>
-		Public ReadOnly Property Code As String Implements IArticle.Code
+		Public ReadOnly Property Code As String
 			Get
 				If CatalogItem IsNot Nothing Then
 					Return CatalogItem.Code

@@ -580,7 +580,7 @@ Namespace Catalogs
                     Me.OEMSearch = New OEM.Search
                     With Me.OEMSearch
                         .Options.Phrase = Params.SearchCode
-                        .Options.Method = ElvaLia.General.TextSearchDirection.LeftRight
+                        .Options.Method = ElvaLia.General.TextSearchDirection.Kdekoli
                         Me.AddAction(Sub()
                                          .Process()
                                      End Sub, "Search for code in OEM articles")

@@ -33,19 +33,19 @@ Namespace General
 
     
         ''' <summary>
-        ''' Direction builds the LIKE pattern: for "abc", Left gives "abc%", Right gives "%abc",
-        ''' Monostrane gives "%abc%", and NACHazeni uses the text as given. A Nothing search text
-        ''' becomes "%" under Left and matches any value. Returns -1 on error.
+        ''' Direction builds the LIKE pattern: for "abc", ZacatekPole gives "abc%", KonecPole gives
+        ''' "%abc", Kdekoli gives "%abc%", and PresnaHodnota uses the text as given. A Nothing search
+        ''' text becomes "%" under ZacatekPole and matches any value. Returns -1 on error.
         ''' </summary>
-        Public Shared Function FindItem(ByVal IDList As ListType, ByVal SearchFor As String, Optional ByVal Direction As TextSearchDirection = TextSearchDirection.Left, Optional ByVal Column As Integer = 1) As Integer
+        Public Shared Function FindItem(ByVal IDList As ListType, ByVal SearchFor As String, Optional ByVal Direction As TextSearchDirection = TextSearchDirection.ZacatekPole, Optional ByVal Column As Integer = 1) As Integer
             Select Case Direction
-                Case TextSearchDirection.Monostrane
+                Case TextSearchDirection.Kdekoli
                     SearchFor = "%" & SearchFor & "%"
-                Case TextSearchDirection.Left
+                Case TextSearchDirection.ZacatekPole
                     SearchFor = SearchFor & "%"
-                Case TextSearchDirection.Right
+                Case TextSearchDirection.KonecPole
                     SearchFor = "%" & SearchFor
-                Case TextSearchDirection.NACHazeni
+                Case TextSearchDirection.PresnaHodnota
                     SearchFor = SearchFor
             End Select
             Try

@@ -17,7 +17,7 @@ Public Class Connector
     ''' value from an earlier call on this instance, which is empty by default.
     ''' </summary>
     Private Sub BuildQuery(ByVal level As InformationLevel, ByVal deviceIDs As List(Of Integer), ByVal driveOrderIDs As List(Of Integer), ByVal routePointIDs As List(Of Integer), ByVal routeTargetIDs As List(Of Integer))
-        Dim script As New SQLQuery
+        Dim script As New Database.SQLQuery
         Select Case level
             Case InformationLevel.DriveOrder
                 ' Only drive orders with at least one row in DOPRAVA_RoutePlan qualify. @StartDT
@@ -213,14 +213,14 @@ Public Class Connector
             End Select
         Next
 
-        _query = New SQLQuery("", "", selStr, orderStr)
+        _query = New Database.SQLQuery("", "", selStr, orderStr)
     End Sub
 
     ''' <summary>
     ''' Holds the result of the most recent build. Each build assigns a new SQLQuery, so an object
     ''' returned earlier by GetQuery is not changed by later builds.
     ''' </summary>
-    Private _query As SQLQuery
+    Private _query As Database.SQLQuery
 
 
     Private UseConditionsDriveOrder As Boolean = False
@@ -331,7 +331,7 @@ Public Class Connector
     ''' <summary>
     ''' Nothing until BuildQuery or GetQuery has run.
     ''' </summary>
-    Public ReadOnly Property Query As SQLQuery
+    Public ReadOnly Property Query As Database.SQLQuery
         Get
             Return _query
         End Get
@@ -953,12 +953,12 @@ Public Class Connector
         Return result
     End Function
 
-    Public Function GetQuery(ByVal InformationLevel As Ixleza.ElvaLia.Logistics.InformationLevel, ByVal deviceIDs As List(Of Integer), ByVal driveOrderIDs As List(Of Integer), ByVal routePointIDs As List(Of Integer), ByVal routeTargetIDs As List(Of Integer)) As SQLQuery
+    Public Function GetQuery(ByVal InformationLevel As Ixleza.ElvaLia.Logistics.InformationLevel, ByVal deviceIDs As List(Of Integer), ByVal driveOrderIDs As List(Of Integer), ByVal routePointIDs As List(Of Integer), ByVal routeTargetIDs As List(Of Integer)) As Database.SQLQuery
         BuildQuery(InformationLevel, deviceIDs, driveOrderIDs, routePointIDs, routeTargetIDs)
         Return Query
     End Function
 
-    Public Function GetQuery(ByVal InformationLevel As Ixleza.ElvaLia.Logistics.InformationLevel, ByVal deviceIDs As List(Of Integer), ByVal driveOrderIDs As List(Of Integer), ByVal routePointIDs As List(Of Integer), ByVal routeTargetIDs As List(Of Integer), ByVal dateStart As DateTime, ByVal dateEnd As DateTime) As SQLQuery
+    Public Function GetQuery(ByVal InformationLevel As Ixleza.ElvaLia.Logistics.InformationLevel, ByVal deviceIDs As List(Of Integer), ByVal driveOrderIDs As List(Of Integer), ByVal routePointIDs As List(Of Integer), ByVal routeTargetIDs As List(Of Integer), ByVal dateStart As DateTime, ByVal dateEnd As DateTime) As Database.SQLQuery
         BuildQuery(InformationLevel, deviceIDs, driveOrderIDs, routePointIDs, routeTargetIDs)
         ' This is a plain text replacement on SelectionPart only. The placeholders occur only at
         ' the DriveOrder level, so other levels pass through unchanged.

@@ -20,7 +20,7 @@ Namespace Logistics
     ''' </summary>
     <Serializable>
     Public Structure InputPoints
-        Public PointsArray As List(Of Point)
+        Public PointsArray As List(Of Ixleza.ElvaLia.Logistics.Point)
         Public PointsType As PlanPointType
         Public TimeWindow As TimeWindow
     End Structure

@@ -12,7 +12,7 @@ Namespace Catalogs.OEM
 ''' chosen match mode, keyed by row ID.
 ''' </summary>
 Public Class Search
-    Inherits General.ParallelList(Of Integer, SearchItem)
+    Inherits ElvaLia.General.ParallelList(Of Integer, SearchItem)
 
     Private _Options As New Params
     Public ReadOnly Property Options() As Params
@@ -30,17 +30,17 @@ Public Class Search
 
     Protected Overrides Sub ProcessInternal()
         Try
-            ' Wildcards are added according to Method; Match and any unlisted value leave the
-            ' phrase unchanged. Example: "AB1" with Contains becomes "%AB1%".
+            ' Wildcards are added according to Method; PresnaHodnota and any unlisted value leave
+            ' the phrase unchanged. Example: "AB1" with Kdekoli becomes "%AB1%".
             Dim pharse As String = Options.Phrase
             Select Case Options.Method
-                Case TextSearchDirection.BeginsWith
+                Case TextSearchDirection.ZacatekPole
                     pharse = Options.Phrase + "%"
-                Case TextSearchDirection.Match
+                Case TextSearchDirection.PresnaHodnota
                     pharse = Options.Phrase
-                Case TextSearchDirection.EndsWith
+                Case TextSearchDirection.KonecPole
                     pharse = "%" + Options.Phrase
-                Case TextSearchDirection.Contains
+                Case TextSearchDirection.Kdekoli
                     pharse = "%" + Options.Phrase + "%"
                 Case Else
             End Select
@@ -74,7 +74,7 @@ Public Class Search
 
     Public Class Params
         Public Property Phrase() As String = ""
-        Public Property Method() As TextSearchDirection = TextSearchDirection.BeginsWith
+        Public Property Method() As TextSearchDirection = TextSearchDirection.ZacatekPole
         Public Property RecordLimitation() As Integer = 0
     End Class
 

@@ -24,20 +24,20 @@ Public MustInherit Class CatalogItemBase
 	End Sub
 
 #Region "IArticle implementation"
-	Public MustOverride ReadOnly Property Type As CatalogItemTypes Implements ElvaLia.Catalogs.IArticle.Type
+	Public MustOverride ReadOnly Property Type As CatalogItemTypes
 
 	''' <summary>
 	''' -1 stays only if no constructor sets it; both constructors do.
 	''' </summary>
 	Private _ID As Integer = -1
-	Public ReadOnly Property ID As Integer Implements ElvaLia.Catalogs.IArticle.ID
+	Public ReadOnly Property ID As Integer
 		Get
 			Return _ID
 		End Get
 	End Property
 
 	Private _Owner As CatalogList = Nothing
-	Public ReadOnly Property Owner As CatalogList Implements ElvaLia.Catalogs.IArticle.Owner
+	Public ReadOnly Property Owner As CatalogList
 		Get
 			Return _Owner
 		End Get

@@ -29,12 +29,12 @@ Namespace Catalogs.Products
         ''' <summary>
         ''' Criteria for list content filtering
         ''' </summary>
-        Property CriteriaFilter As New ElvaLia.Catalogs.CriteriaFilter(Me) Implements ElvaLia.Catalogs.IArticleList.CriteriaFilter
+        Property CriteriaFilter As New ElvaLia.Catalogs.CriteriaFilter(Me)
 
         ''' <summary>
         ''' List of IDs
         ''' </summary>
-        Property IDs As List(Of Integer) = Nothing Implements ElvaLia.Catalogs.IArticleList.IDs
+        Property IDs As List(Of Integer) = Nothing
 
         ''' <summary>
         ''' Items type of list
@@ -46,7 +46,7 @@ Namespace Catalogs.Products
         ''' </summary>
         Public ReadOnly Property Purpose As ArticleListPurpose = ArticleListPurpose.Standard
 
-        Public ReadOnly Property Options As CatalogListParams Implements ElvaLia.Catalogs.IArticleList.Options
+        Public ReadOnly Property Options As CatalogListParams
 
 #Region "Delivery times related objects"
         ''' <summary>

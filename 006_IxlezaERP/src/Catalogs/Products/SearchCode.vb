@@ -133,16 +133,16 @@ Namespace Catalogs.Products
                     Select Case Options.SearchCatalogCodesAlgorithm
                         Case CatalogItemSearchAlgorithm.Basic
                             Select Case Options.SearchCatalogCodesDirection
-                                Case TextSearchDirection.Both
+                                Case TextSearchDirection.Kdekoli
                                     Phrase = "%" & Phrase & "%"
                                     PhraseModified = "%" & PhraseModified & "%"
-                                Case TextSearchDirection.Right
+                                Case TextSearchDirection.ZacatekPole
                                     Phrase = Phrase & "%"
                                     PhraseModified = PhraseModified & "%"
-                                Case TextSearchDirection.Left
+                                Case TextSearchDirection.KonecPole
                                     Phrase = "%" & Phrase
                                     PhraseModified = "%" & PhraseModified
-                                Case TextSearchDirection.NoPercentWildcard
+                                Case TextSearchDirection.PresnaHodnota
                                     Phrase = Phrase
                                     PhraseModified = PhraseModified
                             End Select
@@ -317,7 +317,7 @@ Namespace Catalogs.Products
     <ComponentModel.TypeConverter(GetType(System.ComponentModel.ExpandableObjectConverter))>
     Public Class SearchCodeParams
         Public Property SearchCatalogCodes As Boolean = True
-        Public Property SearchCatalogCodesDirection As TextSearchDirection = TextSearchDirection.Right
+        Public Property SearchCatalogCodesDirection As TextSearchDirection = TextSearchDirection.ZacatekPole
         Public Property SearchCatalogCodesAlgorithm As CatalogItemSearchAlgorithm = CatalogItemSearchAlgorithm.Advanced
         Public Property SearchCatalogCodesMaxResults As Integer = 1000
         Friend ReadOnly Property SearchCatalogCodesAdvanceAlgorithmWildCards As List(Of String)

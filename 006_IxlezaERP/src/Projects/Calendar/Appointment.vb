@@ -169,7 +169,7 @@ Namespace Projects.Calendar
     ''' simply missing. Errors are logged and leave whatever was read so far.
     ''' </summary>
     Public Class AppointmentList
-        Inherits General.ParallelList(Of Integer, Appointment)
+        Inherits ElvaLia.General.ParallelList(Of Integer, Appointment)
 
         Private Property IDs As List(Of Integer) = New List(Of Integer)
 
@@ -269,7 +269,7 @@ Namespace Projects.Calendar
     ''' query errors are not caught here.
     ''' </summary>
     Public Class AppointmentSearch
-        Inherits General.ParallelList(Of Integer, AppointmentSearchItem)
+        Inherits ElvaLia.General.ParallelList(Of Integer, AppointmentSearchItem)
 
         Public ReadOnly Property Options As Params = New Params()
 

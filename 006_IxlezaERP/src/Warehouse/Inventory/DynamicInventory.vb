@@ -579,16 +579,16 @@ Namespace Warehouse.Inventory
         ''' Convertor queries apply only to fast inventories before phase two ends. In any other
         ''' state an empty SQLQuery is returned.
         ''' </summary>
-        Public Function Convertor_GetSQLSelectItems(OnlyNotMatched As Boolean) As SQLQuery
+        Public Function Convertor_GetSQLSelectItems(OnlyNotMatched As Boolean) As Database.SQLQuery
             Try
-                If SecondPhaseFinished Then Return New SQLQuery
-                If InventoryType <> InventoryType.FastInventory Then Return New SQLQuery
+                If SecondPhaseFinished Then Return New Database.SQLQuery
+                If InventoryType <> InventoryType.FastInventory Then Return New Database.SQLQuery
 
                 ' Guards the CType below: a source system outside WhsLocationSystem gives an empty
                 ' query instead of a cast to an undefined member.
-                If Not [Enum].IsDefined(WhsLocationSystem.Dynamic.GetType, LocationSystemFromID) Then Return New SQLQuery
+                If Not [Enum].IsDefined(WhsLocationSystem.Dynamic.GetType, LocationSystemFromID) Then Return New Database.SQLQuery
 
-                Dim Query As New SQLQuery
+                Dim Query As New Database.SQLQuery
 
                 Select Case CType(LocationSystemFromID, WhsLocationSystem)
                     Case WhsLocationSystem.Simple
@@ -621,7 +621,7 @@ Namespace Warehouse.Inventory
                 Return Query
             Catch ex As Exception
                 Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
-                Return New SQLQuery
+                Return New Database.SQLQuery
             End Try
         End Function
 
@@ -629,14 +629,14 @@ Namespace Warehouse.Inventory
         ''' Keyed by the target system LocationSystemID, not the source. Lists warehouse positions
         ''' that no match row of this inventory points to.
         ''' </summary>
-        Public Function Convertor_GetSQLSelectPositionsNotUsed() As SQLQuery
+        Public Function Convertor_GetSQLSelectPositionsNotUsed() As Database.SQLQuery
             Try
-                If SecondPhaseFinished Then Return New SQLQuery
-                If InventoryType <> InventoryType.FastInventory Then Return New SQLQuery
+                If SecondPhaseFinished Then Return New Database.SQLQuery
+                If InventoryType <> InventoryType.FastInventory Then Return New Database.SQLQuery
 
-                If Not [Enum].IsDefined(WhsLocationSystem.Dynamic.GetType, LocationSystemID) Then Return New SQLQuery
+                If Not [Enum].IsDefined(WhsLocationSystem.Dynamic.GetType, LocationSystemID) Then Return New Database.SQLQuery
 
-                Dim Query As New SQLQuery
+                Dim Query As New Database.SQLQuery
 
                 Select Case CType(LocationSystemID, WhsLocationSystem)
                     Case WhsLocationSystem.Simple
@@ -679,7 +679,7 @@ Namespace Warehouse.Inventory
                 Return Query
             Catch ex As Exception
                 Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
-                Return New SQLQuery
+                Return New Database.SQLQuery
             End Try
         End Function
 
@@ -687,14 +687,14 @@ Namespace Warehouse.Inventory
         ''' The complement of Convertor_GetSQLSelectPositionsNotUsed, under the same state checks
         ''' and with the same SQL for Extended and Dynamic.
         ''' </summary>
-        Public Function Convertor_GetSQLSelectPositionsUsed() As SQLQuery
+        Public Function Convertor_GetSQLSelectPositionsUsed() As Database.SQLQuery
             Try
-                If SecondPhaseFinished Then Return New SQLQuery
-                If InventoryType <> InventoryType.FastInventory Then Return New SQLQuery
+                If SecondPhaseFinished Then Return New Database.SQLQuery
+                If InventoryType <> InventoryType.FastInventory Then Return New Database.SQLQuery
 
-                If Not [Enum].IsDefined(WhsLocationSystem.Dynamic.GetType, LocationSystemID) Then Return New SQLQuery
+                If Not [Enum].IsDefined(WhsLocationSystem.Dynamic.GetType, LocationSystemID) Then Return New Database.SQLQuery
 
-                Dim Query As New SQLQuery
+                Dim Query As New Database.SQLQuery
 
                 Select Case CType(LocationSystemID, WhsLocationSystem)
                     Case WhsLocationSystem.Simple
@@ -736,7 +736,7 @@ Namespace Warehouse.Inventory
                 Return Query
             Catch ex As Exception
                 Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
-                Return New SQLQuery
+                Return New Database.SQLQuery
             End Try
         End Function
 
@@ -744,14 +744,14 @@ Namespace Warehouse.Inventory
         ''' Builds the same query for every defined target system. The system check only decides
         ''' whether a query is returned.
         ''' </summary>
-        Public Function Convertor_GetSQLSelectMatches() As SQLQuery
+        Public Function Convertor_GetSQLSelectMatches() As Database.SQLQuery
             Try
-                If SecondPhaseFinished Then Return New SQLQuery
-                If InventoryType <> InventoryType.FastInventory Then Return New SQLQuery
+                If SecondPhaseFinished Then Return New Database.SQLQuery
+                If InventoryType <> InventoryType.FastInventory Then Return New Database.SQLQuery
 
-                If Not [Enum].IsDefined(WhsLocationSystem.Dynamic.GetType, LocationSystemID) Then Return New SQLQuery
+                If Not [Enum].IsDefined(WhsLocationSystem.Dynamic.GetType, LocationSystemID) Then Return New Database.SQLQuery
 
-                Dim Query As New SQLQuery
+                Dim Query As New Database.SQLQuery
 
                 Query.SelectionPart = "
 	SELECT		INVENTURA_Dynamic_Convertor_Matches.ID											ID, 
@@ -774,7 +774,7 @@ Namespace Warehouse.Inventory
                 Return Query
             Catch ex As Exception
                 Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
-                Return New SQLQuery
+                Return New Database.SQLQuery
             End Try
         End Function
 
