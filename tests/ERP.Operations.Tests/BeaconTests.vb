@@ -1,0 +1,19 @@
+Imports Ixleza.ERP.Beacon
+
+' In-process events: what every process logs through UIPrivate reaches the window's handler.
+Public Class BeaconTests
+
+    <Fact>
+    Public Sub PrivateEventsReachTheHandlerWhileEnabled()
+        Controler.Init()
+        Dim got As New List(Of String)
+        Using h As New FormPrivateEventsHandler(True)
+            AddHandler h.PrivateEventHandled, Sub(id, text) got.Add(id.ToString & ":" & text)
+            Controler.UIPrivate.AddEvent(EventsPrivate._textinfo, "Zahájeno")
+            h.EventsEnabled = False
+            Controler.UIPrivate.AddEvent(EventsPrivate._warning, "skryto")
+        End Using
+        Assert.Equal({"_textinfo:Zahájeno"}, got)
+    End Sub
+
+End Class
