@@ -15,7 +15,7 @@ Imports Microsoft.Win32
 ''' script can call its public members such as Map_Click, Map_MouseMove, Map_Idle and LogException.
 ''' </summary>
 <Runtime.InteropServices.ComVisible(True)> _
-<System.Security.Permissions.PermissionSet(Security.Permissions.SecurityAction.Demand, Name:="FullTrust")> _
+<System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")> _
 <Serializable()> _
 Public Class GoogleMap
     Inherits UserControl

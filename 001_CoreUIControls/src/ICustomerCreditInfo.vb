@@ -54,7 +54,7 @@ Partial Public Class ICustomerCreditInfo
                 ' IxlezaLocation. ModificationSave stores the current texts under the same keys,
                 ' so the key names must stay identical in both lists and in MouseDown.
                 Select Case EnableTranslationMode
-                    Case TranslatorMode.Standart, TranslatorMode.Automatic, TranslatorMode.OnDemand, TranslatorMode.LiveOnDemand
+                    Case TranslatorMode._Translate, TranslatorMode._ShowUntranslated, TranslatorMode._TranslateOnDemand, TranslatorMode._ShowTranslated
                         Text = LoadObject(Me.IxlezaLocation, "Text", Text)
                         TextCreditBefore = LoadObject(Me.IxlezaLocation, "TextCreditBefore", TextCreditBefore)
                         TextDebtsNonOverdue = LoadObject(Me.IxlezaLocation, "TextDebtsNonOverdue", TextDebtsNonOverdue)
@@ -65,7 +65,7 @@ Partial Public Class ICustomerCreditInfo
                         TextSummaryDeliveryNotes = LoadObject(Me.IxlezaLocation, "TextSummaryDeliveryNotes", TextSummaryDeliveryNotes)
                         TextSummaryInvoices = LoadObject(Me.IxlezaLocation, "TextSummaryInvoices", TextSummaryInvoices)
                         TextSummary = LoadObject(Me.IxlezaLocation, "TextSummary", TextSummary)
-                    Case TranslatorMode.ModificationSave
+                    Case TranslatorMode._WriteUntranslated
                         SaveObject(Me.IxlezaLocation, "Text", Text)
                         SaveObject(Me.IxlezaLocation, "TextCreditBefore", TextCreditBefore)
                         SaveObject(Me.IxlezaLocation, "TextDebtsNonOverdue", TextDebtsNonOverdue)
@@ -105,7 +105,7 @@ Partial Public Class ICustomerCreditInfo
     ''' returns OK.
     ''' </summary>
     Private Sub ILabel_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
-        If EnableTranslationMode = TranslatorMode.OnDemand Then
+        If EnableTranslationMode = TranslatorMode._TranslateOnDemand Then
             If AutoTranslate Then
                 If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     If rText.Contains(e.Location) Then
@@ -169,7 +169,7 @@ Partial Public Class ICustomerCreditInfo
     ''' Ctrl+click can reach MouseDown.
     ''' </summary>
     Private Sub Me_Layout(sender As Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
-        If EnableTranslationMode = TranslatorMode.OnDemand Then
+        If EnableTranslationMode = TranslatorMode._TranslateOnDemand Then
             Me.Enabled = True
         End If
     End Sub

@@ -220,7 +220,7 @@ Public Class IDateEditor
         If DesignMode Or Not AutoTranslate Or DynamicValue Then Exit Sub
         Select Case DynamicValue
             Case isDynamic
-                If Translator.EnableTranslationMode = Translator.TranslatorMode.DynamicOutput Then
+                If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then
                     NullText = "[D]"
                 End If
                 Exit Sub
@@ -235,9 +235,9 @@ Public Class IDateEditor
                 NullText = OriginValue
             Case Else
                 Select Case Translator.EnableTranslationMode
-                    Case Translator.TranslatorMode.Empty, Translator.TranslatorMode.DynamicOutput, Translator.TranslatorMode.LanguageOutput, Translator.TranslatorMode.ObjectLocation
+                    Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._TranslateOnDemand
                         NullText = Translator.LoadObject(Me.IxlezaLocation, "nulltext", NullText)
-                    Case Translator.TranslatorMode.Controler
+                    Case Translator.TranslatorMode._WriteUntranslated
                         Translator.SaveObject(Me.IxlezaLocation, "nulltext", NullText)
                     Case Else
                 End Select
@@ -253,7 +253,7 @@ Public Class IDateEditor
         Me.Appearance.BorderColor = Color.FromArgb(190, 190, 190)
         MyBase.ButtonStyle = UIElementButtonStyle.FlatBorderless
         ICultureDependent_Refresh()
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.ObjectLocation Then Enabled = True
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then Enabled = True
     End Sub
 
     ''' <summary>
@@ -276,7 +276,7 @@ Public Class IDateEditor
     End Sub
 
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
-        If Not Translator.EnableTranslationMode = Translator.TranslatorMode.ObjectLocation Then Exit Sub
+        If Not Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then Exit Sub
         If AutoTranslate Then
             ' Ctrl+left click opens the translator for the "nulltext" entry. On OK, the text for
             ' the active language is reloaded.

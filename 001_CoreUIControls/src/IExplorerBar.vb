@@ -38,7 +38,7 @@ Public Class IExplorerBar
 
                     ' The key scheme here must match SaveOriginValues, the Save branch and the
                     ' Ctrl+click handler, or captions are stored and loaded under different keys.
-                    Case Translator.TranslatorMode.ByProp, Translator.TranslatorMode.ExtByProp, Translator.TranslatorMode.FastByProp, Translator.TranslatorMode.Automatic
+                    Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._TranslateOnDemand, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated
                         For Each oGroup As UltraExplorerBarGroup In Groups
                             ' A group without a Key is identified by position: index 2 gives
                             ' "ebgroup_index2". Moving the group changes its key, so its stored
@@ -105,7 +105,7 @@ Public Class IExplorerBar
 
                     ' Save mode stores the original captions, not the text currently shown, under
                     ' the same keys the load branch reads.
-                    Case Translator.TranslatorMode.Save
+                    Case Translator.TranslatorMode._WriteUntranslated
                         For Each oGroup As UltraExplorerBarGroup In Groups
                             If oGroup.Key.Length = 0 Then
                                 sKeyGroup = "ebgroup_index" & oGroup.Index
@@ -164,7 +164,7 @@ Public Class IExplorerBar
             End If
 
             'Enable control
-            If Translator.EnableTranslationMode = Translator.TranslatorMode.ExtByProp Then
+            If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
                 ' In this mode the bar is forced enabled so Ctrl+click reaches the click handler,
                 ' since disabled controls get no mouse input.
                 MyBase.Enabled = True
@@ -238,7 +238,7 @@ Public Class IExplorerBar
         ' Items are tested first, so a click on an item never reaches the group branch.
         If ItemFromPoint(e.Location) IsNot Nothing Then
             Dim oSelItem As UltraExplorerBarItem = ItemFromPoint(e.Location)
-            If Translator.EnableTranslationMode = Translator.TranslatorMode.ExtByProp Then
+            If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
                 'Ak bol vybraný Autopreklad
                 If AutoTranslate Then
                     ' ModifierKeys must equal Keys.Control exactly, so Ctrl+Shift+click does not
@@ -290,7 +290,7 @@ Public Class IExplorerBar
         ElseIf GroupFromPoint(e.Location) IsNot Nothing Then
             'Preloz grupu ak je to mozne
             Dim oSelGroup As UltraExplorerBarGroup = GroupFromPoint(e.Location)
-            If Translator.EnableTranslationMode = Translator.TranslatorMode.ExtByProp Then
+            If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
                 'Ak bol vybraný Autopreklad
                 If AutoTranslate Then
                     If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then

@@ -34,9 +34,9 @@ Public Class IFormButton
                         Me.Text = OriginValue
                     Else
                         Select Case Translator.EnableTranslationMode
-                            Case Translator.TranslatorMode.Change, Translator.TranslatorMode.Join, Translator.TranslatorMode.Translate, Translator.TranslatorMode.OnDemand
+                            Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
                                 Me.Text = Translator.LoadObject(Me.IxlezaLocation(), "text", Me.Text)
-                            Case Translator.TranslatorMode.Generate
+                            Case Translator.TranslatorMode._WriteUntranslated
                                 ' Generate mode stores the current caption under this control's
                                 ' location and leaves the text unchanged.
                                 Translator.SaveObject(Me.IxlezaLocation(), "text", Me.Text)
@@ -45,7 +45,7 @@ Public Class IFormButton
                 ' hasWarning is always True, so this case is the branch for a caption that
                 ' Me_TextChanged marked as dynamic.
                 Case hasWarning
-                    If Translator.EnableTranslationMode = Translator.TranslatorMode.Translate Then
+                    If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then
                         ' In Translate mode a dynamic caption is shown as a marker instead of
                         ' translated text.
                         Me.Text = "[D]"
@@ -80,7 +80,7 @@ Public Class IFormButton
     ''' CaptionButton_MouseDown handles the same event and sets the pressed state too.
     ''' </summary>
     Private Sub ILabel_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.OnDemand Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             If AutoTranslate Then
                 If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     Using translatorForm As New frmTranslator(Me, "text", OriginValue)
@@ -104,7 +104,7 @@ Public Class IFormButton
     ''' undone at the next layout.
     ''' </summary>
     Private Sub Me_Layout(sender As Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.OnDemand Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             'Control should be always enabled in On Demand mode
             Me.Enabled = True
         End If
@@ -114,7 +114,7 @@ Public Class IFormButton
     Public Property LicenceLevel As Licencing.LicenceLevels = LicenceLevels.None
 
     Public Property LicencesAllowed As New List(Of LicenceLevels)
-    Public Sub ValidateLicenceLevel() Implements Licencing.ILicenceDependent.ValidateLicenceLevel
+    Public Sub ValidateLicenceLevel() Implements ILicenceDependent.ValidateLicenceLevel
         ' Nothing is hidden before the handle is created. The Visible setter still applies the
         ' same rule whenever Visible is set later.
         If Created Then
@@ -136,7 +136,7 @@ Public Class IFormButton
     ''' calls through IFormButton or ILicenceDependent. Code that sets Visible through a Control
     ''' reference reaches the base property directly.
     ''' </summary>
-    Public Overloads Property Visible As Boolean Implements Licencing.ILicenceDependent.Visible
+    Public Overloads Property Visible As Boolean Implements ILicenceDependent.Visible
         Get
             Return MyBase.Visible
         End Get

@@ -52,24 +52,24 @@ Public Class IFormButtonSpecial
                         Me.Text = OriginValue
                     Else  'Translate 
                         Select Case Translator.EnableTranslationMode
-                            Case Translator.TranslatorMode.Development 'LOAD TRANSLATION
+                            Case Translator.TranslatorMode._Translate 'LOAD TRANSLATION
                                 Me.Text = Translator.LoadObject(Me.IxlezaLocation, "text", Me.Text)
-                            Case Translator.TranslatorMode.Released 'LOAD TRANSLATION AND TRANSLATION IS NOT CHANGE
+                            Case Translator.TranslatorMode._ShowUntranslated 'LOAD TRANSLATION AND TRANSLATION IS NOT CHANGE
                                 Me.Text = Translator.LoadObject(Me.IxlezaLocation, "text", Me.Text)
-                            Case Translator.TranslatorMode.Language
+                            Case Translator.TranslatorMode._ShowTranslated
                                 Me.Text = Translator.LoadObject(Me.IxlezaLocation, "text", Me.Text)
                             ' Only this mode writes the current text out. Every other mode
                             ' replaces Text with the loaded translation.
-                            Case Translator.TranslatorMode.Master 'SAVE TRANSLATION
+                            Case Translator.TranslatorMode._WriteUntranslated 'SAVE TRANSLATION
                                 Translator.SaveObject(Me.IxlezaLocation, "text", Me.Text)
-                            Case Translator.TranslatorMode.Translator
+                            Case Translator.TranslatorMode._TranslateOnDemand
                                 Me.Text = Translator.LoadObject(Me.IxlezaLocation, "text", Me.Text)
                         End Select
                     End If
                 Case True 'Dynamicaly generated object
                     ' Dynamic text is not looked up. In Language mode it is replaced by a
                     ' marker, and in other modes it is left as it is.
-                    If Translator.EnableTranslationMode = Translator.TranslatorMode.Language Then
+                    If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then
                         Me.Text = "[D]"
                     End If
                     Return
@@ -102,7 +102,7 @@ Public Class IFormButtonSpecial
     End Sub
 
     Private Sub ILabel_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.Translator Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             If AutoTranslate Then
                 ' ModifierKeys must equal Control exactly, so Ctrl+Shift or Ctrl+Alt with a
                 ' left click does not open the translator.
@@ -127,7 +127,7 @@ Public Class IFormButtonSpecial
     End Sub
 
     Private Sub Me_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.Translator Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             ' A disabled control receives no mouse input, so translator mode keeps the button
             ' enabled to allow Ctrl+click translation.
             Me.Enabled = True

@@ -302,17 +302,17 @@ Public Class IFormDialogPanel
         Else
             Select Case Translator.EnableTranslationMode
 
-                Case Translator.TranslatorMode.TranslateScreens, _
-                         Translator.TranslatorMode.TranslateControlls, _
-                         Translator.TranslatorMode.ShowCopyright, _
-                         Translator.TranslatorMode.IdentifyControls
+                Case Translator.TranslatorMode._Translate, _
+                         Translator.TranslatorMode._ShowUntranslated, _
+                         Translator.TranslatorMode._ShowTranslated, _
+                         Translator.TranslatorMode._TranslateOnDemand
 
                     ' The keys CancelButtonText and AcceptButtonText must match the ones used
                     ' by the translator editor in the MouseDown handlers.
                     CancelButton.Text = Translator.LoadObject(Me.IxlezaLocation, "CancelButtonText", iCanceButtonText)
                     AcceptButton.Text = Translator.LoadObject(Me.IxlezaLocation, "AcceptButtonText", iAcceptButtonText)
 
-                Case Translator.TranslatorMode.LocalizeApplication
+                Case Translator.TranslatorMode._WriteUntranslated
 
                     ' In LocalizeApplication mode the stored texts are saved under their keys,
                     ' and the button texts are not changed.
@@ -506,7 +506,7 @@ Public Class IFormDialogPanel
 #End Region
 
     Private Sub CancelButton_MouseDown(sender As Object, e As MouseEventArgs) Handles CancelButton.MouseDown
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.IdentifyControls Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             ' Only a left click with Ctrl alone opens the editor; Ctrl with other modifier
             ' keys does not.
             If e.Button = MouseButtons.Left And ModifierKeys = System.Windows.Forms.Keys.Control Then
@@ -525,7 +525,7 @@ Public Class IFormDialogPanel
     End Sub
 
     Private Sub OKButton_MouseDown(sender As Object, e As MouseEventArgs) Handles AcceptButton.MouseDown
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.IdentifyControls Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             If e.Button = MouseButtons.Left And ModifierKeys = System.Windows.Forms.Keys.Control Then
                 Dim translatorForm As New frmTranslator(Me, "AcceptButtonText", iAcceptButtonText)
                 If translatorForm.ShowDialog() = DialogResult.OK Then

@@ -49,7 +49,7 @@ Public Class IFormHeader
     Translated = True
     If Not DesignMode And AutoTranslate Then
       If DynamicValue = True Then
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.Dynamic Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then
           Text = "[D]"
         End If
         ' Leaving here also skips Toolbar.Translate below.
@@ -61,9 +61,9 @@ Public Class IFormHeader
           Text = OriginValue
         Else
           Select Case Translator.EnableTranslationMode
-            Case Translator.TranslatorMode.RunTime, Translator.TranslatorMode.TimeTranslation, Translator.TranslatorMode.Dynamic, Translator.TranslatorMode.OnScreen
+            Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
               Text = Translator.LoadObject(Me.IxlezaLocation(), "text", Me.Text)
-            Case Translator.TranslatorMode.TextGenerating
+            Case Translator.TranslatorMode._WriteUntranslated
               ' TextGenerating only records the current text under this control's location; Text
               ' is not changed.
               Translator.SaveObject(Me.IxlezaLocation(), "text", Me.Text)
@@ -97,7 +97,7 @@ Public Class IFormHeader
   End Sub
 
   Private Sub MouseDown_Translation(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
-    If Translator.EnableTranslationMode = Translator.TranslatorMode.OnScreen Then
+    If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
       If AutoTranslate And Not DynamicValue Then
         If e.Button = Windows.Forms.MouseButtons.Left And System.Windows.Forms.Control.ModifierKeys = Keys.Control Then
           ' Ctrl+left click in on-screen mode edits the entry for OriginValue. On OK the caption
@@ -119,7 +119,7 @@ Public Class IFormHeader
   End Sub
 
   Private Sub Layout_Translation(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
-    If Translator.EnableTranslationMode = Translator.TranslatorMode.OnScreen Then
+    If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
       ' Disabled controls get no mouse events, so the header is kept enabled and Ctrl+left click
       ' can still open the translator in on-screen mode.
       Me.Enabled = True
@@ -132,7 +132,7 @@ Public Class IFormHeader
     MyBase.Dock = System.Windows.Forms.DockStyle.Top
 
     ' Set through MyBase because BackColor is shadowed read-only below.
-    MyBase.BackColor = Styles.IStyle.BackColorCaption
+    MyBase.BackColor = IStyle.BackColorCaption
 
     ' Painting depends on the width because of description clipping, so ResizeRedraw repaints on
     ' each resize; double buffering avoids flicker.
@@ -842,7 +842,7 @@ Public Class IFormHeader
   <Browsable(False)>
   <EditorBrowsable(EditorBrowsableState.Never)>
   <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
-  Default Public ReadOnly Property CustomMenus(ByVal Key As String) As IHeaderMenu
+  Default Public ReadOnly Property CustomMenu(ByVal Key As String) As IHeaderMenu
     Get
       For Each hm As IHeaderMenu In CustomMenus
         If hm.Key = Key Then
@@ -1100,7 +1100,7 @@ Public Class IFormHeader
         Dim TextWithSpaces As Integer = TextRenderer.MeasureText(Text, fnt, New Size(Me.Width, Me.Height), GetFlags()).Width
         Dim CaptionRect As Rectangle = New Rectangle(TextPositionX, 0, TextWithSpaces, HeightHeader - 3)
 
-        TextRenderer.DrawText(e.Graphics, Text, fnt, CaptionRect, Styles.IStyle.BaseForeColor, GetFlags())
+        TextRenderer.DrawText(e.Graphics, Text, fnt, CaptionRect, IStyle.BaseForeColor, GetFlags())
 
 
         Dim DescriptionWidth As Integer = 0
@@ -1118,7 +1118,7 @@ Public Class IFormHeader
 
           ' At 15 pixels or less nothing is drawn, but DescriptionWidth still reserves the space.
           If DescriptionText > 15 Then
-            TextRenderer.DrawText(e.Graphics, Description, fnt, DescriptionRect, Styles.IStyle.BaseForeColor, GetFlags())
+            TextRenderer.DrawText(e.Graphics, Description, fnt, DescriptionRect, IStyle.BaseForeColor, GetFlags())
             Using pn As New Pen(Color.FromArgb(180, 180, 180))
               e.Graphics.DrawLine(pn, desR, 8, desR, HeightHeader - 10)
             End Using
@@ -1134,7 +1134,7 @@ Public Class IFormHeader
           DescriptionWidth = Description2Text + 3
 
           If Description2Text > 15 Then
-            TextRenderer.DrawText(e.Graphics, Description2, fnt, Descriptio2nRect, Styles.IStyle.BaseForeColor, GetFlags())
+            TextRenderer.DrawText(e.Graphics, Description2, fnt, Descriptio2nRect, IStyle.BaseForeColor, GetFlags())
             Using pn As New Pen(Color.FromArgb(180, 180, 180))
               e.Graphics.DrawLine(pn, desR, 8, desR, HeightHeader - 10)
             End Using
@@ -1218,7 +1218,7 @@ Public Class IFormHeader
               End Using
             End If
 
-            TextRenderer.DrawText(e.Graphics, hm.Text, fnt, rgText, Styles.IStyle.BaseForeColor, GetFlags())
+            TextRenderer.DrawText(e.Graphics, hm.Text, fnt, rgText, IStyle.BaseForeColor, GetFlags())
             ButtonPosition += rg.Width
           End If
         Next

@@ -248,7 +248,7 @@ Public Class IHeaderMessagePanel
 	End Property
 	Private ReadOnly Property BtnUnlockText As String
 		Get
-			Return Texts._1326.Translate
+			Return Texts.Unlock.Translate
 		End Get
 	End Property
 	Private ReadOnly Property BtnUnlockFont As Font

@@ -24,7 +24,7 @@ Public Class IListView
             If DesignMode = False And AutoTranslate = True Then
                 Dim objKey As String = ""
                 Select Case Translator.EnableTranslationMode
-                    Case Translator.TranslatorMode.Mixed, Translator.TranslatorMode.Local, Translator.TranslatorMode.Online, Translator.TranslatorMode.SlimTranslator
+                    Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
                         objKey = "MainCol_" & MainColumn.Key
                         ' The first text seen for a key is kept, so later calls always translate
                         ' from the untranslated header, never from an earlier translation.
@@ -37,7 +37,7 @@ Public Class IListView
                         Next
                     ' In this mode the headers are not changed; the untranslated texts are only
                     ' saved.
-                    Case Translator.TranslatorMode.StringExtractor
+                    Case Translator.TranslatorMode._WriteUntranslated
                         objKey = "MainCol_" & MainColumn.Key
                         If Not OriginValues.ContainsKey(objKey) Then OriginValues.Add(objKey, MainColumn.Text)
                         Translator.SaveObject(Me.IxlezaLocation, objKey, OriginValues(objKey))
@@ -53,7 +53,7 @@ Public Class IListView
         End Try
     End Sub
     Private Sub IListView_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.SlimTranslator Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             If AutoTranslate Then
                 ' Keys.Control must be the only modifier held; Control+Shift does not open the
                 ' dialog.
@@ -99,7 +99,7 @@ Public Class IListView
     ''' Control-click still open the header translator.
     ''' </summary>
     Private Sub Me_Layout(sender As Object, e As LayoutEventArgs) Handles Me.Layout
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.SlimTranslator Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             Enabled = True
         End If
     End Sub

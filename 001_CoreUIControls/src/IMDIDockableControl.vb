@@ -20,7 +20,7 @@ Public Class IMDIDockableControl
 	
 	Public Sub Translate() Implements ITranslatable.Translate
 		
-		If Not Translated and Translator.EnableTranslationMode = Translator.TranslatorMode.Translate Then
+		If Not Translated and Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
 			
 			BtnTranslate = new Button()
 			With BtnTranslate
@@ -50,10 +50,10 @@ Public Class IMDIDockableControl
 					TextCaption = OriginValue
 				Else
 					Select Case Translator.EnableTranslationMode
-						Case Translator.TranslatorMode.CacheSingle, Translator.TranslatorMode.CacheStrings, Translator.TranslatorMode.CacheAll, Translator.TranslatorMode.Translate
+						Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
 							' Loading dialogu
 							TextCaption = Translator.LoadObject(Me.IxlezaLocation, "TextCaption", TextCaption)
-						Case Translator.TranslatorMode.CollectStrings
+						Case Translator.TranslatorMode._WriteUntranslated
 							' Ukladani vychoziho nastaveni do slovniku
 							Translator.SaveObject(Me.IxlezaLocation, "TextCaption", TextCaption)
 					End Select
@@ -76,7 +76,7 @@ Public Class IMDIDockableControl
 	End Sub
 	
 	Private Sub BtnTranslate_Click ( sender As Object,  e As EventArgs) Handles BtnTranslate.Click
-		If Ixleza.ERP.Culture.Translation.Translator.EnableTranslationMode = Ixleza.ERP.Culture.Translation.Translator.TranslatorMode.Translate Then
+		If Ixleza.ERP.Culture.Translation.Translator.EnableTranslationMode = Ixleza.ERP.Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then
 			If AutoTranslate Then
 				Dim fDlg As new frmTranslator(Me, "TextCaption", OriginValue)
 				If fDlg.ShowDialog() = DialogResult.OK Then
@@ -88,7 +88,7 @@ Public Class IMDIDockableControl
 	End Sub
 
 	Private Sub Me_Layout(sender As Object, e As LayoutEventArgs ) Handles Me.Layout
-		If Ixleza.ERP.Culture.Translation.Translator.EnableTranslationMode = Ixleza.ERP.Culture.Translation.Translator.TranslatorMode.Translate Then
+		If Ixleza.ERP.Culture.Translation.Translator.EnableTranslationMode = Ixleza.ERP.Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then
 			' In Translate mode the control is forced enabled so the button stays clickable.
 			me.Enabled = True
 			' This keeps the button above child controls added after it.

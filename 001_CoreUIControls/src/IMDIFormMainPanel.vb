@@ -349,7 +349,7 @@ Public Class IMDIFormMainPanel
             If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                 ' A Ctrl+left click outside on-request translation mode does nothing at all: no
                 ' dialog and no popup.
-                If Not Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode.onrequest Then Return
+                If Not Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then Return
                 Dim f As New frmTranslator(Me, "MenuProgram", Me.MenuProgram)
                 If f.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Me.MenuProgram = Culture.Translation.Translator.LoadObjectOnDemand(Me.IxlezaLocation, "MenuProgram", Me.MenuProgram, Culture.Translation.Translator.ActiveLanguage, True)
@@ -371,7 +371,7 @@ Public Class IMDIFormMainPanel
         ElseIf RGMenuPanels.Contains(e.Location) Then
             Dim rp As Rectangle = RGMenuPanels
             If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
-                If Not Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode.onrequest Then Return
+                If Not Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then Return
                 Dim f As New frmTranslator(Me, "MenuPanels", Me.MenuPanels)
                 If f.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Me.MenuPanels = Culture.Translation.Translator.LoadObjectOnDemand(Me.IxlezaLocation, "MenuPanels", Me.MenuPanels, Culture.Translation.Translator.ActiveLanguage, True)
@@ -387,7 +387,7 @@ Public Class IMDIFormMainPanel
             End If
         ElseIf RGMenuTools.Contains(e.Location) Then
             If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
-                If Not Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode.onrequest Then Return
+                If Not Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then Return
                 Dim f As New frmTranslator(Me, "MenuTools", Me.MenuTools)
                 If f.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Me.MenuTools = Culture.Translation.Translator.LoadObjectOnDemand(Me.IxlezaLocation, "MenuTools", Me.MenuTools, Culture.Translation.Translator.ActiveLanguage, True)
@@ -404,7 +404,7 @@ Public Class IMDIFormMainPanel
             End If
         ElseIf RGMenuView.Contains(e.Location) Then
             If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
-                If Not Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode.onrequest Then Return
+                If Not Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then Return
                 Dim f As New frmTranslator(Me, "MenuView", Me.MenuView)
                 If f.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     Me.MenuView = Culture.Translation.Translator.LoadObjectOnDemand(Me.IxlezaLocation, "MenuView", Me.MenuView, Culture.Translation.Translator.ActiveLanguage, True)
@@ -421,7 +421,7 @@ Public Class IMDIFormMainPanel
             End If
         ElseIf RGMenuHelp.Contains(e.Location) Then
             If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
-                If Not Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode.onrequest Then Return
+                If Not Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then Return
                 Dim f As New frmTranslator(Me, "MenuHelp", Me.MenuHelp)
                 If f.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     ' The caption is reloaded only when the dialog returns OK. The new text

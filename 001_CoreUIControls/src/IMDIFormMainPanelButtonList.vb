@@ -161,7 +161,7 @@ Public Class IMDIFormMainPanelButtonList
     ''' </summary>
     Friend Sub RenderImages()
         Select Case Ixleza.ERP.Culture.Translation.Translator.ActiveLanguage
-            Case Ixleza.ElvaLia.Culture.Languages.cz
+            Case Ixleza.ElvaLia.Culture.Languages.cs
                 With Home
                     .Image = My.Resources.home_CZ_2
                     .ImageHover = My.Resources.home_CZ_1

@@ -27,7 +27,7 @@ Public Class IMDIFormMenuHolder
 
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
         'Vyvolání režimu pro editaci textu
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.EditTranslations Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             ' Only the left button with Ctrl alone starts editing. Adding Shift or Alt does
             ' not match.
             If (e.Button = MouseButtons.Left And ModifierKeys = Keys.Control) Then

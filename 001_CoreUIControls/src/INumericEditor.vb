@@ -86,15 +86,15 @@ Public Class INumericEditor
                         Exit Sub
                     End If
                     Select Case Translation.Translator.EnableTranslationMode
-                        Case Translation.Translator.TranslatorMode.Static, Translation.Translator.TranslatorMode.Free, Translation.Translator.TranslatorMode.Newly, Translation.Translator.TranslatorMode.Translation
+                        Case Translation.Translator.TranslatorMode._Translate, Translation.Translator.TranslatorMode._ShowUntranslated, Translation.Translator.TranslatorMode._ShowTranslated, Translation.Translator.TranslatorMode._TranslateOnDemand
                             NullText = Translation.Translator.LoadObject(Me.IxlezaLocation, "nulltext", NullText)
-                        Case Translation.Translator.TranslatorMode.Collecting
+                        Case Translation.Translator.TranslatorMode._WriteUntranslated
                             ' Collecting mode only stores the current text as a source entry and
                             ' leaves NullText unchanged.
                             Call Translation.Translator.SaveObject(Me.IxlezaLocation, "nulltext", NullText)
                     End Select
                 Case True
-                    If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode.Newly Then
+                    If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode._ShowTranslated Then
                         NullText = "[D]"
                     End If
             End Select
@@ -103,7 +103,7 @@ Public Class INumericEditor
     Private Sub Me_Layout(sender As Object, e As LayoutEventArgs) Handles Me.Layout
         ' Translation mode forces the control enabled so that it still receives the Ctrl+click
         ' that opens the translator.
-        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode.Translation Then Me.Enabled = True
+        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode._TranslateOnDemand Then Me.Enabled = True
     End Sub
     ''' <summary>
     ''' Before Translate runs, the first change captures OriginValue and any later change marks the
@@ -120,7 +120,7 @@ Public Class INumericEditor
         End If
     End Sub
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
-        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode.Translation Then
+        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode._TranslateOnDemand Then
             If AutoTranslate Then
                 If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     ' OriginValue is the lookup key, so the translator always edits the

@@ -34,14 +34,14 @@ Public Class IPaneLabel
                         Exit Sub
                     End If
                     Select Case Translator.EnableTranslationMode
-                        Case Translator.TranslatorMode.Static, Translator.TranslatorMode.Advanced, Translator.TranslatorMode.Fluent, Translator.TranslatorMode.RuntimeEditing
+                        Case Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._TranslateOnDemand
                             Me.HeaderText = Translator.LoadObject(Me.IxlezaLocation, "headertext", Me.HeaderText)
-                        Case Translator.TranslatorMode.Translator
+                        Case Translator.TranslatorMode._WriteUntranslated
                             ' In Translator mode the current title is stored rather than replaced.
                             Translator.SaveObject(Me.IxlezaLocation, "headertext", Me.HeaderText)
                     End Select
                 Case True
-                    If Translator.EnableTranslationMode = Translator.TranslatorMode.Static Then
+                    If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then
                         ' Marks code-set titles in Static mode so they stand out from translatable
                         ' ones.
                         Me.HeaderText = "[D]"
@@ -73,7 +73,7 @@ Public Class IPaneLabel
 
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
 
-        If Translator.EnableTranslationMode <> Translator.TranslatorMode.RuntimeEditing Then Exit Sub
+        If Translator.EnableTranslationMode <> Translator.TranslatorMode._TranslateOnDemand Then Exit Sub
 
 
         If AutoTranslate And Not DynamicValue Then

@@ -38,12 +38,12 @@ Public Class IStandardButton
                     Else
                         'Select type of translation
                         Select Case Culture.Translation.Translator.EnableTranslationMode
-                            Case Culture.Translation.Translator.TranslatorMode.TRANSLATION_RUNTIME, Culture.Translation.Translator.TranslatorMode.TRANSLATION_DEBUG, Culture.Translation.Translator.TranslatorMode.TRANSLATION_CLIENT, Culture.Translation.Translator.TranslatorMode.TRANSLATION_RUNTIME2
+                            Case Culture.Translation.Translator.TranslatorMode._Translate, Culture.Translation.Translator.TranslatorMode._TranslateOnDemand, Culture.Translation.Translator.TranslatorMode._ShowTranslated, Culture.Translation.Translator.TranslatorMode._ShowUntranslated
                                 'Live translation
                                 Text = Culture.Translation.Translator.LoadObject(Me.IxlezaLocation(), "text", Me.Text)
                             ' Translator mode records the current caption and leaves the displayed
                             ' text unchanged.
-                            Case Culture.Translation.Translator.TranslatorMode.TRANSLATOR
+                            Case Culture.Translation.Translator.TranslatorMode._WriteUntranslated
                                 'Translator
                                 Culture.Translation.Translator.SaveObject(Me.IxlezaLocation(), "text", Me.Text)
                         End Select
@@ -52,7 +52,7 @@ Public Class IStandardButton
                 ' Dynamic text is never looked up; only client mode swaps it for a marker.
                 Case True
                     'Changing text, do not translate only visuals
-                    If Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode.TRANSLATION_CLIENT Then
+                    If Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode._ShowTranslated Then
                         'Dynamic text indication
                         Text = "[D]"
                     End If
@@ -84,7 +84,7 @@ Public Class IStandardButton
     'Ctrl + left click shows custom translator
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         ' The editor opens only in debug mode, on a Ctrl + left click.
-        If Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode.TRANSLATION_DEBUG Then
+        If Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then
             If AutoTranslate Then
                 If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys() = Keys.Control Then
 
@@ -114,7 +114,7 @@ Public Class IStandardButton
     ''' </summary>
     Private Sub Me_Layout(sender As Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
         'Keep the control enabled while translating in debug mode
-        If Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode.TRANSLATION_DEBUG Then Me.Enabled = True
+        If Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then Me.Enabled = True
     End Sub
 
 

@@ -79,13 +79,13 @@ Public Class IStandardCheckBox
 
                             '-- jen pokud je na formu povoleno "Prekladaci"
                             Select Case Translation.Translator.EnableTranslationMode
-                                Case Translation.Translator.TranslatorMode.Translate, Translation.Translator.TranslatorMode.BasicTranslate, Translation.Translator.TranslatorMode.BasicDialog, Translation.Translator.TranslatorMode.StaticDialog
+                                Case Translation.Translator.TranslatorMode._Translate, Translation.Translator.TranslatorMode._ShowUntranslated, Translation.Translator.TranslatorMode._TranslateOnDemand, Translation.Translator.TranslatorMode._ShowTranslated
                                     Me.Text = Translation.Translator.LoadObject(Me.IxlezaLocation(), "text", Me.Text)
 
 
                                 ' Here the current caption is saved under this control's location
                                 ' instead of being loaded.
-                                Case Translation.Translator.TranslatorMode.Translation
+                                Case Translation.Translator.TranslatorMode._WriteUntranslated
                                     '-- Spusteno z prekladaciho Nastroje, nutno ulozit
 
                                     '-- Nastaveni stringu testu
@@ -101,7 +101,7 @@ Public Class IStandardCheckBox
                     Case True '-- dynamicka polozka
 
                         '-- Dynamic filter, print [Dynamic]
-                        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode.StaticDialog Then
+                        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode._ShowTranslated Then
                             Me.Text = "[D]"
                         End If
 
@@ -151,7 +151,7 @@ Public Class IStandardCheckBox
     End Sub
 
     Private Sub ILabel_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
-        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode.BasicDialog Then
+        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode._TranslateOnDemand Then
             If Me.AutoTranslate = True Then
                 '-- Adding CTRL + LeftClick control for Translators
                 If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = System.Windows.Forms.Keys.Control Then
@@ -191,7 +191,7 @@ Public Class IStandardCheckBox
     ''' </summary>
     Private Sub Me_Layout(sender As System.Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
 
-        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode.BasicDialog Then
+        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode._TranslateOnDemand Then
             Me.Enabled = True
         End If
 

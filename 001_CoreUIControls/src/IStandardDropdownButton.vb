@@ -63,11 +63,11 @@ Public Class IStandardDropdownButton
                     Else
                         'Ak je vybraný iný jazyk
                         Select Case Translator.EnableTranslationMode
-                            Case Translator.TranslatorMode.ByProp, Translator.TranslatorMode.ExtByProp, Translator.TranslatorMode.FastByProp, Translator.TranslatorMode.Automatic
+                            Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._TranslateOnDemand, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated
                                 'Manažovaný preklad
                                 Text = Translator.LoadObject(TypeExtensions.IxlezaLocation(Me), "text", Text)
                             ' Save mode stores the caption currently in Text.
-                            Case Translator.TranslatorMode.Save
+                            Case Translator.TranslatorMode._WriteUntranslated
                                 Translator.SaveObject(TypeExtensions.IxlezaLocation(Me), "text", Text)
                         End Select
                     End If
@@ -104,7 +104,7 @@ Public Class IStandardDropdownButton
     End Sub
 
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.ExtByProp Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             'Ak bol vybraný Autopreklad
             If AutoTranslate Then
                 ' ModifierKeys must equal Keys.Control exactly, so Ctrl+Shift+click does not open
@@ -130,7 +130,7 @@ Public Class IStandardDropdownButton
     End Sub
 
     Private Sub Me_Layout(sender As Object, e As LayoutEventArgs) Handles Me.Layout
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.ExtByProp Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             ' Disabled controls get no mouse input. In this mode the button is re-enabled on every
             ' layout so Ctrl+click keeps reaching the editor.
             MyBase.Enabled = True

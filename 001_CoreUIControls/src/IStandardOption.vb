@@ -29,15 +29,15 @@ Public Class IStandardOption
                         Exit Sub
                     End If
                     Select Case Translation.Translator.EnableTranslationMode
-                        Case Translation.Translator.TranslatorMode.Static, Translation.Translator.TranslatorMode.Free, Translation.Translator.TranslatorMode.Newly, Translation.Translator.TranslatorMode.Translation
+                        Case Translation.Translator.TranslatorMode._Translate, Translation.Translator.TranslatorMode._ShowUntranslated, Translation.Translator.TranslatorMode._ShowTranslated, Translation.Translator.TranslatorMode._TranslateOnDemand
                             Me.Text = Translation.Translator.LoadObject(Me.IxlezaLocation, "text", Me.Text)
-                        Case Translation.Translator.TranslatorMode.Collecting
+                        Case Translation.Translator.TranslatorMode._WriteUntranslated
                             Call Translation.Translator.SaveObject(Me.IxlezaLocation, "text", Me.Text)
                     End Select
                 ' In Newly mode, a caption changed by code is shown as "[D]" so it stands out as
                 ' untranslatable.
                 Case True
-                    If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode.Newly Then
+                    If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode._ShowTranslated Then
                         Me.Text = "[D]"
                     End If
             End Select
@@ -61,7 +61,7 @@ Public Class IStandardOption
         End If
     End Sub
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
-        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode.Translation Then
+        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode._TranslateOnDemand Then
             If AutoTranslate Then
                 If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     ' The translator edits the captured original caption, not the caption
@@ -81,7 +81,7 @@ Public Class IStandardOption
     End Sub
     Private Sub Me_Layout(sender As Object, e As LayoutEventArgs) Handles Me.Layout
         ' Kept enabled in Translation mode so that Ctrl+click still reaches the control.
-        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode.Translation Then Me.Enabled = True
+        If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode._TranslateOnDemand Then Me.Enabled = True
     End Sub
 
 #End Region

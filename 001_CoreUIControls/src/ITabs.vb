@@ -51,10 +51,10 @@ Public Class ITabControl
             ' Skipped in the designer, so designer-serialized captions stay untranslated.
             If Not Me.DesignMode And Me.AutoTranslate = True Then
                 Select Case Ixleza.ERP.Culture.Translation.Translator.EnableTranslationMode
-                    Case Ixleza.ERP.Culture.Translation.Translator.TranslatorMode.Native_desired_language,
-                            Ixleza.ERP.Culture.Translation.Translator.TranslatorMode.Native_desired_language_and_null_key,
-                            Ixleza.ERP.Culture.Translation.Translator.TranslatorMode.Native_desired_language_OnDemand,
-                             Ixleza.ERP.Culture.Translation.Translator.TranslatorMode.Ixleza_Direct_User_dependent_translation
+                    Case Ixleza.ERP.Culture.Translation.Translator.TranslatorMode._Translate,
+                            Ixleza.ERP.Culture.Translation.Translator.TranslatorMode._ShowUntranslated,
+                            Ixleza.ERP.Culture.Translation.Translator.TranslatorMode._ShowTranslated,
+                             Ixleza.ERP.Culture.Translation.Translator.TranslatorMode._TranslateOnDemand
                         Dim i As Infragistics.Win.UltraWinTabControl.UltraTabsCollection.TabEnumerator = MyBase.Tabs.GetEnumerator
                         While i.MoveNext
                             Dim tab As Infragistics.Win.UltraWinTabControl.UltraTab = i.Current
@@ -74,7 +74,7 @@ Public Class ITabControl
 
                     ' Extraction mode only saves the original captions and leaves the tab texts
                     ' unchanged.
-                    Case Ixleza.ERP.Culture.Translation.Translator.TranslatorMode.Extract_language_constants_and_save_to_xml
+                    Case Ixleza.ERP.Culture.Translation.Translator.TranslatorMode._WriteUntranslated
 
                         Dim i As Infragistics.Win.UltraWinTabControl.UltraTabsCollection.TabEnumerator = MyBase.Tabs.GetEnumerator
                         While i.MoveNext
@@ -102,7 +102,7 @@ Public Class ITabControl
     ''' disabled control raises no MouseDown and Ctrl-click editing would never start.
     ''' </summary>
     Private Sub Me_Layout(sender As Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
-        If Ixleza.ERP.Culture.Translation.Translator.EnableTranslationMode = Ixleza.ERP.Culture.Translation.Translator.TranslatorMode.Ixleza_Direct_User_dependent_translation Then
+        If Ixleza.ERP.Culture.Translation.Translator.EnableTranslationMode = Ixleza.ERP.Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then
             Me.Enabled = True
         End If
     End Sub
@@ -111,7 +111,7 @@ Public Class ITabControl
     ''' equal Control exactly, so Ctrl+Shift does not match.
     ''' </summary>
     Private Sub IListView_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
-        If Ixleza.ERP.Culture.Translation.Translator.EnableTranslationMode = Ixleza.ERP.Culture.Translation.Translator.TranslatorMode.Ixleza_Direct_User_dependent_translation Then
+        If Ixleza.ERP.Culture.Translation.Translator.EnableTranslationMode = Ixleza.ERP.Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then
             If Me.AutoTranslate = True Then
                 If e.Button = System.Windows.Forms.MouseButtons.Left And System.Windows.Forms.Control.ModifierKeys = Keys.Control Then
                     If Not Me.TabFromPoint(e.Location) Is Nothing Then

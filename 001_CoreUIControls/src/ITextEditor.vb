@@ -232,7 +232,7 @@ Public Class ITextEditor
     ''' The same licence rules are applied here, so a later Visible = True cannot show a blocked
     ''' control. In design mode the value is passed through as is.
     ''' </summary>
-    Public Shadows Property Visible As Boolean Implements Licencing.ILicenceDependent.Visible
+    Public Shadows Property Visible As Boolean Implements ILicenceDependent.Visible
         Get
             Return MyBase.Visible
         End Get

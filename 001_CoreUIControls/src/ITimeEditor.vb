@@ -79,7 +79,7 @@ Public Class ITimeEditor
         If Not DesignMode And AutoTranslate And Not DynamicValue Then
             Select Case DynamicValue
                 Case True
-                    If Translator.EnableTranslationMode = Translator.TranslatorMode.InternalPLCDiagnose Then
+                    If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then
                         Me.NullText = "[D]"
                     End If
 
@@ -90,9 +90,9 @@ Public Class ITimeEditor
                         Me.NullText = OriginValue
                     Else
                         Select Case Translator.EnableTranslationMode
-                            Case Translator.TranslatorMode.TranslationDisabled, Translator.TranslatorMode.Translation, Translator.TranslatorMode.TranslationActive, Translator.TranslatorMode.InternalPLCDiagnose
+                            Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._TranslateOnDemand, Translator.TranslatorMode._ShowTranslated
                                 Me.NullText = Translator.LoadObject(Me.IxlezaLocation, "nulltext", Me.NullText)
-                            Case Translator.TranslatorMode.Generation
+                            Case Translator.TranslatorMode._WriteUntranslated
                                 Translator.SaveObject(Me.IxlezaLocation, "nulltext", Me.NullText)
 
                         End Select
@@ -116,7 +116,7 @@ Public Class ITimeEditor
 
         ' Keeps the editor enabled in active translation mode, so a disabled editor still receives
         ' the Ctrl+click that opens the translator.
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.TranslationActive Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             Me.Enabled = True
         End If
     End Sub
@@ -145,7 +145,7 @@ Public Class ITimeEditor
     ''' active language.
     ''' </summary>
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.TranslationActive Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             If AutoTranslate Then
                 If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     Dim frmT As New frmTranslator(Me, "nulltext", OriginValue)

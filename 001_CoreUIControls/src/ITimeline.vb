@@ -550,12 +550,12 @@ Public Class ITimeline
     End Sub
 
     ''' <summary>
-    ''' Editing works only in TranslatorMode.All with Control as the only modifier held; Ctrl+Shift
+    ''' Editing works only in TranslatorMode._TranslateOnDemand with Control as the only modifier held; Ctrl+Shift
     ''' does not count. Only Label and Description can be edited.
     ''' </summary>
     Private Sub TranslateSwitch(s As ITimelineItem, Element As ITimelineItemElements)
 
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.All Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             If Me.AutoTranslate Then
                 'translate all elements
                 If ModifierKeys = System.Windows.Forms.Keys.Control Then
@@ -601,7 +601,7 @@ Public Class ITimeline
     Private Sub Me_Layout(sender As Object, e As LayoutEventArgs) Handles MyBase.Layout
         ' In full translation mode the control re-enables itself on every layout, because a
         ' disabled control gets no mouse events and so could not reach TranslateSwitch.
-        If Translator.EnableTranslationMode = Ixleza.ERP.Culture.Translation.Translator.TranslatorMode.All Then Me.Enabled = True
+        If Translator.EnableTranslationMode = Ixleza.ERP.Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then Me.Enabled = True
     End Sub
 
 #End Region

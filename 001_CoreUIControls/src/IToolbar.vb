@@ -97,7 +97,7 @@ Public Class IToolbar
                     ' their current captions. Nothing is reported.
                     Try
                         Select Case Translator.EnableTranslationMode
-                            Case Translator.TranslatorMode.LoadFromDatabase, Translator.TranslatorMode.LoadFromFile, Translator.TranslatorMode.LoadFromCache, Translator.TranslatorMode.LoadFromControl
+                            Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
                                 For Each Tool As Infragistics.Win.UltraWinToolbars.ToolBase In Me.Tools
                                     If TransTools.ContainsKey(Tool.Key.ToString) And Not DynamicKeys.Contains(Tool.Key.ToString) Then
                                         ' The translation key is TranslationID & "_Tool_" &
@@ -109,7 +109,7 @@ Public Class IToolbar
                                         Tool.SharedProps.DescriptionOnMenu = Translator.LoadObject(di.IxlezaLocation, Me.iTranslationID & "_MD_Tool_" & Tool.Key, Tool.SharedProps.DescriptionOnMenu)
                                     End If
                                 Next
-                            Case Translator.TranslatorMode.SaveToDatabase
+                            Case Translator.TranslatorMode._WriteUntranslated
                                 For Each Tool As Infragistics.Win.UltraWinToolbars.ToolBase In Me.Tools
                                     If TransTools.ContainsKey(Tool.Key.ToString) And Not DynamicKeys.Contains(Tool.Key.ToString) Then
                                         ' Saves the caption captured in TransTools, not the
@@ -302,7 +302,7 @@ Public Class IToolbar
         End If
     End Sub
     Private Sub IToolbar_ToolClick(sender As Object, e As Infragistics.Win.UltraWinToolbars.ToolClickEventArgs) Handles Me.ToolClick
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.LoadFromControl Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             ' Requires Ctrl alone. Ctrl+Shift or Ctrl+Alt does not open the translator.
             If System.Windows.Forms.Control.ModifierKeys = Keys.Control Then
                 If Not DynamicKeys.Contains(e.Tool.Key) Then
@@ -324,7 +324,7 @@ Public Class IToolbar
     ''' Same Ctrl-driven translation as ToolClick, for tools that raise a dropdown.
     ''' </summary>
     Private Sub IToolbar_AfterToolDropdown(sender As Object, e As Infragistics.Win.UltraWinToolbars.ToolDropdownEventArgs) Handles Me.AfterToolDropdown
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.LoadFromControl Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             If System.Windows.Forms.Control.ModifierKeys = Keys.Control And Not DynamicKeys.Contains(e.Tool.Key) Then
                 If Not DynamicKeys.Contains(e.Tool.Key) Then
                     Using fr As frmTranslator = New frmTranslator(Me.di, Me.iTranslationID & "_Tool_" & e.Tool.Key, e.Tool.SharedProps.Caption)

@@ -59,7 +59,7 @@ Public Class ITreeView
 
                     Select Case Translator.EnableTranslationMode
 
-                        Case Translator.TranslatorMode.LoadValues, Translator.TranslatorMode.LoadMissingValues, Translator.TranslatorMode.Interactive, Translator.TranslatorMode.AdvancedTranslationMode
+                        Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
                             For Each p As UltraTreeNodeColumn In Me.ColumnSettings.RootColumnSet.Columns
                                 OName = "Col_" & p.Key
                                 ' Only the first text is stored, so a caption set later in code is
@@ -71,7 +71,7 @@ Public Class ITreeView
 
                         ' In save mode the originals are written out and the visible captions are
                         ' left unchanged.
-                        Case Translator.TranslatorMode.SaveValues ' im Documentation Mode Spaltentitel immer setzen
+                        Case Translator.TranslatorMode._WriteUntranslated ' im Documentation Mode Spaltentitel immer setzen
 
                             For Each p As UltraTreeNodeColumn In Me.ColumnSettings.RootColumnSet.Columns
                                 OName = "Col_" & p.Key
@@ -91,7 +91,7 @@ Public Class ITreeView
     End Sub
     Private Sub IListView_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
 
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.AdvancedTranslationMode Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
 
             If AutoTranslateColumns Then
 
@@ -128,7 +128,7 @@ Public Class ITreeView
 
         Select Case Translator.EnableTranslationMode
 
-            Case Translator.TranslatorMode.LoadValues, Translator.TranslatorMode.LoadMissingValues, Translator.TranslatorMode.Interactive, Translator.TranslatorMode.AdvancedTranslationMode
+            Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
 
                 Dim OName As String = "treenode_" & n.Key
                 If Not OriginValues.ContainsKey(OName) Then OriginValues.Add(OName, n.Text)
@@ -144,7 +144,7 @@ Public Class ITreeView
 
                 Next
 
-            Case Translator.TranslatorMode.SaveValues
+            Case Translator.TranslatorMode._WriteUntranslated
 
                 Dim OName As String = "treenode_" & n.Key
                 If Not OriginValues.ContainsKey(OName) Then OriginValues.Add(OName, n.Text)
@@ -170,7 +170,7 @@ Public Class ITreeView
 
     Private Sub Me_Layout(sender As Object, e As LayoutEventArgs) Handles Me.Layout
 
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.AdvancedTranslationMode Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
 
             ' In advanced translation mode the control is enabled on every layout, so header
             ' Ctrl+clicks still reach it.

@@ -72,7 +72,7 @@ Public Class IUserControl
         If NoDataLabel Is Nothing Then
             NoDataLabel = New ILabel
             NoDataLabel.Padding = New Size(15, 10)
-            NoDataLabel.Text = Translation.Translate(Ixleza.ERP.Texts.NoDataText)
+            NoDataLabel.Text = Translation.Translate(Ixleza.ERP.Texts.NoDataToShow)
             NoDataLabel.Appearance.FontData.SizeInPoints = 10
             NoDataLabel.Appearance.TextHAlign = Infragistics.Win.HAlign.Center
             NoDataLabel.Appearance.TextVAlign = Infragistics.Win.VAlign.Middle

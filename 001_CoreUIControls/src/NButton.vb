@@ -58,9 +58,9 @@ Public Class NButton
                 Text = OriginValue
             Else
                 Select Case Translator.EnableTranslationMode
-                    Case Translator.TranslatorMode.Execute, Translator.TranslatorMode.ExecuteAddOnly, Translator.TranslatorMode.ExecuteUpdateOnly, Translator.TranslatorMode.ExecuteOnDemand
+                    Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
                         Text = Translator.LoadObject(Me.IxlezaLocation(), "text", OriginValue)
-                    Case Translator.TranslatorMode.Gather
+                    Case Translator.TranslatorMode._WriteUntranslated
                         ' Gather mode only records the source text and leaves the caption as it
                         ' is.
                         Translator.SaveObject(Me.IxlezaLocation(), "text", OriginValue)
@@ -80,7 +80,7 @@ Public Class NButton
     End Sub
 
     Private Sub ILabel_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.MouseDown
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.ExecuteOnDemand Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             If Me.AutoTranslate Then
                 ' Exactly Ctrl with the left button. Ctrl+Shift or Ctrl+Alt does not open the
                 ' dialog.
@@ -107,7 +107,7 @@ Public Class NButton
     ''' the Ctrl+click.
     ''' </summary>
     Private Sub Me_Layout(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
-        If Translator.EnableTranslationMode = Translator.TranslatorMode.ExecuteOnDemand Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             Me.Enabled = True
         End If
     End Sub
