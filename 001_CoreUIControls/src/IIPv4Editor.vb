@@ -27,4 +27,17 @@ Public Class IIPv4Editor
 
         Next section
     End Sub
+    ''' <summary>Keyboard navigation: the editor (or a part of it) holds the focus.</summary>
+    Private ReadOnly Property IKeyboardNavigationSupport_Focused As Boolean Implements IKeyboardNavigationSupport.Focused
+        Get
+            Return Me.ContainsFocus
+        End Get
+    End Property
+
+    Private ReadOnly Property IKeyboardNavigationSupport_CanFocus As Boolean Implements IKeyboardNavigationSupport.CanFocus
+        Get
+            Return Me.CanFocus
+        End Get
+    End Property
+
 End Class

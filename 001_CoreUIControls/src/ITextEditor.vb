@@ -367,4 +367,17 @@ Public Class ITextEditor
     End Sub
 
 #End Region
+    ''' <summary>Keyboard navigation: the editor (or a part of it) holds the focus.</summary>
+    Private ReadOnly Property IKeyboardNavigationSupport_Focused As Boolean Implements IKeyboardNavigationSupport.Focused
+        Get
+            Return Me.ContainsFocus
+        End Get
+    End Property
+
+    Private ReadOnly Property IKeyboardNavigationSupport_CanFocus As Boolean Implements IKeyboardNavigationSupport.CanFocus
+        Get
+            Return Me.CanFocus
+        End Get
+    End Property
+
 End Class
