@@ -276,7 +276,7 @@ Public Class IHeaderMessagePanel
 	End Property
 	Private ReadOnly Property BtnLinkText As String
 		Get
-			Return Texts._41.Translate
+			Return Texts.Link.Translate
 		End Get
 	End Property
 	Private ReadOnly Property BtnLinkFont As Font
