@@ -274,6 +274,19 @@ Public Class ITimeEditor
     Private Sub Refresh() Implements Culture.ICultureDependent.Refresh
         Me.FormatString = Culture.DateTime.ShortTime
     End Sub
+    ''' <summary>Keyboard navigation: the editor (or a part of it) holds the focus.</summary>
+    Private ReadOnly Property IKeyboardNavigationSupport_Focused As Boolean Implements IKeyboardNavigationSupport.Focused
+        Get
+            Return Me.ContainsFocus
+        End Get
+    End Property
+
+    Private ReadOnly Property IKeyboardNavigationSupport_CanFocus As Boolean Implements IKeyboardNavigationSupport.CanFocus
+        Get
+            Return Me.CanFocus
+        End Get
+    End Property
+
 End Class
 
 ''' <summary>
@@ -322,17 +335,4 @@ Public Class ITimeEditorDrawFilter
         ' here with True.
         Return True
     End Function
-    ''' <summary>Keyboard navigation: the editor (or a part of it) holds the focus.</summary>
-    Private ReadOnly Property IKeyboardNavigationSupport_Focused As Boolean Implements IKeyboardNavigationSupport.Focused
-        Get
-            Return Me.ContainsFocus
-        End Get
-    End Property
-
-    Private ReadOnly Property IKeyboardNavigationSupport_CanFocus As Boolean Implements IKeyboardNavigationSupport.CanFocus
-        Get
-            Return Me.CanFocus
-        End Get
-    End Property
-
 End Class
