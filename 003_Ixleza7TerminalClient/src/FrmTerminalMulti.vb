@@ -9,8 +9,8 @@ Partial Public Class frmTerminalMulti
 
     End Enum
 
-    Dim iVzhled As Vzhled
-    Dim frmHome As frmHome
+    Friend iVzhled As Vzhled
+    Dim frmHome As frmWelcome
 
 
     Private Sub frmTerminalMulti_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -19,7 +19,7 @@ Partial Public Class frmTerminalMulti
             Case Vzhled.Vzhled1
                 CtlConnections1.Visible = False
                 IFormSplitter1.Visible = False
-                frmHome = New frmHome(Me)
+                frmHome = New frmWelcome(Me, UltraToolbarsManager1)
                 frmHome.MdiParent = Me
                 frmHome.Show()
 

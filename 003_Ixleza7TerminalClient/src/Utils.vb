@@ -1,4 +1,7 @@
 Public Class Utils
+    ''' <summary>Key of the passwords in the connection list; both list windows read and write with it.</summary>
+    Public Const PasswordKey As String = "D210412"
+
     Public Shared Function EnCrypt(ByVal Key As String, ByVal Data As String) As String
         Dim i, j As Integer
         Dim CryptData As String = "", CryptData2 As String

@@ -417,7 +417,7 @@ Public Class ctlConnections
 
                 'Loading from XML configuration file
 
-                Dim cfg_file As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments) & "\ntcconfig.xml"
+                Dim cfg_file As String = IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments), "ntcconfig.xml")
                 If CustomFile.Length > 0 Then cfg_file = CustomFile
                 If Not System.IO.File.Exists(cfg_file) Then Exit Sub
 
@@ -442,9 +442,9 @@ Public Class ctlConnections
                     ' Name, Server, User or Pwd still throws, which ends the load with the items
                     ' read so far.
                     Try
-                        c = New TerminalConnectionSetting(xnd.Attributes("ID").Value, xnd.Attributes("Group").Value, xnd.Attributes("Name").Value, xnd.Attributes("Server").Value, xnd.Attributes("User").Value, Utils.DeCrypt("YOUR_ENCRYPTION_KEY", xnd.Attributes("Pwd").Value))
+                        c = New TerminalConnectionSetting(xnd.Attributes("ID").Value, xnd.Attributes("Group").Value, xnd.Attributes("Name").Value, xnd.Attributes("Server").Value, xnd.Attributes("User").Value, Utils.DeCrypt(Utils.PasswordKey, xnd.Attributes("Pwd").Value))
                     Catch ex As Exception
-                        c = New TerminalConnectionSetting(xnd.Attributes("ID").Value, "", xnd.Attributes("Name").Value, xnd.Attributes("Server").Value, xnd.Attributes("User").Value, Utils.DeCrypt("YOUR_ENCRYPTION_KEY", xnd.Attributes("Pwd").Value))
+                        c = New TerminalConnectionSetting(xnd.Attributes("ID").Value, "", xnd.Attributes("Name").Value, xnd.Attributes("Server").Value, xnd.Attributes("User").Value, Utils.DeCrypt(Utils.PasswordKey, xnd.Attributes("Pwd").Value))
                     End Try
 
                     ' Each optional attribute below falls back to a default when it is missing or
@@ -513,7 +513,7 @@ Public Class ctlConnections
                     Try
                         ' If the gateway password cannot be decrypted, it becomes an empty string
                         ' instead of failing the whole entry.
-                        c.GatewayPWD = Utils.DeCrypt("YOUR_ENCRYPTION_KEY", xnd.Attributes("GatewayPWD").Value)
+                        c.GatewayPWD = Utils.DeCrypt(Utils.PasswordKey, xnd.Attributes("GatewayPWD").Value)
                     Catch ex As Exception
                         c.GatewayPWD = ""
                     End Try
@@ -622,7 +622,7 @@ Public Class ctlConnections
     ''' </summary>
     Private Sub SaveConnectionList(Optional CustomFile As String = "")
         Try
-            Dim cfg_file As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments) & "\ntcconfig.xml"
+            Dim cfg_file As String = IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments), "ntcconfig.xml")
             If CustomFile.Length > 0 Then cfg_file = CustomFile
 
             ' An empty file is created when none exists. xdoc.Save then overwrites it completely.
@@ -655,7 +655,7 @@ Public Class ctlConnections
                         xatr = xdoc.CreateAttribute("Name") : xatr.Value = .Name : xvertex.Attributes.Append(xatr)
                         xatr = xdoc.CreateAttribute("Server") : xatr.Value = .Server : xvertex.Attributes.Append(xatr)
                         xatr = xdoc.CreateAttribute("User") : xatr.Value = .User : xvertex.Attributes.Append(xatr)
-                        xatr = xdoc.CreateAttribute("Pwd") : xatr.Value = Utils.EnCrypt("YOUR_ENCRYPTION_KEY", .Pwd) : xvertex.Attributes.Append(xatr)
+                        xatr = xdoc.CreateAttribute("Pwd") : xatr.Value = Utils.EnCrypt(Utils.PasswordKey, .Pwd) : xvertex.Attributes.Append(xatr)
                         ' Numbers and Booleans are written as their string form, such as "True".
                         ' The load code converts these back.
                         xatr = xdoc.CreateAttribute("Port") : xatr.Value = .Port : xvertex.Attributes.Append(xatr)
@@ -668,7 +668,7 @@ Public Class ctlConnections
                         xatr = xdoc.CreateAttribute("Gateway") : xatr.Value = .Gateway : xvertex.Attributes.Append(xatr)
                         xatr = xdoc.CreateAttribute("GatewayPort") : xatr.Value = .GatewayPort : xvertex.Attributes.Append(xatr)
                         xatr = xdoc.CreateAttribute("GatewayUser") : xatr.Value = .GatewayUser : xvertex.Attributes.Append(xatr)
-                        xatr = xdoc.CreateAttribute("GatewayPWD") : xatr.Value = Utils.EnCrypt("YOUR_ENCRYPTION_KEY", .GatewayPWD) : xvertex.Attributes.Append(xatr)
+                        xatr = xdoc.CreateAttribute("GatewayPWD") : xatr.Value = Utils.EnCrypt(Utils.PasswordKey, .GatewayPWD) : xvertex.Attributes.Append(xatr)
                         xatr = xdoc.CreateAttribute("GatewayUseUserLogin") : xatr.Value = .GatewayUseUserLogin : xvertex.Attributes.Append(xatr)
 
                         xatr = xdoc.CreateAttribute("UseIxlezaSSL") : xatr.Value = .ConnectionUseIxlezaSSL : xvertex.Attributes.Append(xatr)

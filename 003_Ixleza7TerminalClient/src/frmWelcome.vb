@@ -173,7 +173,7 @@ Public Class frmWelcome
             lstConnections.Items.Clear()
             lstConnections.Groups.Clear()
             lstConnections.BeginUpdate()
-            Dim Fi As String = IIf(CustomFile.Length > 0, CustomFile, Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\ntcconfig.xml")
+            Dim Fi As String = IIf(CustomFile.Length > 0, CustomFile, IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "ntcconfig.xml"))
             If Not IO.File.Exists(Fi) Then Return
             Dim Xml As New Xml.XmlDocument
             Xml.Load(Fi)
@@ -181,9 +181,9 @@ Public Class frmWelcome
                 Dim S As TerminalConnectionSetting
 
                 Try
-                    S = New TerminalConnectionSetting(N.Attributes("ID").Value, N.Attributes("Group").Value, N.Attributes("Name").Value, N.Attributes("Server").Value, N.Attributes("User").Value, Utils.DeCrypt("D210412", N.Attributes("Pwd").Value))
+                    S = New TerminalConnectionSetting(N.Attributes("ID").Value, N.Attributes("Group").Value, N.Attributes("Name").Value, N.Attributes("Server").Value, N.Attributes("User").Value, Utils.DeCrypt(Utils.PasswordKey, N.Attributes("Pwd").Value))
                 Catch ex As Exception
-                    S = New TerminalConnectionSetting(N.Attributes("ID").Value, "", N.Attributes("Name").Value, N.Attributes("Server").Value, N.Attributes("User").Value, Utils.DeCrypt("D210412", N.Attributes("Pwd").Value))
+                    S = New TerminalConnectionSetting(N.Attributes("ID").Value, "", N.Attributes("Name").Value, N.Attributes("Server").Value, N.Attributes("User").Value, Utils.DeCrypt(Utils.PasswordKey, N.Attributes("Pwd").Value))
                 End Try
                 Try : S.Port = N.Attributes("Port").Value : Catch ex As Exception : S.Port = 3389 : End Try
                 Try : S.Drives = N.Attributes("Drives").Value : Catch ex As Exception : S.Drives = True : End Try
@@ -247,7 +247,7 @@ Public Class frmWelcome
     'save connection to XML
     Private Sub SaveConnectionList(Optional CustomFile As String = "")
         Try
-            Dim Fi As String = IIf(CustomFile.Length > 0, CustomFile, Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\ntcconfig.xml")
+            Dim Fi As String = IIf(CustomFile.Length > 0, CustomFile, IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "ntcconfig.xml"))
             If Not IO.File.Exists(Fi) Then IO.File.WriteAllText(Fi, "")
             Dim Xml As New Xml.XmlDocument
             Dim _Attr As Xml.XmlAttribute
@@ -270,7 +270,7 @@ Public Class frmWelcome
                         _Attr = Xml.CreateAttribute("Name") : _Attr.Value = .Name : _Child.Attributes.Append(_Attr)
                         _Attr = Xml.CreateAttribute("Server") : _Attr.Value = .Server : _Child.Attributes.Append(_Attr)
                         _Attr = Xml.CreateAttribute("User") : _Attr.Value = .User : _Child.Attributes.Append(_Attr)
-                        _Attr = Xml.CreateAttribute("Pwd") : _Attr.Value = Utils.EnCrypt("D210412", .Pwd) : _Child.Attributes.Append(_Attr)
+                        _Attr = Xml.CreateAttribute("Pwd") : _Attr.Value = Utils.EnCrypt(Utils.PasswordKey, .Pwd) : _Child.Attributes.Append(_Attr)
                         _Attr = Xml.CreateAttribute("Port") : _Attr.Value = .Port : _Child.Attributes.Append(_Attr)
                         _Attr = Xml.CreateAttribute("Drives") : _Attr.Value = .Drives : _Child.Attributes.Append(_Attr)
                         _Attr = Xml.CreateAttribute("Printers") : _Attr.Value = .Printers : _Child.Attributes.Append(_Attr)
