@@ -136,6 +136,19 @@ Public Class ConnectionListTests
     End Sub
 
     <Fact>
+    Public Sub ThePanelWidthIsKeptForTheNextStart()
+        Dim before = GetSetting("Ixleza.TerminalClient", "Panel", "Width")
+        Try
+            Dim ctl = Open()
+            ctl.Width = 345
+            Opened(0).Close()
+            Assert.Equal(345, Open().Width)
+        Finally
+            SaveSetting("Ixleza.TerminalClient", "Panel", "Width", before)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AddEditCopyAndDeleteAreWrittenToTheListFile()
         Dim ctl = Open(Session("1", "Alpha", "alpha.local"))
 
