@@ -11,6 +11,7 @@ Public Class ConnectionListTests
     Private ReadOnly ListFile As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "ntcconfig.xml")
     Private ReadOnly Kept As String = ListFile & ".kept-by-tests"
     Private ReadOnly Opened As New List(Of Form)
+    Private Shared ReadOnly Waiting As New List(Of Timer)
 
     Public Sub New()
         If IO.File.Exists(ListFile) Then IO.File.Move(ListFile, Kept)
@@ -19,6 +20,10 @@ Public Class ConnectionListTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        For Each t In Waiting
+            t.Dispose()
+        Next
+        Waiting.Clear()
         For Each f In Opened
             f.Dispose()
         Next
@@ -73,6 +78,7 @@ Public Class ConnectionListTests
     ''' <summary>Runs act on the first open window that matches, once it is shown (it may be modal).</summary>
     Private Shared Sub WhenShown(match As Func(Of Form, Boolean), act As Action(Of Form))
         Dim tm As New Timer With {.Interval = 50}
+        Waiting.Add(tm)
         AddHandler tm.Tick, Sub()
                                 Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.Visible AndAlso match(o))
                                 If f Is Nothing Then Return
@@ -96,9 +102,28 @@ Public Class ConnectionListTests
         WhenShown(Function(f) f.GetType().Name = "MessageBoxForm", Sub(f) f.DialogResult = DialogResult.Yes)
     End Sub
 
+    ''' <summary>Clicks a tool; a message box that nobody waits for (an error) is closed and fails the test.</summary>
     Private Shared Sub ClickTool(ctl As ctlConnections, key As String)
-        ToolClick(ctl.UltraToolbarsManager1, key)
-        Application.DoEvents()
+        Dim unexpected As Form = Nothing
+        Dim watchdog As New Timer With {.Interval = 1000}
+        AddHandler watchdog.Tick, Sub()
+                                      unexpected = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                                      If unexpected IsNot Nothing Then unexpected.DialogResult = DialogResult.Cancel
+                                  End Sub
+        watchdog.Start()
+        Try
+            ToolClick(ctl.UltraToolbarsManager1, key)
+            Application.DoEvents()
+        Finally
+            watchdog.Dispose()
+        End Try
+        Assert.True(unexpected Is Nothing, "a message box came up at " & key)
+    End Sub
+
+    ''' <summary>Clicks a tool of the toolbars as the user does: the manager raises ToolClick.</summary>
+    Private Shared Sub ToolClick(m As Infragistics.Win.UltraWinToolbars.UltraToolbarsManager, key As String)
+        m.GetType().GetMethod("OnToolClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(m, {New Infragistics.Win.UltraWinToolbars.ToolClickEventArgs(m.Tools(key))})
     End Sub
 
     Private Shared Sub PumpUntil(done As Func(Of Boolean), what As String)
@@ -169,6 +194,8 @@ Public Class ConnectionListTests
         Assert.Equal("delta2.local", Saved("Server")("Delta"))
         Assert.Equal(deltaId, Saved("ID")("Delta"))
 
+        ' Editing puts the entry back into the list unselected.
+        Select_(ctl, "Delta")
         WhenDialog(Sub(d)
                    End Sub)
         ClickTool(ctl, "Copy")
