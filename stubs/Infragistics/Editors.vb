@@ -91,10 +91,10 @@ Namespace Infragistics.Win.UltraWinEditors
         Private hotButton As Object
         Friend Sub New(inner As Control)
             Me.Inner = inner
+            ButtonsRight = New EditorButtonsCollection(Me)
             Controls.Add(inner)
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint, True)
             MyBase.BorderStyle = UIElementBorderStyle.Solid
-            ButtonsRight = New EditorButtonsCollection(Me)
             AddHandler inner.KeyDown, Sub(s, e) OnKeyDown(e)
             AddHandler inner.KeyPress, Sub(s, e) OnKeyPress(e)
             AddHandler inner.KeyUp, Sub(s, e) OnKeyUp(e)

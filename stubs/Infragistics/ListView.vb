@@ -499,8 +499,10 @@ Namespace Infragistics.Win.UltraWinListView
             AddHandler Inner.DrawSubItem, AddressOf DrawSubItem
             AddHandler Inner.SelectedIndexChanged, Sub(s, e)
                                                        If syncing Then Return
+                                                       Dim now = Inner.SelectedItems.Cast(Of ListViewItem).Select(Function(l) DirectCast(l.Tag, UltraListViewItem)).ToList
+                                                       If now.SequenceEqual(SelectedItems.List) Then Return
                                                        SelectedItems.List.Clear()
-                                                       SelectedItems.List.AddRange(Inner.SelectedItems.Cast(Of ListViewItem).Select(Function(l) DirectCast(l.Tag, UltraListViewItem)))
+                                                       SelectedItems.List.AddRange(now)
                                                        SelectionChanged(False)
                                                    End Sub
             AddHandler Inner.MouseDoubleClick, Sub(s, e)
