@@ -730,6 +730,56 @@ Namespace Infragistics.Win.UltraWinEditors
         End Sub
     End Class
 
+    ''' <summary>A set of option buttons, one per item; CheckedItem is the item whose button is checked.</summary>
+    Public Class UltraOptionSet
+        Inherits UltraControlBase
+        Private ReadOnly panel As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown, .BackColor = Color.Transparent}
+        Public Event ValueChanged As EventHandler
+        Public Sub New()
+            Controls.Add(panel)
+            Items = New ValueListItemsCollection(Nothing, AddressOf Rebuild)
+        End Sub
+        Public ReadOnly Property Items As ValueListItemsCollection
+        Private iChecked As ValueListItem
+        Public Property CheckedItem As ValueListItem
+            Get
+                Return iChecked
+            End Get
+            Set(value As ValueListItem)
+                If value Is iChecked Then Return
+                iChecked = value
+                For Each rb In panel.Controls.OfType(Of RadioButton)
+                    rb.Checked = rb.Tag Is value
+                Next
+                RaiseEvent ValueChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+        Public Property CheckedIndex As Integer
+            Get
+                Return Items.IndexOf(iChecked)
+            End Get
+            Set(value As Integer)
+                CheckedItem = If(value >= 0 AndAlso value < Items.Count, Items(value), Nothing)
+            End Set
+        End Property
+        Public Property Value As Object
+            Get
+                Return iChecked?.DataValue
+            End Get
+            Set(value As Object)
+                CheckedItem = Items.FirstOrDefault(Function(i) Object.Equals(i.DataValue, value))
+            End Set
+        End Property
+        Private Sub Rebuild()
+            panel.Controls.Clear()
+            For Each item In Items
+                Dim rb As New RadioButton With {.Text = item.DisplayText, .Tag = item, .AutoSize = True, .Checked = item Is iChecked}
+                AddHandler rb.CheckedChanged, Sub(s, e) If rb.Checked Then CheckedItem = DirectCast(rb.Tag, ValueListItem)
+                panel.Controls.Add(rb)
+            Next
+        End Sub
+    End Class
+
     Public Class TrackBarMidpointSettings
         Public Property TrackOffset As Integer
     End Class

@@ -383,6 +383,10 @@ Namespace Infragistics.Win.UltraWinTabbedMdi
             End If
             Dim children = iParent.MdiChildren.Where(Function(f) Not f.IsDisposed).ToList
             For Each f In children
+                If f.FormBorderStyle <> FormBorderStyle.None Then
+                    f.FormBorderStyle = FormBorderStyle.None
+                    f.WindowState = FormWindowState.Maximized
+                End If
                 RemoveHandler f.TextChanged, AddressOf Child_Changed
                 AddHandler f.TextChanged, AddressOf Child_Changed
                 RemoveHandler f.FormClosed, AddressOf Child_Changed

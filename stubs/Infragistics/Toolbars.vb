@@ -416,6 +416,9 @@ Namespace Infragistics.Win.UltraWinToolbars
     ''' <summary>A strip along one side of a container where the manager docks its toolbars.</summary>
     Public Class UltraToolbarsDockArea
         Inherits Control
+        Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
+        End Sub
         Private iManager As UltraToolbarsManager
         Public Property DockedPosition As DockedPosition
         Public Property UseAppStyling As Boolean = True

@@ -688,6 +688,11 @@ Namespace Infragistics.Win
     ''' </summary>
     Public Class UltraControlBase
         Inherits Control
+        Implements ISupportInitialize
+        Public Overridable Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+        Public Overridable Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
         Public Sub New()
             SetStyle(ControlStyles.SupportsTransparentBackColor Or ControlStyles.ResizeRedraw Or ControlStyles.OptimizedDoubleBuffer, True)
         End Sub
