@@ -25,7 +25,7 @@ Public Class Client
     Public ReadOnly Property SOAPCountry As String
     Public ReadOnly Property SOAPCountryGroup As String
     Public ReadOnly Property SupportedLanguages As New List(Of Languages)
-    Public ReadOnly Property DefaultLanguage As Languages = Languages.Unknown
+    Public ReadOnly Property DefaultLanguage As Languages = Languages._NA
     Public ReadOnly Property EndUserName As String = ""
     Public ReadOnly Property EndUserPwd As String = ""
     Public ReadOnly Property SOAP As Proxy.TecdocToCatClient = Nothing

@@ -150,7 +150,7 @@ Namespace Articles
       Get
         Dim _Return As New List(Of ArticleDocument)
 
-        For Each oItem In Documents
+        For Each oItem In Me.Documents
           If oItem.Category = Category Then _Return.Add(oItem)
         Next
 

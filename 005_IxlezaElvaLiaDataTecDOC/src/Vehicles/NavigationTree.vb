@@ -363,7 +363,7 @@ Namespace Vehicles
         Public ReadOnly Property AssemblyIDs(IterateChilds As Boolean) As List(Of Integer)
             Get
                 Dim AssIDs As New List(Of Integer)
-                For Each AssemblyID As Integer In AssemblyIDs
+                For Each AssemblyID As Integer In Me.AssemblyIDs
                     If Not AssIDs.Contains(AssemblyID) Then AssIDs.Add(AssemblyID)
                 Next
 

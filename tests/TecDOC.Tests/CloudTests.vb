@@ -1,0 +1,91 @@
+Imports System.Net
+Imports System.Threading
+Imports Ixleza.ElvaLia.Culture
+Imports Ixleza.ElvaLia.Catalogs.TecDOC
+Imports Ixleza.ElvaLia.Data.TecDOC
+Imports Ixleza.ElvaLia.Data.TecDOC.Articles
+
+''' <summary>
+''' The online jobs against a small SOAP answerer on this machine's loopback address, reached through
+''' the address given to InitializeCloud.
+''' </summary>
+Public Class CloudTests
+    Private Const Body As String = "<s:Envelope xmlns:s=""http://schemas.xmlsoap.org/soap/envelope/""><s:Body><ns:{0}Response xmlns:ns=""http://server.cat.tecdoc.net"">{1}</ns:{0}Response></s:Body></s:Envelope>"
+    Private ReadOnly Answers As New Dictionary(Of String, String) From {
+        {"getLanguages", "<data><array><languageCode>de</languageCode><languageName>Deutsch</languageName></array><array><languageCode>cs</languageCode></array></data><status>200</status>"},
+        {"getArticleDirectSearchAllNumbersWithState", "<data><array><articleId>7001</articleId><articleName>Ölfilter</articleName><articleNo>OC 90</articleNo><articleSearchNo>OC90</articleSearchNo><articleStateId>1</articleStateId><brandName>KNECHT</brandName><brandNo>30</brandNo><genericArticleId>7</genericArticleId><numberType>0</numberType></array></data><status>200</status>"}}
+    Private ReadOnly Requests As New List(Of String)
+
+    ''' <summary>
+    ''' Answers each POST with the canned body of the operation named in it until the listener stops.
+    ''' </summary>
+    Private Function StartService(ByRef Address As String) As HttpListener
+        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Address = $"http://127.0.0.1:{port}/pegasus-3-0/services/TecdocToCatDLB.soapEndpoint"
+        Dim listener As New HttpListener()
+        listener.Prefixes.Add($"http://127.0.0.1:{port}/")
+        listener.Start()
+        Dim t As New Thread(Sub()
+                                Try
+                                    Do
+                                        Dim ctx = listener.GetContext()
+                                        Dim request = New IO.StreamReader(ctx.Request.InputStream).ReadToEnd()
+                                        SyncLock Requests
+                                            Requests.Add(request)
+                                        End SyncLock
+                                        Dim op = Answers.Keys.First(Function(k) request.Contains("<" & k & " ") OrElse request.Contains(":" & k & " "))
+                                        Dim bytes = Text.Encoding.UTF8.GetBytes(String.Format(Body, op, Answers(op)))
+                                        ctx.Response.ContentType = "text/xml; charset=utf-8"
+                                        ctx.Response.OutputStream.Write(bytes, 0, bytes.Length)
+                                        ctx.Response.Close()
+                                    Loop
+                                Catch ex As Exception
+                                End Try
+                            End Sub)
+        t.IsBackground = True
+        t.Start()
+        Return listener
+    End Function
+
+    <Fact>
+    Public Sub InitializeCloudLoadsLanguagesAndAnArticleSearchReadsTheService()
+        Dim address As String = Nothing
+        Using listener = StartService(address)
+            Manager.InitializeCloud(address, 99, "CZ", "", Languages.de, "cloud-test", "", "")
+            Dim client = Manager.Clients("cloud-test")
+            Assert.Equal("", client.ErrMessage)
+            Assert.Equal(New List(Of Languages) From {Languages.de, Languages.cs}, client.SupportedLanguages)
+
+            Dim list As New ArticleList(New ArticleList.ParamsByCode("cloud-test", Languages.cs, "OC 90", CodeSearchType.Article, ArticleListParams.Presets.basic))
+            list.Process()
+            Dim article = Assert.Single(list.Values)
+            Assert.Equal(7001, article.ID)
+            Assert.Equal("OC 90", article.Code)
+            Assert.Equal("KNECHT", article.BrandName)
+            Assert.Equal(30, article.IDBrand)
+            Dim search = Requests.Last()
+            Assert.Contains(">OC 90</articleNumber>", search)
+            Assert.Contains(">cs</lang>", search)
+            Assert.Contains(">99</provider>", search)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnreachableServiceKeepsTheErrorAndTheDefaultLanguage()
+        Dim address As String = Nothing
+        StartService(address).Close()
+        Manager.InitializeCloud(address, 99, "CZ", "", Languages.de, "cloud-down", "", "")
+        Dim client = Manager.Clients("cloud-down")
+        Assert.NotEqual("", client.ErrMessage)
+        Assert.Empty(client.SupportedLanguages)
+        Assert.Equal(address, client.SOAP.Endpoint.Address.Uri.ToString)
+        ' A language the client does not list falls back to the client's default.
+        Dim params As New ArticleList.ParamsByCode("cloud-down", Languages.cs, "OC 90", CodeSearchType.Article, ArticleListParams.Presets.basic)
+        Assert.Equal(Languages.de, params.Language)
+        Dim list As New ArticleList(params)
+        Assert.IsAssignableFrom(Of ServiceModel.CommunicationException)(Assert.ThrowsAny(Of Exception)(Sub() list.Process()))
+    End Sub
+End Class
