@@ -24,20 +24,20 @@ Public MustInherit Class CatalogItemBase
 	End Sub
 
 #Region "IArticle implementation"
-	Public MustOverride ReadOnly Property Type As CatalogItemTypes Implements ElvaLia.Catalogs.IArticle.Type
+	Public MustOverride ReadOnly Property Type As CatalogItemTypes
 
 	''' <summary>
 	''' -1 stays only if no constructor sets it; both constructors do.
 	''' </summary>
 	Private _ID As Integer = -1
-	Public ReadOnly Property ID As Integer Implements ElvaLia.Catalogs.IArticle.ID
+	Public ReadOnly Property ID As Integer
 		Get
 			Return _ID
 		End Get
 	End Property
 
 	Private _Owner As CatalogList = Nothing
-	Public ReadOnly Property Owner As CatalogList Implements ElvaLia.Catalogs.IArticle.Owner
+	Public ReadOnly Property Owner As CatalogList
 		Get
 			Return _Owner
 		End Get
@@ -109,7 +109,7 @@ Public MustInherit Class CatalogItemBase
 	''' <summary>
 	''' Builds a new list on each call; it is empty when no document has the category.
 	''' </summary>
-	Default Public ReadOnly Property Documents(Category As DocumentCategory) As List(Of ElvaLia.Catalogs.ArticleDocument)
+	Public ReadOnly Property Documents(Category As DocumentCategory) As List(Of ElvaLia.Catalogs.ArticleDocument)
 		Get
 			Dim L As New List(Of ElvaLia.Catalogs.ArticleDocument)
 			For Each D In Documents
