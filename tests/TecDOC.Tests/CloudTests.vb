@@ -70,6 +70,13 @@ Public Class CloudTests
             Assert.Contains(">OC 90</articleNumber>", search)
             Assert.Contains(">cs</lang>", search)
             Assert.Contains(">99</provider>", search)
+
+            ' A search by code and brand pairs sends the brand with each code.
+            Dim pairs As New List(Of ArticleList.ParamsByCodePair.CodePair) From {New ArticleList.ParamsByCodePair.CodePair("OC 90", 30)}
+            Dim byPair As New ArticleList(New ArticleList.ParamsByCodePair("cloud-test", Languages.cs, pairs, ArticleListParams.Presets.basic))
+            byPair.Process()
+            Assert.Equal(7001, Assert.Single(byPair.Values).ID)
+            Assert.Contains(">30</brandId>", Requests.Last())
         End Using
     End Sub
 

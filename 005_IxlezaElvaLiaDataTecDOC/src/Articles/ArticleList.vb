@@ -341,6 +341,7 @@ Namespace Articles
                             .articleCountry = Client.SOAPCountry.ToString,
                             .articleNumber = Pair.Code,
                             .brandId = Pair.IDBrand,
+                            .brandIdSpecified = True,
                             .numberType = 0, ' Direct Numbers
                             .searchExact = True
                         }
