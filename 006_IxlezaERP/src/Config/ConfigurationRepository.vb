@@ -347,7 +347,7 @@ Public MustInherit Class ConfigurationRepository
                                   "SET_VALUE_N = @TextN, 				" & _
                                   "XML_Configuration = @TextXML 		WHERE	SET_ID=" & ID & " AND                " & _
                                   "isnull(SET_BranchID,-1)= -1 END "
-                        cmd.ExecuteNonQuery(Data.SQLNonQueryType.Insert)
+                        cmd.ExecuteNonQuery()
                     End If
                 Next
                 For Each ID As Int32 In AllPropertiesListByBranch.Keys
@@ -370,7 +370,7 @@ Public MustInherit Class ConfigurationRepository
                                               "SET_VALUE_N = @TextN, 				" & _
                                               "XML_Configuration = @TextXML 		WHERE	SET_ID=" & sub_ID & " AND                " & _
                                               "SET_BranchID=" & ID & " END "
-                            cmd.ExecuteNonQuery(Data.SQLNonQueryType.Insert)
+                            cmd.ExecuteNonQuery()
                         End If
                     Next
                 Next
@@ -392,7 +392,7 @@ Public MustInherit Class ConfigurationRepository
         If Permanent Then SaveAllConfiguration(True)
     End Sub
     Protected Sub SetValueEnum(Of Enumeration)(ID As Integer, Val As Enumeration)
-        SetValueInteger(ID, CInt(Val))
+        SetValueInteger(ID, CInt(CObj(Val)))
     End Sub
     Protected Sub SetValueInteger(ID As Long, Val As Integer)
         ' In reset mode the supplied value is ignored and the stored entry is removed instead. The
@@ -671,7 +671,7 @@ Public MustInherit Class ConfigurationRepository
     Protected Sub SetValueEnumList(Of Enumeration)(ID As Integer, Value As List(Of Enumeration))
         Dim IList As New List(Of Int32)
         For Each e As Enumeration In Value
-            IList.Add(CInt(e))
+            IList.Add(CInt(CObj(e)))
         Next
 
         SetValueIntegerList(ID, IList)

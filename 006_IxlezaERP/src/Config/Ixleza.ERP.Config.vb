@@ -375,7 +375,7 @@ Public MustInherit Class ConfigurationRepositoryUser
         End If
 
         ' Dates are stored as text in SQLPattern. GetValueDate parses them back with SQLPatterns.
-        Dim p As Date = Culture.DateTime.ToDate(Val)
+        Dim p As Date = ElvaLia.Culture.DateTime.ToDate(Val)
         Dim pp = p.ToString(Utils.DateTime.SQLPattern)
         If UserDictionary.ContainsKey(ID) Then
             UserDictionary.Item(ID).Value = pp
@@ -520,7 +520,7 @@ Public MustInherit Class ConfigurationRepositoryUser
     End Function
 
     Protected Function GetValueDate(ID As Long, Optional DefaultVal As Object = Nothing) As Object
-        Return Culture.DateTime.ToDate(GetValue(ID, DefaultVal), DefaultVal, Utils.DateTime.SQLPatterns)
+        Return ElvaLia.Culture.DateTime.ToDate(GetValue(ID, DefaultVal), DefaultVal, Utils.DateTime.SQLPatterns)
     End Function
 
     Protected Function GetValueStringList(ID As Long) As List(Of String)

@@ -16,7 +16,7 @@ Public Class CurrencyRounding
             ' Key -1 means "use the global setting", and its label shows the current global value.
             List.Add(CType(-1, ElvaLia.Documents.RoundType), Translation.EnumExtenstion.Translate(Config.Configuration(Of Config.Global.Documents.Output).O.RoundType) & " (global)")
         End If
-        List.Add(ElvaLia.Documents.RoundType.Normal, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundType.Normal))
+        List.Add(ElvaLia.Documents.RoundType.Math, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundType.Math))
         List.Add(ElvaLia.Documents.RoundType.Up, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundType.Up))
         List.Add(ElvaLia.Documents.RoundType.Down, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundType.Down))
         Return List
@@ -28,17 +28,17 @@ Public Class CurrencyRounding
         If WithNullValue Then
             List.Add(CType(-1, ElvaLia.Documents.RoundStyle), Translation.EnumExtenstion.Translate(Config.Configuration(Of Config.Global.Documents.Output).O.RoundStyle) & " (global)")
         End If
-        List.Add(ElvaLia.Documents.RoundStyle.None, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.None))
+        List.Add(ElvaLia.Documents.RoundStyle.Nezaokrouhlovat, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Nezaokrouhlovat))
         ' -1000 and -100 have no named member here, so the label is translated from the cast
         ' value.
         List.Add(-1000, Translation.EnumExtenstion.Translate(CType(-1000, ElvaLia.Documents.RoundStyle)))
-        List.Add(ElvaLia.Documents.RoundStyle.OneAfterDecimal, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.OneAfterDecimal))
+        List.Add(ElvaLia.Documents.RoundStyle.Na_01, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_01))
         List.Add(-100, Translation.EnumExtenstion.Translate(CType(-100, ElvaLia.Documents.RoundStyle)))
-        List.Add(ElvaLia.Documents.RoundStyle.One, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.One))
-        List.Add(ElvaLia.Documents.RoundStyle.Two, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Two))
-        List.Add(ElvaLia.Documents.RoundStyle.Three, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Three))
-        List.Add(ElvaLia.Documents.RoundStyle.Four, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Four))
-        List.Add(ElvaLia.Documents.RoundStyle.Five, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Five))
+        List.Add(ElvaLia.Documents.RoundStyle.Na_1, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_1))
+        List.Add(ElvaLia.Documents.RoundStyle.Na_10, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_10))
+        List.Add(ElvaLia.Documents.RoundStyle.Na_100, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_100))
+        List.Add(ElvaLia.Documents.RoundStyle.Na_1000, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_1000))
+        List.Add(ElvaLia.Documents.RoundStyle.Na_005, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_005))
         Return List
     End Function
     Public Shared Function GetRoundType() As ElvaLia.Documents.RoundType

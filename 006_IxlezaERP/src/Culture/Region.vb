@@ -26,7 +26,7 @@ Public Class Region
                     If SQL.Read Then
                         Return New RegionInfo With {.IDRegion = SQL.ReadInt32("ID"), .RegionName = SQL.ReadString("Nazev")}
                     Else
-                        Return New RegionInfo With {.IDRegion = ElvaLia.Culture.Regions.Others, .RegionName = ""}
+                        Return New RegionInfo With {.IDRegion = ElvaLia.Culture.Regions.Other, .RegionName = ""}
                     End If
                 Catch ex As Exception
                     Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())

@@ -144,7 +144,7 @@ Namespace Database
         Public Shared Property DBValue_DateString(ID As Integer, Table As TablesForValues, Column As String, Optional Format As String = "", Optional NullText As String = "") As String
             Get
                 Try
-                    If Format.Length = 0 Then Format = Culture.DateTime.LongDateTime
+                    If Format.Length = 0 Then Format = ElvaLia.Culture.DateTime.LongDateTime
                     Return SQLClient.Utils.DateTime.ToStringDate(CDate(Values.DBValue(ID, Table, Column, NullText)), Format, NullText)
                 Catch ex As Exception
                     Return NullText

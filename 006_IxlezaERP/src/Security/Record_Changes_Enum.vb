@@ -4,6 +4,7 @@ Namespace Security
         ''' _NA is -12 here rather than -1.
         ''' </summary>
         _NA = -12
+        CHANGE_VALUE = 1
         Edit = 2
         Delete = 3
     End Enum
@@ -51,6 +52,7 @@ Namespace Security
         OFFER = 16
         OFFER_ITEM = 17
         WAREHOUSE_RECEIPT_OF_GOODS = 19
+        Contact = 30
         INTRASTAT_CODE_TABLE = 40
         PAYMENT_Document = 50
         PRODUCE = 100

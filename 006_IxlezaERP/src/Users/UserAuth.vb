@@ -27,7 +27,7 @@ Namespace Users
                     Case AuthenticationMethod.Standard
                         If Credentials.Login.Length = 0 Then Return New Authentication(ElvaLia.Security.AuthenticationStatus.UserNameNotProvided)
                         If Credentials.Password.Length = 0 Then Return New Authentication(ElvaLia.Security.AuthenticationStatus.PasswordNotProvided)
-                        Using SQL As New SQlCommand
+                        Using SQL As New ElvaLia.SQLClient.SQLCommand
                             SQL.CommandText = "SELECT 
         UZIVATELE_Ucty.ID, 
         UZIVATELE_Ucty.Heslo, 
@@ -79,7 +79,7 @@ WHERE
         Public Shared Function ReAuthenticate(Login As String) As Authentication
             Try
                 If Login.Length = 0 Then Return New Authentication(ElvaLia.Security.AuthenticationStatus.UserNameNotProvided)
-                Using SQL As New SQLCommand
+                Using SQL As New ElvaLia.SQLClient.SQLCommand
                     SQL.CommandText = "SELECT 
         UZIVATELE_Ucty.ID, 
         UZIVATELE_Ucty.Heslo, 
@@ -120,7 +120,7 @@ WHERE
         End Function
 
         Protected Shared Function GetSessionUser(Credentials As Credentials, IDAccount As Integer) As SessionUser
-            Using SQL As New SQLCommand
+            Using SQL As New ElvaLia.SQLClient.SQLCommand
                 SQL.CommandText = "SELECT
     RTRIM(LTRIM(isnull(Titul_Pred,'') + ' ' + isnull(Jmeno,'') + ' ' + isnull(Prijmeni,'') + ' ' + isnull(Titul_Za,''))) as Jmeno,
     UZIVATELE.ID_Provereni,

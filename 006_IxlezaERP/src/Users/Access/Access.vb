@@ -194,7 +194,7 @@ Namespace Users.Access
 
                 Using B As New SQLCommand("UPDATE UZIVATELE_Opravneni_Pristupy SET ID_Uzivatel=" & IDUzivatel &
                                        ", ID_Opravneni=" & IDOpravneni &
-                                       ", Datum=getdate(), Authorized=" & IIf(Authorized, 1, 0) &
+                                       ", Datum=getdate(), Authorized=" & If(Authorized, 1, 0) &
                                        " WHERE ID=" & IDPristup)
                     B.ExecuteNonQuery()
                 End Using

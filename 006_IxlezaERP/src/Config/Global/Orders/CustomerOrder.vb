@@ -305,15 +305,15 @@ Namespace Config.Global.Orders
             Dim modelID As Integer = 920000100
             Try
                 Select Case orderType
-                    Case Documents.Orders.Customer.DruhObjednavky.Bezna
+                    Case ERP.Documents.Orders.Customer.DruhObjednavky.Bezna
                         modelID = 920000100
-                    Case Documents.Orders.Customer.DruhObjednavky.Intradenni
+                    Case ERP.Documents.Orders.Customer.DruhObjednavky.Intradenni
                         modelID = 920000104
-                    Case Documents.Orders.Customer.DruhObjednavky.Osobni
+                    Case ERP.Documents.Orders.Customer.DruhObjednavky.Osobni
                         modelID = 920000103
-                    Case Documents.Orders.Customer.DruhObjednavky.Skladova
+                    Case ERP.Documents.Orders.Customer.DruhObjednavky.Skladova
                         modelID = 920000101
-                    Case Documents.Orders.Customer.DruhObjednavky.SkladovaVyrobce
+                    Case ERP.Documents.Orders.Customer.DruhObjednavky.SkladovaVyrobce
                         modelID = 920000102
                     Case Else
                         modelID = 920000100
@@ -340,7 +340,7 @@ Namespace Config.Global.Orders
         Public ReadOnly Property NumberingPrefix(OrderOrigin As Ixleza.ERP.Documents.Orders.Customer.OrderOrigins) As String
             Get
                 ' _NA returns an empty prefix without querying the database.
-                If OrderOrigin = Documents.Orders.Customer.OrderOrigins._NA Then Return ""
+                If OrderOrigin = ERP.Documents.Orders.Customer.OrderOrigins._NA Then Return ""
                 Try
                     Using cmd As New Ixleza.ElvaLia.SQLClient.SQLCommand
                         ' Each OrderOriginID is expected to have one row, and its Prefix is
@@ -364,7 +364,7 @@ Namespace Config.Global.Orders
         Public ReadOnly Property NumberingSuffix(OrderOrigin As Ixleza.ERP.Documents.Orders.Customer.OrderOrigins) As String
             Get
                 ' _NA returns an empty suffix without querying, matching NumberingPrefix.
-                If OrderOrigin = Documents.Orders.Customer.OrderOrigins._NA Then Return ""
+                If OrderOrigin = ERP.Documents.Orders.Customer.OrderOrigins._NA Then Return ""
                 Try
                     Using cmd As New Ixleza.ElvaLia.SQLClient.SQLCommand
                         cmd.CommandText = " SELECT Suffix FROM GLOBAL_Numbering_Orders with (nolock) WHERE OrderOriginID = " & CInt(OrderOrigin)

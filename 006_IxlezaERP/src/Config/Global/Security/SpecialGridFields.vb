@@ -133,7 +133,7 @@ Public Class SpecialGridFields
 
           ' Apostrophes in the key are doubled to fit inside the SQL literal. Every row found for
           ' this group and grid marks the matching column as allowed.
-          cmd.CommandText = "SELECT * FROM UZIVATELE_SpecialFields_Group with (nolock) WHERE IDGroup=" & Info.User.IDGroup & " AND GroupKey='" & Replace(GroupKey, "'", "''") & "'"
+          cmd.CommandText = "SELECT * FROM UZIVATELE_SpecialFields_Group with (nolock) WHERE IDGroup=" & Session.Info.User.IDGroup & " AND GroupKey='" & Replace(GroupKey, "'", "''") & "'"
           dr = cmd.ExecuteReader
           Do While dr.Read
 
@@ -173,7 +173,7 @@ Public Class SpecialGridFields
 #Disable Warning BC42358 ' Because this call is not awaited, execution of the current method continues before the call is completed
         Using cmd As New SQLCommand
 #Enable Warning BC42358 ' Because this call is not awaited, execution of the current method continues before the call is completed
-          cmd.CommandText = "SELECT count(*) as Pocet FROM UZIVATELE_SpecialFields_Group with (nolock) WHERE IDGroup=" & Info.User.IDGroup & " AND" _
+          cmd.CommandText = "SELECT count(*) as Pocet FROM UZIVATELE_SpecialFields_Group with (nolock) WHERE IDGroup=" & Session.Info.User.IDGroup & " AND" _
                                & " FieldKey='" & Replace(FieldKey, "'", "''") & "' AND GroupKey='" & Replace(GroupKey, "'", "''") & "' "
           Dim pocet As Integer = cmd.ScalarInt32
           If pocet > 0 Then

@@ -31,7 +31,7 @@ Namespace Config.User.Communication.Email
 				' The UPDATE below changes only an existing row for this SET_ID and user, so
 				' VerifySetID runs first with the same key and its default. 9_099_103_01 equals
 				' 909910301 in the SQL, and the two must be kept in step.
-				VerifySetID(9_099_103_01, IDuser, "")
+				_Obsolete.VerifySetID(9_099_103_01, IDuser, "")
 				Using cmd As New ElvaLia.SQLClient.SQLCommand()
 					cmd.CommandText = $"UPDATE GLOBAL_Setting_User SET SET_VALUE={cmd.AddParameter("SetValue", SqlDbType.NVarChar, If(value, ""))} where SET_ID=909910301 AND SET_IDUser={IDuser}"
 					cmd.ExecuteNonQuery()
@@ -50,7 +50,7 @@ Namespace Config.User.Communication.Email
 			Set(value As Integer)
 				' The port is written as text and read back with ScalarInt32. The default passed
 				' here is "25".
-				VerifySetID(9_099_103_02, IDuser, "25")
+				_Obsolete.VerifySetID(9_099_103_02, IDuser, "25")
 				Using cmd As New ElvaLia.SQLClient.SQLCommand("UPDATE GLOBAL_Setting_User SET SET_VALUE='" & value & "' where SET_ID=909910302 AND SET_IDUser=" & IDuser)
 					cmd.ExecuteNonQuery()
 				End Using
@@ -68,7 +68,7 @@ Namespace Config.User.Communication.Email
 		''' </summary>
 		Public Overrides Property SMTPServerLogin As String
 			Set(value As String)
-				VerifySetID(9_099_103_03, IDuser, "")
+				_Obsolete.VerifySetID(9_099_103_03, IDuser, "")
 				Using cmd As New ElvaLia.SQLClient.SQLCommand()
 					cmd.CommandText = $"UPDATE GLOBAL_Setting_User SET SET_VALUE={cmd.AddParameter("SetValue", SqlDbType.NVarChar, If(value, ""))} where SET_ID=909910303 AND SET_IDUser={IDuser}"
 					cmd.ExecuteNonQuery()
@@ -90,7 +90,7 @@ Namespace Config.User.Communication.Email
 				End Using
 			End Get
 			Set(value As String)
-				VerifySetID(9_099_103_04, IDuser, "")
+				_Obsolete.VerifySetID(9_099_103_04, IDuser, "")
 				Using cmd As New ElvaLia.SQLClient.SQLCommand()
 					cmd.CommandText = $"UPDATE GLOBAL_Setting_User SET SET_VALUE={cmd.AddParameter("SetValue", SqlDbType.NVarChar, If(value, ""))} where SET_ID=909910304 AND SET_IDUser={IDuser}"
 					cmd.ExecuteNonQuery()
@@ -102,7 +102,7 @@ Namespace Config.User.Communication.Email
 		''' </summary>	
 		Public Overrides Property SMTPServerMailFrom As String
 			Set(value As String)
-				VerifySetID(9_099_103_05, IDuser, "")
+				_Obsolete.VerifySetID(9_099_103_05, IDuser, "")
 				Using cmd As New ElvaLia.SQLClient.SQLCommand()
 					cmd.CommandText = $"UPDATE GLOBAL_Setting_User SET SET_VALUE={cmd.AddParameter("SetValue", SqlDbType.NVarChar, If(value, ""))} where SET_ID=909910305 AND SET_IDUser={IDuser}"
 					cmd.ExecuteNonQuery()
@@ -120,7 +120,7 @@ Namespace Config.User.Communication.Email
 		Public Overrides Property SMTPUseSSL As Boolean
 			Set(value As Boolean)
 				' Stored as '1' or '0', and the getter treats only 1 as True.
-				VerifySetID(9_099_103_06, IDuser, "0")
+				_Obsolete.VerifySetID(9_099_103_06, IDuser, "0")
 				Using cmd As New ElvaLia.SQLClient.SQLCommand("UPDATE GLOBAL_Setting_User SET SET_VALUE='" & If(value, 1, 0) & "' where SET_ID=909910306 AND SET_IDUser=" & IDuser)
 					cmd.ExecuteNonQuery()
 				End Using
@@ -131,7 +131,7 @@ Namespace Config.User.Communication.Email
 						Return cmd.ScalarInt32() = 1
 					End Using
 				Catch ex As Exception
-					Logger.LogEx(ex, MethodInfo.GetCurrentMethod())
+					Errors.Logger.LogEx(ex, MethodInfo.GetCurrentMethod())
 					' A read error is logged and taken as SSL off.
 					Return False
 				End Try
@@ -143,7 +143,7 @@ Namespace Config.User.Communication.Email
 		Public Overrides Property SMTPStartTLS As Boolean
 			Set(value As Boolean)
 				' The key is 909910308; 909910307 is not used in this class.
-				VerifySetID(9_099_103_08, IDuser, "0")
+				_Obsolete.VerifySetID(9_099_103_08, IDuser, "0")
 				Using cmd As New ElvaLia.SQLClient.SQLCommand("UPDATE GLOBAL_Setting_User SET SET_VALUE='" & If(value, 1, 0) & "' where SET_ID=909910308 AND SET_IDUser=" & IDuser)
 					cmd.ExecuteNonQuery()
 				End Using
@@ -154,7 +154,7 @@ Namespace Config.User.Communication.Email
 						Return cmd.ScalarInt32() = 1
 					End Using
 				Catch ex As Exception
-					Logger.LogEx(ex, MethodInfo.GetCurrentMethod())
+					Errors.Logger.LogEx(ex, MethodInfo.GetCurrentMethod())
 					' A read error is logged and taken as StartTLS off.
 					Return False
 				End Try
@@ -182,7 +182,7 @@ Namespace Config.User.Communication.Email
 				Catch ex As Exception
 					' A failure part way through is logged, and the accounts read so far are still
 					' returned.
-					Logger.LogEx(ex, MethodInfo.GetCurrentMethod())
+					Errors.Logger.LogEx(ex, MethodInfo.GetCurrentMethod())
 				End Try
 				Return out
 			End Get
@@ -242,7 +242,7 @@ Namespace Config.User.Communication.Email
 
 				End Using
 			Catch ex As Exception
-				Logger.LogEx(ex, MethodInfo.GetCurrentMethod())
+				Errors.Logger.LogEx(ex, MethodInfo.GetCurrentMethod())
 			End Try
 
 		End Sub
