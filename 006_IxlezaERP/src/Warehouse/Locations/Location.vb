@@ -14,7 +14,7 @@ Public Class Location
       ' excluded and Quantity 0 is passed.
       Dim IDSklad As Integer = Catalogs.Products.WhsCard.IDSklad(IDSkladKarta)
 
-      Dim LocationSystem As Config.Global.Products.General.WhsLocationSystem = Config.Configuration(Of Config.Global.Products.General).O.WhsLocationSystem(IDSklad)
+      Dim LocationSystem As Config.Global.Products.General.WhsLocationSystem = Config.Configuration(Of Config.Global.Products.General).O.LocationSystem(IDSklad)
       Dim LocationLevel As Config.Global.Products.General.WhsLocationLevel = Config.Configuration(Of Config.Global.Products.General).O.LocationLevel(IDSklad)
       Dim SortSettings As SortSettings = SortSettings.LoadForReleaseByWarehouse(IDSklad)
 
