@@ -717,7 +717,7 @@ Namespace Payments
         Public Shared ReadOnly Property PaymentForWireTransferCustomerOnly(Payment As PaymentMethods) As Boolean
             Get
                 Dim f = GetType(PaymentMethods).GetField(Payment.ToString())
-                Dim attr = DirectCast(f.GetCustomAttribute(GetType(WireTransferCustomerOnly)), WireTransferCustomerOnly)
+                Dim attr = DirectCast(f.GetCustomAttribute(GetType(ElvaLia.Culture.WireTransferCustomerOnly)), ElvaLia.Culture.WireTransferCustomerOnly)
                 If (attr IsNot Nothing) Then
                     Return True
                 End If

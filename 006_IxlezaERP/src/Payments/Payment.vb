@@ -3,14 +3,6 @@ Imports Ixleza.ERP.Sales.Orders
 Namespace Payments
 
     ''' <summary>
-    ''' Marker attribute with no members; its presence alone tags a payment kind.
-    ''' </summary>
-    Friend Class WireTransferCustomerOnly
-        Inherits Attribute
-
-    End Class
-
-    ''' <summary>
     ''' Marker attribute with no members; only its presence matters.
     ''' </summary>
     Friend Class PaymentInAdvance

@@ -19,7 +19,7 @@ Namespace Payments
         ''' Only Transfer and Voucher carry WireTransferCustomerOnly.
         ''' </summary>
         <Description("Převodní příkaz - na splatnost (po dodání zboží)")>
-        <WireTransferCustomerOnly>
+        <ElvaLia.Culture.WireTransferCustomerOnly>
         Transfer = 2
 
         <Description("Platební karta (při převzetí zboží)")>
@@ -34,7 +34,7 @@ Namespace Payments
         Before = 4
 
         <Description("Poštovní poukázka (po dodání zboží)")>
-        <WireTransferCustomerOnly>
+        <ElvaLia.Culture.WireTransferCustomerOnly>
         Voucher = 5
 
         <Description("Dobírka (při převzetí zboží)")>
