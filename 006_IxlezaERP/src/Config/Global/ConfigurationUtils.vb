@@ -1,4 +1,4 @@
-Imports Microsoft.Data.SqlClient
+Imports Ixleza.ElvaLia
 
 Namespace Config.Global
   Public Class ConfigurationUtils

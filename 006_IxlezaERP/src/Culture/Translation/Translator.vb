@@ -404,7 +404,7 @@ Public Class Translator
     ''' missing file, key or language returns DefaultText with the mode prefixes.
     ''' </summary>
     Public Shared Function LoadObject(ByVal Control As ObjectLocator, ByVal PropertyName As String, ByVal DefaultText As String, ByVal Lang As Languages) As String
-        Dim StartTime As DateTime = Date.Now
+        Dim StartTime As Date = Date.Now
 
         If BasicLanguage = Lang Then
             Return DefaultText

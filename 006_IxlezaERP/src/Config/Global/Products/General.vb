@@ -313,7 +313,7 @@ Namespace Config.Global.Products
             End Set
         End Property
 
-        Public Property UvolneniObjednavky(IDTyp As Documents.Orders.Customer.DruhObjednavky, IDSklad As Integer) As OrderReleaseInterval
+        Public Property UvolneniObjednavky(IDTyp As ERP.Documents.Orders.Customer.DruhObjednavky, IDSklad As Integer) As OrderReleaseInterval
             Get
                 ' The key is built by joining digits as text and then converting to Long. VB turns
                 ' the enum into its numeric value for the &. Example: IDTyp 1 and warehouse 12

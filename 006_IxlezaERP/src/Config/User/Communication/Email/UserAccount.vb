@@ -1,5 +1,6 @@
 Imports System.Reflection
 Imports Microsoft.Data.SqlClient
+Imports Ixleza.ElvaLia
 
 Namespace Config.User.Communication.Email
 	''' <summary>
