@@ -232,7 +232,7 @@ Public Class ITextEditor
     ''' The same licence rules are applied here, so a later Visible = True cannot show a blocked
     ''' control. In design mode the value is passed through as is.
     ''' </summary>
-    Public Shadows Property Visible As Boolean Implements Licencing.ILicenceDependent.Visible
+    Public Shadows Property Visible As Boolean Implements ILicenceDependent.Visible
         Get
             Return MyBase.Visible
         End Get
@@ -367,4 +367,17 @@ Public Class ITextEditor
     End Sub
 
 #End Region
+    ''' <summary>Keyboard navigation: the editor (or a part of it) holds the focus.</summary>
+    Private ReadOnly Property IKeyboardNavigationSupport_Focused As Boolean Implements IKeyboardNavigationSupport.Focused
+        Get
+            Return Me.ContainsFocus
+        End Get
+    End Property
+
+    Private ReadOnly Property IKeyboardNavigationSupport_CanFocus As Boolean Implements IKeyboardNavigationSupport.CanFocus
+        Get
+            Return Me.CanFocus
+        End Get
+    End Property
+
 End Class
