@@ -1175,6 +1175,18 @@ Public Module TypeExtensions
     End Function
 
     ''' <summary>
+    ''' The number as SQL text (SQLClient.Utils.Numeric.ToSQLFormat).
+    ''' </summary>
+    <Runtime.CompilerServices.Extension>
+    Public Function ToSQLFormat(num As Double) As String
+        Return SQLClient.Utils.Numeric.ToSQLFormat(num)
+    End Function
+    <Runtime.CompilerServices.Extension>
+    Public Function ToSQLFormat(num As Double, RoundDigits As Integer) As String
+        Return SQLClient.Utils.Numeric.ToSQLFormat(num, RoundDigits)
+    End Function
+
+    ''' <summary>
     ''' Formats date as string by specified format
     ''' </summary>
     ''' <param name="value">Date to be formatted</param>

@@ -21,6 +21,15 @@ Namespace Culture
         End Property
 
         ''' <summary>
+        ''' Every language the system can translate into: each named member but _NA.
+        ''' </summary>
+        Public Shared ReadOnly Property SupportedLanguages As List(Of Languages)
+            Get
+                Return [Enum].GetValues(GetType(Languages)).Cast(Of Languages).Where(Function(l) l <> Languages._NA).ToList
+            End Get
+        End Property
+
+        ''' <summary>
         ''' Turns a two-letter code into a Languages member, ignoring case. The member names are the
         ''' codes; the ISO codes el (Greek), uk (Ukrainian) and the country code cz map too. Any
         ''' other code gives _NA.

@@ -64,6 +64,7 @@ Namespace Documents
         <Description("Korekce ceny (vydané doklady)"), IssuedItem()> KorekceCeny = 500
         <Description("Korekce"), ReceivedItem(), IssuedItem()> Korekce = 999
         <Description("Bonus"), IssuedItem()> Bonus = 600
+        <Description("Zaokrouhlení"), IssuedItem()> Rounding = 900
     End Enum
 
     ''' <summary>
@@ -140,10 +141,14 @@ Namespace Documents
     ''' </summary>
     Public Enum TypCeny
         ''' <summary>
-        ''' Values are implicit 0 to 2; VcetneDPH is 0 and the default.
+        ''' The first three are implicit 0 to 2; VcetneDPH is 0 and the default.
         ''' </summary>
         <Description("Včetně DPH")> VcetneDPH
         <Description("Bez DPH")> BezDPH
         <Description("Přenos DPH")> PrenosDPH
+        <Description("Vyladit cenu po výrobcích")> VyladitCenuPoVyrobkach = 3
+        <Description("Vyladit cenu po položkách")> VyladitCenuPoPolozkach = 4
+        <Description("Vyladit cenu ne po položkách")> VyladitCenuNePoPolozkach = 5
+        <Description("Ceny pendrek")> Ceny_Pendrek = 6
     End Enum
 End Namespace

@@ -605,6 +605,12 @@ Namespace SQLClient
                 Return CStr(DataReader.Item(Column))
             End If
         End Function
+        ''' <summary>
+        ''' NULL gives Date.MinValue.
+        ''' </summary>
+        Public Function ReadDateTime(Column As String) As Date
+            Return ReadDateTime(Column, Nothing)
+        End Function
         Public Function ReadDateTime(Column As String, DefaultValue As Date) As Date
             If DataReader.Item(Column) Is DBNull.Value Then
                 Return DefaultValue

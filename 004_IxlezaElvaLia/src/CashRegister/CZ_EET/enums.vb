@@ -47,13 +47,15 @@ Namespace CashRegister.CZ_EET
         EETCashboxIDProblem = 10
         <Description("Částka dokladu je nulová! Doklad nebude zaslán na finanční správu.")>
         TaxDocSumZero = 11
-        <Description("Web služba nevrátila FIK kód.")>
+        <Description("Na daňový doklad je navázaný pokladní doklad, který již byl odeslán do EET!")>
         TaxDocWithEETPD = 12
+        <Description("Přijat BKP, čeká se na FIK.")>
+        RecivedBKP = 13
         ''' <summary>
         ''' Values jump to 50, 99 and 1000. Keep the existing numbers as they are when adding
         ''' statuses.
         ''' </summary>
-        <Description("Na daňový doklad je navázaný pokladní doklad, který již byl odeslán do EET!")>
+        <Description("Web služba nevrátila FIK kód.")>
         FIKNotReceived = 50
         <Description("Systémová chyba v EET procesu.")>
         EETSystemError = 99

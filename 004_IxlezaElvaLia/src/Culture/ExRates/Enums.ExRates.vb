@@ -28,6 +28,7 @@ Namespace Culture.ExRates
         ''' </summary>
         <Description("První den nastaveného období")> FirstDayCurrentPeriod = 1
         <Description("Poslední den předchozího období")> LastDayPreviousPeriod = 2
+        <Description("Základní kurz")> Base = 3
     End Enum
 
     Public Enum ExchangeRateSources
