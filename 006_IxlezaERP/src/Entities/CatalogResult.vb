@@ -299,7 +299,7 @@ Namespace Entities
                         foundFvs = Items.FindAll(Function(x) ToCodePair(x.GroupCode.ToLower()) = ToCodePair(searchedBy.ToLower()))
                     End If
 
-                    For Each fv In foundFvs
+                    For Each fv As CatalogItem In foundFvs
                         ' FindIndex returns the first item with this GroupID, so each found item
                         ' is taken out of its sorted place before being moved.
                         Dim index As Integer = Items.FindIndex(Function(x) x.GroupID = fv.GroupID)
@@ -329,7 +329,7 @@ Namespace Entities
                     End If
 
 
-                    For Each fv In foundFvs
+                    For Each fv As CatalogItem In foundFvs
 
                         Dim index As Integer = Items.FindIndex(Function(x) x.GroupID = fv.GroupID)
                         Dim item = Items(index)

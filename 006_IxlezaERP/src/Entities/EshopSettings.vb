@@ -995,21 +995,21 @@ Namespace Entities
         ''' switched separately. A method with no Case here falls through to False, so a new gateway
         ''' needs its own Case or it is always reported as not production.
         ''' </summary>
-        Function GetAggregatorIsProductionEnvironment(type As PaymentMethods) As Boolean
+        Function GetAggregatorIsProductionEnvironment(type As Payments.PaymentMethods) As Boolean
             Select Case type
-                Case PaymentMethods.GoPay
+                Case Payments.PaymentMethods.GoPay
                     Return AggregatorGoPayIsProductionEnvironment
-                Case PaymentMethods.Przelewy24
+                Case Payments.PaymentMethods.Przelewy24
                     Return AggregatorPrzelewy24IsProductionEnvironment
-                Case PaymentMethods.Stripe
+                Case Payments.PaymentMethods.Stripe
                     Return AggregatorStripeIsProductionEnvironment
-                Case PaymentMethods.Klarna
+                Case Payments.PaymentMethods.Klarna
                     Return AggregatorKlarnaIsProductionEnvironment
                 ' Same flag as the Case above. Both Klarna methods share one production switch and
                 ' the single Klarna username and password pair.
-                Case PaymentMethods.KlarnaPayments
+                Case Payments.PaymentMethods.KlarnaPayments
                     Return AggregatorKlarnaIsProductionEnvironment
-                Case PaymentMethods.PayPal
+                Case Payments.PaymentMethods.PayPal
                     Return AggregatorPayPalIsProductionEnvironment
             End Select
             ' Reached by every method without a Case. The caller gets False, meaning not

@@ -385,7 +385,7 @@ Namespace Entities.Seo
         Public Function GetMetaRobotsTecDoc(isPremium As Boolean, isFollow As Boolean, isIndexable As Boolean, manufactures As Ixleza.ElvaLia.Data.TecDOC.Vehicles.ManufacturerList, currentManufacturer As String, currentLanguage As Languages, defaultLanguage As Languages) As String
             Dim result As String = ""
             Dim currentManID As Long = Convert.ToInt64(currentManufacturer)
-            Dim manufacture As Manufacturer = manufactures.Items.FirstOrDefault(Function(x) x.ID = currentManID)
+            Dim manufacture = manufactures.Items.FirstOrDefault(Function(x) x.ID = currentManID)
             'Zjistíme, zda je zadaný výrobce zobrazený, tzn nemá z něčeho zákaz..
             If manufacture IsNot Nothing Then
                 'Je zobrazený..
@@ -633,7 +633,7 @@ Namespace Entities.Seo
                     result.Append("""@type"": ""Offer"",")
                     result.Append("""price"": """ & ToPriceFormat(product.Price.AncestorPerPiecePurchaseWithVATInCurrency) & """,")
                     result.Append("""url"": """ & urlObject.PathAndQuery.Replace(urlObject.AbsoluteUri, "") & """,")
-                    result.Append("""priceValidUntil"": """ & DateTime.Now.AddYears(1).ToString("yyyy-MM-ddTHH:mm:sszzz") & """,")
+                    result.Append("""priceValidUntil"": """ & Date.Now.AddYears(1).ToString("yyyy-MM-ddTHH:mm:sszzz") & """,")
                     If product.Stocks.IsOnStock Then
                         result.Append("""availability"": ""http://schema.org/InStock"",")
                     Else
@@ -662,7 +662,7 @@ Namespace Entities.Seo
                             result.Append("""@type"": ""Offer"",")
                             result.Append("""price"": """ & ToPriceFormat(product.HighestPrice.AncestorPerPiecePurchaseWithVATInCurrency) & """,")
                             result.Append("""url"": """ & urlObject.PathAndQuery.Replace(urlObject.AbsoluteUri, "") & """,")
-                            result.Append("""priceValidUntil"": """ & DateTime.Now.AddYears(1).ToString("yyyy-MM-ddTHH:mm:sszzz") & """,")
+                            result.Append("""priceValidUntil"": """ & Date.Now.AddYears(1).ToString("yyyy-MM-ddTHH:mm:sszzz") & """,")
                             If product.Stocks.IsOnStock Then
                                 result.Append("""availability"": ""http://schema.org/InStock"",")
                             Else
