@@ -193,7 +193,7 @@ Namespace Payments
                         End With
                         cmd.CommandText = query.Text
                     End If
-                    cmd.ExecuteNonQuery(Documents.CommandExecType.CommandText)
+                    cmd.ExecuteNonQuery()
 
                     Return New CreateResult With {.ID = IDUhrada}
 
@@ -303,7 +303,7 @@ Namespace Payments
                         End With
                         cmd.CommandText = query.Text
                     End If
-                    cmd.ExecuteNonQuery(Documents.CommandExecType.CommandText)
+                    cmd.ExecuteNonQuery()
 
                     Return IDRecord
 
@@ -767,7 +767,7 @@ Namespace Payments
                 Try
                     Using cmd As New SQLCommand
                         cmd.CommandText = "UPDATE DOKLADY_Uhrady SET IsTemporary=" & If(value, 1, 0) & " WHERE ID=" & ID
-                        cmd.ExecuteNonQuery(Documents.CommandExecType.Table)
+                        cmd.ExecuteNonQuery()
                     End Using
                 Catch ex As Exception
                     Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
@@ -783,7 +783,7 @@ Namespace Payments
         ''' </summary>
         Public Shared Function Delete(ByVal ID As Integer, ByVal DeleteDependent As Boolean) As ElvaLia.General.DeleteRecordResult
             If Not Controler.OveritOpravneni(463, False) Then Return New ElvaLia.General.DeleteRecordResult(False, "Access denied")
-            If Payments.Locking.Uzamceno(Payment.Datum(ID), Payments.Locking.GetStredisko(ID, LockingAgendaType.Uhrada)) Then Return New ElvaLia.General.DeleteRecordResult(False, "Payment is within closed period and can not be deleted.")
+            If Locking.Uzamceno(Payment.Datum(ID), Locking.GetStredisko(ID, LockingAgendaType.Uhrada)) Then Return New ElvaLia.General.DeleteRecordResult(False, "Payment is within closed period and can not be deleted.")
 
             If DeleteDependent Then
                 Dim result As ElvaLia.General.DeleteRecordResult = DeleteConnectedDocuments(ID)

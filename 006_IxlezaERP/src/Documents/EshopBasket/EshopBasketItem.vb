@@ -123,9 +123,9 @@ Namespace Documents.EshopBasket
 					If p.Amount IsNot Nothing Then
 						p.Amount.ID = p.ID
 						' The amount is aligned to the line quantity before saving. For example,
-						' Quantity 3 with Amount.Quantity 1 calls QuantityComplex(3), while equal
+						' Quantity 3 with Amount.Quantity 1 calls QuantityComplex(3, 0, 0), while equal
 						' quantities skip the call.
-						If p.Quantity <> p.Amount.Quantity Then p.Amount.QuantityComplex(p.Quantity)
+						If p.Quantity <> p.Amount.Quantity Then p.Amount.QuantityComplex(p.Quantity, 0, 0)
 						p.Amount.SaveItemAs(Of EshopBasketItem)(p.ID, PriceLevels.Customer)
 					End If
 
@@ -133,7 +133,7 @@ Namespace Documents.EshopBasket
 					' PriceLevels.Subcustomer.
 					If p.AmountSubcustomer IsNot Nothing Then
 						p.AmountSubcustomer.ID = p.ID
-						If p.Quantity <> p.AmountSubcustomer.Quantity Then p.AmountSubcustomer.QuantityComplex(p.Quantity)
+						If p.Quantity <> p.AmountSubcustomer.Quantity Then p.AmountSubcustomer.QuantityComplex(p.Quantity, 0, 0)
 						p.AmountSubcustomer.SaveItemAs(Of EshopBasketItem)(p.ID, PriceLevels.Subcustomer)
 					End If
 

@@ -12,7 +12,7 @@ Namespace Marketing.Promotions
         ''' </summary>
         Public Shared Function Update(ByVal ID As Integer, ByVal FilePath As String) As Boolean
             Try
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
                     Command.CommandText = "
 	UPDATE		MARKETING_DocumentPrinting 
 	SET			PromoBannerData = @Obrazek 
@@ -42,7 +42,7 @@ Namespace Marketing.Promotions
         ''' After this, GetImage returns Nothing for row ID.
         ''' </summary>
         Public Shared Function Clear(ByVal ID As Integer) As Boolean
-            Dim Command As New SQLCommand
+            Dim Command As New ElvaLia.SQLClient.SQLCommand
             Try
                 Command.CommandText = "
 	UPDATE		MARKETING_DocumentPrinting 
@@ -60,7 +60,7 @@ Namespace Marketing.Promotions
         ''' readable image. Only errors outside the inner Try are logged.
         ''' </summary>
         Public Shared Function GetImage(ByVal ID As Integer) As Image
-            Dim Command As New SQLCommand
+            Dim Command As New ElvaLia.SQLClient.SQLCommand
             Dim dr As SqlDataReader = Nothing
             Try
                 Dim Obrazek As Image = Nothing
@@ -103,7 +103,7 @@ Namespace Marketing.Promotions
         Public Shared Function GeIDActiveBanner() As Integer
             Try
                 GeIDActiveBanner = -1
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
                     Command.CommandText = " IF NOT EXISTS (SELECT ID FROM MARKETING_DocumentPrinting with (nolock) where PromoValidFrom<=getdate() and PromoValidTo>=getdate()) " &
                         "   BEGIN " &
                         "     SELECT -1 as ID " &

@@ -162,7 +162,7 @@ Namespace Documents.Orders.Supplier
 
                     SQL &= vbNewLine & "           And Orders.ID_Typ=" & 2 & " "
                     ' The limit is inclusive: orders dated exactly at limitDate are processed.
-                    SQL &= vbNewLine & "           And Orders.Datum <= " & cmd.AddParameter("Datum", Data.SqlDbType.DateTime, limitDate) & " "
+                    SQL &= vbNewLine & "           And Orders.Datum <= " & cmd.AddParameter("Datum", SqlDbType.DateTime, limitDate) & " "
                     cmd.CommandText = SQL
 
 

@@ -112,25 +112,25 @@ Namespace Documents.Orders.Customer.SubcustomerInfo
           c.CommandText =
           " 
 	UPDATE		" & Tbl & " 
-	SET			" & KeyColumn & " =	" & c.AddParameter("@" & KeyColumn, Data.SqlDbType.Int, DocumentID) & ", 
-				PartyEan =				" & c.AddParameter("@PartyEan", Data.SqlDbType.NVarChar, PartyEan) & ", 
-				PartyDescription =		" & c.AddParameter("@PartyDescription", Data.SqlDbType.NVarChar, PartyDescription) & ", 
-				PartyName =				" & c.AddParameter("@PartyName", Data.SqlDbType.NVarChar, PartyName) & ", 
-				Street =				" & c.AddParameter("@Street", Data.SqlDbType.NVarChar, Street) & ", 
-				Place =					" & c.AddParameter("@Place", Data.SqlDbType.NVarChar, Place) & ", 
-				Postcode =				" & c.AddParameter("@Postcode", Data.SqlDbType.NVarChar, Postcode) & ", 
-				CountryCode =			" & c.AddParameter("@CountryCode", Data.SqlDbType.NVarChar, CountryCode) & ", 
-				CountryName =			" & c.AddParameter("@CountryName", Data.SqlDbType.NVarChar, CountryName) & ", 
-				CompanyID =				" & c.AddParameter("@CompanyID", Data.SqlDbType.NVarChar, CompanyID) & ", 
-				TaxID =					" & c.AddParameter("@TaxID", Data.SqlDbType.NVarChar, TaxID) & ", 
-				VatID =					" & c.AddParameter("@VatID", Data.SqlDbType.NVarChar, VatID) & ", 
-				Registration =			" & c.AddParameter("@Registration", Data.SqlDbType.NVarChar, Registration) & ", 
-				ContactType =			" & c.AddParameter("@ContactType", Data.SqlDbType.NVarChar, ContactType) & ", 
-				ContactName =			" & c.AddParameter("@ContactName", Data.SqlDbType.NVarChar, ContactName) & ", 
-				ContactTel =			" & c.AddParameter("@ContactTel", Data.SqlDbType.NVarChar, ContactTel) & ", 
-				ContactFax =			" & c.AddParameter("@ContactFax", Data.SqlDbType.NVarChar, ContactFax) & ", 
-				ContactEmail =			" & c.AddParameter("@ContactEmail", Data.SqlDbType.NVarChar, ContactEmail) & ", 
-				IDAddYc1 =				" & c.AddParameter("@IDAddYc1", Data.SqlDbType.NVarChar, IDAddYc1) & " 
+	SET			" & KeyColumn & " =	" & c.AddParameter("@" & KeyColumn, SqlDbType.Int, DocumentID) & ", 
+				PartyEan =				" & c.AddParameter("@PartyEan", SqlDbType.NVarChar, PartyEan) & ", 
+				PartyDescription =		" & c.AddParameter("@PartyDescription", SqlDbType.NVarChar, PartyDescription) & ", 
+				PartyName =				" & c.AddParameter("@PartyName", SqlDbType.NVarChar, PartyName) & ", 
+				Street =				" & c.AddParameter("@Street", SqlDbType.NVarChar, Street) & ", 
+				Place =					" & c.AddParameter("@Place", SqlDbType.NVarChar, Place) & ", 
+				Postcode =				" & c.AddParameter("@Postcode", SqlDbType.NVarChar, Postcode) & ", 
+				CountryCode =			" & c.AddParameter("@CountryCode", SqlDbType.NVarChar, CountryCode) & ", 
+				CountryName =			" & c.AddParameter("@CountryName", SqlDbType.NVarChar, CountryName) & ", 
+				CompanyID =				" & c.AddParameter("@CompanyID", SqlDbType.NVarChar, CompanyID) & ", 
+				TaxID =					" & c.AddParameter("@TaxID", SqlDbType.NVarChar, TaxID) & ", 
+				VatID =					" & c.AddParameter("@VatID", SqlDbType.NVarChar, VatID) & ", 
+				Registration =			" & c.AddParameter("@Registration", SqlDbType.NVarChar, Registration) & ", 
+				ContactType =			" & c.AddParameter("@ContactType", SqlDbType.NVarChar, ContactType) & ", 
+				ContactName =			" & c.AddParameter("@ContactName", SqlDbType.NVarChar, ContactName) & ", 
+				ContactTel =			" & c.AddParameter("@ContactTel", SqlDbType.NVarChar, ContactTel) & ", 
+				ContactFax =			" & c.AddParameter("@ContactFax", SqlDbType.NVarChar, ContactFax) & ", 
+				ContactEmail =			" & c.AddParameter("@ContactEmail", SqlDbType.NVarChar, ContactEmail) & ", 
+				IDAddYc1 =				" & c.AddParameter("@IDAddYc1", SqlDbType.NVarChar, IDAddYc1) & " 
 	WHERE		ID = " & ID
 
           c.ExecuteNonQuery()

@@ -200,15 +200,15 @@ Namespace Documents.Orders.Customer.SubcustomerInfo
 
           sqlCommand.CommandText = " 
 	UPDATE		" & SC_Table & " 
-	SET			" & SC_DocumentIDField & " =	" & sqlCommand.AddParameter("@" & SC_DocumentIDField, Data.SqlDbType.Int, DocumentID) & ", 
-				SubcustomerID =			" & sqlCommand.AddParameter("@SubcustomerID", Data.SqlDbType.Int, Info.ID) & ", 
-				Nazev =					" & sqlCommand.AddParameter("@Nazev", Data.SqlDbType.NVarChar, Info.Name) & ", 
-				Ulice =					" & sqlCommand.AddParameter("@Ulice", Data.SqlDbType.NVarChar, Info.Address.Street) & ", 
-				Mesto =					" & sqlCommand.AddParameter("@Mesto", Data.SqlDbType.NVarChar, Info.Address.City) & ", 
-				PSC =					" & sqlCommand.AddParameter("@PSC", Data.SqlDbType.NVarChar, Info.Address.ZIPCode) & ", 
-				Stat =					" & sqlCommand.AddParameter("@Stat", Data.SqlDbType.NVarChar, Info.Address.State) & ", 
-				Telefon =				" & sqlCommand.AddParameter("@Telefon", Data.SqlDbType.NVarChar, Info.Contacts.PhoneNumber) & ", 
-				Email =					" & sqlCommand.AddParameter("@Email", Data.SqlDbType.NVarChar, Info.Contacts.Email) & " 
+	SET			" & SC_DocumentIDField & " =	" & sqlCommand.AddParameter("@" & SC_DocumentIDField, SqlDbType.Int, DocumentID) & ", 
+				SubcustomerID =			" & sqlCommand.AddParameter("@SubcustomerID", SqlDbType.Int, Info.ID) & ", 
+				Nazev =					" & sqlCommand.AddParameter("@Nazev", SqlDbType.NVarChar, Info.Name) & ", 
+				Ulice =					" & sqlCommand.AddParameter("@Ulice", SqlDbType.NVarChar, Info.Address.Street) & ", 
+				Mesto =					" & sqlCommand.AddParameter("@Mesto", SqlDbType.NVarChar, Info.Address.City) & ", 
+				PSC =					" & sqlCommand.AddParameter("@PSC", SqlDbType.NVarChar, Info.Address.ZIPCode) & ", 
+				Stat =					" & sqlCommand.AddParameter("@Stat", SqlDbType.NVarChar, Info.Address.State) & ", 
+				Telefon =				" & sqlCommand.AddParameter("@Telefon", SqlDbType.NVarChar, Info.Contacts.PhoneNumber) & ", 
+				Email =					" & sqlCommand.AddParameter("@Email", SqlDbType.NVarChar, Info.Contacts.Email) & " 
 	WHERE		ID = " & RecordID & "
 	 
 	 " & SC_Script2
