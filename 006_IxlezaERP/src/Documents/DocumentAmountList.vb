@@ -123,7 +123,7 @@ Namespace Documents
             Catch ex As Exception
                 ' Any failure in the loop or in GetNonUnifiedAmounts lands here and is only
                 ' logged, so the list may be partly filled.
-                Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                Errors.Logger.LogEx(ex, MethodBase.GetCurrentMethod)
             End Try
 
         End Sub
@@ -397,7 +397,7 @@ Namespace Documents
                     End If
                 Next
             Catch ex As Exception
-                Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                Errors.Logger.LogEx(ex, MethodBase.GetCurrentMethod)
             End Try
 
         End Sub
@@ -610,11 +610,11 @@ Namespace Documents
                         Next
 
                     Catch ex As Exception
-                        Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                        Errors.Logger.LogEx(ex, MethodBase.GetCurrentMethod)
                     End Try
                 End Using
             Catch ex As Exception
-                Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                Errors.Logger.LogEx(ex, MethodBase.GetCurrentMethod)
             End Try
         End Sub
 
@@ -669,7 +669,7 @@ Namespace Documents
                     Loop
                 Catch ex As Exception
                     ' A failure mid-read is only logged, and the overview items added so far stay.
-                    Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                    Errors.Logger.LogEx(ex, MethodBase.GetCurrentMethod)
                 End Try
             End Using
         End Sub
@@ -690,7 +690,7 @@ Namespace Documents
                     End If
                 Next
             Catch ex As Exception
-                Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                Errors.Logger.LogEx(ex, MethodBase.GetCurrentMethod)
             End Try
         End Sub
 
@@ -748,7 +748,7 @@ Namespace Documents
                 Catch ex As Exception
                     ' A failure while reading is logged, and the rows read so far are still
                     ' returned.
-                    Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                    Errors.Logger.LogEx(ex, MethodBase.GetCurrentMethod)
                 End Try
             End Using
 
@@ -769,7 +769,7 @@ Namespace Documents
                     End If
                 Next
             Catch ex As Exception
-                Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                Errors.Logger.LogEx(ex, MethodBase.GetCurrentMethod)
             End Try
         End Sub
 

@@ -77,7 +77,7 @@ Partial Public Class Reclamation
       End Using
       _Loaded = True
     Catch ex As Exception
-      Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+      Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
     End Try
   End Sub
 
