@@ -36,7 +36,7 @@ Namespace Accounting
                         While dr.Read
 
                             srted.Add(dr("SortIndex").ToString.ToInt32, _
-                                      New VATRateInfo(CType(dr("ID").ToString.ToInt32, Documents.VATRateTypes), _
+                                      New VATRateInfo(CType(dr("ID").ToString.ToInt32, ElvaLia.Documents.VATRateTypes), _
                                                       dr("Name").ToString.Trim, _
                                                       CDec(dr("Value").ToString.ToDouble)))
 

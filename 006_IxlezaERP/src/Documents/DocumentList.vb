@@ -29,7 +29,7 @@ Public MustInherit Class DocumentList(Of TDocument As IDocument(Of TDocument, TD
 
             For Each Document In Me
                 Dim CurrentItems As New List(Of IDocumentItemAmount)
-                For Each Item In Document.Value.Items
+                For Each Item As TDocumentItem In Document.Value.Items
                     ' DirectCast throws if an item amount does not implement IDocumentItemAmount,
                     ' which abandons the whole batch.
                     CurrentItems.Add(DirectCast(Item.Amount, IDocumentItemAmount))

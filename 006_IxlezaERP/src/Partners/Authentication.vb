@@ -48,7 +48,7 @@ Namespace Partners
             Me._IDPartnerUser = IDPartnerUser
             Me._IDBranch = Partner.SystemBranchID(IDPartnerBranch)
             Me._IDPartnerCurrency = Partner.IDCurrency(IDPartner)
-            Me._Country = PartnerSubsidiary.Address.IDCountry(IDPartnerBranch)
+            Me._Country = Partner.IDCountry(IDPartnerBranch)
             Me._Warehouses = Customer.AssignedWarehouses.Load(IDPartnerBranch)
             Me._WarehousesExternal = Customer.WarehousesExternal(IDPartnerBranch)
             Me._DeliveryTimesOptions = New CatalogItemDeliveryOptionsConfiguration(IDPartnerBranch)
@@ -76,7 +76,7 @@ Namespace Partners
                 End If
 
                 Using SQL As New ElvaLia.SQLClient.SQLCommand
-                    SQL.CommandText = $"SELECT TOP 1 ID, ID_Kontakt, NPPassword FROM SYSTEM_Kontakty_Osoby with (nolock) WHERE NPLogin = {SQL.AddParameter("Login", System.SqlDbType.NVarChar, Credentials.Login)} "
+                    SQL.CommandText = $"SELECT TOP 1 ID, ID_Kontakt, NPPassword FROM SYSTEM_Kontakty_Osoby with (nolock) WHERE NPLogin = {SQL.AddParameter("Login", System.Data.SqlDbType.NVarChar, Credentials.Login)} "
                     If SQL.Read Then
                         Dim NPPassword As String = SQL.Reader("NPPassword", "")
 
@@ -97,7 +97,7 @@ Namespace Partners
 
                         Return New Authentication(IDPartner, IDPartnerSource, SQL.Reader("ID"), Credentials.CredentialsHash)
                     Else
-                        SQL.CommandText = $"SELECT TOP 1 ID, EshopZak_Heslo FROM SYSTEM_Kontakty with (nolock) WHERE EshopZak_Login = {SQL.AddParameter("Login", System.SqlDbType.NVarChar, Credentials.Login)} "
+                        SQL.CommandText = $"SELECT TOP 1 ID, EshopZak_Heslo FROM SYSTEM_Kontakty with (nolock) WHERE EshopZak_Login = {SQL.AddParameter("Login", System.Data.SqlDbType.NVarChar, Credentials.Login)} "
                         If SQL.Read Then
                             Dim NPPassword As String = SQL.Reader("EshopZak_Heslo", "")
 
@@ -144,7 +144,7 @@ Namespace Partners
                 End If
 
                 Using SQL As New ElvaLia.SQLClient.SQLCommand
-                    SQL.CommandText = $"SELECT TOP 1 ID, ID_Kontakt, NPPassword FROM SYSTEM_Kontakty_Osoby with (nolock) WHERE NPLogin = {SQL.AddParameter("Login", System.SqlDbType.NVarChar, Credentials.Login)} "
+                    SQL.CommandText = $"SELECT TOP 1 ID, ID_Kontakt, NPPassword FROM SYSTEM_Kontakty_Osoby with (nolock) WHERE NPLogin = {SQL.AddParameter("Login", System.Data.SqlDbType.NVarChar, Credentials.Login)} "
                     If Await SQL.ReadAsync Then
                         Dim NPPassword As String = SQL.Reader("NPPassword", "")
 
@@ -165,7 +165,7 @@ Namespace Partners
 
                         Return New Authentication(IDPartner, IDPartnerSource, SQL.Reader("ID"), Credentials.CredentialsHash)
                     Else
-                        SQL.CommandText = $"SELECT TOP 1 ID, EshopZak_Heslo FROM SYSTEM_Kontakty with (nolock) WHERE EshopZak_Login = {SQL.AddParameter("Login", System.SqlDbType.NVarChar, Credentials.Login)} "
+                        SQL.CommandText = $"SELECT TOP 1 ID, EshopZak_Heslo FROM SYSTEM_Kontakty with (nolock) WHERE EshopZak_Login = {SQL.AddParameter("Login", System.Data.SqlDbType.NVarChar, Credentials.Login)} "
                         If SQL.Read Then
                             Dim NPPassword As String = SQL.Reader("EshopZak_Heslo", "")
 

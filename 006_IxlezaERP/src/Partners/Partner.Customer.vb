@@ -1921,7 +1921,7 @@ Namespace Partners
 
             Public Property ID As Integer = -1
             Public Property Name As String = ""
-            Public Property Address As New Address
+            Public Property Address As New Entities.Address
             Public Property Contacts As New ContactInformation
 
             Public Property TransportID As Integer = -1

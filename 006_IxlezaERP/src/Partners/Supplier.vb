@@ -130,7 +130,7 @@ Public Class Supplier
                         ' The delete always runs. When Configured is False, only the delete is
                         ' sent, and the supplier's warehouse rows are removed.
                         If value.Configured Then
-                            For Each config In value
+                            For Each config As SupplierWhsConfigItem In value
                                 .Append("INSERT INTO    SYSTEM_Kontakty_Dodavatele_Warehouses ")
                                 .Append("               (")
                                 .Append("               IDSupplier").Comma()
@@ -214,7 +214,7 @@ Public Class Supplier
                         ' The delete above covers every supplier for this assignment. Suppliers
                         ' missing from value, or not Configured, end up with no rows, and
                         ' GetStatus then reports them as Allowed.
-                        For Each config In value.Values
+                        For Each config As SupplierWhsConfig In value.Values
                             If config.Configured Then
                                 For Each item In config
                                     .Append("INSERT INTO    SYSTEM_Kontakty_Dodavatele_Warehouses ")

@@ -32,7 +32,7 @@ Namespace Documents.Invoices
         End Sub
 
         Public Property [Type] As Ixleza.ElvaLia.Documents.DocumentType = CType(-1, Ixleza.ElvaLia.Documents.DocumentType)
-        Public Property Number As String = ""
+        Public Overloads Property Number As String = ""
         Public Property NumberInternal As String = ""
         Public Property NumberPayment As String = ""
         Public Property PartnerID As Integer = -1
@@ -116,7 +116,7 @@ Namespace Documents.Invoices
             End Set
         End Property
 
-        Public Shared ReadOnly Property Number(ID As Integer) As String
+        Public Overloads Shared ReadOnly Property Number(ID As Integer) As String
             Get
                 Return Ixleza.ERP.Database.Values.DBValue_String(ID, Ixleza.ERP.Database.TablesForValues.DOKLADY, "Cislo_Dokladu", "")
             End Get

@@ -63,7 +63,7 @@ Namespace Documents.Invoices
 	DELETE		DOKLADY_Polozky 
 	WHERE		Je_Zaokrouhleni = 1 And 
 				ID_Doklad = " & DocumentID
-                    c.ExecuteNonQuery(SQLCore.CON_MAIN)
+                    c.ExecuteNonQuery()
                 Catch ex As Exception
                     Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
                 End Try
@@ -83,7 +83,7 @@ Namespace Documents.Invoices
                     ' Removes every VAT overview row of the document. Unlike ClearRoundingItems,
                     ' there is no DocumentID check.
                     c.CommandText = " DELETE DOKLADY_DPH WHERE ID_Doklad=" & DocumentID
-                    c.ExecuteNonQuery(SQLCore.CON_MAIN)
+                    c.ExecuteNonQuery()
                 Catch ex As Exception
                     Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
                 End Try
@@ -131,7 +131,7 @@ Namespace Documents.Invoices
 			DPHSazba=" & Numeric.ToSQLFormat(Item.VATRateValue) & ", 
 			ID_Doklad=" & DocumentID & " 
 	WHERE	ID = " & AddRow("DOKLADY_Polozky")
-                    c.ExecuteNonQuery(SQLCore.CON_MAIN)
+                    c.ExecuteNonQuery()
                 Catch ex As Exception
                     Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
                 End Try
@@ -218,7 +218,7 @@ Namespace Documents.Invoices
                     q.Append("			Castka_Cizi=" & c.AddParameter("Castka_Cizi", SqlDbType.Decimal, TotalForeign) & " ")
                     q.Append("	WHERE	ID=" & DocumentID)
                     c.CommandText = q.Text
-                    c.ExecuteNonQuery(SQLCore.CON_MAIN)
+                    c.ExecuteNonQuery()
                 Catch ex As Exception
                     Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
                 End Try

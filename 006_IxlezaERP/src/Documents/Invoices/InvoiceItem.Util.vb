@@ -8,7 +8,7 @@ Namespace Documents.Invoices
         ''' Reads or sets the owning document of item ID directly in DOKLADY_Polozky. The getter
         ''' passes -1 as the fallback for a missing row. Errors here are not caught.
         ''' </summary>
-        Public Shared Property IDDocument(ID As Integer) As Integer
+        Public Overloads Shared Property IDDocument(ID As Integer) As Integer
             Get
                 Using c As New SQLCommand("SELECT ID_Doklad FROM DOKLADY_Polozky with (nolock) WHERE ID=" & ID)
                     Return c.ScalarInt32(-1)

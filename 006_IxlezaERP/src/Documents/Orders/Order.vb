@@ -60,7 +60,7 @@ Public MustInherit Class Order(Of TOrder As IOrder(Of TOrder, TOrderAmount, TOrd
 		End Get
 	End Property
 
-	Public Shared ReadOnly Property Number(ByVal ID As Integer) As String
+	Public Overloads Shared ReadOnly Property Number(ByVal ID As Integer) As String
 		Get
 			Return Database.Values.DBValue_String(ID, Database.TablesForValues.OBJEDNAVKY, "Cislo_Objednavky", "")
 		End Get

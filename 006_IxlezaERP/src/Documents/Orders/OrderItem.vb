@@ -17,7 +17,7 @@ Namespace Documents.Orders
         ''' <summary>
         ''' Returns "---" on error so that log lines built from it can still be written.
         ''' </summary>
-        Public Shared ReadOnly Property Text(ID As Integer) As String
+        Public Overloads Shared ReadOnly Property Text(ID As Integer) As String
             Get
                 Try
                     Using cmd As New SQLCommand

@@ -13,7 +13,7 @@ Namespace Prices.Policy
 			Dim AreaList As New List(Of Integer)
 			AreaList.Add(-1)
 			Using cmd As New SQLCommand("SELECT ID from GLOBAL_PriceAreas with (nolock) ORDER BY ID")
-				For Each value In cmd.ExecuteList(Of Integer)
+				For Each value In cmd.ExecuteList()
 					If Not AreaList.Contains(value) Then AreaList.Add(value)
 				Next
 			End Using

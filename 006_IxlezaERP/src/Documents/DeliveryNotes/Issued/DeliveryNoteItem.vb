@@ -406,14 +406,14 @@ Namespace Documents.DeliveryNotes.Issued
                     sql &= vbNewLine
                     sql &= vbTab & "UPDATE" & vbTab & vbTab & "DOKLADY_Polozky " & vbNewLine
                     sql &= vbTab & "SET" & vbTab & vbTab & vbTab & vbNewLine
-                    sql &= vbTab & vbTab & vbTab & vbTab & "ID_Typ=" & DeliveryNoteItems.TypesOfItem.Item & ", " & vbNewLine
+                    sql &= vbTab & vbTab & vbTab & vbTab & "ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Zbozi) & ", " & vbNewLine
                     sql &= vbTab & vbTab & vbTab & vbTab & "ID_Prijemka=" & IDVydejka & ", " & vbNewLine
                     sql &= vbTab & vbTab & vbTab & vbTab & "ID_Doklad=" & -1 & ", " & vbNewLine
                     sql &= vbTab & vbTab & vbTab & vbTab & "ID_Doklad_2=" & IDDoklad2 & ", " & vbNewLine
                     sql &= vbTab & vbTab & vbTab & vbTab & "ID_DodaciList=" & -1 & ", " & vbNewLine
                     sql &= vbTab & vbTab & vbTab & vbTab & "ID_Produkt=" & IDProdukt & ", " & vbNewLine
                     sql &= vbTab & vbTab & vbTab & vbTab & "ID_SkladKarta=" & IDSkladKarta & ", " & vbNewLine
-                    sql &= vbTab & vbTab & vbTab & vbTab & "ID_DruhPohybu=" & Enums.DruhPohybuZbozi.VydejkaSkladu & ", " & vbNewLine
+                    sql &= vbTab & vbTab & vbTab & vbTab & "ID_DruhPohybu=" & CInt(Documents.DruhPohybu.Vydej) & ", " & vbNewLine
                     sql &= vbTab & vbTab & vbTab & vbTab & "ID_MJednotka=" & IDMJednotka & ", " & vbNewLine
                     sql &= vbTab & vbTab & vbTab & vbTab & "ID_Vyrobek=" & IDVyrobek & ", " & vbNewLine
                     sql &= vbTab & vbTab & vbTab & vbTab & "ID_PolozkaZdroj = " & IDParentItem & " , " & vbNewLine
@@ -653,7 +653,7 @@ Namespace Documents.DeliveryNotes.Issued
                     sql &= "SET "
                     sql &= "ID_Produkt = " & IDSluzba & ", "
                     sql &= "ID_Prijemka = " & IDVydejka & ", "
-                    sql &= "ID_DruhPohybu = " & Enums.DruhPohybuZbozi.VydejkaSkladu & ", "
+                    sql &= "ID_DruhPohybu = " & CInt(Documents.DruhPohybu.Vydej) & ", "
                     sql &= "ID_MJednotka = " & _mernaJednotkaZakladni & ", "
                     sql &= "ID_DPH = " & _vat.IDSazba & ", "
                     sql &= "ID_PolozkaZdroj = " & IDParentItem & " , "
@@ -710,7 +710,7 @@ Namespace Documents.DeliveryNotes.Issued
                     sql &= "DPHSazba = " & _vat.Sazba.ToSQLFormat & ", "
                     sql &= "Cena_MJ_Nakupni = 0.0, "
                     sql &= "Je_Zaokrouhleni = 0, "
-                    sql &= "ID_Typ = " & DeliveryNoteItems.TypesOfItem.ItemService & ", "
+                    sql &= "ID_Typ = " & CInt(ElvaLia.Documents.DocumentItemType.Sluzba) & ", "
                     sql &= "ID_Pripad = -1 "
                     sql &= "WHERE      ID=" & _ID
                     cmd.CommandText = sql
@@ -798,7 +798,7 @@ Namespace Documents.DeliveryNotes.Issued
                     sql &= "SET "
                     sql &= "ID_Produkt = " & -1 & ", "
                     sql &= "ID_Prijemka = " & IDVydejka & ", "
-                    sql &= "ID_DruhPohybu = " & Enums.DruhPohybuZbozi.VydejkaSkladu & ", "
+                    sql &= "ID_DruhPohybu = " & CInt(Documents.DruhPohybu.Vydej) & ", "
                     sql &= "ID_MJednotka = " & -1 & ", "
                     ' ID_ASTKarta receives the parent line's product ID.
                     sql &= "ID_ASTKarta = " & IDParentItemIDProdukt & " , "
@@ -858,7 +858,7 @@ Namespace Documents.DeliveryNotes.Issued
                     sql &= "DPHSazba = " & dphP.ToSQLFormat & ", "
                     sql &= "Cena_MJ_Nakupni = 0.0, "
                     sql &= "Je_Zaokrouhleni = 0, "
-                    sql &= "ID_Typ = " & DeliveryNoteItems.TypesOfItem.ItemOutText & ", "
+                    sql &= "ID_Typ = " & CInt(ElvaLia.Documents.DocumentItemType.Ostatni) & ", "
                     sql &= "ID_Pripad = -1 "
                     sql &= "WHERE      ID=" & _ID
                     cmd.CommandText = sql

@@ -86,7 +86,7 @@ Namespace Documents.DeliveryNotes.Received
         Public Shared Function CreateItem(ByVal IDPrijemka As Integer, ByVal IDProdukt As Integer, ByVal IDSkladKarta As Integer, ByVal IDMJednotka As Integer, ByVal Mnozstvi As Double, ByVal Poznamka As String, ByVal CenaMJ As Double, ByVal CenaMJPoSleve As Double, ByVal SlevaProcenta As Double) As Integer
             Using q As New SQLCommand
                 Try
-                    Dim Kurz As Double = Database.Values.DBValue_Double(IDPrijemka, Database.TablesForValues.DOKLADY_Prijemky, "Kurz", 1.0, False)
+                    Dim Kurz As Double = Database.Values.DBValue_Double(IDPrijemka, Database.TablesForValues.DOKLADY_Prijemky, "Kurz", 1.0)
                     If Kurz = 0.0 Then Kurz = 1.0
                     Dim Divide As Boolean = Config.Configuration(Of Config.Global.Currencies.Currency).O.RateDivide
                     Dim ToForeign = Function(v As Double) If(Divide, v * Kurz, v / Kurz)

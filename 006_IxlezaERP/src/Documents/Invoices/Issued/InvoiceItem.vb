@@ -24,7 +24,7 @@ Namespace Documents.Invoices.Issued
         ''' <summary>
         ''' A failed product lookup yields -1, which is passed on unchanged to CatalogItemProduct.
         ''' </summary>
-        Public Shared ReadOnly Property IDCatalogItem(ByVal ID As Integer) As Integer
+        Public Overloads Shared ReadOnly Property IDCatalogItem(ByVal ID As Integer) As Integer
             Get
                 Return CatalogItemProduct.IDCatalogItem(IDCatalogItemProduct(ID))
             End Get

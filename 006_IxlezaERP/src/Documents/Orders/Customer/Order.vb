@@ -1366,20 +1366,20 @@ Public Class Order
 					NewCenaMJPoSleve_Cizi = Math.Abs(NewCenaMJPoSleve_Cizi) * -1
 					NewCenaMJ_Cizi = Math.Abs(NewCenaMJ_Cizi) * -1
 				End If
-				strSQL &= "Cena_MJ = " & Utils.Numeric.ToSQLFormat(NewCenaMJ) & ", "
-				strSQL &= "Cena_MJ_Cizi = " & Utils.Numeric.ToSQLFormat(NewCenaMJ_Cizi) & ", "
-				strSQL &= "Cena_Celkem = " & Utils.Numeric.ToSQLFormat((NewCenaMJ * Math.Abs(MnozstviVObjednavce))) & ", "
-				strSQL &= "Cena_Celkem_Cizi = " & Utils.Numeric.ToSQLFormat((NewCenaMJ_Cizi * Math.Abs(MnozstviVObjednavce))) & ", "
-				strSQL &= "Cena_MJ_DPH = " & Utils.Numeric.ToSQLFormat(If(NeuvadejDPH = False, DPH.DPHCastka, 0)) & ", "
-				strSQL &= "Cena_MJ_PoSleve = " & Utils.Numeric.ToSQLFormat(NewCenaMJPoSleve) & ", "
-				strSQL &= "Cena_MJ_PoSleve_Cizi=" & Utils.Numeric.ToSQLFormat(NewCenaMJPoSleve_Cizi) & ", "
-				strSQL &= "Cena_Celkem_PoSleve = " & Utils.Numeric.ToSQLFormat(NewCenaMJPoSleve * Math.Abs(MnozstviVObjednavce)) & ", "
-				strSQL &= "Cena_Celkem_PoSleve_Cizi=" & Utils.Numeric.ToSQLFormat(NewCenaMJPoSleve_Cizi * Math.Abs(MnozstviVObjednavce)) & ", "
-				strSQL &= "Sleva_Procenta = " & Utils.Numeric.ToSQLFormat(oPriceCalc.DiscountPercent) & ", "
-				strSQL &= "Sleva_Castka = " & Utils.Numeric.ToSQLFormat((NewCenaMJ - NewCenaMJPoSleve) * Math.Abs(MnozstviVObjednavce)) & ", "
-				strSQL &= "Sleva_Castka_Cizi=" & Utils.Numeric.ToSQLFormat((NewCenaMJ_Cizi - NewCenaMJPoSleve_Cizi) * Math.Abs(MnozstviVObjednavce)) & ", "
+				strSQL &= "Cena_MJ = " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(NewCenaMJ) & ", "
+				strSQL &= "Cena_MJ_Cizi = " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(NewCenaMJ_Cizi) & ", "
+				strSQL &= "Cena_Celkem = " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat((NewCenaMJ * Math.Abs(MnozstviVObjednavce))) & ", "
+				strSQL &= "Cena_Celkem_Cizi = " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat((NewCenaMJ_Cizi * Math.Abs(MnozstviVObjednavce))) & ", "
+				strSQL &= "Cena_MJ_DPH = " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(If(NeuvadejDPH = False, DPH.DPHCastka, 0)) & ", "
+				strSQL &= "Cena_MJ_PoSleve = " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(NewCenaMJPoSleve) & ", "
+				strSQL &= "Cena_MJ_PoSleve_Cizi=" & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(NewCenaMJPoSleve_Cizi) & ", "
+				strSQL &= "Cena_Celkem_PoSleve = " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(NewCenaMJPoSleve * Math.Abs(MnozstviVObjednavce)) & ", "
+				strSQL &= "Cena_Celkem_PoSleve_Cizi=" & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(NewCenaMJPoSleve_Cizi * Math.Abs(MnozstviVObjednavce)) & ", "
+				strSQL &= "Sleva_Procenta = " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(oPriceCalc.DiscountPercent) & ", "
+				strSQL &= "Sleva_Castka = " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat((NewCenaMJ - NewCenaMJPoSleve) * Math.Abs(MnozstviVObjednavce)) & ", "
+				strSQL &= "Sleva_Castka_Cizi=" & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat((NewCenaMJ_Cizi - NewCenaMJPoSleve_Cizi) * Math.Abs(MnozstviVObjednavce)) & ", "
 				strSQL &= "ID_Mena=" & CInt(oPriceCalc.IDCurrencyForeign) & ", "
-				strSQL &= "Kurz=" & Utils.Numeric.ToSQLFormat(oPriceCalc.ExRate) & " "
+				strSQL &= "Kurz=" & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(oPriceCalc.ExRate) & " "
 				strSQL &= "WHERE ID=" & ID
 
 				cmd.CommandText = strSQL
@@ -1431,7 +1431,7 @@ Public Class Order
 				End If
 
 				If KurzZakaznika <> KurzZL Then
-					cmd.CommandText = "UPDATE OBJEDNAVKY SET Kurz=" & Utils.Numeric.ToSQLFormat(KurzZakaznika) & " WHERE ID=" & OrderID
+					cmd.CommandText = "UPDATE OBJEDNAVKY SET Kurz=" & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(KurzZakaznika) & " WHERE ID=" & OrderID
 					cmd.ExecuteNonQuery(SQLCommand.QueryReturnType.NoValue)
 				End If
 
@@ -1712,27 +1712,27 @@ Public Class Order
 
 			' The supplier block is the headquarters address of the system branch, and the bank
 			' account is picked for the given currency.
-			Dim addr As Adresa = Branch.HeadquartersAddress(SystemBranchID)
+			Dim addr As Adresa = Company.Branch.HeadquartersAddress(SystemBranchID)
 			Using cmd As New SQLCommand
 				cmd.CommandText = " 
 	UPDATE	OBJEDNAVKY 
-	Set		Adresa_DOD_Nazev='" & CorrectSQLString(addr.Nazev, 140) & "', 
-			Adresa_DOD_Ulice='" & CorrectSQLString(addr.AdrUlice, 100) & "', 
-			Adresa_DOD_Mesto='" & CorrectSQLString(addr.AdrMesto, 140) & "', 
-			Adresa_DOD_PSC='" & CorrectSQLString(addr.AdrPSC, 10) & "', 
-			Adresa_DOD_Okres='" & CorrectSQLString(addr.AdrOkres, 50) & "', 
-			Adresa_DOD_Kraj='" & CorrectSQLString(addr.AdrKraj, 30) & "', 
-			Adresa_DOD_Stat='" & CorrectSQLString(addr.AdrStat, 50) & "', 
-			Adresa_DOD_ICO='" & CorrectSQLString(addr.ICO, 20) & "', 
-			Adresa_DOD_DIC='" & CorrectSQLString(addr.DIC, 20) & "', 
-			Adresa_DOD_ICDPH='" & CorrectSQLString(addr.DIC2, 20) & "', 
-			DOD_Telefon='" & CorrectSQLString(addr.AdrTelefon, 30) & "', 
-			DOD_Fax='" & CorrectSQLString(addr.AdrFax, 30) & "', 
-			DOD_Mobil='" & CorrectSQLString(addr.AdrMobil, 30) & "', 
-			DOD_Email='" & CorrectSQLString(addr.AdrEmail, 60) & "', 
-			DOD_Www='" & CorrectSQLString(addr.AdrWww, 50) & "', 
-			DOD_Banka_Nazev='" & CorrectSQLString(Branch.BankAccount(SystemBranchID, CurrencyID).NazevBanky, 120) & "', 
-			DOD_Banka_Ucet='" & CorrectSQLString(Branch.BankAccount(SystemBranchID, CurrencyID).CisloUctuProTisk, 50) & "' 
+	Set		Adresa_DOD_Nazev='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.Nazev, 140) & "', 
+			Adresa_DOD_Ulice='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.AdrUlice, 100) & "', 
+			Adresa_DOD_Mesto='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.AdrMesto, 140) & "', 
+			Adresa_DOD_PSC='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.AdrPSC, 10) & "', 
+			Adresa_DOD_Okres='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.AdrOkres, 50) & "', 
+			Adresa_DOD_Kraj='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.AdrKraj, 30) & "', 
+			Adresa_DOD_Stat='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.AdrStat, 50) & "', 
+			Adresa_DOD_ICO='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.ICO, 20) & "', 
+			Adresa_DOD_DIC='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.DIC, 20) & "', 
+			Adresa_DOD_ICDPH='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.DIC2, 20) & "', 
+			DOD_Telefon='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.AdrTelefon, 30) & "', 
+			DOD_Fax='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.AdrFax, 30) & "', 
+			DOD_Mobil='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.AdrMobil, 30) & "', 
+			DOD_Email='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.AdrEmail, 60) & "', 
+			DOD_Www='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(addr.AdrWww, 50) & "', 
+			DOD_Banka_Nazev='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(Company.Branch.BankAccount(SystemBranchID, CurrencyID).NazevBanky, 120) & "', 
+			DOD_Banka_Ucet='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(Company.Branch.BankAccount(SystemBranchID, CurrencyID).CisloUctuProTisk, 50) & "' 
 	FROM	OBJEDNAVKY 
 	WHERE	ID = " & OrderID
 				cmd.ExecuteNonQuery()
@@ -1765,24 +1765,24 @@ Public Class Order
 			Using cmd As New SQLCommand
 				cmd.CommandText = " 
 	UPDATE	OBJEDNAVKY 
-	SET		Adresa_ODB_Nazev='" & CorrectSQLString(BillingInformation.GetCustomerName, 120) & "', 
-			Adresa_ODB_Ulice='" & CorrectSQLString(BillingInformation.Address.Street, 100) & "', 
-			Adresa_ODB_Mesto='" & CorrectSQLString(BillingInformation.Address.City, 140) & "', 
-			Adresa_ODB_PSC='" & CorrectSQLString(BillingInformation.Address.ZIPCode, 10) & "', 
-			Adresa_ODB_Okres='" & CorrectSQLString(BillingInformation.Address.District, 50) & "', 
-			Adresa_ODB_Kraj='" & CorrectSQLString(BillingInformation.Address.Region, 30) & "', 
-			Adresa_ODB_Stat='" & CorrectSQLString(BillingInformation.Address.State, 50) & "', 
+	SET		Adresa_ODB_Nazev='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.GetCustomerName, 120) & "', 
+			Adresa_ODB_Ulice='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.Address.Street, 100) & "', 
+			Adresa_ODB_Mesto='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.Address.City, 140) & "', 
+			Adresa_ODB_PSC='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.Address.ZIPCode, 10) & "', 
+			Adresa_ODB_Okres='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.Address.District, 50) & "', 
+			Adresa_ODB_Kraj='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.Address.Region, 30) & "', 
+			Adresa_ODB_Stat='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.Address.State, 50) & "', 
 			Adresa_ODB_IDStat=" & BillingInformation.Address.StateID & ", 
-			Adresa_ODB_ICO='" & CorrectSQLString(BillingInformation.CompanyInformation.Ico, 20) & "', 
-			Adresa_ODB_DIC='" & CorrectSQLString(BillingInformation.CompanyInformation.Dic, 20) & "', 
-			Adresa_ODB_ICDPH='" & CorrectSQLString(BillingInformation.CompanyInformation.Dic2, 20) & "', 
-			ODB_Telefon='" & CorrectSQLString(BillingInformation.ContactInformation.PhoneNumber, 30) & "', 
-			ODB_Fax='" & CorrectSQLString(BillingInformation.ContactInformation.FaxNumber, 30) & "', 
-			ODB_Mobil='" & CorrectSQLString(BillingInformation.ContactInformation.PhoneNumber2, 30) & "', 
-			ODB_Email='" & CorrectSQLString(BillingInformation.ContactInformation.Email, 60) & "', 
-			ODB_Www='" & CorrectSQLString(BillingInformation.ContactInformation.WebAddress, 50) & "', 
-			ODB_Banka_Nazev='" & CorrectSQLString(BillingInformation.CompanyInformation.BankAccount.NazevBanky, 120) & "', 
-			ODB_Banka_Ucet='" & CorrectSQLString(BillingInformation.CompanyInformation.BankAccount.Ucet_Kompletni, 50) & "' 
+			Adresa_ODB_ICO='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.CompanyInformation.Ico, 20) & "', 
+			Adresa_ODB_DIC='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.CompanyInformation.Dic, 20) & "', 
+			Adresa_ODB_ICDPH='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.CompanyInformation.Dic2, 20) & "', 
+			ODB_Telefon='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.ContactInformation.PhoneNumber, 30) & "', 
+			ODB_Fax='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.ContactInformation.FaxNumber, 30) & "', 
+			ODB_Mobil='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.ContactInformation.PhoneNumber2, 30) & "', 
+			ODB_Email='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.ContactInformation.Email, 60) & "', 
+			ODB_Www='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.ContactInformation.WebAddress, 50) & "', 
+			ODB_Banka_Nazev='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.CompanyInformation.BankAccount.NazevBanky, 120) & "', 
+			ODB_Banka_Ucet='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(BillingInformation.CompanyInformation.BankAccount.Ucet_Kompletni, 50) & "' 
 	FROM	OBJEDNAVKY 
 	WHERE	ID = " & OrderID
 
@@ -1817,21 +1817,21 @@ Public Class Order
 				' cleared on every write.
 				cmd.CommandText = " 
 	UPDATE	OBJEDNAVKY 
-	SET		Adresa_PRJ_Nazev='" & CorrectSQLString(DeliveryInformation.CompanyName, 120) & "', 
-			Adresa_PRJ_Ulice='" & CorrectSQLString(DeliveryInformation.Address.Street, 100) & "', 
-			Adresa_PRJ_Mesto='" & CorrectSQLString(DeliveryInformation.Address.City, 140) & "', 
-			Adresa_PRJ_PSC='" & CorrectSQLString(DeliveryInformation.Address.ZIPCode, 10) & "', 
-			Adresa_PRJ_Okres='" & CorrectSQLString(DeliveryInformation.Address.District, 50) & "', 
-			Adresa_PRJ_Kraj='" & CorrectSQLString(DeliveryInformation.Address.Region, 30) & "', 
-			Adresa_PRJ_Stat='" & CorrectSQLString(DeliveryInformation.Address.State, 50) & "', 
+	SET		Adresa_PRJ_Nazev='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.CompanyName, 120) & "', 
+			Adresa_PRJ_Ulice='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.Address.Street, 100) & "', 
+			Adresa_PRJ_Mesto='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.Address.City, 140) & "', 
+			Adresa_PRJ_PSC='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.Address.ZIPCode, 10) & "', 
+			Adresa_PRJ_Okres='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.Address.District, 50) & "', 
+			Adresa_PRJ_Kraj='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.Address.Region, 30) & "', 
+			Adresa_PRJ_Stat='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.Address.State, 50) & "', 
 			Adresa_PRJ_IDStat=" & DeliveryInformation.Address.StateID & ", 
 			Adresa_PRJ_ICO='', 
 			Adresa_PRJ_DIC='', 
-			PRJ_Telefon='" & CorrectSQLString(DeliveryInformation.ContactInformation.PhoneNumber, 30) & "', 
-			PRJ_Fax='" & CorrectSQLString(DeliveryInformation.ContactInformation.FaxNumber, 30) & "', 
-			PRJ_Mobil='" & CorrectSQLString(DeliveryInformation.ContactInformation.PhoneNumber2, 30) & "', 
-			PRJ_Email='" & CorrectSQLString(DeliveryInformation.ContactInformation.Email, 60) & "', 
-			PRJ_Www='" & CorrectSQLString(DeliveryInformation.ContactInformation.WebAddress, 50) & "', 
+			PRJ_Telefon='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.ContactInformation.PhoneNumber, 30) & "', 
+			PRJ_Fax='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.ContactInformation.FaxNumber, 30) & "', 
+			PRJ_Mobil='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.ContactInformation.PhoneNumber2, 30) & "', 
+			PRJ_Email='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.ContactInformation.Email, 60) & "', 
+			PRJ_Www='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(DeliveryInformation.ContactInformation.WebAddress, 50) & "', 
 			PRJ_Banka_Nazev='', 
 			PRJ_Banka_Ucet='' 
 	FROM	OBJEDNAVKY 

@@ -180,7 +180,7 @@ Namespace Documents.Orders.Customer
                 Dim itemIDs As List(Of Integer) = OrderItem.GetIDsByOrderIDs(Me.Keys.ToList)
                 Dim itemList As New OrderItemList(itemIDs, Options.ItemsParams)
                 itemList.Process()
-                For Each item In itemList.Values
+                For Each item As OrderItem In itemList.Values
                     ' If an item's OrderID is not a key here, this raises. The handler below logs
                     ' it, and the remaining items are not attached.
                     Me(item.OrderID).Items.Add(item)
