@@ -48,7 +48,7 @@ Namespace Partners
             Me._IDPartnerUser = IDPartnerUser
             Me._IDBranch = Partner.SystemBranchID(IDPartnerBranch)
             Me._IDPartnerCurrency = Partner.IDCurrency(IDPartner)
-            Me._Country = PartnerSubsidiary.Address.IDCountry(IDPartnerBranch)
+            Me._Country = Partner.IDCountry(IDPartnerBranch)
             Me._Warehouses = Customer.AssignedWarehouses.Load(IDPartnerBranch)
             Me._WarehousesExternal = Customer.WarehousesExternal(IDPartnerBranch)
             Me._DeliveryTimesOptions = New CatalogItemDeliveryOptionsConfiguration(IDPartnerBranch)
