@@ -28,7 +28,7 @@ Namespace Catalogs
 		Public Property Source As ArticleSource = ArticleSource.Unknown
 
 		Private CatalogItem As Products.CatalogItem = Nothing
-		Private TecDocItem As Article = Nothing
+		Private TecDocItem As Ixleza.ElvaLia.Data.TecDOC.Articles.Article = Nothing
 		Private OEMItem As OEMArticle = Nothing
 		Private TecDocItemIsBackward As Boolean = False
 
@@ -219,7 +219,7 @@ Namespace Catalogs
 			End Get
 		End Property
 
-		Public ReadOnly Property ArticleTecDoc As Article
+		Public ReadOnly Property ArticleTecDoc As Ixleza.ElvaLia.Data.TecDOC.Articles.Article
 			Get
 				Return TecDocItem
 			End Get
@@ -240,7 +240,7 @@ Namespace Catalogs
 		''' item. In that case Name, Code, BrandName and AdditionalName ignore the parts-database
 		''' data.
 		''' </summary>
-		Public Sub SetItemTCD(ByVal Item As Article, ByVal Backward As Boolean)
+		Public Sub SetItemTCD(ByVal Item As Ixleza.ElvaLia.Data.TecDOC.Articles.Article, ByVal Backward As Boolean)
 			TecDocItem = Item
 			TecDocItemIsBackward = Backward
 		End Sub
@@ -408,9 +408,9 @@ Namespace Catalogs
 		''' Catalogue, parts-database and OEM documents are concatenated in that order, and
 		''' duplicates are kept.
 		''' </summary>
-		Public ReadOnly Property Documents As List(Of ArticleDocument)
+		Public ReadOnly Property Documents As List(Of ElvaLia.Catalogs.ArticleDocument)
 			Get
-				Dim list As New List(Of ArticleDocument)
+				Dim list As New List(Of ElvaLia.Catalogs.ArticleDocument)
 				If CatalogItem IsNot Nothing Then
 					For Each item In CatalogItem.Documents
 						list.Add(item)
@@ -430,9 +430,9 @@ Namespace Catalogs
 				Return list
 			End Get
 		End Property
-		Public ReadOnly Property Documents(ByVal Category As DocumentCategory) As List(Of ArticleDocument)
+		Public ReadOnly Property Documents(ByVal Category As DocumentCategory) As List(Of ElvaLia.Catalogs.ArticleDocument)
 			Get
-                Dim list As New List(Of ArticleDocument)
+                Dim list As New List(Of ElvaLia.Catalogs.ArticleDocument)
 				If CatalogItem IsNot Nothing Then
 					For Each item In CatalogItem.Documents(Category)
 						list.Add(item)
@@ -472,9 +472,9 @@ Namespace Catalogs
 		''' <summary>
 		''' Same order as Documents, limited to DocumentCategory.Image.
 		''' </summary>
-		Public ReadOnly Property Images As List(Of ArticleDocument)
+		Public ReadOnly Property Images As List(Of ElvaLia.Catalogs.ArticleDocument)
 			Get
-				Dim list As New List(Of ArticleDocument)
+				Dim list As New List(Of ElvaLia.Catalogs.ArticleDocument)
 				If CatalogItem IsNot Nothing Then
 					For Each item In CatalogItem.Documents(DocumentCategory.Image)
 						list.Add(item)

@@ -3,6 +3,7 @@ Imports Ixleza.ERP.Database
 Imports Ixleza.ERP.General.Confirmation
 Imports Ixleza.ERP.Logistics.Map
 Imports ConfirmationState = Ixleza.ElvaLia.General.Confirmation.ConfirmationState
+Imports MethodResponseStatus = Ixleza.ElvaLia.General.Confirmation.MethodResponseStatus
 Imports Ixleza.ElvaLia
 Imports Ixleza.ElvaLia.Logistics
 Imports Ixleza.ElvaLia.Partners
@@ -763,7 +764,7 @@ Public Class Connector
                             Document.CurrencyCode = reader("RoutePlanItemCurrencyCode").ToString().Trim()
                             Document.LogisticMovementType = CType(reader("DocItemLogisticMovementType").ToString.ToInt32(-1), Ixleza.ElvaLia.Logistics.LogisticMovementType)
                             Document.DocumentOfDelivery = CType(reader("DocItemDocGroupType").ToString.ToInt32(-1), Ixleza.ElvaLia.Logistics.DocumentOfDelivery)
-                            Document.PaymentMethod = CType(reader("DocItemDocGroupPaymentID").ToString.ToInt32(-1), Ixleza.ElvaLia.Culture.PaymentMethods)
+                            Document.PaymentMethod = CType(reader("DocItemDocGroupPaymentID").ToString.ToInt32(-1), Ixleza.ERP.Payments.PaymentMethods)
                             Document.ConfirmationStatus = reader("RoutePlanItemConfirmationStatus").ToString().ToInt32(-1)
                             Document.ConfirmationNote = reader("RoutePlanItemConfirmationNote").ToString().Trim()
                             Document.ConfirmationDate = reader("RoutePlanItemConfirmationDate")

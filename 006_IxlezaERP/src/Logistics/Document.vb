@@ -37,7 +37,7 @@ Namespace Logistics
         Property DocumentOfDeliveryText As String
 
         <DataMember>
-        Property PaymentMethod As PaymentMethods
+        Property PaymentMethod As Payments.PaymentMethods
         <DataMember(EmitDefaultValue:=False)>
         Property PaymentMethodText As String
         <DataMember(EmitDefaultValue:=False)>
@@ -82,7 +82,7 @@ Namespace Logistics
         ''' The items list is stored by reference, so later changes made through the caller's list
         ''' show in this document.
         ''' </summary>
-        Public Sub New(_RouteTargetID As Integer, _RouteItemID As Integer, _ID As Integer, _DocID As Integer, _LogisticMovementType As LogisticMovementType, _LogisticMovementTypeText As String, _DocumentOfDelivery As DocumentOfDelivery, _DocumentOfDeliverytext As String, _PaymentMethod As PaymentMethods, _PaymentMethodText As String, _DocNumber As String, _Price As Double, _Cost As Double, _CurrencyID As Integer, _CurrencyCode As String, _ConfirmationID As Integer, _ConfirmationType As Integer, _ConfirmationStatus As Integer, _ConfirmationNote As String, _ConfirmationDate As Date, _ConfirmationSolution As String, _Note As String, _Items As List(Of DocumentItem))
+        Public Sub New(_RouteTargetID As Integer, _RouteItemID As Integer, _ID As Integer, _DocID As Integer, _LogisticMovementType As LogisticMovementType, _LogisticMovementTypeText As String, _DocumentOfDelivery As DocumentOfDelivery, _DocumentOfDeliverytext As String, _PaymentMethod As Payments.PaymentMethods, _PaymentMethodText As String, _DocNumber As String, _Price As Double, _Cost As Double, _CurrencyID As Integer, _CurrencyCode As String, _ConfirmationID As Integer, _ConfirmationType As Integer, _ConfirmationStatus As Integer, _ConfirmationNote As String, _ConfirmationDate As Date, _ConfirmationSolution As String, _Note As String, _Items As List(Of DocumentItem))
             RouteTargetID = _RouteTargetID
             RouteItemID = _RouteItemID
             ID = _ID
@@ -112,7 +112,7 @@ Namespace Logistics
         ''' Same as the constructor above but without items, so Items stays Nothing until set.
         ''' Callers must check for Nothing before enumerating.
         ''' </summary>
-        Public Sub New(_RouteTargetID As Integer, _RouteItemID As Integer, _ID As Integer, _DocID As Integer, _LogisticMovementType As LogisticMovementType, _LogisticMovementTypeText As String, _DocumentOfDelivery As DocumentOfDelivery, _DocumentOfDeliverytext As String, _PaymentMethod As PaymentMethods, _PaymentMethodText As String, _DocNumber As String, _Price As Double, _Cost As Double, _CurrencyID As Integer, _CurrencyCode As String, _ConfirmationID As Integer, _ConfirmationType As Integer, _ConfirmationStatus As Integer, _ConfirmationNote As String, _ConfirmationDate As Date, _ConfirmationSolution As String, _Note As String)
+        Public Sub New(_RouteTargetID As Integer, _RouteItemID As Integer, _ID As Integer, _DocID As Integer, _LogisticMovementType As LogisticMovementType, _LogisticMovementTypeText As String, _DocumentOfDelivery As DocumentOfDelivery, _DocumentOfDeliverytext As String, _PaymentMethod As Payments.PaymentMethods, _PaymentMethodText As String, _DocNumber As String, _Price As Double, _Cost As Double, _CurrencyID As Integer, _CurrencyCode As String, _ConfirmationID As Integer, _ConfirmationType As Integer, _ConfirmationStatus As Integer, _ConfirmationNote As String, _ConfirmationDate As Date, _ConfirmationSolution As String, _Note As String)
             RouteTargetID = _RouteTargetID
             RouteItemID = _RouteItemID
             ID = _ID
