@@ -38,7 +38,7 @@ Partial Public Class ICustomerCreditInfo
             ' The basic language restores the recorded originals instead of loading a translation.
             ' If Translate runs before Text ever changed, the originals are still empty and the
             ' labels are blanked.
-            If BasicLanguage Is ActiveLanguage Then
+            If BasicLanguage = ActiveLanguage Then
                 Text = OriginValueText
                 TextCreditBefore = OriginValueTextCreditBefore
                 TextDebtsNonOverdue = OriginValueTextDebtsNonOverdue

@@ -43,6 +43,8 @@ Public Class IForm
   Public Event CommHistory(sender As Object, e As EventArgs)
   ''' <summary>The header's window menu asked for the notification history.</summary>
   Public Event NotificationHistory(sender As Object, e As EventArgs)
+  ''' <summary>The unlock button of the header's message panel was pressed.</summary>
+  Public Event UnlockRequest(sender As Object, e As EventArgs)
 #End Region
 
   Public Sub New()
@@ -219,6 +221,10 @@ Public Class IForm
 
   Public Sub RaiseNotificationHistoryEvent()
     RaiseEvent NotificationHistory(Me, EventArgs.Empty)
+  End Sub
+
+  Public Sub RaiseUnlockRequest()
+    RaiseEvent UnlockRequest(Me, EventArgs.Empty)
   End Sub
 #End Region
 

@@ -100,7 +100,7 @@ Public Class IFormDialogPanel
 
 #End Region
 
-    Public ReadOnly Property PriorityLevel As Integer
+    Public ReadOnly Property PriorityLevel As Integer Implements IDockingArea.PriorityLevel
         Get
             Return 1000
         End Get

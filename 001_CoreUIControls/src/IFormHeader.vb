@@ -1279,7 +1279,7 @@ Public Class IFormHeader
 
 #Region " Keyboard shortcuts "
 
-  Public ReadOnly Property PriorityLevel As Integer Implements IKeyboardShortcutInterface.PriorityLevel
+  Public ReadOnly Property PriorityLevel As Integer Implements IKeyboardShortcutInterface.PriorityLevel, Infragistics.Win.UltraWinDock.IDockingArea.PriorityLevel
     Get
       Return 1000
     End Get

@@ -347,7 +347,7 @@ Public Class ITimeline
     ''' </summary>
     Private Sub ITimeline_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         For Each Item In Me.Items
-            Item.HoveredElement = Item.Item(e.Location)
+            Item.HoveredElement = Item.ElementFromPoint(e.Location)
         Next
 
         Me.Invalidate()
@@ -367,7 +367,7 @@ Public Class ITimeline
     ''' </summary>
     Private Sub ITimeline_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         For Each Item In Me.Items
-            Item.PressedElement = Item.Item(e.Location)
+            Item.PressedElement = Item.ElementFromPoint(e.Location)
 
             If Item.PressedElement <> ITimelineItemElements._none Then
                 ' Translation Mode
@@ -393,7 +393,7 @@ Public Class ITimeline
 
             For Each Item In Me.Items
                 'See if this is pressed on a button
-                If Item.Item(e.Location) = ITimelineItemElements.Button Then
+                If Item.ElementFromPoint(e.Location) = ITimelineItemElements.Button Then
                     'Here were take action. We assume this control is used as a workflow indicator and process-management system.
 
                     ProcessItem(Item)
