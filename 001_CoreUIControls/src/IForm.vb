@@ -67,7 +67,7 @@ Public Class IForm
 
   ''' <summary>Table of the record the window shows, for the change log (ICS).</summary>
   <Category("ICS")>
-  Public Property ICSRecordType As Ixleza.ERP.Database.Tables
+  Public Property ICSRecordType As Ixleza.ERP.Database.Tables = Ixleza.ERP.Database.Tables._NA
 
   ''' <summary>The header offers the change log of the record (ID, ICSRecordType).</summary>
   <Category("ICS"), DefaultValue(False)>
@@ -178,7 +178,7 @@ Public Class IForm
 #End Region
 
 #Region " Window configuration "
-  ''' <summary>Applies the stored layout for this screen size, if one is stored.</summary>
+  ''' <summary>Applies the stored layout for this screen size, if one is stored (a minimized state is not restored).</summary>
   Public Sub WindowConfigLoad()
     Dim cfg As New IFormConfiguration
     Persistence.WindowLayout.ConfigurationLoad(ConfigurationKey, ScreenSize, cfg)
@@ -186,8 +186,8 @@ Public Class IForm
       Me.StartPosition = FormStartPosition.Manual
       Me.Size = cfg.Size
       Me.Location = cfg.Location
+      If cfg.State <> FormWindowState.Minimized Then Me.WindowState = cfg.State
     End If
-    If cfg.State <> FormWindowState.Minimized Then Me.WindowState = cfg.State
   End Sub
 
   ''' <summary>Stores the current layout for this screen size.</summary>
