@@ -65,16 +65,20 @@ Public Class IMDIFormCaption_Blue
     MyBase.OnPaint(e)
   End Sub
 
+  ''' <summary>The form whose Text is drawn while Caption is empty; it repaints the bar when its Text changes.</summary>
+  Private WithEvents CaptionForm As Form
+
   Protected Overrides Sub OnParentChanged(e As EventArgs)
     MyBase.OnParentChanged(e)
-    Dim f = FindForm()
-    If f IsNot Nothing Then
-      RemoveHandler f.TextChanged, AddressOf ParentForm_TextChanged
-      AddHandler f.TextChanged, AddressOf ParentForm_TextChanged
-    End If
+    CaptionForm = FindForm()
   End Sub
 
-  Private Sub ParentForm_TextChanged(sender As Object, e As EventArgs)
+  Protected Overrides Sub OnHandleCreated(e As EventArgs)
+    MyBase.OnHandleCreated(e)
+    CaptionForm = FindForm()
+  End Sub
+
+  Private Sub CaptionForm_TextChanged(sender As Object, e As EventArgs) Handles CaptionForm.TextChanged
     If iCaption = "" Then Invalidate()
   End Sub
 
