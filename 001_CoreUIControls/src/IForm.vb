@@ -143,20 +143,8 @@ Public Class IForm
 
   Protected Overrides Sub OnShown(e As EventArgs)
     iIsShown = True
-    If Not DesignMode Then ValidateLicences(Me)
+    If Not DesignMode Then LicenceValidation.ValidateLicences(Me)
     MyBase.OnShown(e)
-  End Sub
-
-  ''' <summary>
-  ''' Lets every licence-dependent control on the form hide itself when the session's licence does
-  ''' not reach it (ILicenceDependent.ValidateLicenceLevel needs created controls, so this runs
-  ''' once the form is shown).
-  ''' </summary>
-  Public Shared Sub ValidateLicences(Container As Control)
-    For Each c As Control In Container.Controls
-      If TypeOf c Is ILicenceDependent Then CType(c, ILicenceDependent).ValidateLicenceLevel()
-      If c.HasChildren Then ValidateLicences(c)
-    Next
   End Sub
 
   Private Sub ApplyStartOverrides()

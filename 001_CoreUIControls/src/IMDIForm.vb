@@ -16,6 +16,11 @@ Public Class IMDIForm
     Me.Size = New Size(1024, 700)
   End Sub
 
+  Protected Overrides Sub OnShown(e As EventArgs)
+    If Not DesignMode Then LicenceValidation.ValidateLicences(Me)
+    MyBase.OnShown(e)
+  End Sub
+
   ''' <summary>First control of type T docked directly on the form, or Nothing.</summary>
   Protected Function FindSection(Of T As Class)() As T
     For Each c As Control In Me.Controls
