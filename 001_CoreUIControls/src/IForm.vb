@@ -43,6 +43,8 @@ Public Class IForm
   Public Event CommHistory(sender As Object, e As EventArgs)
   ''' <summary>The header's window menu asked for the notification history.</summary>
   Public Event NotificationHistory(sender As Object, e As EventArgs)
+  ''' <summary>The unlock button of the header's message panel was pressed.</summary>
+  Public Event UnlockRequest(sender As Object, e As EventArgs)
 #End Region
 
   Public Sub New()
@@ -65,7 +67,7 @@ Public Class IForm
 
   ''' <summary>Table of the record the window shows, for the change log (ICS).</summary>
   <Category("ICS")>
-  Public Property ICSRecordType As Ixleza.ERP.Database.Tables
+  Public Property ICSRecordType As Ixleza.ERP.Database.Tables = Ixleza.ERP.Database.Tables._NA
 
   ''' <summary>The header offers the change log of the record (ID, ICSRecordType).</summary>
   <Category("ICS"), DefaultValue(False)>
@@ -141,20 +143,8 @@ Public Class IForm
 
   Protected Overrides Sub OnShown(e As EventArgs)
     iIsShown = True
-    If Not DesignMode Then ValidateLicences(Me)
+    If Not DesignMode Then LicenceValidation.ValidateLicences(Me)
     MyBase.OnShown(e)
-  End Sub
-
-  ''' <summary>
-  ''' Lets every licence-dependent control on the form hide itself when the session's licence does
-  ''' not reach it (ILicenceDependent.ValidateLicenceLevel needs created controls, so this runs
-  ''' once the form is shown).
-  ''' </summary>
-  Public Shared Sub ValidateLicences(Container As Control)
-    For Each c As Control In Container.Controls
-      If TypeOf c Is ILicenceDependent Then CType(c, ILicenceDependent).ValidateLicenceLevel()
-      If c.HasChildren Then ValidateLicences(c)
-    Next
   End Sub
 
   Private Sub ApplyStartOverrides()
@@ -176,7 +166,7 @@ Public Class IForm
 #End Region
 
 #Region " Window configuration "
-  ''' <summary>Applies the stored layout for this screen size, if one is stored.</summary>
+  ''' <summary>Applies the stored layout for this screen size, if one is stored (a minimized state is not restored).</summary>
   Public Sub WindowConfigLoad()
     Dim cfg As New IFormConfiguration
     Persistence.WindowLayout.ConfigurationLoad(ConfigurationKey, ScreenSize, cfg)
@@ -184,8 +174,8 @@ Public Class IForm
       Me.StartPosition = FormStartPosition.Manual
       Me.Size = cfg.Size
       Me.Location = cfg.Location
+      If cfg.State <> FormWindowState.Minimized Then Me.WindowState = cfg.State
     End If
-    If cfg.State <> FormWindowState.Minimized Then Me.WindowState = cfg.State
   End Sub
 
   ''' <summary>Stores the current layout for this screen size.</summary>
@@ -219,6 +209,10 @@ Public Class IForm
 
   Public Sub RaiseNotificationHistoryEvent()
     RaiseEvent NotificationHistory(Me, EventArgs.Empty)
+  End Sub
+
+  Public Sub RaiseUnlockRequest()
+    RaiseEvent UnlockRequest(Me, EventArgs.Empty)
   End Sub
 #End Region
 
