@@ -457,6 +457,28 @@ Public Module TypeExtensions
     End Function
 
     ''' <summary>
+    ''' Cyrillic letters written in Latin letters, then normalized like NxNormalize, so Cyrillic
+    ''' text can be searched with Latin keys: "Москва" gives "Moskva".
+    ''' </summary>
+    <Runtime.CompilerServices.Extension>
+    Public Function CyrilicToLatin(Value As String) As String
+        Const Cyrillic As String = "абвгдеёжзийклмнопрстуфхцчшщъыьэюяіїєґў"
+        Dim Latin() As String = {"a", "b", "v", "g", "d", "e", "e", "zh", "z", "i", "y", "k", "l", "m", "n", "o", "p", "r", "s", "t", "u", "f", "h", "ts", "ch", "sh", "sht", "a", "y", "", "e", "yu", "ya", "i", "yi", "ye", "g", "u"}
+        Dim sb As New StringBuilder
+        For Each c As Char In If(Value, "")
+            Dim i = Cyrillic.IndexOf(Char.ToLowerInvariant(c))
+            If i < 0 Then
+                sb.Append(c)
+            ElseIf Char.IsUpper(c) AndAlso Latin(i).Length > 0 Then
+                sb.Append(Char.ToUpperInvariant(Latin(i)(0))).Append(Latin(i).Substring(1))
+            Else
+                sb.Append(Latin(i))
+            End If
+        Next
+        Return sb.ToString.NxNormalize
+    End Function
+
+    ''' <summary>
     ''' Prevede ciselnou hodnotu na jeji ceske vyjadreni
     ''' </summary>
     <System.Runtime.CompilerServices.Extension()>
@@ -1184,6 +1206,10 @@ Public Module TypeExtensions
     <Runtime.CompilerServices.Extension>
     Public Function ToSQLFormat(num As Double, RoundDigits As Integer) As String
         Return SQLClient.Utils.Numeric.ToSQLFormat(num, RoundDigits)
+    End Function
+    <Runtime.CompilerServices.Extension>
+    Public Function ToSQLFormat(num As Integer) As String
+        Return SQLClient.Utils.Numeric.ToSQLFormat(num)
     End Function
 
     ''' <summary>

@@ -13,5 +13,7 @@ Namespace Documents
         Public Property Amount As TDocumentAmount Implements IDocument(Of TDocumentAmount, TDocumentItem, TDocumentItemAmount).Amount
         Public Property AmountSubcustomer As TDocumentAmount Implements IDocument(Of TDocumentAmount, TDocumentItem, TDocumentItemAmount).AmountSubcustomer
         Public Property Items As New List(Of TDocumentItem) Implements IDocument(Of TDocumentAmount, TDocumentItem, TDocumentItemAmount).Items
+        Public Property Status As DocumentStatus = DocumentStatus.Unknown
+        Public Property Note As String = ""
     End Class
 End Namespace

@@ -134,3 +134,15 @@ Namespace SQLClient
         End Function
     End Class
 End Namespace
+
+Namespace Data
+    ''' <summary>
+    ''' Kinds of statement callers name when they run one; the kind does not change how it runs.
+    ''' </summary>
+    Public Enum SQLNonQueryType
+        Insert = 1
+    End Enum
+    Public Enum CommandQueryType
+        DELETE = 1
+    End Enum
+End Namespace

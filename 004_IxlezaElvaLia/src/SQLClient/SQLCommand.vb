@@ -946,9 +946,9 @@ Namespace SQLClient
 
 
                 Select Case SqlDbType
-                    Case Data.SqlDbType.NVarChar
+                    Case SqlDbType.NVarChar
                         _cm.Parameters.Item(Name).Value = Utils.Strings.CorrectSQLStringRaw(CStr(Value), Size)
-                    Case Data.SqlDbType.DateTime, Data.SqlDbType.Date
+                    Case SqlDbType.DateTime, SqlDbType.Date
                         ' Nothing, DBNull and a date with zero ticks (the default DateTime) are
                         ' all sent as NULL.
                         _cm.Parameters.Item(Name).Value = If(Value IsNot Nothing AndAlso Value IsNot DBNull.Value AndAlso CDate(Value).Ticks = 0, DBNull.Value, If(Value IsNot Nothing AndAlso Value IsNot DBNull.Value, Value, DBNull.Value))

@@ -11,6 +11,7 @@ Namespace Culture.ExRates
         <Description("Kalkulace nákupní ceny")> BuyPriceCalculation = 2
         <Description("Prodejní faktura")> SellInvoice = 10
         <Description("Prodejní faktura (DPH)")> SellInvoiceVAT = 11
+        <Description("Zálohová faktura")> AdvancesInvoices = 12
         <Description("Prodejní cena")> SellPriceCalculation = 100
         <Description("Konkurenční cena")> ConcurencyPriceCalculation = 120
         <Description("Platba")> Payment = 500
