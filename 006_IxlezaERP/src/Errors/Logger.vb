@@ -21,7 +21,7 @@ Namespace Errors
             Return LogEx(ex, method, "", False)
         End Function
 
-        Public Shared Function LogEx(ex As Exception, method As MethodBase, AdditionalInfo As String, SuppressUI As Boolean) As Exception
+        Public Shared Function LogEx(ex As Exception, method As MethodBase, Optional AdditionalInfo As String = "", Optional SuppressUI As Boolean = False) As Exception
 
             ' Trigger messages are swapped for a translated SQLTriggerException, and callers get
             ' that new exception back.
