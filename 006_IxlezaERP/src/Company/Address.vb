@@ -23,8 +23,8 @@ Namespace Company
         Public Property District As String = ""
         Public Property Region As String = ""
         Public Property PostalCode As String = ""
-        Public Property Country As Countries = Countries.Bulgaria
-        Public Property DefaultLanguage As Languages = Languages.Bulgarian
+        Public Property Country As Countries = Countries.BG
+        Public Property DefaultLanguage As Languages = Languages.bg
         Public Property Phone As String = ""
         Public Property Mobil As String = ""
         Public Property Email As String = ""

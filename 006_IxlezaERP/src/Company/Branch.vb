@@ -201,7 +201,7 @@ Namespace Company
 							myBankAccount.Mena = ""
 							myBankAccount.JeHlavni = True
 							myBankAccount.JePlatny = True
-							myBankAccount.VolbyTisku = ElvaLia.Banking.BankAccountPrintingOptions.PrintingSet
+							myBankAccount.VolbyTisku = ElvaLia.Banking.BankAccountPrintingOptions.TisknoutUcet
 							myBankAccount.num_BLZ = ""
 							myBankAccount.num_IBAN = ""
 							myBankAccount.num_Swift = ""

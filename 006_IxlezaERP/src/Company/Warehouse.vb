@@ -51,10 +51,10 @@ Namespace Company
                 Dim createdId As Integer = CInt(Database.Table.AddRow("PROVOZOVNY_CIS_Sklady"))
 
                 Using cmd As New SQLCommand
-                    cmd.CommandText = "UPDATE         PROVOZOVNY_CIS_Sklady SET            Name='" & Utils.Strings.CorrectSQLString(Name, 100) &
-                        "',                Number='" & Utils.Strings.CorrectSQLString(No, 50) &
-                        "',                Popis='" & Utils.Strings.CorrectSQLString("", 500) &
-                        "',                NameEshop='" & Utils.Strings.CorrectSQLString("", 30) &
+                    cmd.CommandText = "UPDATE         PROVOZOVNY_CIS_Sklady SET            Name='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(Name, 100) &
+                        "',                Number='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(No, 50) &
+                        "',                Popis='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 500) &
+                        "',                NameEshop='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 30) &
                         "',                ID_Level= 1 ,                ID_Parent= -1 ,                ID_Provozovna= " & Session.Info.IDProvozovna &
                         ",                ID_Stredisko=" & IDBranch &
                         ",                EshopView=" & 1 &

@@ -85,15 +85,15 @@ Namespace Partners
 
         Public Shared Property IDMainWarehouse(ID As Integer) As Integer
             Get
-                Using sqlC As New SQLCommand
+                Using sqlC As New ElvaLia.SQLClient.SQLCommand
                     sqlC.CommandText = "SELECT Eshop_IDSklad  from SYSTEM_Kontakty WHERE ID=" & ID
                     Return sqlC.ScalarInt32(-1)
                 End Using
             End Get
             Set(value As Integer)
-                Using sql As New SQLCommand
+                Using sql As New ElvaLia.SQLClient.SQLCommand
                     sql.CommandText = "UPDATE SYSTEM_Kontakty  SET Eshop_IDSklad = " & value & " WHERE ID=" & ID
-                    sql.ExecuteNonQuery(SQLCommand.SQLCommandLogType.nouzeSobota77daysAgoAfter730)
+                    sql.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.SQLCommandLogType.nouzeSobota77daysAgoAfter730)
                 End Using
             End Set
         End Property
@@ -210,7 +210,7 @@ Namespace Partners
                 If IDPartner < 1 Then Return PaymentMethod
                 Dim Query As String = "SELECT IDPrefferedPayment FROM SYSTEM_Kontakty_Settings with (nolock) WHERE IDPartner=" & IDPartner
                 Try
-                    Using m As New SQLCommand(Query)
+                    Using m As New ElvaLia.SQLClient.SQLCommand(Query)
                         PaymentMethod = m.ScalarInt32()
                         If PaymentMethod > 0 Then Return PaymentMethod
                     End Using
@@ -220,9 +220,9 @@ Namespace Partners
             Set(value As Payments.PaymentMethods)
                 If IDPartner > 0 Then
                     Try
-                        Using m As New SQLCommand
+                        Using m As New ElvaLia.SQLClient.SQLCommand
                             m.CommandText = "IF EXISTS (SELECT * FROM SYSTEM_Kontakty_Settings WHERE IDPartner=" & IDPartner & ") BEGIN UPDATE SYSTEM_Kontakty_Settings SET IDPrefferedPayment=" & value & "  WHERE IDPartner=" & IDPartner & " END ELSE       BEGIN INSERT INTO SYSTEM_Kontakty_Settings (IDPrefferedPayment,IDPartner) SELECT " & value & " , " & IDPartner & " END "
-                            m.ExecuteNonQuery(SQLCommand.SQLCommandLogType.nouzeSobota77daysAgoAfter730)
+                            m.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.SQLCommandLogType.nouzeSobota77daysAgoAfter730)
                         End Using
                     Catch ex As Exception : Throw ex : End Try
                 End If
@@ -319,7 +319,7 @@ Namespace Partners
 
                     Dim CustomerPaymentType As Payments.PaymentTypes = PaymentType(IDCustomer)
 
-                    Using m As New SQLCommand
+                    Using m As New ElvaLia.SQLClient.SQLCommand
                         m.CommandText = ""
                         m.CommandText &= vbNewLine & "Declare @IDCustomer Int =  " & IDCustomerBranch & " "
                         m.CommandText &= vbNewLine & "Declare @IDBranch Int =  " & IDBranch & " "
@@ -477,7 +477,7 @@ Namespace Partners
         Public Shared Property PaymentType(ID As Integer) As Payments.PaymentTypes
             Get
                 Try
-                    Using SQLcmd As New SQLCommand("SELECT VychoziFormaUhrady from SYSTEM_Kontakty with (nolock) where ID=" & ID)
+                    Using SQLcmd As New ElvaLia.SQLClient.SQLCommand("SELECT VychoziFormaUhrady from SYSTEM_Kontakty with (nolock) where ID=" & ID)
                         Dim i As Integer = SQLcmd.ScalarInt32(0)
                         If i <> 0 Then
                             Return CType(i, Payments.PaymentTypes)
@@ -487,15 +487,15 @@ Namespace Partners
                 Catch ex As Exception : Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod) : Return Payments.PaymentTypes.CashOnly : End Try
             End Get
             Set(value As Payments.PaymentTypes)
-                Using m As New SQLCommand("UPDATE SYSTEM_Kontakty SET VychoziFormaUhrady=" & CType(value, Integer) & " where ID=" & ID)
-                    m.ExecuteNonQuery(SQLCommand.SQLCommandLogType.nouzeSobota77daysAgoAfter730)
+                Using m As New ElvaLia.SQLClient.SQLCommand("UPDATE SYSTEM_Kontakty SET VychoziFormaUhrady=" & CType(value, Integer) & " where ID=" & ID)
+                    m.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.SQLCommandLogType.nouzeSobota77daysAgoAfter730)
                 End Using
             End Set
         End Property
 
         Public Shared Property Coordinates(ID As Integer) As Coordinates
             Get
-                Using Com As New SQLCommand
+                Using Com As New ElvaLia.SQLClient.SQLCommand
                     Try
                         Dim P As New Coordinates
                         If ID <= 0 Then Return P
@@ -520,7 +520,7 @@ Namespace Partners
                 End Using
             End Get
             Set(value As Coordinates)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         If value IsNot Nothing AndAlso value.IsNothing = False Then
                             m.CommandText = "UPDATE SYSTEM_Kontakty SET GPSLat='" & value.Lat.Value.ToString(Globalization.CultureInfo.InvariantCulture) & "', GPSLon='" & value.Lng.Value.ToString(Globalization.CultureInfo.InvariantCulture) & "' WHERE ID=" & ID
@@ -533,13 +533,13 @@ Namespace Partners
 
         Public Shared Property BonusPointsType(IDPartner As Integer) As BonusPointsTypes
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = "SELECT BonusPointsType FROM SYSTEM_Kontakty_Settings with (nolock) WHERE IDPartner=" & IDPartner
                     Return CType(m.ScalarInt32(0), BonusPointsTypes)
                 End Using
             End Get
             Set(value As BonusPointsTypes)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = "IF EXISTS (SELECT * FROM SYSTEM_Kontakty_Settings with (nolock) WHERE IDPartner=" & IDPartner & ") BEGIN UPDATE SYSTEM_Kontakty_Settings SET BonusPointsType=" & value & "  WHERE IDPartner=" & IDPartner & " END ELSE       BEGIN INSERT INTO SYSTEM_Kontakty_Settings (BonusPointsType,IDPartner) SELECT " & value & " , " & IDPartner & " END    "
                     m.ExecuteNonQuery()
                 End Using
@@ -548,13 +548,13 @@ Namespace Partners
 
         Public Shared Property BonusPointsProfilID(IDPartner As Integer) As Integer
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = "SELECT BonusPointsProfil FROM SYSTEM_Kontakty_Settings with (nolock) WHERE IDPartner=" & IDPartner
                     Return m.ScalarInt32(0)
                 End Using
             End Get
             Set(value As Integer)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = "IF EXISTS (SELECT * FROM SYSTEM_Kontakty_Settings with (nolock) WHERE IDPartner=" & IDPartner & ") BEGIN UPDATE SYSTEM_Kontakty_Settings SET BonusPointsProfil=" & value & "  WHERE IDPartner=" & IDPartner & " END ELSE       BEGIN INSERT INTO SYSTEM_Kontakty_Settings (BonusPointsProfil,IDPartner) SELECT " & value & " , " & IDPartner & " END    "
                     m.ExecuteNonQuery()
                 End Using
@@ -600,7 +600,7 @@ Namespace Partners
                         l.Add([Event], True)
                     End If
                 Next
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = vbCrLf &
                         vbTab & "SELECT" & vbTab & vbTab & "isnull(GLOBAL_Notifications_EventsForPartners.EventID, -1)" & vbTab & vbTab & "EventID, " & vbCrLf &
                         vbTab & vbTab & vbTab & vbTab & "isnull(GLOBAL_Notifications_EventsForPartners.Enabled, 0)" & vbTab & vbTab & "Enabled " & vbCrLf &
@@ -629,7 +629,7 @@ Namespace Partners
 
         Public Shared Property CustomOrderInfo(IDPartner As Integer, TransportID As Integer, TryWithoutTransport As Boolean) As Documents.Orders.Customer.CustomOrders.CustomOrderInfo
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         If TransportID > 0 Then
                             m.CommandText = " " & vbCrLf &
@@ -663,7 +663,7 @@ Namespace Partners
                 End Using
             End Get
             Set(value As Documents.Orders.Customer.CustomOrders.CustomOrderInfo)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         If TransportID > 0 Then
                             If value.IsSet Then
@@ -716,7 +716,7 @@ Namespace Partners
 
         Public Shared Property CustomOrderAllow(IDPartner As Integer, TransportID As Integer, OrderType As Documents.Orders.Customer.DruhObjednavky) As Boolean
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         Dim OrderTypeSuffix As String = ""
                         Select Case OrderType
@@ -754,7 +754,7 @@ Namespace Partners
                 End Using
             End Get
             Set(value As Boolean)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         Dim OrderTypeSuffix As String = ""
                         Select Case OrderType
@@ -818,7 +818,7 @@ Namespace Partners
 
         Public Shared Property CustomOrderIDAlternativeStock(IDPartner As Integer, TransportID As Integer, OrderType As Documents.Orders.Customer.DruhObjednavky) As Integer
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         Dim OrderTypeSuffix As String = ""
                         Select Case OrderType
@@ -857,7 +857,7 @@ Namespace Partners
             End Get
 
             Set(value As Integer)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         Dim OrderTypeSuffix As String = ""
                         Select Case OrderType
@@ -920,7 +920,7 @@ Namespace Partners
 
         Public Shared Property CustomOrderTakeBO(IDPartner As Integer, TransportID As Integer, OrderType As Documents.Orders.Customer.DruhObjednavky) As Boolean
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         Dim OrderTypeSuffix As String = ""
                         Select Case OrderType
@@ -958,7 +958,7 @@ Namespace Partners
                 End Using
             End Get
             Set(value As Boolean)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         Dim OrderTypeSuffix As String = ""
                         Select Case OrderType
@@ -1022,7 +1022,7 @@ Namespace Partners
 
         Public Shared Property CustomOrderIDTransport(IDPartner As Integer, TransportID As Integer, OrderType As Documents.Orders.Customer.DruhObjednavky) As Integer
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         Dim OrderTypeSuffix As String = ""
                         Select Case OrderType
@@ -1061,7 +1061,7 @@ Namespace Partners
             End Get
 
             Set(value As Integer)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         Dim OrderTypeSuffix As String = ""
                         Select Case OrderType
@@ -1149,7 +1149,7 @@ Namespace Partners
 
         Public Shared ReadOnly Property ParentPartnerID(ID As Integer) As Integer
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         m.CommandText = "SELECT ISNULL(ID_Materska, -1) from SYSTEM_KONTAKTY WHERE ID=" & ID
                         Dim i As Integer = m.ScalarInt32()
@@ -1165,7 +1165,7 @@ Namespace Partners
 
         Public Shared ReadOnly Property ParentPartnerBranchID(ID As Integer) As Integer
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Try
                         m.CommandText = "SELECT ISNULL(ID_MaterskaDodAdresa, -1) from SYSTEM_KONTAKTY WHERE ID = @ID"
                         m.AddParameter("@ID", SqlDbType.Int, ID)
@@ -1200,7 +1200,7 @@ Namespace Partners
         Public Shared Property Rating(ID_Kontakt As Integer) As String
             Get
                 Try
-                    Using m As New SQLCommand
+                    Using m As New ElvaLia.SQLClient.SQLCommand
                         m.CommandText = "SELECT Rating FROM SYSTEM_Kontakty_CustomInfo with (nolock) where ID_Kontakt=" & ID_Kontakt
                         Return m.ScalarString().Trim
                     End Using
@@ -1208,7 +1208,7 @@ Namespace Partners
             End Get
             Set(value As String)
                 Try
-                    Using m As New SQLCommand
+                    Using m As New ElvaLia.SQLClient.SQLCommand
                         m.CommandText = "SELECT Count(ID) FROM SYSTEM_Kontakty_CustomInfo with (nolock) WHERE ID_Kontakt=" & ID_Kontakt
                         If m.ScalarInt32(0) = 1 Then
                             m.CommandText = "UPDATE SYSTEM_Kontakty_CustomInfo SET Rating=@Rating WHERE ID_Kontakt=" & ID_Kontakt
@@ -1225,7 +1225,7 @@ Namespace Partners
 
         Public Shared Property KreditPoSplatnosti(IDPartner As Integer) As Double
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = "SELECT KreditPoSplatnosti FROM SYSTEM_Kontakty with (nolock) where ID=" & IDPartner
                     If m.Read Then
                         If m.ReadInt32("KreditPoSplatnosti") > 0 Then
@@ -1240,7 +1240,7 @@ Namespace Partners
             End Get
 
             Set(value As Double)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = "UPDATE SYSTEM_Kontakty SET KreditPoSplatnosti=" & Numeric.ToSQLFormat(value) & " where ID=" & IDPartner
                     m.ExecuteNonQuery()
                 End Using
@@ -1249,14 +1249,14 @@ Namespace Partners
 
         Public Shared Property KreditToleranceDny(IDPartner As Integer) As Integer
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = "SELECT KreditTolerancePo FROM SYSTEM_Kontakty with (nolock) where ID=" & IDPartner
                     Return m.ScalarInt32(0)
                 End Using
             End Get
 
             Set(value As Integer)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = "UPDATE SYSTEM_Kontakty SET KreditTolerancePo=" & value & " where ID=" & IDPartner
                     m.ExecuteNonQuery()
                 End Using
@@ -1265,7 +1265,7 @@ Namespace Partners
 
         Public Shared Property KreditPredSplatnosti(IDPartner As Integer) As Double
             Get
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = "SELECT KreditPredSplatnosti FROM SYSTEM_Kontakty with (nolock) where ID=" & IDPartner
                     If m.Read Then
                         If m.ReadInt32("KreditPredSplatnosti") > 0 Then
@@ -1280,7 +1280,7 @@ Namespace Partners
             End Get
 
             Set(value As Double)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = "UPDATE SYSTEM_Kontakty SET KreditPredSplatnosti=" & Numeric.ToSQLFormat(value) & " where ID=" & IDPartner
                     m.ExecuteNonQuery()
                 End Using
@@ -1297,7 +1297,7 @@ Namespace Partners
                     If NewCreditToleranceOverdueDays > 0 Then
                         RozhodkyDatum = NewCreditToleranceOverdueDays
                     End If
-                    Using m As New SQLCommand
+                    Using m As New ElvaLia.SQLClient.SQLCommand
                         Dim sql As New Text.StringBuilder
                         sql.AppendLine("DECLARE @IDs TABLE (ID INT)")
                         sql.AppendLine("INSERT INTO @IDs (ID)")
@@ -1308,7 +1308,7 @@ Namespace Partners
                         sql.AppendLine("        AND [ID_Kontakt] = " & IDPartner)
                         sql.AppendLine("        AND [UCT_Rok] >= Year(Getdate()) - 4")
                         sql.AppendLine("        AND Dateadd(Day, " & RozhodkyDatum & ", [Datum_Splatnost]) <= Getdate()")
-                        sql.AppendLine("        AND Datum >= isnull(" & Utils.DateTime.ToSQLDate(Config.Configuration(Of Config.Global.Documents.Output).O.DebtsStartDate) & ",'01.01.2000 00:00:00')")
+                        sql.AppendLine("        AND Datum >= isnull(" & Ixleza.ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(Config.Configuration(Of Config.Global.Documents.Output).O.DebtsStartDate) & ",'01.01.2000 00:00:00')")
                         'True count of invoices
                         sql.AppendLine("SELECT  Count(IDs.[ID]) AS Neuhrazen")
                         'End True count of invoices
@@ -1335,7 +1335,7 @@ Namespace Partners
                 Dim CM As New Credit(True)
                 Try
                     If IDPartner < 1 Then Return CM
-                    Using m As New SQLCommand
+                    Using m As New ElvaLia.SQLClient.SQLCommand
                         m.CommandText = " SELECT sum(cDoklady) - sum (cUhrady) as Zbyva FROM ( SELECT isnull(DOKLADY.Castka,0.0) as cDoklady, isnull(DOKLADY_Uhrady.Castka,0.0) as cUhrady FROM (SELECT ID FROM DOKLADY with (nolock) where ID_TypDokladu=2 AND ID_Kontakt=" & IDPartner & " AND UCT_Rok>= Year(GetDate()) - 4 AND Datum_Splatnost>GetDate() AND ID <> " & NezapocitavatIDFaktura & ") C_DOKLADY LEFT JOIN (SELECT ID, Castka FROM DOKLADY with (nolock)) DOKLADY                                                      ON C_DOKLADY.ID=DOKLADY.ID LEFT OUTER JOIN (SELECT ID_Doklad, SUM(Castka) as Castka,SUM(Castka_Cizi) as Castka_Cizi FROM (SELECT * FROM DOKLADY_Uhrady with (nolock)) DOKLADY_Uhrady GROUP BY ID_Doklad ) DOKLADY_Uhrady  ON C_DOKLADY.ID=DOKLADY_Uhrady.ID_Doklad where abs(isnull(DOKLADY.Castka,0.00) - isnull(DOKLADY_Uhrady.Castka,0.0)) > 0.009 ) DTBL"
                         CM.DebtsBefore = m.ScalarDouble()
                         m.CommandText = " SELECT sum(cDoklady) - sum (cUhrady) as Zbyva FROM ( SELECT isnull(DOKLADY.Castka,0.0) as cDoklady, isnull(DOKLADY_Uhrady.Castka,0.0) as cUhrady FROM (SELECT ID FROM DOKLADY with (nolock) where ID_TypDokladu=2 AND ID_Kontakt=" & IDPartner & " AND UCT_Rok>= Year(GetDate()) - 4 AND Datum_Splatnost<GetDate() AND ID <> " & NezapocitavatIDFaktura & ") C_DOKLADY LEFT JOIN (SELECT ID, Castka FROM DOKLADY with (nolock)) DOKLADY                                                      ON C_DOKLADY.ID=DOKLADY.ID LEFT OUTER JOIN (SELECT ID_Doklad, SUM(Castka) as Castka,SUM(Castka_Cizi) as Castka_Cizi FROM (SELECT * FROM DOKLADY_Uhrady with (nolock)) DOKLADY_Uhrady GROUP BY ID_Doklad ) DOKLADY_Uhrady  ON C_DOKLADY.ID=DOKLADY_Uhrady.ID_Doklad where abs(isnull(DOKLADY.Castka,0.00) - isnull(DOKLADY_Uhrady.Castka,0.0)) > 0.009 ) DTBL"
@@ -1394,7 +1394,7 @@ Namespace Partners
                         End If
                     End If
 
-                    Using m As New SQLCommand
+                    Using m As New ElvaLia.SQLClient.SQLCommand
                         m.CommandText = " " & vbCrLf &
                             vbTab & "SELECT" & vbTab & "Sum(Zbyva " & UsingExRate & ") AS Zbyva " & vbCrLf &
                             vbTab & "FROM" & vbTab & "(" & vbTab & "SELECT" & vbTab & vbTab & "isnull(DOKLADY.Castka, 0.0) - isnull(DOKLADY_Uhrady.Castka, 0.0) as Zbyva, " & vbCrLf &
@@ -1405,7 +1405,7 @@ Namespace Partners
                             New String(vbTab(0), 9) & "AND ID_Kontakt=" & IDPartner & " " & vbCrLf &
                             New String(vbTab(0), 9) & "AND UCT_Rok>= Year(GetDate()) - 4 " & vbCrLf &
                             New String(vbTab(0), 9) & "AND DATEADD(Day," & RozhodkyDatum & ",Datum_Splatnost)>GetDate() " & vbCrLf &
-                            New String(vbTab(0), 9) & "AND Datum >= isnull(" & Utils.DateTime.ToSQLDate(Config.Configuration(Of Config.Global.Documents.Output).O.DebtsStartDate) & ",'01.01.2000 00:00:00') " & vbCrLf &
+                            New String(vbTab(0), 9) & "AND Datum >= isnull(" & Ixleza.ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(Config.Configuration(Of Config.Global.Documents.Output).O.DebtsStartDate) & ",'01.01.2000 00:00:00') " & vbCrLf &
                             New String(vbTab(0), 7) & ") DOKLADY " & vbCrLf &
                             vbTab & vbTab & vbTab & vbTab & "LEFT JOIN" & vbTab & "(" & vbTab & "SELECT" & vbTab & vbTab & "ID_Doklad, " & vbCrLf &
                             New String(vbTab(0), 11) & "SUM(Castka) as Castka " & vbCrLf &
@@ -1428,7 +1428,7 @@ Namespace Partners
                             New String(vbTab(0), 9) & "AND ID_Kontakt=" & IDPartner & " " & vbCrLf &
                             New String(vbTab(0), 9) & "AND UCT_Rok>= Year(GetDate()) - 4 " & vbCrLf &
                             New String(vbTab(0), 9) & "AND DATEADD(Day," & RozhodkyDatum & ",Datum_Splatnost)<=GetDate() " & vbCrLf &
-                            New String(vbTab(0), 9) & "AND Datum >=isnull(" & Utils.DateTime.ToSQLDate(Config.Configuration(Of Config.Global.Documents.Output).O.DebtsStartDate) & ",'01.01.2000 00:00:00') " & vbCrLf &
+                            New String(vbTab(0), 9) & "AND Datum >=isnull(" & Ixleza.ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(Config.Configuration(Of Config.Global.Documents.Output).O.DebtsStartDate) & ",'01.01.2000 00:00:00') " & vbCrLf &
                             New String(vbTab(0), 7) & ") DOKLADY " & vbCrLf &
                             vbTab & vbTab & vbTab & vbTab & "LEFT JOIN" & vbTab & "(" & vbTab & "SELECT" & vbTab & vbTab & "ID_Doklad, " & vbCrLf &
                             New String(vbTab(0), 11) & "SUM(Castka) as Castka " & vbCrLf &
@@ -1452,7 +1452,7 @@ Namespace Partners
                             New String(vbTab(0), 7) & "AND Isnull(Zapujcka,0)=0 " & vbCrLf &
                             New String(vbTab(0), 7) & "AND ID_Typ=2 " & vbCrLf &
                             New String(vbTab(0), 7) & "AND Je_Interni !=1 " & vbCrLf &
-                            New String(vbTab(0), 7) & "AND Datum >= isnull(" & Utils.DateTime.ToSQLDate(Config.Configuration(Of Config.Global.Documents.Output).O.DebtsStartDate) & ",'01.01.2000 00:00:00') " & vbCrLf &
+                            New String(vbTab(0), 7) & "AND Datum >= isnull(" & Ixleza.ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(Config.Configuration(Of Config.Global.Documents.Output).O.DebtsStartDate) & ",'01.01.2000 00:00:00') " & vbCrLf &
                             vbTab & vbTab & vbTab & vbTab & ") Vydejky " & vbCrLf &
                             vbTab & "LEFT JOIN" & vbTab & "(" & vbTab & "SELECT" & vbTab & vbTab & "ID_Prijemka as ID_Vydejka, " & vbCrLf &
                             New String(vbTab(0), 8) & "Sum (Cena_Celkem_PoSleve + Cena_Celkem_DPH) as Cena " & vbCrLf &
@@ -1668,7 +1668,7 @@ Namespace Partners
 
             Public Shared Function Load(IDPartner As Integer) As APIAccess
                 Dim a As New APIAccess(IDPartner)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     m.CommandText = "SELECT WsExportInvoices, WsExportDeliveryNotes, WsImportOrders  FROM SYSTEM_Kontakty with (nolock) WHERE ID=" & IDPartner
                     If m.Read Then
                         With a
@@ -1689,7 +1689,7 @@ Namespace Partners
             End Sub
 
             Public Shared Sub Update(a As APIAccess)
-                Using m As New SQLCommand
+                Using m As New ElvaLia.SQLClient.SQLCommand
                     Dim q As New Database.Query
                     With q
                         .Append("UPDATE" & vbTab & vbTab & "SYSTEM_Kontakty ")
@@ -1699,7 +1699,7 @@ Namespace Partners
                         .Append("WHERE" & vbTab & vbTab & "ID = " & a.IDPartner)
                     End With
                     m.CommandText = q.Text
-                    m.ExecuteNonQuery(SQLCommand.SQLCommandLogType.nouzeSobota77daysAgoAfter730)
+                    m.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.SQLCommandLogType.nouzeSobota77daysAgoAfter730)
                 End Using
             End Sub
 
@@ -1738,14 +1738,14 @@ Namespace Partners
 
             Public Shared Function Load(IDCustomer As Integer) As AssignedWarehouses
                 Dim IDMainWhs As Integer = Customer.IDMainWarehouse(IDCustomer)
-                If IDMainWhs = -1 Then IDMainWhs = Warehouse.IDHlavniSkladStrediska(Partner.SystemBranchID(IDCustomer))
+                If IDMainWhs = -1 Then IDMainWhs = Company.Warehouse.IDHlavniSkladStrediska(Partner.SystemBranchID(IDCustomer))
                 Return Load(IDCustomer, IDMainWhs)
             End Function
 
             Public Shared Function Load(IDCustomer As Integer, IDMainWhs As Integer) As AssignedWarehouses
                 Dim l As New AssignedWarehouses(IDCustomer, IDMainWhs)
                 If IDCustomer > 0 Then
-                    Using m As New SQLCommand
+                    Using m As New ElvaLia.SQLClient.SQLCommand
                         Dim q As New Database.Query
                         With q
                             .Append("SELECT" & vbTab & vbTab & "*  ")
@@ -1772,7 +1772,7 @@ Namespace Partners
 
             Public Shared Sub Update(w As AssignedWarehouses)
                 Try
-                    Using m As New SQLCommand
+                    Using m As New ElvaLia.SQLClient.SQLCommand
                         Dim q As New Database.Query
                         With q
                             .Append("DELETE SYSTEM_Kontakty_AllowWarehouse WHERE IDPartner=" & w.IDPartner)
@@ -1892,7 +1892,7 @@ Namespace Partners
 
             Public Overrides Sub Load(IDPartner As Integer)
                 Try
-                    Using m As New SQLCommand
+                    Using m As New ElvaLia.SQLClient.SQLCommand
                         m.CommandText = "SELECT VAL_I, VAL_N from PARTNER_SETTINGS with (nolock) where PARTNER_ID=" & IDPartner & " and SET_ID = " & PropertyID & " "
                         If m.Read Then
                             Status = m.ReadEnum(Of ExtendedServiceStatus)("VAL_I", ExtendedServiceStatus.Inherit)
@@ -1904,7 +1904,7 @@ Namespace Partners
 
             Public Overrides Sub Save(IDPartner As Integer)
                 Try
-                    Using m As New SQLCommand
+                    Using m As New ElvaLia.SQLClient.SQLCommand
                         m.CommandText = "IF NOT EXISTS(SELECT * FROM PARTNER_SETTINGS " &
                                          "with (nolock) WHERE  SET_ID= " & PropertyID & " AND PARTNER_ID= " & IDPartner & ") BEGIN " &
                                          "INSERT INTO PARTNER_SETTINGS (SET_ID,PARTNER_ID ,VAL_I) " &

@@ -163,7 +163,7 @@ Namespace Partners
 
 					' The update runs in its own transaction. Errors are only logged, and the
 					' caller is not told.
-					sqlcmd.ExecuteNonQuery(TransactionCreate.Yes)
+					sqlcmd.ExecuteNonQuery()
 				End Using
 			Catch ex As Exception
 				ERP.Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)

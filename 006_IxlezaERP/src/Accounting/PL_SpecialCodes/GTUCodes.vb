@@ -39,11 +39,11 @@ Public Class GTUCodes
 					SQLCommand.CommandText = "
  IF EXISTS(select ID from DOKLADY_CustomInfo with(nolock) where ID_Doklad = " & IDDoklad & ") 
      BEGIN 
-         UPDATE DOKLADY_CustomInfo SET GTUCodes = '" & Utils.Strings.CorrectSQLString(value, 400) & "' WHERE ID_Doklad = " & IDDoklad & " 
+         UPDATE DOKLADY_CustomInfo SET GTUCodes = '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "' WHERE ID_Doklad = " & IDDoklad & " 
      END 
  ELSE 
      BEGIN 
-         INSERT INTO DOKLADY_CustomInfo(ID, ID_Doklad, GTUCodes) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_CustomInfo)+1, " & IDDoklad & ", '" & Utils.Strings.CorrectSQLString(value, 400) & "') 
+         INSERT INTO DOKLADY_CustomInfo(ID, ID_Doklad, GTUCodes) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_CustomInfo)+1, " & IDDoklad & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
      END "
 					SQLCommand.ExecuteNonQuery(5)
 				End Using

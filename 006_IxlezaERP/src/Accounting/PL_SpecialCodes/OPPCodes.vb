@@ -236,11 +236,11 @@ Public Class OPPCodes
                             SQLCommand.CommandText = "
  IF EXISTS(select ID from DOKLADY_CustomInfo with(nolock) where ID_Doklad = " & ID & ") 
      BEGIN 
-         UPDATE DOKLADY_CustomInfo SET OPPCodes = '" & Utils.Strings.CorrectSQLString(value, 400) & "' WHERE ID_Doklad = " & ID & " 
+         UPDATE DOKLADY_CustomInfo SET OPPCodes = '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "' WHERE ID_Doklad = " & ID & " 
      END 
  ELSE 
      BEGIN 
-         INSERT INTO DOKLADY_CustomInfo(ID, ID_Doklad, OPPCodes) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_CustomInfo)+1, " & ID & ", '" & Utils.Strings.CorrectSQLString(value, 400) & "') 
+         INSERT INTO DOKLADY_CustomInfo(ID, ID_Doklad, OPPCodes) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_CustomInfo)+1, " & ID & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
      END "
                             SQLCommand.ExecuteNonQuery(5)
                         ' Supplier and customer codes are two columns of one partner row, so
@@ -249,22 +249,22 @@ Public Class OPPCodes
                             SQLCommand.CommandText = "
  IF EXISTS(select ID from SYSTEM_Kontakty_CustomInfo with(nolock) where ID_Kontakt = " & ID & ") 
      BEGIN 
-         UPDATE SYSTEM_Kontakty_CustomInfo SET OPPCodes_Supplier = '" & Utils.Strings.CorrectSQLString(value, 400) & "' WHERE ID_Kontakt = " & ID & " 
+         UPDATE SYSTEM_Kontakty_CustomInfo SET OPPCodes_Supplier = '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "' WHERE ID_Kontakt = " & ID & " 
      END 
  ELSE 
      BEGIN 
-         INSERT INTO SYSTEM_Kontakty_CustomInfo(ID, ID_Kontakt, OPPCodes_Supplier) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SYSTEM_Kontakty_CustomInfo)+1, " & ID & ", '" & Utils.Strings.CorrectSQLString(value, 400) & "') 
+         INSERT INTO SYSTEM_Kontakty_CustomInfo(ID, ID_Kontakt, OPPCodes_Supplier) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SYSTEM_Kontakty_CustomInfo)+1, " & ID & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
      END "
                             SQLCommand.ExecuteNonQuery(5)
                         Case TableType.PARTNERS_CUSTOMER
                             SQLCommand.CommandText = "
  IF EXISTS(select ID from SYSTEM_Kontakty_CustomInfo with(nolock) where ID_Kontakt = " & ID & ") 
      BEGIN 
-         UPDATE SYSTEM_Kontakty_CustomInfo SET OPPCodes_Customer = '" & Utils.Strings.CorrectSQLString(value, 400) & "' WHERE ID_Kontakt = " & ID & " 
+         UPDATE SYSTEM_Kontakty_CustomInfo SET OPPCodes_Customer = '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "' WHERE ID_Kontakt = " & ID & " 
      END 
  ELSE 
      BEGIN 
-         INSERT INTO SYSTEM_Kontakty_CustomInfo(ID, ID_Kontakt, OPPCodes_Customer) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SYSTEM_Kontakty_CustomInfo)+1, " & ID & ", '" & Utils.Strings.CorrectSQLString(value, 400) & "') 
+         INSERT INTO SYSTEM_Kontakty_CustomInfo(ID, ID_Kontakt, OPPCodes_Customer) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SYSTEM_Kontakty_CustomInfo)+1, " & ID & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
      END "
                             SQLCommand.ExecuteNonQuery(5)
                     End Select

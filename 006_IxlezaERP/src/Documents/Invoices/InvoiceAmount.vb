@@ -126,11 +126,11 @@ Namespace Documents.Invoices
 			Cena_MJ_DPH_Cizi=" & Numeric.ToSQLFormat(Item.PriceVATForeign) & ", 
 			Cena_Celkem_PoSleve_Cizi=" & Numeric.ToSQLFormat(Item.PriceWithoutVATForeign) & ", 
 			Cena_Celkem_DPH_Cizi=" & Numeric.ToSQLFormat(Item.PriceVATForeign) & ", 
-			Nazev_2=" & c.AddParameter("Nazev_2", SqlDbType.NVarChar, Translation.Translator.TranslateObject(Account.Translations.ROUNDING)) & " , 
-			ID_DPH=" & Accounting.VATRate.GetDPHIDByValue(Item.VATRateValue, IDBranch) & ", 
+			Nazev_2=" & c.AddParameter("Nazev_2", SqlDbType.NVarChar, Translation.EnumExtenstion.Translate(Texts.Rounding)) & " , 
+			ID_DPH=" & Accounting.VATRate.GetDPHIDByValue(Item.VATRateValue, Invoice.IDBranch(DocumentID)) & ", 
 			DPHSazba=" & Numeric.ToSQLFormat(Item.VATRateValue) & ", 
 			ID_Doklad=" & DocumentID & " 
-	WHERE	ID = " & AddRow("DOKLADY_Polozky")
+	WHERE	ID = " & Database.Table.AddRow("DOKLADY_Polozky")
                     c.ExecuteNonQuery()
                 Catch ex As Exception
                     Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)

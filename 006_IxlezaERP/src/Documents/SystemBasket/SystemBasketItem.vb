@@ -214,10 +214,10 @@ Namespace Documents.SystemBasket
                         ' VAT and foreign with VAT) of this product's price.
                         CMD.CommandText = $"
 	UPDATE		SKLAD_Kosik	
-	SET			Cena_Priplatky={Utils.Numeric.ToSQLFormat(Price2.CustomerPrice)}, 
-	            Cena_Priplatky_Cizi={Utils.Numeric.ToSQLFormat(Price2.CustomerPriceForeign)}, 
-	            Cena_Priplatky_DPH={Utils.Numeric.ToSQLFormat(Price2.CustomerPriceIncVAT)}, 
-	            Cena_Priplatky_DPH_Cizi={Utils.Numeric.ToSQLFormat(Price2.CustomerPriceForeignIncVAT)} 
+	SET			Cena_Priplatky={Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(Price2.CustomerPrice)}, 
+	            Cena_Priplatky_Cizi={Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(Price2.CustomerPriceForeign)}, 
+	            Cena_Priplatky_DPH={Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(Price2.CustomerPriceIncVAT)}, 
+	            Cena_Priplatky_DPH_Cizi={Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(Price2.CustomerPriceForeignIncVAT)} 
 	WHERE		ID = {BasketItemID}"
                         CMD.ExecuteNonQuery()
                     End If

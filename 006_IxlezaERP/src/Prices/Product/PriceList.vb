@@ -111,12 +111,12 @@ Namespace Prices.Product
 
                     cmd += vbCrLf & "DECLARE @IDCustomer int ; SET @IDCustomer = " & Params.IDCustomer & " "
                     cmd += vbCrLf & "DECLARE @IDCurrency int ; SET @IDCurrency =  " & PartnerPriceConfiguration.IDCurrencyPartner & " "
-                    cmd += vbCrLf & "DECLARE @ExRate decimal (18,4)  ; SET @ExRate = " & Utils.Numeric.ToSQLFormat(ExRate.exRate) & "  "
+                    cmd += vbCrLf & "DECLARE @ExRate decimal (18,4)  ; SET @ExRate = " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(ExRate.exRate) & "  "
                     cmd += vbCrLf & "	SELECT		isnull(SKLAD_Produkty.ID, isnull(Skupiny.ID, -1))		IDProduct,  "
                     cmd += vbCrLf & "				isnull(SKLAD_Produkty.Cena_Nakupni,0.00)				PurchasePrice,"
                     ' VAT comes from the parent group's rate first, then the product's own rate,
                     ' then the global default, as decimal(19,2).
-                    cmd += vbCrLf & "				CONVERT(decimal(19,2),isnull(VATRateVirtualTable.Value, " & Utils.Numeric.ToSQLFormat(ERP.Config.Configuration(Of ERP.Config.[Global].Products.General).O.KartaProduktuDPHSazba) & "))			SazbaDPH, "
+                    cmd += vbCrLf & "				CONVERT(decimal(19,2),isnull(VATRateVirtualTable.Value, " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(ERP.Config.Configuration(Of ERP.Config.[Global].Products.General).O.KartaProduktuDPHSazba) & "))			SazbaDPH, "
                     cmd += vbCrLf & "				Cenik.* "
                     cmd += vbCrLf & "	FROM		dbo.fn_PriceList(@IDs ,@IDCustomer, @IDCurrency, @ExRate, " & If(Params.EshopDiscount, 1, 0) & ")		Cenik  "
                     cmd += vbCrLf & "	LEFT JOIN	SKLAD_Produkty				WITH (NOLOCK) ON SKLAD_Produkty.ID = Cenik.ID  "

@@ -760,7 +760,7 @@ Namespace Documents.DeliveryNotes.Issued
                     ' alike.
                     If IDParentItem > 0 Then
                         'najdu položku obsahující shodný poplatek pro shodnou položku
-                        cmd.CommandText = "SELECT ID FROM DOKLADY_Polozky with (nolock) WHERE ID_Prijemka=" & IDVydejka & " AND ID_PolozkaZdroj=" & IDParentItem & " AND Nazev_2='" & Utils.Strings.CorrectSQLString(Text, 80) & "' "
+                        cmd.CommandText = "SELECT ID FROM DOKLADY_Polozky with (nolock) WHERE ID_Prijemka=" & IDVydejka & " AND ID_PolozkaZdroj=" & IDParentItem & " AND Nazev_2='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(Text, 80) & "' "
                         _ID = cmd.ScalarInt32(0)
                     End If
 
@@ -804,7 +804,7 @@ Namespace Documents.DeliveryNotes.Issued
                     sql &= "ID_ASTKarta = " & IDParentItemIDProdukt & " , "
                     sql &= "ID_PolozkaZdroj = " & IDParentItem & " , "
                     sql &= "ID_DPH = " & IDDPH & ", "
-                    sql &= "Nazev_2='" & Utils.Strings.CorrectSQLString(Text, 80) & "' , "
+                    sql &= "Nazev_2='" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(Text, 80) & "' , "
                     sql &= "Mnozstvi_Vydej = " & Mnozstvi.ToSQLFormat & " ,  "
 
                     ' Mnozstvi_Vydej has been appended with its sign. From here the price carries

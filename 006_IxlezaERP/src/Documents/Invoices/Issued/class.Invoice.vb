@@ -248,10 +248,10 @@ Namespace Documents.Invoices.Issued
                 ' Any value other than the three accepted ones reads back as
                 ' VyladitCenuNePoPolozkach.
                 Select Case val
-                    Case TypCeny.VyladitCenuPoVyrobkach, TypCeny.VyladitCenuPoPolozkach, TypCeny.Ceny_Pendrek
+                    Case Ixleza.ElvaLia.Documents.TypCeny.VyladitCenuPoVyrobkach, Ixleza.ElvaLia.Documents.TypCeny.VyladitCenuPoPolozkach, Ixleza.ElvaLia.Documents.TypCeny.Ceny_Pendrek
                         'ok
                     Case Else
-                        val = TypCeny.VyladitCenuNePoPolozkach
+                        val = Ixleza.ElvaLia.Documents.TypCeny.VyladitCenuNePoPolozkach
                 End Select
 
                 Return val
@@ -260,10 +260,10 @@ Namespace Documents.Invoices.Issued
                 ' Writes are normalised the same way, so an unsupported type is stored as
                 ' VyladitCenuNePoPolozkach.
                 Select Case Value
-                    Case TypCeny.VyladitCenuPoVyrobkach, TypCeny.VyladitCenuPoPolozkach, TypCeny.Ceny_Pendrek 'vyladcen, vyladcen_pv, vyladcen_vp
+                    Case Ixleza.ElvaLia.Documents.TypCeny.VyladitCenuPoVyrobkach, Ixleza.ElvaLia.Documents.TypCeny.VyladitCenuPoPolozkach, Ixleza.ElvaLia.Documents.TypCeny.Ceny_Pendrek 'vyladcen, vyladcen_pv, vyladcen_vp
                         'ok
                     Case Else
-                        Value = TypCeny.VyladitCenuNePoPolozkach
+                        Value = Ixleza.ElvaLia.Documents.TypCeny.VyladitCenuNePoPolozkach
                 End Select
 
                 Values.DBValue_Integer(ID, TablesForValues.DOKLADY, "ID_TypCeny", 0, False) = CInt(Value)

@@ -1903,7 +1903,7 @@ Public Class Order
 					cmd.CommandText = "
 	UPDATE		OBJEDNAVKY 
 	SET			PaymentGatewayID = " & If(value.PaymentGatewayID = "", "NULL", cmd.AddParameter("PaymentGatewayID", SqlDbType.NVarChar, value.PaymentGatewayID)) & ", 
-				PaymentGatewayReceivedDate = " & Utils.DateTime.ToSQLDate(value.ReceivedDate) & ", 
+				PaymentGatewayReceivedDate = " & Ixleza.ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(value.ReceivedDate) & ", 
 				PaymentGatewayState = " & value.StateIntegerValue & " 
 	WHERE		ID = " & OrderID & " "
 					cmd.ExecuteNonQuery()

@@ -61,7 +61,7 @@ Namespace Documents.Orders.Supplier
             Try
                 Using cmd As New SQLCommand
                     cmd.CommandText = "
-	UPDATE		OBJEDNAVKY_Polozky SET QTY_Finished = QTY_Finished + " & Utils.Numeric.ToSQLFormat(Quantity) & " WHERE ID=" & OrderItemID & " 
+	UPDATE		OBJEDNAVKY_Polozky SET QTY_Finished = QTY_Finished + " & Ixleza.ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(Quantity) & " WHERE ID=" & OrderItemID & " 
 	UPDATE		OBJEDNAVKY_Polozky SET QTY_Finished = CASE WHEN QTY_Finished < 0 THEN 0.0 ELSE QTY_Finished END  WHERE ID=" & OrderItemID & " 
 	UPDATE		OBJEDNAVKY_Polozky SET QTY_Closed=CASE WHEN isnull(OBJEDNAVKY_Polozky.QTY_Finished,0.0) >=  isnull(OBJEDNAVKY_Polozky.Mnozstvi,0) + isnull(OBJEDNAVKY_Polozky.Mnozstvi_Zakaznici,0) - isnull(OBJEDNAVKY_Polozky.Mnozstvi_Odecet,0) THEN 1 ELSE 0 END  WHERE ID = " & OrderItemID & " 
 	

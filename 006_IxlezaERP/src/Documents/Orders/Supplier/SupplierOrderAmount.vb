@@ -39,7 +39,7 @@ Namespace Documents.Orders.Supplier
         Public Sub New(SupplierOrderID As Integer)
             ' SupplierOrderID is passed straight to the base, and the type fixes which price
             ' details are read.
-            MyBase.New(SupplierOrderID, [Catalogs].PriceDetailItemType.SupplierOrder)
+            MyBase.New(SupplierOrderID, Documents.PriceDetailItemType.SupplierOrder)
         End Sub
 
     End Class
