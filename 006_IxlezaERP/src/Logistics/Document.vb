@@ -64,7 +64,7 @@ Namespace Logistics
         ''' date" and a missing member look the same.
         ''' </summary>
         <DataMember(EmitDefaultValue:=False)>
-        Property ConfirmationDate As DateTime
+        Property ConfirmationDate As Date
         <DataMember(EmitDefaultValue:=False)>
         Property ConfirmationSolution As String
 

@@ -35,9 +35,9 @@ Public Class Service
                 If Configuration.LastStatusOnly Then
                     ' This count must select the same rows as the read query below, so that the
                     ' progress total matches the number of rows read.
-                    SQL.CommandText = "SELECT count(*) FROM (SELECT Max(IDStatus) as IDStatus FROM NOTIFIER_Statuses WHERE Notified = " & NotificationResults.Initialized & " GROUP BY IDDocument,IDDocumentType) Statuses  "
+                    SQL.CommandText = "SELECT count(*) FROM (SELECT Max(IDStatus) as IDStatus FROM NOTIFIER_Statuses WHERE Notified = " & NotificationResults.NotNotified & " GROUP BY IDDocument,IDDocumentType) Statuses  "
                 Else
-                    SQL.CommandText = "SELECT count(*) FROM NOTIFIER_Statuses WHERE Notified = " & NotificationResults.Initialized & " "
+                    SQL.CommandText = "SELECT count(*) FROM NOTIFIER_Statuses WHERE Notified = " & NotificationResults.NotNotified & " "
                 End If
                 Dim AllItems = SQL.ScalarInt32(0)
                 Dim x As Integer = 0
@@ -45,11 +45,11 @@ Public Class Service
                     ' With LastStatusOnly, only the highest pending IDStatus of each document is
                     ' read. For example, if statuses 2, 3 and 5 are pending, only 5 is read. Once
                     ' 5 is Notified, UpdateStatus marks 2 and 3 as Skipped.
-                    SQL.CommandText = "SELECT max(IDStatus) as IDStatus, IDDocument,IDDocumentType FROM NOTIFIER_Statuses WHERE Notified = " & NotificationResults.Initialized & " GROUP BY IDDocument,IDDocumentType "
+                    SQL.CommandText = "SELECT max(IDStatus) as IDStatus, IDDocument,IDDocumentType FROM NOTIFIER_Statuses WHERE Notified = " & NotificationResults.NotNotified & " GROUP BY IDDocument,IDDocumentType "
                 Else
                     ' Oldest evaluations come first, so a document's messages go out in the order
                     ' its statuses were raised.
-                    SQL.CommandText = "SELECT IDStatus, IDDocument,IDDocumentType FROM NOTIFIER_Statuses WHERE Notified = " & NotificationResults.Initialized & " ORDER BY EvaluateDate Asc "
+                    SQL.CommandText = "SELECT IDStatus, IDDocument,IDDocumentType FROM NOTIFIER_Statuses WHERE Notified = " & NotificationResults.NotNotified & " ORDER BY EvaluateDate Asc "
                 End If
                 While SQL.Read
                     ' Cancelling leaves the unread rows at Initialized, so the next run picks them
@@ -74,7 +74,7 @@ Public Class Service
                     End If
                     If Profile.RestrictTransports Then
                         AppendLog("Transport restriction enabled in the selected profile.")
-                        If Profile.TransportIDs.Contains(Order.IDTransport(IDDocument)) = False Then
+                        If Profile.TransportIDs.Contains(Documents.Orders.Customer.Order.IDTransport(IDDocument)) = False Then
                             AppendLog("Transport disabled in the selected profile.")
                             Call UpdateStatus(IDDocument, DocumentType, EventID, NotificationResults.Skipped)
                             Continue While
@@ -82,7 +82,7 @@ Public Class Service
                     End If
                     If Profile.RestrictDocumentSource Then
                         AppendLog("Document source restriction enabled in the selected profile.")
-                        Dim UID = Order.IDUserCreated(IDDocument)
+                        Dim UID = Documents.Orders.Customer.Order.IDUserCreated(IDDocument)
                         Dim Source As NotificationDocumentSource = NotificationDocumentSource._NA
                         ' Non-system users map to SystemUser. System users map by their
                         ' SystemUserName value, and unlisted values become Other.
@@ -136,7 +136,7 @@ Public Class Service
     ''' </summary>
     Public Function NotifyOrder(ID As Integer, EventID As NotificationEvents, UpdateStatus As Boolean) As Boolean
         Try
-            AppendLog(Order.Text(ID, True, True) & ", STATUS: " & EventID.ToString)
+            AppendLog(Documents.Orders.Order.Text(ID, True, True) & ", STATUS: " & EventID.ToString)
             Dim mails As New List(Of String), phones As New List(Of String)
             ' Debug mode replaces the order's contacts with the configured debug recipients. Copy
             ' recipients below are still added.
@@ -195,7 +195,7 @@ Public Class Service
                 phones.Add(Configuration.SendCopyPhoneNo)
             End If
 
-            Dim PID As Integer = Order.PartnerID(ID)
+            Dim PID As Integer = Documents.Orders.Order.PartnerID(ID)
             Dim Notifier As Partners.Customer.PartnerNotificationSetting = Partners.Customer.NotifierConfiguration(PID)
             ' The text is built in the partner's language from the profile's template for this
             ' event.
@@ -280,7 +280,7 @@ Public Class Service
             ' result leaves them pending.
             If Result = NotificationResults.Notified And Configuration.LastStatusOnly Then
                 If Configuration.LastStatusOnly Then
-                    SQL.CommandText = "UPDATE NOTIFIER_Statuses SET Notified = " & NotificationResults.Skipped & " WHERE IDStatus < " & EventID & " And Notified = " & NotificationResults.Initialized & " And IDDocument=" & IDDocument & " And IDDocumentType=" & DocType & ""
+                    SQL.CommandText = "UPDATE NOTIFIER_Statuses SET Notified = " & NotificationResults.Skipped & " WHERE IDStatus < " & EventID & " And Notified = " & NotificationResults.NotNotified & " And IDDocument=" & IDDocument & " And IDDocumentType=" & DocType & ""
                     SQL.ExecuteNonQuery(3)
                 End If
             End If

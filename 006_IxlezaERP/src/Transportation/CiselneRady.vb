@@ -54,7 +54,7 @@ Public Class CiselneRady
         Set
             Using SQL As New SQLCommand()
                 Try
-                    SQL.CommandText = "UPDATE DOPRAVA_CiselneRady SET Nazev=" & SQL.AddParameter("@Nazev", Data.SqlDbType.NVarChar, Value, 100) & " WHERE ID=" & IDRada
+                    SQL.CommandText = "UPDATE DOPRAVA_CiselneRady SET Nazev=" & SQL.AddParameter("@Nazev", SqlDbType.NVarChar, Value, 100) & " WHERE ID=" & IDRada
                     SQL.ExecuteNonQuery()
                 Catch ex As Exception
                     Logger.LogEx(ex, MethodBase.GetCurrentMethod)

@@ -111,7 +111,7 @@ Public Class CustomerTransport
 
                     .Append("DECLARE        @IDCustomer int ; SET @IDCustomer = " & Me.IDCustomer & "  ")
                     .Append("DECLARE        @IDCurrency int ; SET @IDCurrency = " & CInt(IDCurrency) & "  ")
-                    .Append("DECLARE        @ExRate decimal (18,4)  ; SET @ExRate =  " & SQL.AddParameter("", Data.SqlDbType.Decimal, ExRate.exRate) & " ")
+                    .Append("DECLARE        @ExRate decimal (18,4)  ; SET @ExRate =  " & SQL.AddParameter("", SqlDbType.Decimal, ExRate.exRate) & " ")
 
                     .Append("SELECT         DOPRAVA_Prices.ID,  ")
                     .Append("               DOPRAVA_Prices.TransportID, ")

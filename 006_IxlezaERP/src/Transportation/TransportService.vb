@@ -545,7 +545,7 @@ Public Class TransportService
                         If Not retVal.ContainsKey(Iddopravy) Then
                             Dim transportNew As New Ixleza.ERP.Transportation.Transport(DBActionTransportConfig.ReadInt32("ID", -1))
                             transportNew.Name = DBActionTransportConfig.ReadString("Nazev", "")
-                            transportNew.Country = DBActionTransportConfig.ReadEnum(Of Ixleza.ElvaLia.Culture.Countries)("IDCountry", Ixleza.ElvaLia.Culture.Countries.NONE)
+                            transportNew.Country = DBActionTransportConfig.ReadEnum(Of Ixleza.ElvaLia.Culture.Countries)("IDCountry", Ixleza.ElvaLia.Culture.Countries._notset)
                             transportNew.Description = DBActionTransportConfig.ReadString("Popis", "")
                             transportNew.PickupType = DBActionTransportConfig.ReadEnum(Of Entities.TransportMethodItem.Types)("PickupTypeID", Entities.TransportMethodItem.Types.Standard)
 

@@ -166,7 +166,7 @@ Namespace Catalogs.Fulltext
 
             ' DateCreated is not mapped in BulkInsertCatalog, so the server's getdate() default
             ' fills it.
-            CatTbl.Columns.Add("DateCreated", GetType(DateTime))
+            CatTbl.Columns.Add("DateCreated", GetType(Date))
 
             Dim NewRow As DataRow = Nothing
 
@@ -178,7 +178,7 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Dim Cnt As Integer = 0
 
@@ -198,7 +198,7 @@ Namespace Catalogs.Fulltext
                     ' Cnt advances once per product and language, so the total is scaled to match.
                     ' For example, 1,000 products and 3 languages give 3,000.
                     TotalCount *= Engine.SupportedLanguages.Count
-                    Dim dnb As DateTime = DateTime.Now
+                    Dim dnb As Date = Date.Now
                     Command.CommandText = fulltq
                     Dim Counter = 0
                     Do While Command.Read
@@ -394,7 +394,7 @@ Namespace Catalogs.Fulltext
 
         Private Sub BulkInsertCatalog(ByVal Table As DataTable)
 
-            Using SBC As New SqlBulkCopy(New SQLConnection().cn)
+            Using SBC As New SqlBulkCopy(New ElvaLia.SQLClient.SQLConnection().cn)
 
                 SBC.ColumnMappings.Add("ID", "ID")
                 SBC.ColumnMappings.Add("IDLanguage", "IDLanguage")
@@ -416,7 +416,7 @@ Namespace Catalogs.Fulltext
 
         Private Sub BulInsertIndex(Table As DataTable)
 
-            Using SBC As New SqlBulkCopy(New SQLConnection().cn)
+            Using SBC As New SqlBulkCopy(New ElvaLia.SQLClient.SQLConnection().cn)
 
                 SBC.ColumnMappings.Add("IDRecord", "IDRecord")
                 SBC.ColumnMappings.Add("IDFullText", "IDFullText")
@@ -468,17 +468,17 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Dim SQL As String
 
                     SQL = " IF EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[GLOBAL_FullTextCatalog_TEMP]') AND type in (N'U'))  BEGIN " & vbTab & "DROP TABLE [dbo].[GLOBAL_FullTextCatalog_TEMP]  END "
                     Command.CommandText = SQL
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                     SQL = " IF EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[GLOBAL_FullTextIndex_TEMP]') AND type in (N'U'))  BEGIN " & vbTab & "DROP TABLE [dbo].[GLOBAL_FullTextIndex_TEMP]  END "
                     Command.CommandText = SQL
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
 
                 End Using
@@ -501,7 +501,7 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Dim SQL As String
 
@@ -528,7 +528,7 @@ Namespace Catalogs.Fulltext
                     " END "
 
                     Command.CommandText = SQL
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                     ' The primary key on (IDRecord, IDFullText) rejects duplicate pairs, which is
                     ' why TransferIndex filters with DISTINCT and EXCEPT.
@@ -549,13 +549,13 @@ Namespace Catalogs.Fulltext
                     " END "
 
                     Command.CommandText = SQL
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                     SQL = "IF NOT EXISTS (SELECT id from sysobjects where name = '__FULLTEXT' and [Type]='U') " &
                         " BEGIN CREATE TABLE	__FULLTEXT 				(				IDRecord int NOT NULL , 				IDFullText int NOT NULL				) 				" &
                         " END	ELSE	BEGIN		TRUNCATE TABLE __FULLTEXT END	"
                     Command.CommandText = SQL
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
 
                 End Using
@@ -578,17 +578,17 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Command.CommandTimeout = 300
 
                     Command.CommandText = "IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[GLOBAL_FullTextIndex]') AND type in (N'U')) DROP TABLE [dbo].[GLOBAL_FullTextIndex] EXEC sp_rename GLOBAL_FullTextIndex_TEMP, GLOBAL_FullTextIndex EXEC sp_rename PK_GLOBAL_FullTextIndex_TEMP, PK_GLOBAL_FullTextIndex EXEC sp_rename DF_GLOBAL_FullTextIndex_Date_TEMP, DF_GLOBAL_FullTextIndex_Date " &
                         "IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[GLOBAL_FullTextCatalog]') AND type in (N'U')) DROP TABLE [dbo].[GLOBAL_FullTextCatalog] EXEC sp_rename GLOBAL_FullTextCatalog_TEMP, GLOBAL_FullTextCatalog EXEC sp_rename PK_GLOBAL_FullTextCatalog_TEMP, PK_GLOBAL_FullTextCatalog EXEC sp_rename DF_GLOBAL_FullTextCatalog_Date_TEMP, DF_GLOBAL_FullTextCatalog_Date EXEC sp_rename DF_GLOBAL_FullTextCatalog_IDFullItem_TEMP, DF_GLOBAL_FullTextCatalog_IDFullItem EXEC sp_rename DF_GLOBAL_FullTextCatalog_IDLanguage_TEMP, DF_GLOBAL_FullTextCatalog_IDLanguage EXEC sp_rename DF_GLOBAL_FullTextCatalog_IsFull_TEMP, DF_GLOBAL_FullTextCatalog_IsFull "
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                     ' The next TemporaryTablesCreate recreates __FULLTEXT.
                     Command.CommandText = "DROP TABLE __FULLTEXT "
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                 End Using
 
@@ -602,7 +602,7 @@ Namespace Catalogs.Fulltext
 
         Private Sub TransferIndex()
 
-            Using Command As New SQLCommand
+            Using Command As New ElvaLia.SQLClient.SQLCommand
 
                 ' EXCEPT skips pairs already present in the target, so the insert does not hit the
                 ' primary key when staging data overlaps it.
@@ -610,12 +610,12 @@ Namespace Catalogs.Fulltext
                     "FROM				GLOBAL_FullTextIndex_TEMP "
 
                 Command.CommandTimeout = 1500
-                Command.ExecuteNonQuery(SQLCommand.CacheUsage.NoCacheUse)
+                Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.NoCacheUse)
 
                 Command.CommandText = "TRUNCATE TABLE __FULLTEXT "
                 Command.CommandTimeout = 10
 
-                Command.ExecuteNonQuery(SQLCommand.CacheUsage.NoCacheUse)
+                Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.NoCacheUse)
 
             End Using
 
@@ -629,7 +629,7 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Command.CommandTimeout = 600
 
@@ -638,18 +638,18 @@ Namespace Catalogs.Fulltext
                     Query = "IF  EXISTS (SELECT * FROM sys.indexes WHERE object_id = OBJECT_ID(N'[dbo].[GLOBAL_FullTextCatalog]') AND name = N'ix_GLOBAL_FullTextCatalog_Invert') " & vbNewLine
                     Query &= "DROP INDEX [ix_GLOBAL_FullTextCatalog_Invert] ON [dbo].[GLOBAL_FullTextCatalog] " & vbNewLine
                     Command.CommandText = Query
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                     Query = "IF  EXISTS (SELECT * FROM sys.indexes WHERE object_id = OBJECT_ID(N'[dbo].[GLOBAL_FullTextCatalog]') AND name = N'ix_GLOBAL_FullTextCatalog_Normal') " & vbNewLine
                     Query &= "DROP INDEX [ix_GLOBAL_FullTextCatalog_Normal] ON [dbo].[GLOBAL_FullTextCatalog] " & vbNewLine
                     Command.CommandText = Query
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
 
                     Query = "IF  EXISTS (SELECT * FROM sys.indexes WHERE object_id = OBJECT_ID(N'[dbo].[GLOBAL_FullTextIndex]') AND name = N'ix_GLOBAL_FullTextIndex') " & vbNewLine
                     Query &= "DROP INDEX [ix_GLOBAL_FullTextIndex] ON [dbo].[GLOBAL_FullTextIndex] " & vbNewLine
                     Command.CommandText = Query
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
 
                 End Using
@@ -672,7 +672,7 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Command.CommandTimeout = 600
 
@@ -688,7 +688,7 @@ Namespace Catalogs.Fulltext
                     Query &= "INCLUDE ( " & vbTab & "[IDFullItem], " & vbNewLine
                     Query &= vbTab & "[ID]) WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, SORT_IN_TEMPDB = OFF, DROP_EXISTING = OFF, ONLINE = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY] " & vbNewLine
                     Command.CommandText = Query
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                     Query = "IF NOT EXISTS (SELECT * FROM sys.indexes WHERE object_id = OBJECT_ID(N'[dbo].[GLOBAL_FullTextCatalog]') AND name = N'ix_GLOBAL_FullTextCatalog_Normal') " & vbNewLine
                     Query &= "CREATE NONCLUSTERED INDEX [ix_GLOBAL_FullTextCatalog_Normal] ON [dbo].[GLOBAL_FullTextCatalog] " & vbNewLine
@@ -700,7 +700,7 @@ Namespace Catalogs.Fulltext
                     Query &= "INCLUDE ( " & vbTab & "[IDFullItem], " & vbNewLine
                     Query &= vbTab & "[ID]) WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, SORT_IN_TEMPDB = OFF, DROP_EXISTING = OFF, ONLINE = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY] " & vbNewLine
                     Command.CommandText = Query
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                     Query = "IF NOT EXISTS (SELECT * FROM sys.indexes WHERE object_id = OBJECT_ID(N'[dbo].[GLOBAL_FullTextIndex]') AND name = N'ix_GLOBAL_FullTextIndex') " & vbNewLine
                     Query &= "CREATE NONCLUSTERED INDEX [ix_GLOBAL_FullTextIndex] ON [dbo].[GLOBAL_FullTextIndex] " & vbNewLine
@@ -709,7 +709,7 @@ Namespace Catalogs.Fulltext
                     Query &= ") " & vbNewLine
                     Query &= "INCLUDE ( " & vbTab & "[IDRecord]) WITH (PAD_INDEX = OFF, STATISTICS_NORECOMPUTE = OFF, SORT_IN_TEMPDB = OFF, DROP_EXISTING = OFF, ONLINE = OFF, ALLOW_ROW_LOCKS = ON, ALLOW_PAGE_LOCKS = ON) ON [PRIMARY] " & vbNewLine
                     Command.CommandText = Query
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                 End Using
 
@@ -732,7 +732,7 @@ Namespace Catalogs.Fulltext
 
                 IndexDrop()
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Command.CommandTimeout = 600
 
@@ -740,11 +740,11 @@ Namespace Catalogs.Fulltext
 
                     Query = "DBCC DBREINDEX (GLOBAL_FullTextCatalog) " & vbNewLine
                     Command.CommandText = Query
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                     Query = "DBCC DBREINDEX (GLOBAL_FullTextIndex) " & vbNewLine
                     Command.CommandText = Query
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                 End Using
 
@@ -822,7 +822,7 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Command.CommandTimeout = 5
 
@@ -872,7 +872,7 @@ Namespace Catalogs.Fulltext
 
                 Me.ReportProgress(TotalCount, 0, "Full-text tracking changes")
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Command.CommandTimeout = 300
 
@@ -918,13 +918,13 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Command.CommandTimeout = 600
 
                     Command.CommandText = "DELETE GLOBAL_FullTextChangeTrack WHERE IDRecord not in (SELECT ID FROM SKLAD_Produkty WHERE ID_Level=1)"
 
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                 End Using
 
@@ -942,13 +942,13 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Command.CommandTimeout = 600
 
                     Command.CommandText = "DELETE GLOBAL_FullTextChangeTrack WHERE IDRecord = " & IDRecord & " AND IDType=" & Type
 
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                 End Using
 
@@ -964,13 +964,13 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Command.CommandTimeout = 600
 
                     Command.CommandText = "DELETE GLOBAL_FullTextIndex WHERE IDRecord = " & IDRecord
 
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                 End Using
 
@@ -986,13 +986,13 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                Using Command As New SQLCommand
+                Using Command As New ElvaLia.SQLClient.SQLCommand
 
                     Command.CommandTimeout = 600
 
                     Command.CommandText = "DELETE GLOBAL_FullTextCatalog WHERE ID not in (SELECT IDFullText FROM GLOBAL_FullTextIndex with (nolock)) "
 
-                    Command.ExecuteNonQuery(SQLCommand.CacheUsage.ClearCache)
+                    Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
                 End Using
 
@@ -1052,7 +1052,7 @@ Namespace Catalogs.Fulltext
 
                     Dim TestIDFullItem As Integer = -1
 
-                    Using Command As New SQLCommand
+                    Using Command As New ElvaLia.SQLClient.SQLCommand
 
                         ' The lookup ignores language and matches only full-word rows. Quotes are
                         ' doubled to fit inside the string literal.
@@ -1122,7 +1122,7 @@ Namespace Catalogs.Fulltext
 
                 Try
 
-                    Using Command As New SQLCommand
+                    Using Command As New ElvaLia.SQLClient.SQLCommand
 
                         Command.CommandText = "SELECT Count(*) FROM GLOBAL_FullTextChangeTrack with (nolock) "
 
@@ -1150,7 +1150,7 @@ Namespace Catalogs.Fulltext
 
                 Try
 
-                    Using Command As New SQLCommand
+                    Using Command As New ElvaLia.SQLClient.SQLCommand
 
                         Command.CommandText = "select count(*) from GLOBAL_FullTextIndex with (nolock) "
 
@@ -1176,7 +1176,7 @@ Namespace Catalogs.Fulltext
 
                 Try
 
-                    Using Command As New SQLCommand
+                    Using Command As New ElvaLia.SQLClient.SQLCommand
 
                         Command.CommandText = "select count(*) from GLOBAL_FullTextCatalog with (nolock) "
 
@@ -1202,7 +1202,7 @@ Namespace Catalogs.Fulltext
 
                 Try
 
-                    Using Command As New SQLCommand
+                    Using Command As New ElvaLia.SQLClient.SQLCommand
 
                         Command.CommandText = "select count(*) from GLOBAL_FullTextChangeTrack with (nolock) "
 

@@ -17,9 +17,9 @@ Public Class CatalogItemDeliveryOptions
     End Property
 
 
-    Public Property DecissionTime As DateTime
-    Public Property FastestETA As DateTime
-    Friend Sub SetFastestETA(ETA As DateTime)
+    Public Property DecissionTime As Date
+    Public Property FastestETA As Date
+    Friend Sub SetFastestETA(ETA As Date)
         ' Keeps the earliest non-default ETA; a default (zero-tick) ETA never replaces or sets the
         ' value.
         If Me.FastestETA.Ticks = 0 And ETA.Ticks > 0 Then
@@ -212,7 +212,7 @@ Public Class CatalogItemDeliveryOption
     ''' With an incomplete owner chain this returns the default DateTime, which the pickup text and
     ''' grouping then measure against.
     ''' </summary>
-    <JsonRequired> Public ReadOnly Property DecissionTime As DateTime
+    <JsonRequired> Public ReadOnly Property DecissionTime As Date
         Get
             If Me.Owner IsNot Nothing AndAlso Me.Owner.Owner IsNot Nothing AndAlso Me.Owner.Owner.Owner IsNot Nothing Then
                 Return Me.Owner.Owner.Owner.Options.DecisionTime
@@ -274,8 +274,8 @@ Public Class CatalogItemDeliveryOption
                 End If
                 ' Year 1 is only a carrier so ToShortTimeString formats the time of day in the
                 ' current culture.
-                Dim dPickup As New DateTime(1, 1, 1, Me.PersonalPickup.Hour, Me.PersonalPickup.Minute, 0)
-                Dim dClose As New DateTime(1, 1, 1, Me.PersonalPickupInfo.TimeClose.Hours, Me.PersonalPickupInfo.TimeClose.Minutes, 0)
+                Dim dPickup As New Date(1, 1, 1, Me.PersonalPickup.Hour, Me.PersonalPickup.Minute, 0)
+                Dim dClose As New Date(1, 1, 1, Me.PersonalPickupInfo.TimeClose.Hours, Me.PersonalPickupInfo.TimeClose.Minutes, 0)
                 sText &= " " & dPickup.ToShortTimeString
                 sText &= " - " & dClose.ToShortTimeString
             End If

@@ -190,7 +190,7 @@ Namespace Catalogs.Products
                 Try
                     Using comm As New SQLCommand
                         ' The value is sent as a Decimal parameter rather than concatenated text.
-                        comm.CommandText = "UPDATE SKLAD_Produkty SET Cena_Nakupni=" & comm.AddParameter("@CenaNakupni", Data.SqlDbType.Decimal, value) & " WHERE ID=" & IDProdukt
+                        comm.CommandText = "UPDATE SKLAD_Produkty SET Cena_Nakupni=" & comm.AddParameter("@CenaNakupni", SqlDbType.Decimal, value) & " WHERE ID=" & IDProdukt
                         comm.ExecuteNonQuery()
                     End Using
                 Catch ex As Exception

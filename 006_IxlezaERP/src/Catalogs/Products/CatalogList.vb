@@ -57,7 +57,7 @@ Namespace Catalogs.Products
         ''' <summary>
         ''' Copied from Options in DeliveryTimesPrepare and used by every delivery calculation.
         ''' </summary>
-        Private DecisionTime As DateTime
+        Private DecisionTime As Date
 
         Private CustomerTransports As Partners.Customer.CustomerTransports
         Private SupplierDelivery As DeliveryTimes.SupplierDeliveryTimes
@@ -142,7 +142,7 @@ Namespace Catalogs.Products
 
                 Using SQL As New SQLCommand
                     Dim SQLBuilder As String = ""
-                    Dim time As Long = DateTime.Now.Ticks
+                    Dim time As Long = Date.Now.Ticks
 
                     With SQL.Bulk.Add("IDs", "ID")
                         .Columns.Add("ID", GetType(Integer))
@@ -155,9 +155,9 @@ Namespace Catalogs.Products
                     ' The IDs must be committed before any query refers to the table alias.
                     SQL.Bulk("IDs").Commit()
 
-                    AddProcessingTime(New TimeSpan(DateTime.Now.Ticks - time), "List of IDs creation")
+                    AddProcessingTime(New TimeSpan(Date.Now.Ticks - time), "List of IDs creation")
 
-                    time = DateTime.Now.Ticks
+                    time = Date.Now.Ticks
                     ' Maps each product ID to the ID of its parent catalog item. It is the only
                     ' input of every product-level loader, so products left out of it never get
                     ' prices, stock or deposits. SortedList.Add throws on a repeated key, so a
@@ -252,7 +252,7 @@ Namespace Catalogs.Products
                             End With
 
                     End Select
-                    AddProcessingTime(New TimeSpan(DateTime.Now.Ticks - time), "List of products loading")
+                    AddProcessingTime(New TimeSpan(Date.Now.Ticks - time), "List of products loading")
 
                     ' Catalog-item loaders only make sense when the list is keyed by catalog item.
                     ' The product loaders below run for both list types, using IDsSubitems.
@@ -414,7 +414,7 @@ Namespace Catalogs.Products
                                         ' An item stays new until IsNewDate has passed. A new flag
                                         ' without a date defaults to tomorrow, so it always reads
                                         ' as new.
-                                        If DateTime.Now.Ticks > SQL.ReadDateTime("IsNewDate", DateTime.Now.AddDays(1)).Ticks Then
+                                        If Date.Now.Ticks > SQL.ReadDateTime("IsNewDate", Date.Now.AddDays(1)).Ticks Then
                                             .IsNew = False
                                         Else
                                             .IsNew = True
@@ -1656,7 +1656,7 @@ Namespace Catalogs.Products
         End Sub
 
         Private Sub GetBonusPoints(ByVal IDsProducts As SortedList(Of Integer, Integer))
-            Dim time As DateTime = DateTime.Now
+            Dim time As Date = Date.Now
             Try
                 ' The customer's setting chooses between the profile calculation, the system
                 ' values and no bonus points.
@@ -1781,7 +1781,7 @@ Namespace Catalogs.Products
                 Throw
             Finally
                 ' The timing is recorded even when the calculation throws.
-                AddProcessingTime(New TimeSpan(DateTime.Now.Ticks - time.Ticks), "GetBonusPoints")
+                AddProcessingTime(New TimeSpan(Date.Now.Ticks - time.Ticks), "GetBonusPoints")
             End Try
         End Sub
 
@@ -1789,7 +1789,7 @@ Namespace Catalogs.Products
 
 
         Private Sub DeliveryTimesPrepare()
-            Dim time = DateTime.Now.Ticks
+            Dim time = Date.Now.Ticks
             Try
                 DecisionTime = Options.DecisionTime
 
@@ -1826,14 +1826,14 @@ Namespace Catalogs.Products
             Catch ex As Exception
                 Throw ex
             Finally
-                AddProcessingTime(New TimeSpan(DateTime.Now.Ticks - time), "Delivery times preparation")
+                AddProcessingTime(New TimeSpan(Date.Now.Ticks - time), "Delivery times preparation")
             End Try
 
         End Sub
 
 
         Private Sub DeliveryTimesCalculate()
-            Dim time = DateTime.Now.Ticks
+            Dim time = Date.Now.Ticks
 
             Try
                 For Each Item In Me.Values
@@ -1854,8 +1854,8 @@ Namespace Catalogs.Products
                             If avbInt.Configuration.IsMain And avbInt.Qty > 0 Then
 
 
-                                avbInt.NearestOrderTreshold = New DateTime
-                                avbInt.NearestSupplierDelivery = New DateTime
+                                avbInt.NearestOrderTreshold = New Date
+                                avbInt.NearestSupplierDelivery = New Date
                                 avbInt.NearestPersonalPickup = BranchOpening.NearestPickup(DecisionTime)
 
                                 For Each Transport In TransportsDelivery
@@ -1941,7 +1941,7 @@ Namespace Catalogs.Products
             Catch ex As Exception
                 Throw
             Finally
-                AddProcessingTime(New TimeSpan(DateTime.Now.Ticks - time), "Delivery times calculation")
+                AddProcessingTime(New TimeSpan(Date.Now.Ticks - time), "Delivery times calculation")
             End Try
         End Sub
 

@@ -108,7 +108,7 @@ Namespace Catalogs.Products
             End If
 
 
-            ExRate = ExRates.ExchangeRate.GetExRate(ExRates.ExRatePurposes.SellingPrice, IDCurrencyCustomer, IDCustomer)
+            ExRate = ExRates.ExchangeRate.GetExRate(ExRates.ExRatePurposes.SellPriceCalculation, IDCurrencyCustomer, IDCustomer)
             ' The country read from the customer branch replaces the value set in either path
             ' above.
             IDCustomerCountry = Partners.Partner.IDCountry(IDCustomerBranch)
@@ -134,7 +134,7 @@ Namespace Catalogs.Products
                 IDCurrencyCustomer = Partners.Partner.IDCurrency(Me.IDCustomer)
                 Warehouses = Customer.AssignedWarehouses.Load(Me.IDCustomerBranch, IDWarehouse)
                 WarehousesExternal = Customer.WarehousesExternal(Me.IDCustomerBranch)
-                ExRate = ExRates.ExchangeRate.GetExRate(ExRates.ExRatePurposes.SellingPrice, IDCurrencyCustomer, Me.IDCustomer)
+                ExRate = ExRates.ExchangeRate.GetExRate(ExRates.ExRatePurposes.SellPriceCalculation, IDCurrencyCustomer, Me.IDCustomer)
                 IDCustomerCountry = Partners.Partner.IDCountry(Me.IDCustomerBranch)
                 IDBranchAssigned = Partners.Partner.SystemBranchID(Me.IDCustomerBranch)
                 _DeliveryTimesOptions = New CatalogItemDeliveryOptionsConfiguration(IDCustomer)
@@ -153,7 +153,7 @@ Namespace Catalogs.Products
                 IDCurrencyCustomer = IDCurrencyBase
                 Warehouses = Partners.Customer.AssignedWarehouses.Load(-1, IDWarehouse)
                 WarehousesExternal = Company.Branch.WarehousesExternal(Session.Info.IDStredisko)
-                ExRate = ExRates.ExchangeRate.GetExRate(ExRates.ExRatePurposes.SellingPrice, IDCurrencyCustomer, Me.IDCustomer)
+                ExRate = ExRates.ExchangeRate.GetExRate(ExRates.ExRatePurposes.SellPriceCalculation, IDCurrencyCustomer, Me.IDCustomer)
                 IDCustomerCountry = Company.Headquarters.IDCountry
                 IDBranchAssigned = Me.IDBranch
                 _DeliveryTimesOptions = New CatalogItemDeliveryOptionsConfiguration(-1)

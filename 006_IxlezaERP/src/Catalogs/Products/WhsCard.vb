@@ -368,8 +368,8 @@ Public Shared Sub CopyLocations(IDSkladKarta As Integer, IDSkladKartaNova As Int
             'Nutnost získat aktuální sklad karty z důvodu načtení aktuálního nastavení
             Dim iSklad As Integer = IDSklad(IDSkladKarta)
             'Získání nastavení z configu, pokud bylo nastaveno
-            If Not LocationSystem.HasValue Then LocationSystem = Configuration(Of General).O()(iSklad)
-            If Not LocationLevel.HasValue Then LocationLevel = Configuration(Of General).O.LocationLevel(iSklad)
+            If Not LocationSystem.HasValue Then LocationSystem = Configuration(Of Config.Global.Products.General).O().LocationSystem(iSklad)
+            If Not LocationLevel.HasValue Then LocationLevel = Configuration(Of Config.Global.Products.General).O.LocationLevel(iSklad)
         End If
                        
         ' Locations are copied only at supplier level. NonSupplier and TEST_NONFIXED copy nothing.

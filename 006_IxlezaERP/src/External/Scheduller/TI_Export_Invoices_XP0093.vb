@@ -198,7 +198,7 @@ Namespace External.Scheduller
                         Dim RemoteFolder As String = Cfg.FTPRemoteFolder
                         If Not RemoteFolder.EndsWith("/") Then RemoteFolder += "/"
                         FTPClient.UploadFile(DocumentFile.Value, RemoteFolder & DocumentFile.Value.Replace(LocalPath, ""))
-                        Invoice.ExternalExportStatusType(DocumentFile.Key) = ExportExtStatusType.EFIT
+                        Documents.Invoices.Issued.Invoice.ExternalExportStatusType(DocumentFile.Key) = ExportExtStatusType.EFIT
                     Next
                     ' This clears every XP0093_*.xml in the temporary folder, including files left
                     ' by an earlier run that stopped part way. It is reached only after all

@@ -559,9 +559,9 @@ Namespace Logistics.RoutePlanner
 	WHERE		Zarizeni.ID = " & SelectedDevice.ID & " 
 			AND Doprava.ID in (" & String.Join(",", SelectedDevice.TransportServiceList) & ") 
 			and (
-					(DOKLADY_Prijemky.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFrom, True) & " And isnull(GC_ITEM.Status, -1) < 0 AND isNull(GC_DO.Status,-1) in (-1," & ConfirmationStatus.Storno & ")) 
+					(DOKLADY_Prijemky.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFrom, True) & " And isnull(GC_ITEM.Status, -1) < 0 AND isNull(GC_DO.Status,-1) in (-1," & ElvaLia.General.Confirmation.ConfirmationState.Cancel & ")) 
 					Or 
-					(DOKLADY_Prijemky.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFromMonthBack, True) & " AND isnull(GC_ITEM.Status, -1) = " & ConfirmationStatus.Ok & " AND isNull(GC_DO.Status,-1)=" & ConfirmationStatus.Odeslano & ") 
+					(DOKLADY_Prijemky.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFromMonthBack, True) & " AND isnull(GC_ITEM.Status, -1) = " & ElvaLia.General.Confirmation.ConfirmationState.Accepted & " AND isNull(GC_DO.Status,-1)=" & ElvaLia.General.Confirmation.ConfirmationState.Create & ") 
 				) 
 			AND (DOKLADY_Prijemky.ID_Dodavatel > 0 OR DOKLADY_Prijemky.ID_Prijemce > 0) 
 			AND DOKLADY_Prijemky.ID_Typ = 2 
@@ -616,9 +616,9 @@ Namespace Logistics.RoutePlanner
 	WHERE		Zarizeni.ID = " & SelectedDevice.ID & " 
 			AND Doprava.ID in (" & String.Join(",", SelectedDevice.TransportServiceList) & ") 
 			and (
-					(VRACENKY.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFrom, True) & " And isnull(GC_ITEM.Status, -1) < 0 AND isNull(GC_DO.Status,-1) in (-1," & ConfirmationStatus.Storno & ")) 
+					(VRACENKY.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFrom, True) & " And isnull(GC_ITEM.Status, -1) < 0 AND isNull(GC_DO.Status,-1) in (-1," & ElvaLia.General.Confirmation.ConfirmationState.Cancel & ")) 
 					Or 
-					(VRACENKY.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFromMonthBack, True) & " AND isnull(GC_ITEM.Status, -1) = " & ConfirmationStatus.Ok & " AND isNull(GC_DO.Status,-1)=" & ConfirmationStatus.Odeslano & ") 
+					(VRACENKY.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFromMonthBack, True) & " AND isnull(GC_ITEM.Status, -1) = " & ElvaLia.General.Confirmation.ConfirmationState.Accepted & " AND isNull(GC_DO.Status,-1)=" & ElvaLia.General.Confirmation.ConfirmationState.Create & ") 
 				) 
 			AND (VRACENKY.ID_Kontakt > 0 OR VRACENKY.ID_Prijemce > 0) 
 			AND VRACENKY.ID not in (" & Utils.GetIgnoredSQLCmd(SelectedDevice.ID, DocType.BackReceipt) & ") 
@@ -672,9 +672,9 @@ Namespace Logistics.RoutePlanner
 	WHERE		Zarizeni.ID = " & SelectedDevice.ID & " 
 			AND Doprava.ID in (" & String.Join(",", SelectedDevice.TransportServiceList) & ") 
 			and (
-					(DOKLADY_Prijemky.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFrom, True) & " And isnull(GC_ITEM.Status, -1) < 0 AND isNull(GC_DO.Status,-1) in (-1," & ConfirmationStatus.Storno & ")) 
+					(DOKLADY_Prijemky.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFrom, True) & " And isnull(GC_ITEM.Status, -1) < 0 AND isNull(GC_DO.Status,-1) in (-1," & ElvaLia.General.Confirmation.ConfirmationState.Cancel & ")) 
 					Or 
-					(DOKLADY_Prijemky.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFromMonthBack, True) & " AND isnull(GC_ITEM.Status, -1) = " & ConfirmationStatus.Ok & " AND isNull(GC_DO.Status,-1)=" & ConfirmationStatus.Odeslano & ") 
+					(DOKLADY_Prijemky.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFromMonthBack, True) & " AND isnull(GC_ITEM.Status, -1) = " & ElvaLia.General.Confirmation.ConfirmationState.Accepted & " AND isNull(GC_DO.Status,-1)=" & ElvaLia.General.Confirmation.ConfirmationState.Create & ") 
 				) 
 			AND (DOKLADY_Prijemky.ID_Dodavatel > 0 OR DOKLADY_Prijemky.ID_Prijemce > 0) 
 			AND DOKLADY_Prijemky.ID_Typ = 2 
@@ -730,9 +730,9 @@ Namespace Logistics.RoutePlanner
 			AND Doprava.SkupinaID in (" & String.Join(",", SelectedDevice.TransportServiceList) & ") 
 			and 
 				(
-				(DOKLADY.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFrom, True) & " And isnull(GC_ITEM.Status, -1) < 0 AND isNull(GC_DO.Status,-1) in (-1," & ConfirmationStatus.Storno & ")) 
+				(DOKLADY.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFrom, True) & " And isnull(GC_ITEM.Status, -1) < 0 AND isNull(GC_DO.Status,-1) in (-1," & ElvaLia.General.Confirmation.ConfirmationState.Cancel & ")) 
 				Or 
-				(DOKLADY.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFromMonthBack, True) & " AND isnull(GC_ITEM.Status, -1) = " & ConfirmationStatus.Ok & " AND isNull(GC_DO.Status,-1)=" & ConfirmationStatus.Odeslano & ") 
+				(DOKLADY.Datum >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(DateFromMonthBack, True) & " AND isnull(GC_ITEM.Status, -1) = " & ElvaLia.General.Confirmation.ConfirmationState.Accepted & " AND isNull(GC_DO.Status,-1)=" & ElvaLia.General.Confirmation.ConfirmationState.Create & ") 
 				) 
 			AND (DOKLADY.ID_Kontakt > 0 OR DOKLADY.ID_Prijemce > 0) 
 			AND DOKLADY.DocType = " & Ixleza.ElvaLia.Logistics.DocType.Document & " 
@@ -796,7 +796,7 @@ Namespace Logistics.RoutePlanner
 			AND Doprava.ID in (" & String.Join(",", SelectedDevice.TransportServiceList) & ") 
 			AND DOPRAVA_RoutePlan_SpecialPoint.ValidFrom <= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(System.DateTime.Now, False) & " 
 			AND DOPRAVA_RoutePlan_SpecialPoint.ValidTo >= " & ElvaLia.SQLClient.Utils.DateTime.ToSQLDate(System.DateTime.Now, True) & " 
-			AND ((isnull(GC_ITEM.Status, -1)<0 AND isNull(GC_DO.Status,-1) in (-1," & ConfirmationStatus.Storno & ")) OR (isnull(GC_ITEM.Status, -1)=" & ConfirmationStatus.Ok & " AND isNull(GC_DO.Status,-1)=" & ConfirmationStatus.Odeslano & ")) 
+			AND ((isnull(GC_ITEM.Status, -1)<0 AND isNull(GC_DO.Status,-1) in (-1," & ElvaLia.General.Confirmation.ConfirmationState.Cancel & ")) OR (isnull(GC_ITEM.Status, -1)=" & ElvaLia.General.Confirmation.ConfirmationState.Accepted & " AND isNull(GC_DO.Status,-1)=" & ElvaLia.General.Confirmation.ConfirmationState.Create & ")) 
 			AND DOPRAVA_RoutePlan_SpecialPoint.ID_Kontakt > 0 
 			AND DOPRAVA_RoutePlan_SpecialPoint.ID_TransportGroup > 0 
 			AND Zarizeni.Povoleno = 1 

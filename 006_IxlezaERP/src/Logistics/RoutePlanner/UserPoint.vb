@@ -13,7 +13,7 @@ Public Class UserPoint
   Public Property Name As String = ""
   Public Property Street As String = ""
   Public Property City As String = ""
-  Public Property Country As New ElvaLia.Culture.CountryInfo(ElvaLia.Culture.Countries._58Česká_republika)
+  Public Property Country As New ElvaLia.Culture.CountryInfo(ElvaLia.Culture.Countries.CZ)
   Public Property Coordinates As Map.Coordinates
   Public Property DelayDuration As Integer = 0
 End Class

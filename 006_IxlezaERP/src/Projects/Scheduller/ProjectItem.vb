@@ -87,7 +87,7 @@ Namespace Projects.Scheduller
                                           "            IDPredecessor=" & IDPredecessor & ", " &
                                           "            IDTemplateItem=" & -1 & ", " &
                                           "            DependentOnThirdParty=" & 0 & " , " &
-                                          "            TaskName='" & Utils.Strings.CorrectSQLString(Subject, 50) & "', " &
+                                          "            TaskName='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(Subject, 50) & "', " &
                                           "            TaskStarted=0, " &
                                           "            TaskStartedDate=NULL, " &
                                           "            TaskFinished=0, " &
@@ -98,7 +98,7 @@ Namespace Projects.Scheduller
                                           "            TaskRejected=0, " &
                                           "            TaskRejectedDate=NULL, " &
                                           "            TaskRejectedReason='', " &
-                                          "            Description='" & Utils.Strings.CorrectSQLString(Description, 4000) & "', " &
+                                          "            Description='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(Description, 4000) & "', " &
                                           "            Priority=" & Priority & ", " &
                                           "            IDUserCreated=" & Session.Info.User.ID & ", " &
                                           "            CreatedDate = GetDate() , " &

@@ -32,11 +32,11 @@ Namespace Transportation.LabelServices
         ''' </summary>
         Public Function ResolveErr(err As E_BASELINKER_ERRLIST) As String
             Select Case err
-                Case E_BASELINKER_ERRLIST.E_PARAMS
+                Case E_BASELINKER_ERRLIST.WRONG_REQUEST
                     Return Translation.Translator.TranslateObject("Chyba ve stupních parametrech při volání služby BaseLinker.")
-                Case E_BASELINKER_ERRLIST.E_COMMUNICATION
+                Case E_BASELINKER_ERRLIST.SERVICE_ERR
                     Return Translation.Translator.TranslateObject("Chyba komunikace se službou BaseLinker.")
-                Case E_BASELINKER_ERRLIST.E_NOCONFIG
+                Case E_BASELINKER_ERRLIST.INIT_FAILED
                     Return Translation.Translator.TranslateObject("Chybí konfigurace pro službu BaseLinker.")
                 Case Else
                     Return Translation.Translator.TranslateObject("Naznámá chyba ve službě BaseLinker.")
@@ -138,7 +138,7 @@ Namespace Transportation.LabelServices
           AND Ulice = " & SQL.AddParameter("Ulice", SqlDbType.NVarChar, Address) & " 
           AND Mesto = " & SQL.AddParameter("Mesto", SqlDbType.NVarChar, City) & " 
           AND PSC = " & SQL.AddParameter("PSC", SqlDbType.NVarChar, Postcode) & " 
-          AND Stat = " & SQL.AddParameter("Stat", SqlDbType.NVarChar, CountryList.GetInfo(CountryCode).Country) & " 
+          AND Stat = " & SQL.AddParameter("Stat", SqlDbType.NVarChar, Ixleza.ERP.Culture.CountryList.GetInfo(CountryCode).Country) & " 
           AND Je_Provozovna = 0 "
                         IDFound = SQL.ScalarInt32(-1)
                     End If
@@ -428,11 +428,11 @@ Namespace Transportation.LabelServices
                         SQL.CommandText = "UPDATE     SYSTEM_Kontakty SET    " & _
                                     "    ZaraditJako=" & SQL.AddParameter("ZaraditJako", SqlDbType.NVarChar, LimitLength(If(UserLogin.Length > 0, UserLogin, InvoicingInfo.GetCustomerName), 30)) & ", " & _
                                     "    NazevFirmy=" & SQL.AddParameter("NazevFirmy", SqlDbType.NVarChar, LimitLength(InvoicingInfo.GetCustomerName, 250)) & ", " & _
-                                    "    TitulPredJmenem='" & CorrectSQLString("", 15) & "', " & _
-                                    "    KrestniJmeno='" & CorrectSQLString("", 40) & "', " & _
-                                    "    Prijmeni='" & CorrectSQLString("", 40) & "', " & _
-                                    "    TitulZaJmenem='" & CorrectSQLString("", 15) & "', " & _
-                                    "    Pridomek='" & CorrectSQLString("", 15) & "', " & _
+                                    "    TitulPredJmenem='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 15) & "', " & _
+                                    "    KrestniJmeno='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 40) & "', " & _
+                                    "    Prijmeni='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 40) & "', " & _
+                                    "    TitulZaJmenem='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 15) & "', " & _
+                                    "    Pridomek='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 15) & "', " & _
                                     "    Fyzicka_Pomlcka='', " & _
                                     "    TypKontaktu=0, " & _
                                     "    Eshop_IDStredisko=" & CentreID & ", " & _
@@ -442,7 +442,7 @@ Namespace Transportation.LabelServices
                                     "    PSC=" & SQL.AddParameter("PSC", SqlDbType.NVarChar, LimitLength(InvoicingInfo.Address.ZIPCode, 15)) & ", " & _
                                     "    Kraj=" & SQL.AddParameter("Kraj", SqlDbType.NVarChar, LimitLength(InvoicingInfo.Address.Region, 30)) & ", " & _
                                     "    Okres=" & SQL.AddParameter("Okres", SqlDbType.NVarChar, LimitLength(InvoicingInfo.Address.District, 30)) & ", " & _
-                                    "    Stat=" & SQL.AddParameter("Stat", SqlDbType.NVarChar, CountryList.GetInfo(InvoicingInfo.Address.State).Country) & ", " & _
+                                    "    Stat=" & SQL.AddParameter("Stat", SqlDbType.NVarChar, Ixleza.ERP.Culture.CountryList.GetInfo(InvoicingInfo.Address.State).Country) & ", " & _
                                     "    SpisovaZnackaText='', " & _
                                     "    ICO='', " & _
                                     "    DIC=" & SQL.AddParameter("DIC", SqlDbType.NVarChar, LimitLength(InvoicingInfo.CompanyInformation.Dic, 20)) & ", " & _
@@ -539,11 +539,11 @@ Namespace Transportation.LabelServices
                             SQL.CommandText = "UPDATE     SYSTEM_Kontakty SET    " & _
                                     "    ZaraditJako=" & SQL.AddParameter("ZaraditJako", SqlDbType.NVarChar, LimitLength(If(UserLogin.Length > 0, UserLogin, InvoicingInfo.GetCustomerName), 30)) & ", " & _
                                     "    NazevFirmy=" & SQL.AddParameter("NazevFirmy", SqlDbType.NVarChar, LimitLength(DeliveryInfo.CompanyName, 250)) & ", " & _
-                                    "    TitulPredJmenem='" & CorrectSQLString("", 15) & "', " & _
-                                    "    KrestniJmeno='" & CorrectSQLString("", 40) & "', " & _
-                                    "    Prijmeni='" & CorrectSQLString("", 40) & "', " & _
-                                    "    TitulZaJmenem='" & CorrectSQLString("", 15) & "', " & _
-                                    "    Pridomek='" & CorrectSQLString("", 15) & "', " & _
+                                    "    TitulPredJmenem='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 15) & "', " & _
+                                    "    KrestniJmeno='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 40) & "', " & _
+                                    "    Prijmeni='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 40) & "', " & _
+                                    "    TitulZaJmenem='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 15) & "', " & _
+                                    "    Pridomek='" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString("", 15) & "', " & _
                                     "    Fyzicka_Pomlcka='', " & _
                                     "    TypKontaktu=0, " & _
                                     "    Eshop_IDStredisko=" & CentreID & ", " & _
@@ -552,7 +552,7 @@ Namespace Transportation.LabelServices
                                     "    PSC=" & SQL.AddParameter("PSCProvozovny", SqlDbType.NVarChar, LimitLength(DeliveryInfo.Address.ZIPCode, 15)) & ", " & _
                                     "    Kraj=" & SQL.AddParameter("Kraj", SqlDbType.NVarChar, LimitLength(DeliveryInfo.Address.Region, 30)) & ", " & _
                                     "    Okres=" & SQL.AddParameter("Okres", SqlDbType.NVarChar, LimitLength(DeliveryInfo.Address.District, 30)) & ", " & _
-                                    "    Stat=" & SQL.AddParameter("Stat", SqlDbType.NVarChar, CountryList.GetInfo(DeliveryInfo.Address.State).Country) & ", " & _
+                                    "    Stat=" & SQL.AddParameter("Stat", SqlDbType.NVarChar, Ixleza.ERP.Culture.CountryList.GetInfo(DeliveryInfo.Address.State).Country) & ", " & _
                                     "    SpisovaZnackaText='', " & _
                                     "    ICO='', " & _
                                     "    DIC='', " & _
@@ -806,8 +806,8 @@ Namespace Transportation.LabelServices
             Private Sub DebugLog(Typ As String, Text As String)
                 Try
                     If iDebugLogging = False Then Exit Sub
-                    Dim tW As StreamWriter = File.AppendText(iLogPath & "/baselinker.txt")
-                    tW.WriteLine(DateTime.Now.ToString & " " & Typ & ": " & Text)
+                    Dim tW As StreamWriter = System.IO.File.AppendText(iLogPath & "/baselinker.txt")
+                    tW.WriteLine(Date.Now.ToString & " " & Typ & ": " & Text)
                     tW.Close()
                 Catch ex As Exception
                 End Try
@@ -1419,7 +1419,7 @@ Namespace Transportation.LabelServices
                                 rtn = EshopURL & "/" & Language.ToString & "/katalog/informacija-o-produkte/" & Ecommerce.Utils.TextToUrlFormat(ProductName, CharactersMap) & "/" & Ecommerce.Utils.TextToUrlFormat(ProductBrandName, CharactersMap) & "/" & Ecommerce.Utils.TextToUrlFormat(ProductCode, CharactersMap) & "/" & ProductID
                             Case Languages.FR
                                 rtn = EshopURL & "/" & Language.ToString & "/catalogue/detail-de-produit/" & Ecommerce.Utils.TextToUrlFormat(ProductName, CharactersMap) & "/" & Ecommerce.Utils.TextToUrlFormat(ProductBrandName, CharactersMap) & "/" & Ecommerce.Utils.TextToUrlFormat(ProductCode, CharactersMap) & "/" & ProductID
-                            Case Languages.SI
+                            Case Languages.sl
                                 rtn = EshopURL & "/" & Language.ToString & "/katalog/detajl-blago/" & Ecommerce.Utils.TextToUrlFormat(ProductName, CharactersMap) & "/" & Ecommerce.Utils.TextToUrlFormat(ProductBrandName, CharactersMap) & "/" & Ecommerce.Utils.TextToUrlFormat(ProductCode, CharactersMap) & "/" & ProductID
                             ' Languages without a localised path use the "feed-link" segment.
                             Case Else

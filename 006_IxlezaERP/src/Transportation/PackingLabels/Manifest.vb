@@ -208,7 +208,7 @@ LEFT JOIN	DOPRAVA_CIS_ParentGroups						with (nolock)	ON DOPRAVA_CIS_ParentGroup
                     Case PackingLabelCloseStates.OnlyOpened : Query.Append("			AND DOPRAVA_NakladoveListy.IsClosed = 0 ")
                 End Select
 
-                Query.Append("			AND DOPRAVA_NakladoveListy.PackingLabelType = " & PackingLabelTypes.BalickovyStitek & " ")
+                Query.Append("			AND DOPRAVA_NakladoveListy.PackingLabelType = " & PackingLabelType.Package & " ")
                 ' The issue-date cutoff applies only to the first branch; for example, 7 days back
                 ' keeps labels issued from now minus 7 days. Item-based labels in the second
                 ' branch have no date limit.
@@ -229,7 +229,7 @@ LEFT JOIN	DOPRAVA_CIS_ParentGroups						with (nolock)	ON DOPRAVA_CIS_ParentGroup
                     Case PackingLabelCloseStates.OnlyOpened : Query.Append("			AND DOPRAVA_NakladoveListy.IsClosed = 0 ")
                 End Select
 
-                Query.Append("			AND DOPRAVA_NakladoveListy.PackingLabelType = " & PackingLabelTypes.VolnePosilky & " ")
+                Query.Append("			AND DOPRAVA_NakladoveListy.PackingLabelType = " & PackingLabelType.Crate & " ")
                 Query.Append("			" & PlusSQL_WHERE & " ")
                 Query.Append("	")
 
@@ -248,7 +248,7 @@ LEFT JOIN	DOPRAVA_CIS_ParentGroups						with (nolock)	ON DOPRAVA_CIS_ParentGroup
         ''' configured number of days is used.
         ''' </summary>
         Public Shared Function GetPackingLabelsForManifestGroupedByTransports(WarehouseID As Integer) As SortedList(Of String, ManifestDraft)
-            Return GetPackingLabelsForManifestGroupedByTransports(Warehouse.IDStredisko(WarehouseID), WarehouseID, PackingLabelCloseStates.All, Configuration(Of Config.Global.Documents.Output).O.NumberOfDaysBackForPackingLabelsIntoManifest)
+            Return GetPackingLabelsForManifestGroupedByTransports(Company.Warehouse.IDStredisko(WarehouseID), WarehouseID, PackingLabelCloseStates.All, Configuration(Of Config.Global.Documents.Output).O.NumberOfDaysBackForPackingLabelsIntoManifest)
         End Function
 
         ''' <summary>
@@ -259,7 +259,7 @@ LEFT JOIN	DOPRAVA_CIS_ParentGroups						with (nolock)	ON DOPRAVA_CIS_ParentGroup
             Try
                 Dim Result = New SortedList(Of String, ManifestDraft)
                 ' A branch ID of zero or below is derived from the warehouse.
-                If SystemBranchID <= 0 Then SystemBranchID = Warehouse.IDStredisko(WarehouseID)
+                If SystemBranchID <= 0 Then SystemBranchID = Company.Warehouse.IDStredisko(WarehouseID)
 
                 Dim PackingLabelList = New PackingLabelForManifestDraftList(WarehouseID, ManifestGeneratedFrom._NA, -1, CloseState, NumberOfDaysBack)
                 PackingLabelList.Options.IncludePackingLabelItems = False

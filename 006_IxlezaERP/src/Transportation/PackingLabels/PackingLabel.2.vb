@@ -317,7 +317,7 @@ Partial Public Class PackingLabel
 
                 ' Dete_Group holds the creation date formatted with the country's transportation
                 ' date format.
-                str.Append("Dete_Group='" & Strings.CorrectSQLString(DateTime.Now.ToString(Config.Configuration(Of Config.Global.Localization.CountryOptions).O.TransportationDateFormat), 20) & "', ")
+                str.Append("Dete_Group='" & Strings.CorrectSQLString(Date.Now.ToString(Config.Configuration(Of Config.Global.Localization.CountryOptions).O.TransportationDateFormat), 20) & "', ")
 
                 ' GEIS pickup routing uses the carrier client number, plus the depot found from
                 ' the carrier's own pickup state and PSC. RT_Kod_Zeme_Start is written only for
@@ -392,7 +392,7 @@ Partial Public Class PackingLabel
                         str.Append("GEIS_TelAvizo=" & If(GEIS.GEIS.GEIS_UseTelAvizo(Options.PartnerBranchID), 1, 0) & ", ")
 
                     Case Else
-                        str.Append("RT_EAN_A_ControlChar='" & Strings.CorrectSQLString(SPS.GetControlChar(TypeExtensions.ControlCharType.ISO7064), 10) & "', ")
+                        str.Append("RT_EAN_A_ControlChar='" & Strings.CorrectSQLString(SPS.GetControlChar(TypeExtensions.ControlCharType.Modulo36), 10) & "', ")
                         str.Append("GEIS_D12=0, ")
                         str.Append("GEIS_SMSAvizo=0, ")
                         str.Append("GEIS_TelAvizo=0, ")
@@ -403,7 +403,7 @@ Partial Public Class PackingLabel
                 ' becomes "0011000". The control character on the next line must be computed over
                 ' exactly the same string.
                 str.Append("RT_EAN_B='" & Strings.CorrectSQLString(PrijemceInfo.PSC.PadLeft(7, "0") & SPS & CodeDopravy & CodeCountryDest, 50) & "', ")
-                str.Append("RT_EAN_B_ControlChar='" & Strings.CorrectSQLString((PrijemceInfo.PSC.PadLeft(7, "0") & SPS & CodeDopravy & CodeCountryDest).GetControlChar(TypeExtensions.ControlCharType.ISO7064), 10) & "', ")
+                str.Append("RT_EAN_B_ControlChar='" & Strings.CorrectSQLString((PrijemceInfo.PSC.PadLeft(7, "0") & SPS & CodeDopravy & CodeCountryDest).GetControlChar(TypeExtensions.ControlCharType.Modulo36), 10) & "', ")
 
 
                 str.Append("Dorucit_Sobota=0, ")

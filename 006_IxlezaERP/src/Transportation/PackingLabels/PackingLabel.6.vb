@@ -90,7 +90,7 @@ Namespace Transportation.PackingLabels
 
                         Dim InvID As Integer = Command.ReadInt32("ID_Doklad", -1)
 
-                        Dim InvoiceAmount As IssuedInvoiceAmount = Invoice.GetAmount(InvID)
+                        Dim InvoiceAmount As IssuedInvoiceAmount = Documents.Invoices.Issued.Invoice.GetAmount(InvID)
 
                         InvDobirkaHodnota = Convert.ToDouble(InvoiceAmount.TotalForeign)
 
@@ -98,7 +98,7 @@ Namespace Transportation.PackingLabels
 
                         Dim SystemBranchID As Integer = Command.ReadInt32("SystemBranchID", -1)
 
-                        Dim BaseLinkerReportSourceID As Integer = Configuration(Of [Global].BaseLinker).Current(SystemBranchID).BaselinkerMarketplaceCustomSourceID
+                        Dim BaseLinkerReportSourceID As Integer = Configuration(Of [Global].BaseLinker).O(SystemBranchID).BaselinkerMarketplaceCustomSourceID
 
                         ' A branch-specific source ID is used only when it is positive; otherwise
                         ' the global BaseLinker setting applies.

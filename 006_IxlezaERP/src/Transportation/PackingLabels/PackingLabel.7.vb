@@ -197,12 +197,12 @@ Partial Public Class PackingLabel
 			Dim Items As PackingItemsGroupedBySettings(Of Integer) = LoadTransportPrepareItems(FromTransportPrepareIDs)
 			Dim PackingLabelSettings As PackingLabelComparedSettings = LoadPackingLabelComparedSettings(ToPackingLabelID)
 
-			For Each Warehouse In Items.Warehouses.Values
+			For Each Warehouse As WarehouseWithPackingItems(Of Integer) In Items.Warehouses.Values
 				' A target value of 0 or less places no limit, so any warehouse passes. The same
 				' rule applies to the carrier, partner, recipient and order checks.
 				If PackingLabelSettings.WarehouseID > 0 AndAlso PackingLabelSettings.WarehouseID <> Warehouse.WarehouseID Then Return False
 
-				For Each Transport In Warehouse.TransportServices.Values
+				For Each Transport As TransportWithPackingItems(Of Integer) In Warehouse.TransportServices.Values
 					If PackingLabelSettings.TransportServiceID > 0 AndAlso PackingLabelSettings.TransportServiceID <> Transport.TransportServiceID Then Return False
 
 					For Each Recipient In Transport.Recipients.Values
@@ -240,10 +240,10 @@ Partial Public Class PackingLabel
 			Dim Items As PackingItemsGroupedBySettings(Of PackingLabelItem) = LoadPackingLabelItems(FromPackingLabelID)
 			Dim PackingLabelSettings As PackingLabelComparedSettings = LoadPackingLabelComparedSettings(ToPackingLabelID)
 
-			For Each Warehouse In Items.Warehouses.Values
+			For Each Warehouse As WarehouseWithPackingItems(Of PackingLabelItem) In Items.Warehouses.Values
 				If PackingLabelSettings.WarehouseID > 0 AndAlso PackingLabelSettings.WarehouseID <> Warehouse.WarehouseID Then Continue For
 
-				For Each Transport In Warehouse.TransportServices.Values
+				For Each Transport As TransportWithPackingItems(Of PackingLabelItem) In Warehouse.TransportServices.Values
 					If PackingLabelSettings.TransportServiceID > 0 AndAlso PackingLabelSettings.TransportServiceID <> Transport.TransportServiceID Then Continue For
 
 					For Each Recipient In Transport.Recipients.Values

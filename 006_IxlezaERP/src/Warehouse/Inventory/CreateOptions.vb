@@ -24,8 +24,8 @@ Namespace Warehouse.Inventory
                 Try
                     Me.WarehouseID = WarehouseID
                     WarehouseName = Company.Warehouse.Name(Me.WarehouseID, True)
-                    CurrentLocationLevel = Configuration(Of General).O().LocationLevel(Me.WarehouseID)
-                    CurrentLocationSystem = Configuration(Of General).O()(Me.WarehouseID)
+                    CurrentLocationLevel = Configuration(Of Config.Global.Products.General).O().LocationLevel(Me.WarehouseID)
+                    CurrentLocationSystem = Configuration(Of Config.Global.Products.General).O().LocationSystem(Me.WarehouseID)
                     ' Počáteční inicializace jednotlivých možností
                     FastInventory.Init(WarehouseID, CurrentLocationLevel, CurrentLocationSystem)
                     FullInventory.Init(WarehouseID, CurrentLocationLevel, CurrentLocationSystem)

@@ -139,10 +139,10 @@ Namespace Warehouse.Inventory
 	SET			StartedDate = isnull(StartedDate, GETDATE()), 
 				StartedTerminalSN = CASE WHEN isnull(StartedTerminalSN, '') <> '' THEN StartedTerminalSN ELSE '" & Session.Info.Machine.MachineName & "' END, 
 				FinishedDate = isnull(FinishedDate, GETDATE()), 
-				Status = " & OrderStatus.Completed & " 
+				Status = " & OrderStatus.Checked & " 
 	WHERE		OrderID = " & InventoryOrderID & " 
 			AND	LocationID = " & LocationID & " 
-			AND	Status = " & OrderStatus.Pending & " "
+			AND	Status = " & OrderStatus.ToCheck & " "
 					End If
 					CMD.CommandText &= " 
 	UPDATE		INVENTURA_Dynamic_LocationOrder 
@@ -151,7 +151,7 @@ Namespace Warehouse.Inventory
 				CreatedDate = GETDATE(), 
 				CreatedUserID = " & Session.Info.User.ID & ", 
 				AssignedUserID = " & AssignedUserID & ", 
-				Status = " & OrderStatus.Pending & " 
+				Status = " & OrderStatus.ToCheck & " 
 	WHERE		ID = " & NewLocationOrderID & " "
 
 					CMD.ExecuteNonQuery(5)

@@ -67,7 +67,7 @@ Namespace Warehouse.Inventory
                                         "	SELECT		PositionID  " & vbNewLine &
                                         "	FROM		INVENTURA_Dynamic_Order			with (nolock) " & vbNewLine &
                                         "	WHERE		InventoryID = " & Inventory.ID & " " & vbNewLine &
-                                        "			AND Status IN (" & OrderStatus.Closed & ") "
+                                        "			AND Status IN (" & OrderStatus.Verified & ") "
 
                 ' Unit price used by every price column. A preset price always wins. When the
                 ' summed FIFO quantity is zero, the group's lowest positive purchase price from NC

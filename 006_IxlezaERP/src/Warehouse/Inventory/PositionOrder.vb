@@ -73,7 +73,7 @@ Namespace Warehouse.Inventory
         Public Property Items As SortedList(Of Integer, PositionOrderItem)
 
         Public Shared Sub DeleteOrders(OrderIDs As List(Of Integer))
-            Using SqlCmd As New SQLCommand
+            Using SqlCmd As New ElvaLia.SQLClient.SQLCommand
                 Try
 
                     ' An empty list is skipped because "IN ()" is not valid SQL. The same guard is
@@ -100,7 +100,7 @@ Namespace Warehouse.Inventory
 
 
         Public Shared Sub AssignOrdersToUserToSupervise(OrderIDs As List(Of Integer), UserID As Integer)
-            Using SqlCmd As New SQLCommand
+            Using SqlCmd As New ElvaLia.SQLClient.SQLCommand
                 Try
 
                     If OrderIDs.Count > 0 Then
@@ -120,7 +120,7 @@ Namespace Warehouse.Inventory
         End Sub
 
         Public Shared Sub AssignOrdersToUserToCheck(OrderIDs As List(Of Integer), UserID As Integer)
-            Using SqlCmd As New SQLCommand
+            Using SqlCmd As New ElvaLia.SQLClient.SQLCommand
                 Try
 
                     If OrderIDs.Count > 0 Then
@@ -137,7 +137,7 @@ Namespace Warehouse.Inventory
             End Using
         End Sub
         Public Shared Sub AssignOrdersToUserToVerify(OrderIDs As List(Of Integer), UserID As Integer)
-            Using SqlCmd As New SQLCommand
+            Using SqlCmd As New ElvaLia.SQLClient.SQLCommand
                 Try
 
                     If OrderIDs.Count > 0 Then
@@ -159,7 +159,7 @@ Namespace Warehouse.Inventory
         ''' from the current session user and machine name.
         ''' </summary>
         Public Shared Sub SetOrderStatus(OrderIDs As List(Of Integer), OrderStatus As OrderStatus, ClearItems As Boolean)
-            Using SqlCmd As New SQLCommand
+            Using SqlCmd As New ElvaLia.SQLClient.SQLCommand
                 Try
 
                     If OrderIDs.Count > 0 Then
@@ -248,7 +248,7 @@ Namespace Warehouse.Inventory
         ''' logged.
         ''' </summary>
         Public Shared Function CreateOrder(InventoryID As Integer, PositionID As Integer, CreatedUserID As Integer) As Integer
-            Dim SqlCmd As New SQLCommand
+            Dim SqlCmd As New ElvaLia.SQLClient.SQLCommand
             Dim SqlDataReader As SqlDataReader = Nothing
             Try
                 Dim CreateSQLCommand = GetCreateSQLCommand(InventoryID, PositionID, CreatedUserID)

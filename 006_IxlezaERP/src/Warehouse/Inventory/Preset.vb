@@ -301,7 +301,7 @@ Namespace Warehouse.Inventory
                                 ' The currency price list per supplier and the rate per currency
                                 ' are cached, so each is looked up at most once per call.
                                 If Not CurrencyPricelists.ContainsKey(mSupplierID) Then CurrencyPricelists.Add(mSupplierID, Partners.Supplier.IDCurrencyPriceList(mSupplierID))
-                                If Not Rates.ContainsKey(CurrencyPricelists(mSupplierID)) Then Rates.Add(CurrencyPricelists(mSupplierID), Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Purchase, CurrencyPricelists(mSupplierID), -1).exRateBuy)
+                                If Not Rates.ContainsKey(CurrencyPricelists(mSupplierID)) Then Rates.Add(CurrencyPricelists(mSupplierID), Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.BuyPriceCalculation, CurrencyPricelists(mSupplierID), -1).exRateBuy)
 
                                 ' The price-list price is in the supplier's price-list currency
                                 ' and is converted with the purchase buy rate. RateDivide decides

@@ -19,7 +19,7 @@ Namespace Warehouse.Locations
 		Public Shared Function TablePositionsWithPattern() As String
 			Try
 				Dim Pattern As String = Config.Configuration(Of Ixleza.ERP.Config.Global.Products.General).O.PositionPattern
-				' A NULL Expedition ranks as Regular. Ranks are LoadPlace 1, SectorPlace 2,
+				' A NULL Expedition ranks as Regular. Ranks are Receiving 1, Picking 2,
 				' Regular 3 and Pallet 4. Any other type gets 0 and sorts first. Each part is
 				' padded with zeros to 8 characters and cut at 8, so Sektor 'B' gives 'B0000000'.
 				' Under default SQL Server settings, one NULL part makes the whole
@@ -30,8 +30,8 @@ Namespace Warehouse.Locations
 	SELECT	ID, 
 			IsBlocked, 
 			CASE isnull(Expedition, " & PositionType.Regular & ") 
-				WHEN " & PositionType.LoadPlace & "	THEN 1 
-				WHEN " & PositionType.SectorPlace & "		THEN 2 
+				WHEN " & PositionType.Receiving & "	THEN 1 
+				WHEN " & PositionType.Picking & "		THEN 2 
 				WHEN " & PositionType.Regular & "		THEN 3 
 				WHEN " & PositionType.Pallet & "		THEN 4 
 				ELSE 0 
@@ -60,7 +60,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 		''' positive, or an error occurs.
 		''' </summary>
 		Public Shared Function PositionID(WarehouseID As Integer, PositionText As String) As Integer
-			Using sql As New SQLCommand
+			Using sql As New ElvaLia.SQLClient.SQLCommand
 				Try
 					sql.CommandText = " 
 	SELECT		Positions.ID as PositionID 
@@ -97,7 +97,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 										  Police As String,
 										  Oddil As String,
 										  OddilPolice As String) As Integer
-			Using sql As New SQLCommand
+			Using sql As New ElvaLia.SQLClient.SQLCommand
 				Try
 					sql.CommandText = " 
 	SELECT		SKLAD_CIS_Pozice.ID as PositionID 
@@ -138,7 +138,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 		''' Returns "" when an error occurs.
 		''' </summary>
 		Public Shared Function PositionText(PositionID As Integer) As String
-			Using sql As New SQLCommand
+			Using sql As New ElvaLia.SQLClient.SQLCommand
 				Try
 					sql.CommandText = "SELECT Positions.Position as PositionText FROM (" & TablePositionsWithPattern() & ") Positions where Positions.ID=" & PositionID
 					Return sql.ScalarString
@@ -202,7 +202,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 		''' <param name="positionType"></param>
 		''' <param name="AutoArchivate"></param>
 		Public Shared Sub AddOrUpdatePosition(existingPositionID As Integer, WarehouseID As Integer, velikostID As Integer, patro As String, ulice As String, rada As String, regal As String, police As String, oddil As String, oddilPolice As String, sektor As String, userID As String, positionType As PositionType, AutoArchivate As Boolean)
-			Using sql As New SQLCommand
+			Using sql As New ElvaLia.SQLClient.SQLCommand
 				Try
 					' -1 means look the row up by its parts. Any ID that is not positive ends in a
 					' new row.
@@ -246,7 +246,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 
 		Public Shared Property IsBlocked(PositionID As Integer) As Boolean
 			Get
-				Using sql As New SQLCommand
+				Using sql As New ElvaLia.SQLClient.SQLCommand
 					Try
 						Dim OutputValue As Double = 0
 						sql.CommandText = "
@@ -264,7 +264,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 				End Using
 			End Get
 			Set(value As Boolean)
-				Using sql As New SQLCommand
+				Using sql As New ElvaLia.SQLClient.SQLCommand
 					Try
 						sql.CommandText = "
 	UPDATE		SKLAD_CIS_Pozice 
@@ -283,7 +283,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 		''' </summary>
 		Public Shared WriteOnly Property AreBlocked(PositionIDs As List(Of Int32)) As Boolean
 			Set(value As Boolean)
-				Using sql As New SQLCommand
+				Using sql As New ElvaLia.SQLClient.SQLCommand
 					Try
 						If PositionIDs IsNot Nothing AndAlso PositionIDs.Count > 0 Then
 							Dim str As String = ""
@@ -333,7 +333,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 				' ID -1, Regular and "" are returned for a missing, deleted or failing position.
 				Dim positionInfo As New PositionInfo(-1, PositionType.Regular, "")
 
-				Using sql As New SQLCommand
+				Using sql As New ElvaLia.SQLClient.SQLCommand
 					Dim PositionsTable As String = TablePositionsWithPattern()
 
 					sql.CommandText = " 
@@ -364,7 +364,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 		''' <param name="WarehouseID"></param>
 		''' <returns></returns>
 		Public Shared Function GetListOfPositions(WarehouseID As Integer, FilterPositionType As Boolean, PositionType As PositionType) As List(Of PositionInfo)
-			Using sql As New SQLCommand
+			Using sql As New ElvaLia.SQLClient.SQLCommand
 				Try
 					Dim positions As New List(Of PositionInfo)
 					Dim PositionsTable As String = TablePositionsWithPattern()
@@ -398,7 +398,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 		''' Soft delete that stamps the session user. The row is kept and still found by PositionID.
 		''' </summary>
 		Public Shared Sub ArchivatePosition(PositionID As Integer)
-			Using sql As New SQLCommand
+			Using sql As New ElvaLia.SQLClient.SQLCommand
 				Try
 					sql.CommandText = "
 	UPDATE		SKLAD_CIS_Pozice 
@@ -415,7 +415,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 
 		Public Shared WriteOnly Property AreAutoArchivate(PositionIDs As List(Of Int32)) As Boolean
 			Set(value As Boolean)
-				Using sql As New SQLCommand
+				Using sql As New ElvaLia.SQLClient.SQLCommand
 					Try
 						If PositionIDs IsNot Nothing AndAlso PositionIDs.Count > 0 Then
 							Dim str As String = ""
@@ -454,7 +454,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 
 		Public Shared Property Sector(PositionID As Integer) As String
 			Get
-				Using sql As New SQLCommand
+				Using sql As New ElvaLia.SQLClient.SQLCommand
 					Try
 						sql.CommandText = "SELECT Sektor FROM SKLAD_CIS_Pozice with (nolock) WHERE ID=" & PositionID
 						Return sql.ScalarString
@@ -465,7 +465,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 				End Using
 			End Get
 			Set(value As String)
-				Using sql As New SQLCommand
+				Using sql As New ElvaLia.SQLClient.SQLCommand
 					Try
 						sql.CommandText = "UPDATE SKLAD_CIS_Pozice SET Sektor = @Sektor WHERE ID=" & PositionID
 						' Nothing is stored as "".
@@ -480,7 +480,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 
 		Public Shared WriteOnly Property Sector(PositionIDs As List(Of Int32)) As String
 			Set(value As String)
-				Using sql As New SQLCommand
+				Using sql As New ElvaLia.SQLClient.SQLCommand
 					Try
 						' A Nothing list throws and is only logged. All IDs go in one statement.
 						If PositionIDs.Count > 0 Then
@@ -500,7 +500,7 @@ FROM   SKLAD_CIS_Pozice with (nolock) "
 		''' </summary>
 		Public Shared WriteOnly Property LocationType(PositionIDs As List(Of Int32)) As PositionType
 			Set(value As PositionType)
-				Using sql As New SQLCommand
+				Using sql As New ElvaLia.SQLClient.SQLCommand
 					Try
 						If PositionIDs IsNot Nothing AndAlso PositionIDs.Count > 0 Then
 							sql.CommandText = "

@@ -332,10 +332,10 @@ Namespace Warehouse.OutboundPositions
         End Function
         ''' <summary>
         ''' Returns candidate positions for the label, best first, in six tiers. Positions already
-        ''' holding labels that are not full come first: LikeFirstOne (1), then SameTransport (2),
-        ''' then Unlimited (3). Empty positions follow in the same rule order (4 to 6). Within a
-        ''' tier, lower position IDs come first. Positions of any other fill rule, NoRule included,
-        ''' never appear. An empty list means no match or a failed query.
+        ''' holding labels that are not full come first: SameRecipient (1), then SameTransport (2),
+        ''' then NoRule (3). Empty positions follow in the same rule order (4 to 6). Within a
+        ''' tier, lower position IDs come first. Positions of any other fill rule never
+        ''' appear. An empty list means no match or a failed query.
         ''' </summary>
         Public Shared Function GetPossibleOutboundPositionIDs(ByVal WarehouseID As Integer, ByVal PackingLabelID As Integer) As List(Of Integer)
             Try
@@ -358,7 +358,7 @@ Namespace Warehouse.OutboundPositions
                     ' fixed by whichever label entered it first.
                     Query.Append("				LEFT JOIN	DOPRAVA_NakladoveListy			with (nolock)	ON	DOPRAVA_NakladoveListy.ID = Joins.FirstPackingLabelID ")
                     Query.Append("				WHERE       SKLAD_CIS_OutboundPositions.WarehouseID = @WarehouseID ")
-                    Query.Append("						AND SKLAD_CIS_OutboundPositions.FillRuleType = " & CInt(FillRuleTypes.LikeFirstOne) & " ")
+                    Query.Append("						AND SKLAD_CIS_OutboundPositions.FillRuleType = " & CInt(FillRuleTypes.SameRecipient) & " ")
                     ' Size 0 means no limit. Otherwise the position takes labels only while its
                     ' count is below Size. For example, Size 3 holding 3 labels drops out, and
                     ' holding 2 it stays. Empty positions in tiers 4 to 6 skip this check.
@@ -401,7 +401,7 @@ Namespace Warehouse.OutboundPositions
                     Query.Append("								GROUP BY	OutboundPositionID ")
                     Query.Append("							) Joins	ON	joins.OutboundPositionID = SKLAD_CIS_OutboundPositions.ID ")
                     Query.Append("				WHERE       SKLAD_CIS_OutboundPositions.WarehouseID = @WarehouseID ")
-                    Query.Append("						AND SKLAD_CIS_OutboundPositions.FillRuleType = " & CInt(FillRuleTypes.Unlimited) & " ")
+                    Query.Append("						AND SKLAD_CIS_OutboundPositions.FillRuleType = " & CInt(FillRuleTypes.NoRule) & " ")
                     Query.Append("						AND (SKLAD_CIS_OutboundPositions.Size = 0 OR SKLAD_CIS_OutboundPositions.Size > NumberOfPackingLabels) ")
                     Query.Append("						AND Joins.OutboundPositionID Is Not null ")
                     Query.Append("				UNION ALL ")
@@ -416,7 +416,7 @@ Namespace Warehouse.OutboundPositions
                     Query.Append("								GROUP BY	OutboundPositionID ")
                     Query.Append("							) Joins	ON	joins.OutboundPositionID = SKLAD_CIS_OutboundPositions.ID ")
                     Query.Append("				WHERE       SKLAD_CIS_OutboundPositions.WarehouseID = @WarehouseID ")
-                    Query.Append("						AND SKLAD_CIS_OutboundPositions.FillRuleType = " & CInt(FillRuleTypes.LikeFirstOne) & " ")
+                    Query.Append("						AND SKLAD_CIS_OutboundPositions.FillRuleType = " & CInt(FillRuleTypes.SameRecipient) & " ")
                     ' Is null selects positions with no link rows at all, meaning empty positions,
                     ' whatever their Size.
                     Query.Append("						AND Joins.OutboundPositionID Is null ")
@@ -446,7 +446,7 @@ Namespace Warehouse.OutboundPositions
                     Query.Append("								GROUP BY	OutboundPositionID ")
                     Query.Append("							) Joins	ON	joins.OutboundPositionID = SKLAD_CIS_OutboundPositions.ID ")
                     Query.Append("				WHERE       SKLAD_CIS_OutboundPositions.WarehouseID = @WarehouseID ")
-                    Query.Append("						AND SKLAD_CIS_OutboundPositions.FillRuleType = " & CInt(FillRuleTypes.Unlimited) & " ")
+                    Query.Append("						AND SKLAD_CIS_OutboundPositions.FillRuleType = " & CInt(FillRuleTypes.NoRule) & " ")
                     Query.Append("						AND Joins.OutboundPositionID Is null ")
                     Query.Append("			) DTBL ")
                     Query.Append("ORDER BY	Priority, SortIndex ")

@@ -55,7 +55,7 @@ Public Class ApplyingPhysicalProtocolProcess
 				'Vytvoření příjemek
 				Dim Suppliers As New SortedList(Of Integer, Integer)
 				Dim ReceiptOfGoods_Items As New SortedList(Of Integer, List(Of Integer))
-				Dim IDDodavatelPrimarni As Integer = Configuration(Of General).O.IDDodavatelPrimarni
+				Dim IDDodavatelPrimarni As Integer = Configuration(Of Config.Global.Products.General).O.IDDodavatelPrimarni
 				Dim CatalogItemID As Integer = -1
 				Dim WhsCardID As Integer = -1
 				Dim UnitID As Integer = -1
@@ -126,9 +126,9 @@ Public Class ApplyingPhysicalProtocolProcess
 					Dim DeliveryNoteSession As New Session(Company.Warehouse.IDStredisko(WarehouseID), WarehouseID)
 					' One issue note serves all negative items. IDDodavatelPrimarni is passed as
 					' both parties.
-					Dim DeliveryNoteID As Integer = DeliveryNote.Create(DeliveryNoteSession, IDDodavatelPrimarni, IDDodavatelPrimarni, DruhVydeje.Inventura, WarehouseID, False, -1, New DeliveryNote.CreateOptions())
+					Dim DeliveryNoteID As Integer = Documents.DeliveryNotes.Issued.DeliveryNote.Create(DeliveryNoteSession, IDDodavatelPrimarni, IDDodavatelPrimarni, DruhVydeje.Inventura, WarehouseID, False, -1, New Documents.DeliveryNotes.Issued.DeliveryNote.CreateOptions())
 					If DeliveryNoteID > 0 Then
-						DeliveryNote.InterniVydejka(DeliveryNoteID) = True
+						Documents.DeliveryNotes.Issued.DeliveryNote.InterniVydejka(DeliveryNoteID) = True
 						Dim WhsCards As New SortedList(Of Integer, Double)
 						Dim DeliveryNoteItem_Items As New List(Of Integer)
 						For Each item In ExpiringItems
@@ -148,7 +148,7 @@ Public Class ApplyingPhysicalProtocolProcess
 										NewWhsCardQuantity = WhsCardQuantity
 									End If
 									CatalogItemID = WhsCard.IDProdukt(wc)
-									DeliveryNoteItemID = DeliveryNoteItem.CreateItem(DeliveryNoteSession, DeliveryNoteID, CatalogItemID, wc, UnitID, CDbl(NewWhsCardQuantity), "", CDbl(item.UnitPrice), CDbl(item.UnitPrice), CDbl(item.UnitPrice), -1, 0.0, False, -1, True, -1, -1, -1, -1, -1, False, -1, -1, -1, -1, -1, -1, True)
+									DeliveryNoteItemID = Documents.DeliveryNotes.Issued.DeliveryNoteItem.CreateItem(DeliveryNoteSession, DeliveryNoteID, CatalogItemID, wc, UnitID, CDbl(NewWhsCardQuantity), "", CDbl(item.UnitPrice), CDbl(item.UnitPrice), CDbl(item.UnitPrice), -1, 0.0, False, -1, True, -1, -1, -1, -1, -1, False, -1, -1, -1, -1, -1, -1, True)
 									If DeliveryNoteItemID > 0 Then
 										MovementQuantity -= NewWhsCardQuantity
 										' The remainder drops only when the item was created, so a
@@ -167,7 +167,7 @@ Public Class ApplyingPhysicalProtocolProcess
 							ReportProgress(6, 3, "Zápis fyzických rozdílů - výdej", ExpiringItems.Count, i, "")
 						Next
 
-						DeliveryNote.InterniVydejka(DeliveryNoteID) = True
+						Documents.DeliveryNotes.Issued.DeliveryNote.InterniVydejka(DeliveryNoteID) = True
 						Dim vList = New List(Of Integer)
 						For q = 1 To DeliveryNoteItem_Items.Count
 							vList.Add(DeliveryNoteItem_Items(q - 1))

@@ -168,7 +168,7 @@ Namespace Warehouse.Locations.MinimumsAtSectors
 
 
                 Dim TargetsDictionary As New Dictionary(Of Target, Integer)
-                For Each Target In ResortedTargets.Values
+                For Each Target As Target In ResortedTargets.Values
                     ' Counts and the original targets are stored under Key, so both are looked up
                     ' by it.
                     TargetsDictionary.Add(SortedTargets(Target.Key), Counts(Target.Key))
@@ -485,7 +485,7 @@ Namespace Warehouse.Locations.MinimumsAtSectors
                 If MinimumInfos.Count > 0 Then
                     ' Minimums are keyed by ID, so the one reserved is the fillable minimum with
                     ' the lowest ID. The held quantity is its whole fillable amount.
-                    MoveID = Warehouse.Locations.Move.Hold(SessionGUID, WarehouseID, MinimumInfos.First.Value.Target.Type, MinimumInfos.First.Value.Target.ID, MinimumInfos.First.Value.Target.Name, MinimumInfos.First.Value.CatalogItemID, MinimumInfos.First.Value.QuantityPossibleToFill)
+                    MoveID = Move.Hold(SessionGUID, WarehouseID, MinimumInfos.First.Value.Target.Type, MinimumInfos.First.Value.Target.ID, MinimumInfos.First.Value.Target.Name, MinimumInfos.First.Value.CatalogItemID, MinimumInfos.First.Value.QuantityPossibleToFill)
                 End If
 
                 Return MoveID

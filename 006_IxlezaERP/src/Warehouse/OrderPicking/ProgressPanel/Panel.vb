@@ -84,15 +84,15 @@ Namespace Warehouse.OrderPicking.ProgressPanel
 
             'Zónová laviny
             Dim TileZoneFilters As New List(Of General.ProgressPanel.TileConfigurationFilterBase)
-            TileZoneFilters.Add(New TileConfigurationFilterZone(General.ProgressPanel.BaseSortType.ByName, False))
+            TileZoneFilters.Add(New TileConfigurationFilterZone(General.ProgressPanel.BaseSortType.ByName, False, Nothing, Nothing, Nothing))
             Dim TileZoneConfig As General.ProgressPanel.TileConfiguration = New General.ProgressPanel.TileConfiguration(General.ProgressPanel.TileTypes.Zone, 0, 0, 1, 1, 2, 15, General.ProgressPanel.FillingWayTypes.ByColumns, TileZoneFilters)
             Tile = New TileZone(TileZoneConfig)
             Tiles.Add(Tile)
 
             'Tranportní laviny
             Dim TileTransportFilters As New List(Of General.ProgressPanel.TileConfigurationFilterBase)
-            TileTransportFilters.Add(New TileConfigurationFilterTransport(General.ProgressPanel.BaseSortType.ByName, False))
-            TileTransportFilters.Add(New TileConfigurationFilterTransport(General.ProgressPanel.BaseSortType.ByName, True))
+            TileTransportFilters.Add(New TileConfigurationFilterTransport(General.ProgressPanel.BaseSortType.ByName, False, Nothing))
+            TileTransportFilters.Add(New TileConfigurationFilterTransport(General.ProgressPanel.BaseSortType.ByName, True, Nothing))
             Dim TileTransportConfig As General.ProgressPanel.TileConfiguration = New General.ProgressPanel.TileConfiguration(General.ProgressPanel.TileTypes.Transport, 1, 0, 1, 1, 2, 0, General.ProgressPanel.FillingWayTypes.ByRows, TileTransportFilters)
             Tile = New TileTransport(TileTransportConfig)
             Tiles.Add(Tile)
