@@ -80,7 +80,7 @@ Namespace Catalogs
 					Dim CodePairs As New Generic.List(Of Articles.ArticleList.ParamsByCodePair.CodePair)
 					CodePairs.Add(New Articles.ArticleList.ParamsByCodePair.CodePair(newItem.ArticleInternal.CodeTecDoc, newItem.ArticleInternal.IDBrand))
 
-					Dim ArticleParams As New Articles.ArticleList.ParamsByCodePair("", Lang, CodePairs, ArticleListParams.Presets.TradingProcessDetail_FromKType)
+					Dim ArticleParams As New Articles.ArticleList.ParamsByCodePair("", Lang, CodePairs, ArticleListParams.Presets.detail)
 					Using TecDocArticles As New Articles.ArticleList(ArticleParams)
 						With TecDocArticles
 							.Process()
@@ -117,10 +117,10 @@ Namespace Catalogs
 				IDs.Add(IDArticle)
 				' EnginesList.Values.First throws when IDEngine resolves to no engine. This
 				' happens before any article lookup.
-				Dim ArticleParams As New Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleList.ParamsByArticleIDs("", Lang, IDs, False, EnginesList.Values.First, ArticleListParams.Presets.TradingProcessDetail_FromKType)
+				Dim ArticleParams As New Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleList.ParamsByArticleIDs("", Lang, IDs, False, EnginesList.Values.First, ArticleListParams.Presets.detail)
 				Dim ArticleList As New Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleList(ArticleParams)
 				With ArticleList
-					.Options.ApplyPreset(ArticleListParams.Presets.TradingProcessDetail_FromKType)
+					.Options.ApplyPreset(ArticleListParams.Presets.detail)
 					.Process()
 				End With
 				If (ArticleList.Count > 0) Then
@@ -164,10 +164,10 @@ Namespace Catalogs
 			If (ArticleNo.Length > 0) Then
 				Dim EnginesList As New EngineList(New EngineList.ParamsByKType("", Lang, TecDocTargetType.CarsAndTrucks, IDEngine))
 				EnginesList.Process()
-				Dim ArticleParams As New Articles.ArticleList.ParamsByCode("", Lang, ArticleNo, -1, IDBrand, "", CodeSearchType.FullNumber, ArticleListParams.Presets.TradingProcessDetail_FromKType)
+				Dim ArticleParams As New Articles.ArticleList.ParamsByCode("", Lang, ArticleNo, -1, IDBrand, "", CodeSearchType.FullNumber, ArticleListParams.Presets.detail)
 				Dim ArticleList As New Articles.ArticleList(ArticleParams)
 				With ArticleList
-					.Options.ApplyPreset(ArticleListParams.Presets.TradingProcessDetail_FromKType)
+					.Options.ApplyPreset(ArticleListParams.Presets.detail)
 					.Process()
 				End With
 				If (ArticleList.Count > 0) Then

@@ -93,7 +93,7 @@ Namespace Catalogs
                 ' tie-breakers.
                 Dim OutputSorted As New SortedList(Of String, CombinedArticle)
                 Dim KS As String
-                For Each Item In ItemsFiltered(Source).Values
+                For Each Item As CombinedArticle In ItemsFiltered(Source).Values
                     KS = ""
                     Select Case p.Field
 
@@ -494,14 +494,14 @@ Namespace Catalogs
         End Property
 
         Private Sub ProcessTCDVehicleAssemblies(Params As ArticleListForTCDVehicleAssemblies)
-            Dim P As New ArticleList.ParamsByVehicle("", Params.Language, Params.Engine, Params.Assemblies, ArticleList.IDsType.TecDOCAssemblyGroupNodeIDs, Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.Details)
+            Dim P As New ArticleList.ParamsByVehicle("", Params.Language, Params.Engine, Params.Assemblies, ArticleList.IDsType.AssemblyGroups, Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.detail)
             ' The TecDoc list is built and fetched only once per instance, with the Connection
             ' preset. FillTCDArticleDetails later applies Details and processes it again for the
             ' IDs chosen by Display.
             If Me.TCDArticles Is Nothing Then
                 Me.TCDArticles = New ArticleList(P)
                 With Me.TCDArticles
-                    .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.Connection)
+                    .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.basic)
                     .Process()
                 End With
             End If
@@ -510,11 +510,11 @@ Namespace Catalogs
         End Sub
 
         Private Sub ProcessTCDVehicleGenericArticles(Params As ArticleListForTCDVehicleGenericArticles)
-            Dim P As New ArticleList.ParamsByVehicle("", Params.Language, Params.Engine, Params.GenericArticles, ArticleList.IDsType.TecDOCGenericArticleIDs, Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.Details)
+            Dim P As New ArticleList.ParamsByVehicle("", Params.Language, Params.Engine, Params.GenericArticles, ArticleList.IDsType.GenericArticles, Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.detail)
             If Me.TCDArticles Is Nothing Then
                 Me.TCDArticles = New ArticleList(P)
                 With Me.TCDArticles
-                    .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.Connection)
+                    .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.basic)
                     .Process()
                 End With
             End If
@@ -527,7 +527,7 @@ Namespace Catalogs
             If Me.TCDArticles Is Nothing Then
                 Me.TCDArticles = New ArticlePartsList(P)
                 With Me.TCDArticles
-                    .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.Connection)
+                    .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.basic)
                     .Process()
                 End With
             End If
@@ -536,11 +536,11 @@ Namespace Catalogs
         End Sub
 
         Private Sub ProcessTCDArticleIDs(Params As ArticleListForTCDArticleIDs)
-            Dim P As New ArticleList.ParamsByArticleIDs("", Params.Language, Params.ArticleIDs, Params.Replacements, Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.Details)
+            Dim P As New ArticleList.ParamsByArticleIDs("", Params.Language, Params.ArticleIDs, Params.Replacements, Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.detail)
             If Me.TCDArticles Is Nothing Then
                 Me.TCDArticles = New ArticleList(P)
                 With Me.TCDArticles
-                    .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.Connection)
+                    .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.basic)
                     .Process()
                 End With
             End If
@@ -550,11 +550,11 @@ Namespace Catalogs
 
         Private Sub ProcessCodeSearch(Params As ArticleListForCode)
             If Params.SearchTCD Then
-                Dim P As New ArticleList.ParamsByCode("", Params.Language, Params.SearchCode, Params.SearchIDName, -1, "", Ixleza.ElvaLia.Catalogs.TecDOC.CodeSearchType.Complete, Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.Details)
+                Dim P As New ArticleList.ParamsByCode("", Params.Language, Params.SearchCode, Params.SearchIDName, -1, "", Ixleza.ElvaLia.Catalogs.TecDOC.CodeSearchType.Complete, Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.detail)
                 If Me.TCDArticles Is Nothing Then
                     Me.TCDArticles = New ArticleList(P)
                     With Me.TCDArticles
-                        .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.Connection)
+                        .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.basic)
                         ' The three searches are queued and run by RunActions. Their results are
                         ' read only after it returns.
                         Me.AddAction(Sub()
@@ -648,7 +648,7 @@ Namespace Catalogs
             ' only when UnifyNameByFolder is set.
             If Params.UnifyNameByFolder Then
                 Dim CommonName As String = Uniparts.Folder.Name(Params.IDFolder)
-                For Each Item In Me.Values
+                For Each Item As CombinedArticle In Me.Values
                     If Not Item.ArticleInternal Is Nothing AndAlso Item.ArticleInternal.NameUnified.Length > 0 Then
                         Item.NameUnified = Item.ArticleInternal.NameUnified
                     Else
@@ -656,7 +656,7 @@ Namespace Catalogs
                     End If
                 Next
             Else
-                For Each Item In Me.Values
+                For Each Item As CombinedArticle In Me.Values
                     If Not Item.ArticleInternal Is Nothing AndAlso Item.ArticleInternal.NameUnified.Length > 0 Then
                         Item.NameUnified = Item.ArticleInternal.NameUnified
                     End If
@@ -772,7 +772,7 @@ Namespace Catalogs
                             ' details.
                             .Options.FilterArticleIDs.Clear()
                     End Select
-                    .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.Details)
+                    .Options.ApplyPreset(Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.detail)
                     .Process()
                 End With
             End If
@@ -826,7 +826,7 @@ Namespace Catalogs
                     End If
                 Next
                 If KeysReal.Count > 0 Then
-                    Dim P As New ArticleList.ParamsByCodePair("", Me.Params.Language, KeysReal.Values.ToList, ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.Details)
+                    Dim P As New ArticleList.ParamsByCodePair("", Me.Params.Language, KeysReal.Values.ToList, ElvaLia.Data.TecDOC.Articles.ArticleListParams.Presets.detail)
 
                     Using TCD As New ArticleList(P)
                         With TCD
@@ -864,7 +864,7 @@ Namespace Catalogs
                                                 IDCatalogItem As System.Nullable(Of Integer),
                                                 IDTecDocArticle As System.Nullable(Of Integer),
                                                 IDOEMCrossItem As System.Nullable(Of Integer)) As CombinedArticle
-            For Each Item In Me.Values
+            For Each Item As CombinedArticle In Me.Values
                 ' A parameter left Nothing matches any value. The first item that passes all given
                 ' checks is returned.
                 If (IDCatalogItem.HasValue AndAlso Item.IDCatalogItem <> IDCatalogItem) Then Continue For
@@ -876,7 +876,7 @@ Namespace Catalogs
         End Function
 
         Public Function FindArticle(Code As String, Brand As String) As CombinedArticle
-            For Each Item In Me.Values
+            For Each Item As CombinedArticle In Me.Values
                 ' Code and brand are compared after ToCodePair and upper-casing, so letter case
                 ' does not matter.
                 If Item.Code.ToCodePair.ToUpperInvariant.Equals(Code.ToCodePair.ToUpperInvariant) And Item.BrandName.ToCodePair.ToUpperInvariant.Equals(Brand.ToCodePair.ToUpperInvariant) Then
@@ -964,7 +964,7 @@ Namespace Catalogs
                         End If
                     Case DataDisplayOptions.Connected
                         If Not Me.TCDConnector Is Nothing Then
-                            For Each Current In Me.TCDConnector.Items
+                            For Each Current In Me.TCDConnector.Items(-1)
                                 If Me.FindCombination(Current.IDCatalogItem, Current.IDArticle, Nothing) Is Nothing AndAlso (Me.CatalogArtitcles.ContainsKey(Current.IDCatalogItem) And Me.TCDArticles.ContainsKey(Current.IDArticle)) Then
 
                                     Dim CR As New CombinedArticle(InformationSourcePrefference.TecDocThanSystem)
@@ -1002,7 +1002,7 @@ Namespace Catalogs
 
                     Case DataDisplayOptions.AllItems
                         If Not Me.TCDConnector Is Nothing Then
-                            For Each Current In Me.TCDConnector.Items
+                            For Each Current In Me.TCDConnector.Items(-1)
                                 If Me.FindCombination(Current.IDCatalogItem, Current.IDArticle, Nothing) Is Nothing AndAlso (Me.CatalogArtitcles.ContainsKey(Current.IDCatalogItem) And Me.TCDArticles.ContainsKey(Current.IDArticle)) Then
 
                                     Dim CR As New CombinedArticle(InformationSourcePrefference.TecDocThanSystem)

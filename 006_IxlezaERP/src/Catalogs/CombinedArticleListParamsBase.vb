@@ -7,7 +7,7 @@ Namespace Catalogs
 	<JsonObject>
 	Public MustInherit Class CombinedArticleListParamsBase
 
-		Public Property Language As Languages = Languages.invalid
+		Public Property Language As Languages = Languages._NA
 		<JsonRequired>
 		Public Property Display As DataDisplayOptions = DataDisplayOptions.Connected
 		<JsonRequired>

@@ -122,7 +122,7 @@ Namespace Catalogs.Products
         Public ReadOnly Property ProductPriorized(ByVal Rule As CatalogItemProductPriorityRule) As CatalogItemProduct
             Get
                 Select Case Rule
-                    Case Annotations.CatalogItemProductPriorityRule._default
+                    Case CatalogItemProductPriorityRule._default
 
                         If (Me.Products.Count > 0) Then
                             Dim sortedList As SortedList(Of String, CatalogItemProduct) = New SortedList(Of String, CatalogItemProduct)()
@@ -145,7 +145,7 @@ Namespace Catalogs.Products
                         ' for Nothing will read as a real variant.
                         Return New CatalogItemProduct(-1)
 
-                    Case Annotations.CatalogItemProductPriorityRule.Cheapest
+                    Case CatalogItemProductPriorityRule.Cheapest
                         ' Vrací a produkt s nejnižší cenou
                         Dim cheapest As CatalogItemProduct = Nothing
 
@@ -164,7 +164,7 @@ Namespace Catalogs.Products
                         Next
 
                         Return cheapest
-                    Case Annotations.CatalogItemProductPriorityRule.MostExpensive
+                    Case CatalogItemProductPriorityRule.MostExpensive
                         ' Vrací produkt s nejvyší cenou
                         Dim mostExpensive As CatalogItemProduct = Nothing
 
@@ -480,7 +480,7 @@ Namespace Catalogs.Products
         ''' <summary>
         ''' Vrací nebo nastavuje název značky dle TecDOC
         ''' </summary>
-        Public Shared Property BrandName(ByVal ID As Int32) As String
+        Public Shared Overloads Property BrandName(ByVal ID As Int32) As String
             Get
                 Using SQL As New SQLCommand("SELECT Tecdoc_BrandName FROM SKLAD_Produkty with (nolock) where ID=" & ID)
                     Return SQL.ScalarString.Trim

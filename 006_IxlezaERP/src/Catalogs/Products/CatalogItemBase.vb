@@ -231,7 +231,7 @@ Public MustInherit Class CatalogItemBase
 										   IDStatPrijemce As Integer) As Integer
 
 		Try
-			Dim IDX As Integer = Database.AddRow("SKLAD_Produkty_VazaneProdukty")
+			Dim IDX As Integer = Database.Table.AddRow("SKLAD_Produkty_VazaneProdukty")
 			' A country of 0 is stored as -1.
 			If IDStatPrijemce = 0 Then IDStatPrijemce = -1
 			' A quantity of 0 is stored as 1.

@@ -149,7 +149,7 @@ Namespace Catalogs.Products
                 Dim ids As New List(Of Integer) From {
                     ID
                 }
-                Using List As New CatalogList(CatalogListTypes.Products, ArticleListPurpose.Standard, ids, Session.Info.IDStredisko, Session.Info.IDSklad)
+                Using List As New CatalogList(CatalogListTypes.Products, ArticleListPurpose.Standard, ids, Session.Info.IDStredisko, Session.Info.IDSklad, -1, -1, CatalogListPresets.None)
                     List.Process()
                     ' An ID not found in the catalog still returns a new empty product with that
                     ' ID, never Nothing.

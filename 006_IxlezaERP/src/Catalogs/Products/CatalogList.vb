@@ -104,7 +104,7 @@ Namespace Catalogs.Products
         Public Function ItemsOfType(Of ItemType As CatalogItemBase)() As List(Of ItemType)
             ' Filters by the runtime type. The result is empty when no item matches.
             Dim l As New List(Of ItemType)
-            For Each Item In Me.Values
+            For Each Item As CatalogItemBase In Me.Values
                 If TypeOf Item Is ItemType Then l.Add(DirectCast(Item, ItemType))
             Next
             Return l
@@ -117,7 +117,7 @@ Namespace Catalogs.Products
             Get
                 ' Only goods items count. Services add nothing.
                 Dim Count As Integer = 0
-                For Each Item In Me.Values
+                For Each Item As CatalogItemBase In Me.Values
                     If Item.Type = CatalogItemTypes.Goods Then Count += DirectCast(Item, CatalogItem).Products.Count
                 Next
                 Return Count
@@ -1188,7 +1188,7 @@ Namespace Catalogs.Products
 
                     With SQL.Bulk.Add("Warehouses", "ID")
                         .Columns.Add("ID", GetType(Integer))
-                        For Each Warehouse In Options.Warehouses.Values
+                        For Each Warehouse As Partners.Customer.AssignedWarehousesItem In Options.Warehouses.Values
                             ' A warehouse is queried when it is main, enabled or visible, and only
                             ' when its ID is positive.
                             If (Warehouse.IsMain Or Warehouse.Enabled Or Warehouse.Visible) And Warehouse.ID > 0 Then
@@ -1282,7 +1282,7 @@ Namespace Catalogs.Products
                         Dim NameEshop As String = Company.Warehouse.NameToShow(IDMainWarehouse)
                         Select Case ListType
                             Case CatalogListTypes.CatalogItems
-                                For Each Item In Me.Values
+                                For Each Item As CatalogItemBase In Me.Values
                                     If Item.Type = CatalogItemTypes.Goods Then
                                         Dim GoodsItem As CatalogItem = CType(Item, CatalogItem)
                                         For Each _product In GoodsItem.Products.Values
@@ -1291,7 +1291,7 @@ Namespace Catalogs.Products
                                     End If
                                 Next
                             Case CatalogListTypes.Products
-                                For Each Item In Me.Values
+                                For Each Item As CatalogItemBase In Me.Values
                                     Dim Product As CatalogItemProduct = CType(Item, CatalogItemProduct)
                                     If Not Product.AvailabilityInternal.ContainsKey(IDMainWarehouse) Then Product.AvailabilityInternal.Add(Options.Warehouses.IDMainWhs, New CatalogItemAvailabilityInternal(IDMainWarehouse, IDBranch, NameInternal, NameEshop, 0, Options.Warehouses.Item(IDMainWarehouse)))
                                 Next
@@ -1666,13 +1666,13 @@ Namespace Catalogs.Products
                         If IDBonusPointsProfil > 0 Then
                             Dim Profil As Marketing.Bonuses.BonusPointsProfile = Marketing.Bonuses.Points.Profile(IDBonusPointsProfil)
                             If Profil.isValid Then
-                                For Each Item In Me.ItemsOfType(Of CatalogItem)
+                                For Each Item As CatalogItem In Me.ItemsOfType(Of CatalogItem)
                                     ' With brand selection on, only items whose BrandName is in
                                     ' the profile's list earn points.
                                     If Profil.SelectedBrands = True And Profil.SelectedBrandsList.Contains(Item.BrandName) = False Then Continue For
 
                                     For Each newitem As CatalogItemProduct In Item.Products.Values
-                                        Dim Margin As Double = (New Prices.Margin.MarginCalculator(newitem.PurchasePrice, newitem.Price.CustomerPrice))(Prices.MarginCalculatorModes.TradingMargin)
+                                        Dim Margin As Double = (New Prices.Margin.MarginCalculator(newitem.PurchasePrice, newitem.Price.CustomerPrice)).ValueInPercent(Prices.MarginCalculatorModes.TradingMargin)
                                         ' Products whose trading margin is below the profile
                                         ' minimum are skipped and keep their current BonusPoints.
                                         If Profil.MinimumProfit = True And Profil.MinimumProfitValue > Margin Then Continue For
@@ -1836,14 +1836,14 @@ Namespace Catalogs.Products
             Dim time = Date.Now.Ticks
 
             Try
-                For Each Item In Me.Values
+                For Each Item As CatalogItemBase In Me.Values
                     Dim currentItem As CatalogItem = Nothing
                     ' Only goods catalog items get delivery times.
                     If Item.Type <> CatalogItemTypes.Goods Then Continue For
                     currentItem = CType(Item, CatalogItem)
 
                     currentItem.DeliveryTimes.DecissionTime = Options.DecisionTime
-                    For Each product In currentItem.Products.Values
+                    For Each product As CatalogItemProduct In currentItem.Products.Values
                         For Each avbInt In product.AvailabilityInternal.Values
 
                             avbInt.DecissionTime = DecisionTime
@@ -1861,7 +1861,7 @@ Namespace Catalogs.Products
                                 For Each Transport In TransportsDelivery
                                     Dim NewDelivery As New CatalogItemProductDeliveryTime
                                     With NewDelivery
-                                        .DepartureTime = Transport.DeliveryDeparture(DecisionTime)
+                                        .DepartureTime = Transport.NearestDeparture(DecisionTime)
                                         .ETA = .DepartureTime.AddHours(Transport.Delivery.Hours).AddMinutes(Transport.Delivery.Minutes)
                                         .IDTransport = Transport.ID
                                         .TransportName = Transport.Name
@@ -1881,8 +1881,8 @@ Namespace Catalogs.Products
                                     ' Ticks = 0 marks a threshold not set yet, so the first
                                     ' candidate is always taken and later ones replace it only
                                     ' when they depart earlier.
-                                    If avbInt.NearestOrderTreshold > SupplierDeliveryTime.DeliveryDeparture(DecisionTime) Or avbInt.NearestOrderTreshold.Ticks = 0 Then
-                                        avbInt.NearestOrderTreshold = SupplierDeliveryTime.DeliveryDeparture(DecisionTime)
+                                    If avbInt.NearestOrderTreshold > SupplierDeliveryTime.NearestOrderTreshold(DecisionTime) Or avbInt.NearestOrderTreshold.Ticks = 0 Then
+                                        avbInt.NearestOrderTreshold = SupplierDeliveryTime.NearestOrderTreshold(DecisionTime)
                                         avbInt.NearestSupplierDelivery = SupplierDeliveryTime.NearestSupplierDelivery(DecisionTime)
                                         avbInt.NearestPersonalPickup = BranchOpening.NearestPickup(avbInt.NearestSupplierDelivery)
                                     End If
@@ -1891,7 +1891,7 @@ Namespace Catalogs.Products
                                 For Each Transport In TransportsDelivery
                                     Dim NewDelivery As New CatalogItemProductDeliveryTime
                                     With NewDelivery
-                                        .DepartureTime = Transport.DeliveryDeparture(avbInt.NearestSupplierDelivery)
+                                        .DepartureTime = Transport.NearestDeparture(avbInt.NearestSupplierDelivery)
                                         .ETA = .DepartureTime.AddHours(Transport.Delivery.Hours).AddMinutes(Transport.Delivery.Minutes)
                                         .IDTransport = Transport.ID
                                         .TransportName = Transport.Name
@@ -1909,8 +1909,8 @@ Namespace Catalogs.Products
                             ' Supplier stock of zero or less gets no delivery times.
                             If avbSup.Qty > 0 Then
                                 For Each SupplierDeliveryTime In SupplierDelivery.GetPotentialDeliveryTimes(Options.IDBranch, avbSup.IDSupplier, avbSup.IDWarehouse, DeliveryTimes.SupplierType.supplier)
-                                    If avbSup.NearestOrderTreshold > SupplierDeliveryTime.DeliveryDeparture(DecisionTime) Or avbSup.NearestOrderTreshold.Ticks = 0 Then
-                                        avbSup.NearestOrderTreshold = SupplierDeliveryTime.DeliveryDeparture(DecisionTime)
+                                    If avbSup.NearestOrderTreshold > SupplierDeliveryTime.NearestOrderTreshold(DecisionTime) Or avbSup.NearestOrderTreshold.Ticks = 0 Then
+                                        avbSup.NearestOrderTreshold = SupplierDeliveryTime.NearestOrderTreshold(DecisionTime)
                                         avbSup.NearestSupplierDelivery = SupplierDeliveryTime.NearestSupplierDelivery(DecisionTime)
                                         avbSup.NearestPersonalPickup = BranchOpening.NearestPickup(avbSup.NearestSupplierDelivery)
                                     End If
@@ -1923,7 +1923,7 @@ Namespace Catalogs.Products
                                     For Each Transport In TransportsDelivery
                                         Dim NewDelivery As New CatalogItemProductDeliveryTime
                                         With NewDelivery
-                                            .DepartureTime = Transport.DeliveryDeparture(avbSup.NearestSupplierDelivery)
+                                            .DepartureTime = Transport.NearestDeparture(avbSup.NearestSupplierDelivery)
                                             .ETA = .DepartureTime.AddHours(Transport.Delivery.Hours).AddMinutes(Transport.Delivery.Minutes)
                                             .IDTransport = Transport.ID
                                             .TransportName = Transport.Name

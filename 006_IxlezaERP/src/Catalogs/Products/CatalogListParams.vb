@@ -168,7 +168,7 @@ Namespace Catalogs.Products
 
         Private Sub GetSystemDefaults()
 
-            IDCurrencyBase = Currency.Info.ID
+            IDCurrencyBase = ERP.Culture.Currency.Info.ID
 
         End Sub
 

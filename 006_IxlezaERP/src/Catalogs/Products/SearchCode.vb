@@ -69,7 +69,7 @@ Namespace Catalogs.Products
                     With cmd.Bulk.Add("Data", "ID")
                         .Columns.Add("ID", GetType(Integer))
                         .Columns.Add("Scope", GetType(Integer))
-                        For Each Item In Me.InternalResult.Values
+                        For Each Item As SearchCodeItem In Me.InternalResult.Values
                             With .Rows.Add
                                 .Item("ID") = Item.ID
                                 .Item("Scope") = Item.Scope

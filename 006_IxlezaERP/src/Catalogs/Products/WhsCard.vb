@@ -376,22 +376,22 @@ Public Shared Sub CopyLocations(IDSkladKarta As Integer, IDSkladKartaNova As Int
         ' Errors are logged and not rethrown, so the caller cannot tell a copy from a failure.
         Select Case LocationSystem
             'UMÍSŤOVÁNÍ NETEKUTÝCH ZÁSOB
-            Case WhsLocationSystem.FixedOnlyForNonLiquid
+            Case WhsLocationSystem.Simple
                 Select Case LocationLevel
-                    Case WhsLocationLevel.Supplier
+                    Case WhsLocationLevel.OnProduct
                         SimpleSupplierLocation.CopyLocations(IDSkladKarta, IDSkladKartaNova)
-                    Case WhsLocationLevel.NonSupplier
+                    Case WhsLocationLevel.OnGroup
                     'není možné
                 End Select
             'TRVALÉ UMÍSŤOVÁNÍ
-            Case WhsLocationSystem.FixedAlways
+            Case WhsLocationSystem.Extended
                 Select Case LocationLevel
-                    Case WhsLocationLevel.Supplier
+                    Case WhsLocationLevel.OnProduct
                         ExtendedSupplierLocation.CopyLocations(IDSkladKarta, IDSkladKartaNova)
-                    Case WhsLocationLevel.NonSupplier
+                    Case WhsLocationLevel.OnGroup
                     'není možné
                 End Select
-            Case WhsLocationSystem.TEST_NONFIXED
+            Case WhsLocationSystem.Dynamic
         End Select
     Catch ex As Exception
         Logger.LogEx(ex, MethodBase.GetCurrentMethod)

@@ -30,7 +30,7 @@ Namespace Catalogs.TecDoc
                     Return Me.Values.ToList
                 Else
                     Dim OutList As New List(Of ConnectorItem)
-                    For Each Item In Me.Values
+                    For Each Item As ConnectorItem In Me.Values
                         If Item.Priority >= MinPriority Then
                             OutList.Add(Item)
                         End If
@@ -48,7 +48,7 @@ Namespace Catalogs.TecDoc
             Get
                 Dim OutList As New List(Of Integer)
 
-                For Each Item In Me.Values
+                For Each Item As ConnectorItem In Me.Values
                     If MinPriority = -1 Or Item.Priority >= MinPriority Then
                         If Not OutList.Contains(Item.IDCatalogItem) Then
                             OutList.Add(Item.IDCatalogItem)
@@ -71,13 +71,13 @@ Namespace Catalogs.TecDoc
         ''' This shadows the base Count rather than overriding it, so a caller holding the base type
         ''' gets the unfiltered count.
         ''' </summary>
-        Shadows ReadOnly Property Count(MinPriority As Integer) As Integer
+        Shadows ReadOnly Property Count(Optional MinPriority As Integer = -1) As Integer
             Get
                 If MinPriority = -1 Then
                     Return MyBase.Count
                 Else
                     Dim Out As Integer = 0
-                    For Each Item In Me.Values
+                    For Each Item As ConnectorItem In Me.Values
                         If Item.Priority >= MinPriority Then
                             Out += 1
                         End If
@@ -97,13 +97,13 @@ Namespace Catalogs.TecDoc
                 Dim OutList As New List(Of Integer)
 
                 If MinPriority = -1 Then
-                    For Each Item In Me.Values
+                    For Each Item As ConnectorItem In Me.Values
                         If Not OutList.Contains(Item.IDArticle) Then
                             OutList.Add(Item.IDArticle)
                         End If
                     Next
                 Else
-                    For Each Item In Me.Values
+                    For Each Item As ConnectorItem In Me.Values
                         If MinPriority = -1 Or Item.Priority >= MinPriority Then
                             If Not OutList.Contains(Item.IDArticle) Then
                                 OutList.Add(Item.IDArticle)
@@ -120,7 +120,7 @@ Namespace Catalogs.TecDoc
 
         ReadOnly Property ContainsArticle(ID As Integer) As Boolean
             Get
-                For Each Item In Me.Values
+                For Each Item As ConnectorItem In Me.Values
                     If Item.IDArticle = ID Then Return True
                 Next
                 Return False
@@ -131,7 +131,7 @@ Namespace Catalogs.TecDoc
         ReadOnly Property ContainsCatalogItem(ID As Integer) As Boolean
             Get
 
-                For Each Item In Me.Values
+                For Each Item As ConnectorItem In Me.Values
                     If Item.IDCatalogItem = ID Then Return True
                 Next
                 Return False
@@ -152,7 +152,7 @@ Namespace Catalogs.TecDoc
                     Table.Columns.Add("Code", GetType(String))
                     Table.Columns.Add("IDBrand", GetType(Integer))
 
-                    For Each Item In Request
+                    For Each Item As ConnectorPair In Request
                         Dim Row = Table.Rows.Add
                         Row("IDArticle") = Item.IDArticle
                         ' Spaces, dots, hyphens and slashes are stripped before matching, so "0

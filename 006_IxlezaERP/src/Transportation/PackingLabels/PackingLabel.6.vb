@@ -102,14 +102,14 @@ Namespace Transportation.PackingLabels
 
                         ' A branch-specific source ID is used only when it is positive; otherwise
                         ' the global BaseLinker setting applies.
-                        If BaseLinkerReportSourceID <= 0 Then BaseLinkerReportSourceID = Configuration(Of [Global].BaseLinker).Current.BaselinkerMarketplaceCustomSourceID
+                        If BaseLinkerReportSourceID <= 0 Then BaseLinkerReportSourceID = Configuration(Of [Global].BaseLinker).O.BaselinkerMarketplaceCustomSourceID
 
                         Dim Currency As String = Command.ReadString("Dobirka_Castka_Mena", "")
 
                         ' The two flags are opposites. Example: COD 1200 with 200 already paid
                         ' leaves 1000, so the first flag is True and the second False. When 1200
                         ' is paid in full, the difference is 0 and the flags swap.
-                        Info.InitCommon(Configuration(Of [Global].BaseLinker).Current.DefaultStatus, Currency, "", DobirkaHodnota - PaidAmount > 0, DobirkaHodnota - PaidAmount <= 0, "", BaseLinkerReportSourceID)
+                        Info.InitCommon(Configuration(Of [Global].BaseLinker).O.DefaultStatus, Currency, "", DobirkaHodnota - PaidAmount > 0, DobirkaHodnota - PaidAmount <= 0, "", BaseLinkerReportSourceID)
 
                         ' --------------------------------------------------------------- platební metoda
 
