@@ -57,7 +57,7 @@ Namespace Catalogs.Products
         ''' <summary>
         ''' Copied from Options in DeliveryTimesPrepare and used by every delivery calculation.
         ''' </summary>
-        Private DecisionTime As DateTime
+        Private DecisionTime As Date
 
         Private CustomerTransports As Partners.Customer.CustomerTransports
         Private SupplierDelivery As DeliveryTimes.SupplierDeliveryTimes
@@ -104,7 +104,7 @@ Namespace Catalogs.Products
         Public Function ItemsOfType(Of ItemType As CatalogItemBase)() As List(Of ItemType)
             ' Filters by the runtime type. The result is empty when no item matches.
             Dim l As New List(Of ItemType)
-            For Each Item In Me.Values
+            For Each Item As CatalogItemBase In Me.Values
                 If TypeOf Item Is ItemType Then l.Add(DirectCast(Item, ItemType))
             Next
             Return l
@@ -117,7 +117,7 @@ Namespace Catalogs.Products
             Get
                 ' Only goods items count. Services add nothing.
                 Dim Count As Integer = 0
-                For Each Item In Me.Values
+                For Each Item As CatalogItemBase In Me.Values
                     If Item.Type = CatalogItemTypes.Goods Then Count += DirectCast(Item, CatalogItem).Products.Count
                 Next
                 Return Count
@@ -142,7 +142,7 @@ Namespace Catalogs.Products
 
                 Using SQL As New SQLCommand
                     Dim SQLBuilder As String = ""
-                    Dim time As Long = DateTime.Now.Ticks
+                    Dim time As Long = Date.Now.Ticks
 
                     With SQL.Bulk.Add("IDs", "ID")
                         .Columns.Add("ID", GetType(Integer))
@@ -155,9 +155,9 @@ Namespace Catalogs.Products
                     ' The IDs must be committed before any query refers to the table alias.
                     SQL.Bulk("IDs").Commit()
 
-                    AddProcessingTime(New TimeSpan(DateTime.Now.Ticks - time), "List of IDs creation")
+                    AddProcessingTime(New TimeSpan(Date.Now.Ticks - time), "List of IDs creation")
 
-                    time = DateTime.Now.Ticks
+                    time = Date.Now.Ticks
                     ' Maps each product ID to the ID of its parent catalog item. It is the only
                     ' input of every product-level loader, so products left out of it never get
                     ' prices, stock or deposits. SortedList.Add throws on a repeated key, so a
@@ -252,7 +252,7 @@ Namespace Catalogs.Products
                             End With
 
                     End Select
-                    AddProcessingTime(New TimeSpan(DateTime.Now.Ticks - time), "List of products loading")
+                    AddProcessingTime(New TimeSpan(Date.Now.Ticks - time), "List of products loading")
 
                     ' Catalog-item loaders only make sense when the list is keyed by catalog item.
                     ' The product loaders below run for both list types, using IDsSubitems.
@@ -414,7 +414,7 @@ Namespace Catalogs.Products
                                         ' An item stays new until IsNewDate has passed. A new flag
                                         ' without a date defaults to tomorrow, so it always reads
                                         ' as new.
-                                        If DateTime.Now.Ticks > SQL.ReadDateTime("IsNewDate", DateTime.Now.AddDays(1)).Ticks Then
+                                        If Date.Now.Ticks > SQL.ReadDateTime("IsNewDate", Date.Now.AddDays(1)).Ticks Then
                                             .IsNew = False
                                         Else
                                             .IsNew = True
@@ -1188,7 +1188,7 @@ Namespace Catalogs.Products
 
                     With SQL.Bulk.Add("Warehouses", "ID")
                         .Columns.Add("ID", GetType(Integer))
-                        For Each Warehouse In Options.Warehouses.Values
+                        For Each Warehouse As Partners.Customer.AssignedWarehousesItem In Options.Warehouses.Values
                             ' A warehouse is queried when it is main, enabled or visible, and only
                             ' when its ID is positive.
                             If (Warehouse.IsMain Or Warehouse.Enabled Or Warehouse.Visible) And Warehouse.ID > 0 Then
@@ -1282,7 +1282,7 @@ Namespace Catalogs.Products
                         Dim NameEshop As String = Company.Warehouse.NameToShow(IDMainWarehouse)
                         Select Case ListType
                             Case CatalogListTypes.CatalogItems
-                                For Each Item In Me.Values
+                                For Each Item As CatalogItemBase In Me.Values
                                     If Item.Type = CatalogItemTypes.Goods Then
                                         Dim GoodsItem As CatalogItem = CType(Item, CatalogItem)
                                         For Each _product In GoodsItem.Products.Values
@@ -1291,7 +1291,7 @@ Namespace Catalogs.Products
                                     End If
                                 Next
                             Case CatalogListTypes.Products
-                                For Each Item In Me.Values
+                                For Each Item As CatalogItemBase In Me.Values
                                     Dim Product As CatalogItemProduct = CType(Item, CatalogItemProduct)
                                     If Not Product.AvailabilityInternal.ContainsKey(IDMainWarehouse) Then Product.AvailabilityInternal.Add(Options.Warehouses.IDMainWhs, New CatalogItemAvailabilityInternal(IDMainWarehouse, IDBranch, NameInternal, NameEshop, 0, Options.Warehouses.Item(IDMainWarehouse)))
                                 Next
@@ -1656,7 +1656,7 @@ Namespace Catalogs.Products
         End Sub
 
         Private Sub GetBonusPoints(ByVal IDsProducts As SortedList(Of Integer, Integer))
-            Dim time As DateTime = DateTime.Now
+            Dim time As Date = Date.Now
             Try
                 ' The customer's setting chooses between the profile calculation, the system
                 ' values and no bonus points.
@@ -1666,13 +1666,13 @@ Namespace Catalogs.Products
                         If IDBonusPointsProfil > 0 Then
                             Dim Profil As Marketing.Bonuses.BonusPointsProfile = Marketing.Bonuses.Points.Profile(IDBonusPointsProfil)
                             If Profil.isValid Then
-                                For Each Item In Me.ItemsOfType(Of CatalogItem)
+                                For Each Item As CatalogItem In Me.ItemsOfType(Of CatalogItem)
                                     ' With brand selection on, only items whose BrandName is in
                                     ' the profile's list earn points.
                                     If Profil.SelectedBrands = True And Profil.SelectedBrandsList.Contains(Item.BrandName) = False Then Continue For
 
                                     For Each newitem As CatalogItemProduct In Item.Products.Values
-                                        Dim Margin As Double = (New Prices.Margin.MarginCalculator(newitem.PurchasePrice, newitem.Price.CustomerPrice))(Prices.MarginCalculatorModes.TradingMargin)
+                                        Dim Margin As Double = (New Prices.Margin.MarginCalculator(newitem.PurchasePrice, newitem.Price.CustomerPrice)).ValueInPercent(Prices.MarginCalculatorModes.TradingMargin)
                                         ' Products whose trading margin is below the profile
                                         ' minimum are skipped and keep their current BonusPoints.
                                         If Profil.MinimumProfit = True And Profil.MinimumProfitValue > Margin Then Continue For
@@ -1781,7 +1781,7 @@ Namespace Catalogs.Products
                 Throw
             Finally
                 ' The timing is recorded even when the calculation throws.
-                AddProcessingTime(New TimeSpan(DateTime.Now.Ticks - time.Ticks), "GetBonusPoints")
+                AddProcessingTime(New TimeSpan(Date.Now.Ticks - time.Ticks), "GetBonusPoints")
             End Try
         End Sub
 
@@ -1789,7 +1789,7 @@ Namespace Catalogs.Products
 
 
         Private Sub DeliveryTimesPrepare()
-            Dim time = DateTime.Now.Ticks
+            Dim time = Date.Now.Ticks
             Try
                 DecisionTime = Options.DecisionTime
 
@@ -1826,24 +1826,24 @@ Namespace Catalogs.Products
             Catch ex As Exception
                 Throw ex
             Finally
-                AddProcessingTime(New TimeSpan(DateTime.Now.Ticks - time), "Delivery times preparation")
+                AddProcessingTime(New TimeSpan(Date.Now.Ticks - time), "Delivery times preparation")
             End Try
 
         End Sub
 
 
         Private Sub DeliveryTimesCalculate()
-            Dim time = DateTime.Now.Ticks
+            Dim time = Date.Now.Ticks
 
             Try
-                For Each Item In Me.Values
+                For Each Item As CatalogItemBase In Me.Values
                     Dim currentItem As CatalogItem = Nothing
                     ' Only goods catalog items get delivery times.
                     If Item.Type <> CatalogItemTypes.Goods Then Continue For
                     currentItem = CType(Item, CatalogItem)
 
                     currentItem.DeliveryTimes.DecissionTime = Options.DecisionTime
-                    For Each product In currentItem.Products.Values
+                    For Each product As CatalogItemProduct In currentItem.Products.Values
                         For Each avbInt In product.AvailabilityInternal.Values
 
                             avbInt.DecissionTime = DecisionTime
@@ -1854,14 +1854,14 @@ Namespace Catalogs.Products
                             If avbInt.Configuration.IsMain And avbInt.Qty > 0 Then
 
 
-                                avbInt.NearestOrderTreshold = New DateTime
-                                avbInt.NearestSupplierDelivery = New DateTime
+                                avbInt.NearestOrderTreshold = New Date
+                                avbInt.NearestSupplierDelivery = New Date
                                 avbInt.NearestPersonalPickup = BranchOpening.NearestPickup(DecisionTime)
 
                                 For Each Transport In TransportsDelivery
                                     Dim NewDelivery As New CatalogItemProductDeliveryTime
                                     With NewDelivery
-                                        .DepartureTime = Transport.DeliveryDeparture(DecisionTime)
+                                        .DepartureTime = Transport.NearestDeparture(DecisionTime)
                                         .ETA = .DepartureTime.AddHours(Transport.Delivery.Hours).AddMinutes(Transport.Delivery.Minutes)
                                         .IDTransport = Transport.ID
                                         .TransportName = Transport.Name
@@ -1881,8 +1881,8 @@ Namespace Catalogs.Products
                                     ' Ticks = 0 marks a threshold not set yet, so the first
                                     ' candidate is always taken and later ones replace it only
                                     ' when they depart earlier.
-                                    If avbInt.NearestOrderTreshold > SupplierDeliveryTime.DeliveryDeparture(DecisionTime) Or avbInt.NearestOrderTreshold.Ticks = 0 Then
-                                        avbInt.NearestOrderTreshold = SupplierDeliveryTime.DeliveryDeparture(DecisionTime)
+                                    If avbInt.NearestOrderTreshold > SupplierDeliveryTime.NearestOrderTreshold(DecisionTime) Or avbInt.NearestOrderTreshold.Ticks = 0 Then
+                                        avbInt.NearestOrderTreshold = SupplierDeliveryTime.NearestOrderTreshold(DecisionTime)
                                         avbInt.NearestSupplierDelivery = SupplierDeliveryTime.NearestSupplierDelivery(DecisionTime)
                                         avbInt.NearestPersonalPickup = BranchOpening.NearestPickup(avbInt.NearestSupplierDelivery)
                                     End If
@@ -1891,7 +1891,7 @@ Namespace Catalogs.Products
                                 For Each Transport In TransportsDelivery
                                     Dim NewDelivery As New CatalogItemProductDeliveryTime
                                     With NewDelivery
-                                        .DepartureTime = Transport.DeliveryDeparture(avbInt.NearestSupplierDelivery)
+                                        .DepartureTime = Transport.NearestDeparture(avbInt.NearestSupplierDelivery)
                                         .ETA = .DepartureTime.AddHours(Transport.Delivery.Hours).AddMinutes(Transport.Delivery.Minutes)
                                         .IDTransport = Transport.ID
                                         .TransportName = Transport.Name
@@ -1909,8 +1909,8 @@ Namespace Catalogs.Products
                             ' Supplier stock of zero or less gets no delivery times.
                             If avbSup.Qty > 0 Then
                                 For Each SupplierDeliveryTime In SupplierDelivery.GetPotentialDeliveryTimes(Options.IDBranch, avbSup.IDSupplier, avbSup.IDWarehouse, DeliveryTimes.SupplierType.supplier)
-                                    If avbSup.NearestOrderTreshold > SupplierDeliveryTime.DeliveryDeparture(DecisionTime) Or avbSup.NearestOrderTreshold.Ticks = 0 Then
-                                        avbSup.NearestOrderTreshold = SupplierDeliveryTime.DeliveryDeparture(DecisionTime)
+                                    If avbSup.NearestOrderTreshold > SupplierDeliveryTime.NearestOrderTreshold(DecisionTime) Or avbSup.NearestOrderTreshold.Ticks = 0 Then
+                                        avbSup.NearestOrderTreshold = SupplierDeliveryTime.NearestOrderTreshold(DecisionTime)
                                         avbSup.NearestSupplierDelivery = SupplierDeliveryTime.NearestSupplierDelivery(DecisionTime)
                                         avbSup.NearestPersonalPickup = BranchOpening.NearestPickup(avbSup.NearestSupplierDelivery)
                                     End If
@@ -1923,7 +1923,7 @@ Namespace Catalogs.Products
                                     For Each Transport In TransportsDelivery
                                         Dim NewDelivery As New CatalogItemProductDeliveryTime
                                         With NewDelivery
-                                            .DepartureTime = Transport.DeliveryDeparture(avbSup.NearestSupplierDelivery)
+                                            .DepartureTime = Transport.NearestDeparture(avbSup.NearestSupplierDelivery)
                                             .ETA = .DepartureTime.AddHours(Transport.Delivery.Hours).AddMinutes(Transport.Delivery.Minutes)
                                             .IDTransport = Transport.ID
                                             .TransportName = Transport.Name
@@ -1941,7 +1941,7 @@ Namespace Catalogs.Products
             Catch ex As Exception
                 Throw
             Finally
-                AddProcessingTime(New TimeSpan(DateTime.Now.Ticks - time), "Delivery times calculation")
+                AddProcessingTime(New TimeSpan(Date.Now.Ticks - time), "Delivery times calculation")
             End Try
         End Sub
 

@@ -368,30 +368,30 @@ Public Shared Sub CopyLocations(IDSkladKarta As Integer, IDSkladKartaNova As Int
             'Nutnost získat aktuální sklad karty z důvodu načtení aktuálního nastavení
             Dim iSklad As Integer = IDSklad(IDSkladKarta)
             'Získání nastavení z configu, pokud bylo nastaveno
-            If Not LocationSystem.HasValue Then LocationSystem = Configuration(Of General).O()(iSklad)
-            If Not LocationLevel.HasValue Then LocationLevel = Configuration(Of General).O.LocationLevel(iSklad)
+            If Not LocationSystem.HasValue Then LocationSystem = Configuration(Of Config.Global.Products.General).O().LocationSystem(iSklad)
+            If Not LocationLevel.HasValue Then LocationLevel = Configuration(Of Config.Global.Products.General).O.LocationLevel(iSklad)
         End If
                        
         ' Locations are copied only at supplier level. NonSupplier and TEST_NONFIXED copy nothing.
         ' Errors are logged and not rethrown, so the caller cannot tell a copy from a failure.
         Select Case LocationSystem
             'UMÍSŤOVÁNÍ NETEKUTÝCH ZÁSOB
-            Case WhsLocationSystem.FixedOnlyForNonLiquid
+            Case WhsLocationSystem.Simple
                 Select Case LocationLevel
-                    Case WhsLocationLevel.Supplier
+                    Case WhsLocationLevel.OnProduct
                         SimpleSupplierLocation.CopyLocations(IDSkladKarta, IDSkladKartaNova)
-                    Case WhsLocationLevel.NonSupplier
+                    Case WhsLocationLevel.OnGroup
                     'není možné
                 End Select
             'TRVALÉ UMÍSŤOVÁNÍ
-            Case WhsLocationSystem.FixedAlways
+            Case WhsLocationSystem.Extended
                 Select Case LocationLevel
-                    Case WhsLocationLevel.Supplier
+                    Case WhsLocationLevel.OnProduct
                         ExtendedSupplierLocation.CopyLocations(IDSkladKarta, IDSkladKartaNova)
-                    Case WhsLocationLevel.NonSupplier
+                    Case WhsLocationLevel.OnGroup
                     'není možné
                 End Select
-            Case WhsLocationSystem.TEST_NONFIXED
+            Case WhsLocationSystem.Dynamic
         End Select
     Catch ex As Exception
         Logger.LogEx(ex, MethodBase.GetCurrentMethod)
