@@ -1022,6 +1022,15 @@ Namespace Config.Global.Localization
             End Set
         End Property
 
+        ''' <summary>
+        ''' The rounding digits of a currency, read as O()(Currency): CurrencyDigits(Currency).
+        ''' </summary>
+        Default Public ReadOnly Property Item(Currency As ElvaLia.Culture.Currencies) As Integer
+            Get
+                Return CurrencyDigits(Currency)
+            End Get
+        End Property
+
         <Browsable(True)>
         <DisplayName("Desetinné místa (DPH)")>
         <Category("")>
