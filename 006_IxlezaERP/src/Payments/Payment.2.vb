@@ -131,10 +131,10 @@ Namespace Payments
                     IDUhrada = Table.AddRow("DOKLADY_Uhrady")
 
                     Dim misc2 As Double
-                    If p.IDMenaCizi = CType(Configuration(Of Currency).O.SystemCurrrency, ElvaLia.Culture.Currencies) Then
+                    If p.IDMenaCizi = CType(Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency, ElvaLia.Culture.Currencies) Then
                         misc2 = 1
                     Else
-                        misc2 = CType(ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(p.IDMenaCizi, Integer), p.Datum, -1), ExchangeRate).exRate
+                        misc2 = CType(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(p.IDMenaCizi, Integer), p.Datum, -1), Culture.ExRates.ExchangeRate).exRate
                     End If
 
                     ' Any iKurz other than the -1 sentinel overrides the looked-up rate. That
@@ -144,7 +144,7 @@ Namespace Payments
 
                     Dim query As New Database.Query
 
-                    If Not Configuration(Of Currency).O.RateDivide Then
+                    If Not Configuration(Of Config.Global.Currencies.Currency).O.RateDivide Then
                         With query
                             .Append("UPDATE     DOKLADY_Uhrady ")
                             .Append("SET        ID_Doklad=" & p.IDDoklad & ", ")
@@ -152,7 +152,7 @@ Namespace Payments
                             .Append("           ID_Uhrada_Typ=" & CType(p.IDTyp, Integer) & ", ")
                             .Append("           ID_Uhrada_Druh=" & p.IDDruh & ", ")
                             .Append("           Datum=" & cmd.AddParameter("Datum", SqlDbType.DateTime, p.Datum) & " , ")
-                            .Append("           ID_Mena=" & CType(Configuration(Of Currency).O.SystemCurrrency, Integer) & ", ")
+                            .Append("           ID_Mena=" & CType(Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency, Integer) & ", ")
                             .Append("           ID_Mena_Cizi=" & CType(p.IDMenaCizi, Integer) & ", ")
                             ' Multiply mode gives home amount = foreign amount × rate, e.g. 100 ×
                             ' 25.0 = 2500. Castka_Cizi is stored as 0 for conversion differences,
@@ -178,7 +178,7 @@ Namespace Payments
                             .Append("           ID_Uhrada_Typ=" & CType(p.IDTyp, Integer) & ", ")
                             .Append("           ID_Uhrada_Druh=" & p.IDDruh & ", ")
                             .Append("           Datum=" & cmd.AddParameter("Datum", SqlDbType.DateTime, p.Datum) & " , ")
-                            .Append("           ID_Mena=" & CType(Configuration(Of Currency).O.SystemCurrrency, Integer) & ", ")
+                            .Append("           ID_Mena=" & CType(Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency, Integer) & ", ")
                             .Append("           ID_Mena_Cizi=" & CType(p.IDMenaCizi, Integer) & ", ")
                             ' Divide mode treats the rate as foreign units per home unit, e.g. 100
                             ' / 0.04 = 2500.
@@ -254,17 +254,17 @@ Namespace Payments
                     IDRecord = Table.AddRow("DOKLADY_Uhrady")
 
                     Dim misc2 As Double
-                    If IDMenaCizi = Configuration(Of Currency).O.SystemCurrrency Then
+                    If IDMenaCizi = Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency Then
                         misc2 = 1
                     Else
-                        misc2 = CType(ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, IDMenaCizi, Datum, -1), ExchangeRate).exRate
+                        misc2 = CType(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, IDMenaCizi, Datum, -1), Culture.ExRates.ExchangeRate).exRate
                     End If
 
                     If iKurz <> -1 Then misc2 = iKurz
 
                     Dim query As New Database.Query
 
-                    If Not Configuration(Of Currency).O.RateDivide Then
+                    If Not Configuration(Of Config.Global.Currencies.Currency).O.RateDivide Then
                         With query
                             .Append("UPDATE     DOKLADY_Uhrady ")
                             .Append("SET        ID_Doklad=" & IDDoklad & ", ")
@@ -272,7 +272,7 @@ Namespace Payments
                             .Append("           ID_Uhrada_Typ=" & CType(IDTyp, Integer) & ", ")
                             .Append("           ID_Uhrada_Druh=" & IDDruh & ", ")
                             .Append("           Datum=" & cmd.AddParameter("Datum", SqlDbType.DateTime, Datum) & " , ")
-                            .Append("           ID_Mena=" & CType(Configuration(Of Currency).O.SystemCurrrency, Integer) & ", ")
+                            .Append("           ID_Mena=" & CType(Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency, Integer) & ", ")
                             .Append("           ID_Mena_Cizi=" & IDMenaCizi & ", ")
                             .Append("           Castka=" & cmd.AddParameter("Castka", SqlDbType.Decimal, (Castka * misc2)) & ", ")
                             .Append("           Castka_Cizi=" & cmd.AddParameter("Castka_Cizi", SqlDbType.Decimal, (If(bIsConversionDifference, 0, Castka))) & ", ")
@@ -291,7 +291,7 @@ Namespace Payments
                             .Append("           ID_Uhrada_Typ=" & CType(IDTyp, Integer) & ", ")
                             .Append("           ID_Uhrada_Druh=" & IDDruh & ", ")
                             .Append("           Datum=" & cmd.AddParameter("Datum", SqlDbType.DateTime, Datum) & " , ")
-                            .Append("           ID_Mena=" & CType(Configuration(Of Currency).O.SystemCurrrency, Integer) & ", ")
+                            .Append("           ID_Mena=" & CType(Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency, Integer) & ", ")
                             .Append("           ID_Mena_Cizi=" & IDMenaCizi & ", ")
                             .Append("           Castka=" & cmd.AddParameter("Castka", SqlDbType.Decimal, Castka / misc2) & ", ")
                             .Append("           Castka_Cizi=" & cmd.AddParameter("Castka_Cizi", SqlDbType.Decimal, (If(bIsConversionDifference, 0, Castka))) & ", ")
@@ -342,10 +342,10 @@ Namespace Payments
                     Dim Kurz As New Culture.ExRates.ExchangeRate
 
                     'Pokud je vystavena v cizi mene, pak ziskat kurz
-                    If IDCizi <> Configuration(Of Currency).O.SystemCurrrency Then
+                    If IDCizi <> Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency Then
                         ' A foreign document takes the rate for the payment date; a home-currency
                         ' document keeps a default rate object.
-                        Kurz = ExchangeRate._GetExchnageRateCNB(IDCizi, Datum)
+                        Kurz = Culture.ExRates.ExchangeRate._GetExchnageRateCNB(IDCizi, Datum)
                     End If
 
                     Dim Castka, CastkaCizi As Double
@@ -360,7 +360,7 @@ Namespace Payments
                             'Ziskat cizi castku
                             Castka = iCastka
                             'Podle zpusobu prepoctu kurzu..převést částku
-                            If Not Configuration(Of Currency).O.RateDivide Then
+                            If Not Configuration(Of Config.Global.Currencies.Currency).O.RateDivide Then
                                 CastkaCizi = iCastka / Kurz.exRate
                             Else
                                 CastkaCizi = iCastka * Kurz.exRate
@@ -374,7 +374,7 @@ Namespace Payments
                             'Ziskat cizi castku
                             CastkaCizi = iCastka
                             'Podle zpusobu prepoctu kurzu..převést částku
-                            If Not Configuration(Of Currency).O.RateDivide Then
+                            If Not Configuration(Of Config.Global.Currencies.Currency).O.RateDivide Then
                                 Castka = CastkaCizi / Kurz.exRate
                             Else
                                 Castka = CastkaCizi * Kurz.exRate
@@ -587,10 +587,10 @@ Namespace Payments
                     If ExRate <> 0 Then
                         misc = ExRate
                     ElseIf ExRate = 0 Then
-                        misc = ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(AmountDocument.CurrencyForeignID, Integer), Datum, -1).exRate
+                        misc = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(AmountDocument.CurrencyForeignID, Integer), Datum, -1).exRate
                     End If
                     Dim KurzovlastKorekce As Double = 0
-                    If Configuration(Of Currency).O.RateDivide Then
+                    If Configuration(Of Config.Global.Currencies.Currency).O.RateDivide Then
                         KurzovlastKorekce = AmountDocument.PaidRemainingForeign / misc
                     Else
                         KurzovlastKorekce = AmountDocument.PaidRemainingForeign * misc

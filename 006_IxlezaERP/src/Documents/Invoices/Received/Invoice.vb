@@ -88,7 +88,7 @@ Namespace Documents.Invoices.Received
                 ' set.
                 If Sql.Read Then
                     With InvoiceAmount
-                        .CurrencyID = Sql.ReadInt32("ID_Mena", Currency.Info.ID)
+                        .CurrencyID = Sql.ReadInt32("ID_Mena", Culture.Currency.Info.ID)
                         ' This call is given the home currency read on the line above, so it must
                         ' stay after that line.
                         .CurrencyForeignID = Sql.ReadInt32("ID_Mena_Cizi", InvoiceAmount.CurrencyID)
