@@ -241,8 +241,8 @@ Public MustInherit Class CatalogItemBase
 	UPDATE	SKLAD_Produkty_VazaneProdukty 
 	SET		ID_Produkt=" & IDProdukt & ", 
 			ID_Produkt_Vazany=" & IDVazanyProdukt & ", 
-			Cena=" & Utils.ToSQLFormat(Cena) & ", 
-			Mnozstvi=" & Utils.ToSQLFormat(Mnozstvi) & ", 
+			Cena=" & Utils.Numeric.ToSQLFormat(Cena) & ", 
+			Mnozstvi=" & Utils.Numeric.ToSQLFormat(Mnozstvi) & ", 
 			ID_StatPrijemce=" & IDStatPrijemce & ", 
 			ID_Typ=" & Typ & " 
 	WHERE	ID=" & IDX & " "

@@ -88,7 +88,7 @@ Public Class DynamicLocation
 	UPDATE		SKLAD_Karty_Umisteni_Dynamicke_Pohyby 
 	SET			ID_Location = " & LocationID & ", 
 				ID_Type = " & IDType & ", 
-				QtyAdd = " & ToSQLFormat(QuantityAdd) & ", 
+				QtyAdd = " & ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(QuantityAdd) & ", 
 				DateUpdated = GetDate(), 
 				IDUserUpdated = " & Session.Info.User.ID & ", 
 				ID_BasketItem = " & BasketItemID & ", 
