@@ -1,6 +1,6 @@
 Imports Ixleza.ElvaLia.External.Google
 Imports Ixleza.ElvaLia.Logistics
-Imports Ixleza.ElvaLia.Logistics.VehicleRouting
+Imports TimeWindow = Ixleza.ElvaLia.Logistics.VehicleRouting.TimeWindow
 Imports Ixleza.ERP.Logistics
 Imports Ixleza.ERP.Logistics.RoutePlanner
 

@@ -35,8 +35,8 @@ Namespace Printing.VirtualPrint
         Dim LastWriteDate As Date = Controler.NullDate
         ' The attribute text is converted to Date implicitly. Text that does not parse as a date
         ' throws, and the whole load falls into the catch.
-        If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.Item("MappingsDate") IsNot Nothing Then
-          LastWriteDate = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.Item("MappingsDate").Value
+        If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.ItemOf("MappingsDate") IsNot Nothing Then
+          LastWriteDate = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.ItemOf("MappingsDate").Value
         End If
 
         Dim LoadedMapping As New VirtualPrint.Mappings(LastWriteDate)
@@ -47,75 +47,75 @@ Namespace Printing.VirtualPrint
         ' before the first pass.
         For i = 0 To XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Count - 1
           Dim LoadedMappingLocked As Boolean = False
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("MappingLocked") IsNot Nothing Then
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("MappingLocked") IsNot Nothing Then
             ' Boolean attributes are converted from their text. The writers store Boolean values
             ' as text, and that same text converts back here.
-            LoadedMappingLocked = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("MappingLocked").Value
+            LoadedMappingLocked = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("MappingLocked").Value
           End If
 
           Dim LoadedUseExternalApp As Boolean = False
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseExternalApp") IsNot Nothing Then
-            LoadedUseExternalApp = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseExternalApp").Value
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseExternalApp") IsNot Nothing Then
+            LoadedUseExternalApp = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseExternalApp").Value
           End If
 
           Dim LoadedUseExternalAppCommand As String = ""
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ExternalAppCommand") IsNot Nothing Then
-            LoadedUseExternalAppCommand = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ExternalAppCommand").Value
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ExternalAppCommand") IsNot Nothing Then
+            LoadedUseExternalAppCommand = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ExternalAppCommand").Value
           End If
 
           Dim LoadedTextFileLF As Integer = 0
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLF") IsNot Nothing Then
-            LoadedTextFileLF = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLF").Value
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLF") IsNot Nothing Then
+            LoadedTextFileLF = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLF").Value
           End If
 
           Dim LoadedTextFileLFHeader As Integer = 0
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLFHeader") IsNot Nothing Then
-            LoadedTextFileLFHeader = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLFHeader").Value
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLFHeader") IsNot Nothing Then
+            LoadedTextFileLFHeader = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLFHeader").Value
           End If
 
           Dim LoadedCutPaperESC As String = ""
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("CutPaperESC") IsNot Nothing Then
-            LoadedCutPaperESC = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("CutPaperESC").Value
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("CutPaperESC") IsNot Nothing Then
+            LoadedCutPaperESC = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("CutPaperESC").Value
           End If
 
           Dim LoadedUseDirectPortTransfer As Boolean = False
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseDirectPortTransfer") IsNot Nothing Then
-            LoadedUseDirectPortTransfer = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseDirectPortTransfer").Value
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseDirectPortTransfer") IsNot Nothing Then
+            LoadedUseDirectPortTransfer = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseDirectPortTransfer").Value
           End If
 
           Dim LoadedDirectPortName As String = ""
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DirectPortName") IsNot Nothing Then
-            LoadedDirectPortName = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DirectPortName").Value
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DirectPortName") IsNot Nothing Then
+            LoadedDirectPortName = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DirectPortName").Value
           End If
 
           ' A missing PrintCopyType falls back to UseGlobalSettings.
           Dim LoadedPrintCopyType As VirtualPrint.PrintCopyTypes = VirtualPrint.PrintCopyTypes.UseGlobalSettings
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("PrintCopyType") IsNot Nothing Then
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("PrintCopyType") IsNot Nothing Then
             ' The number is stored as an Integer and widened into the enum without a range check,
             ' so an undefined number is kept as it is.
-            LoadedPrintCopyType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("PrintCopyType").Value)
+            LoadedPrintCopyType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("PrintCopyType").Value)
           End If
           ' A missing DuplexType falls back to Simplex.
           Dim LoadedDuplexType As DuplexType = DuplexType.Simplex
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DuplexType") IsNot Nothing Then
-            LoadedDuplexType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DuplexType").Value)
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DuplexType") IsNot Nothing Then
+            LoadedDuplexType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DuplexType").Value)
           End If
 
           Dim LoadedTargetTray As String = ""
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TargetTray") IsNot Nothing Then
-            LoadedTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TargetTray").Value
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TargetTray") IsNot Nothing Then
+            LoadedTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TargetTray").Value
           End If
 
           Dim LoadedChangeTargetTray As Boolean = False
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ChangeTargetTray") IsNot Nothing Then
-            LoadedChangeTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ChangeTargetTray").Value
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ChangeTargetTray") IsNot Nothing Then
+            LoadedChangeTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ChangeTargetTray").Value
           End If
 
           ' IDReport, ReportName, LocalPrinter and GenerateTextOutput are required. If any one is
           ' missing on any Mapping, .Value throws and the catch discards every mapping already
           ' read, not just this one. Note that ChangeTargetTray is passed before TargetTray, the
           ' reverse of the order the locals are read in.
-          LoadedMapping.Add(New VirtualPrint.Mapping(CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("IDReport").Value), XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ReportName").Value, XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("LocalPrinter").Value, CBool(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("GenerateTextOutput").Value), LoadedUseExternalApp, LoadedUseExternalAppCommand, LoadedTextFileLF, LoadedTextFileLFHeader, LoadedCutPaperESC, LoadedMappingLocked, LoadedUseDirectPortTransfer, LoadedDirectPortName, LoadedPrintCopyType, LoadedDuplexType, LoadedChangeTargetTray, LoadedTargetTray))
+          LoadedMapping.Add(New VirtualPrint.Mapping(CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("IDReport").Value), XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ReportName").Value, XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("LocalPrinter").Value, CBool(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("GenerateTextOutput").Value), LoadedUseExternalApp, LoadedUseExternalAppCommand, LoadedTextFileLF, LoadedTextFileLFHeader, LoadedCutPaperESC, LoadedMappingLocked, LoadedUseDirectPortTransfer, LoadedDirectPortName, LoadedPrintCopyType, LoadedDuplexType, LoadedChangeTargetTray, LoadedTargetTray))
         Next
 
         Return LoadedMapping
@@ -163,8 +163,8 @@ Namespace Printing.VirtualPrint
           ' From here on, parsing follows the same rules as the file loader: optional attributes
           ' fall back to defaults, and a missing required attribute discards every mapping.
           Dim LastWriteDate As Date = Controler.NullDate ' Nastavím počáteční výchozí datum
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.Item("MappingsDate") IsNot Nothing Then
-            LastWriteDate = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.Item("MappingsDate").Value
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.ItemOf("MappingsDate") IsNot Nothing Then
+            LastWriteDate = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.ItemOf("MappingsDate").Value
           End If
 
           Dim LoadedMapping As New VirtualPrint.Mappings(LastWriteDate)
@@ -173,65 +173,65 @@ Namespace Printing.VirtualPrint
           Dim i As Integer = 0
           For i = 0 To XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Count - 1
             Dim LoadedMappingLocked As Boolean = False
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("MappingLocked") IsNot Nothing Then
-              LoadedMappingLocked = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("MappingLocked").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("MappingLocked") IsNot Nothing Then
+              LoadedMappingLocked = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("MappingLocked").Value
             End If
 
             Dim LoadedUseExternalApp As Boolean = False
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseExternalApp") IsNot Nothing Then
-              LoadedUseExternalApp = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseExternalApp").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseExternalApp") IsNot Nothing Then
+              LoadedUseExternalApp = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseExternalApp").Value
             End If
 
             Dim LoadedUseExternalAppCommand As String = ""
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ExternalAppCommand") IsNot Nothing Then
-              LoadedUseExternalAppCommand = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ExternalAppCommand").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ExternalAppCommand") IsNot Nothing Then
+              LoadedUseExternalAppCommand = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ExternalAppCommand").Value
             End If
 
             Dim LoadedTextFileLF As Integer = 0
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLF") IsNot Nothing Then
-              LoadedTextFileLF = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLF").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLF") IsNot Nothing Then
+              LoadedTextFileLF = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLF").Value
             End If
 
             Dim LoadedTextFileLFHeader As Integer = 0
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLFHeader") IsNot Nothing Then
-              LoadedTextFileLFHeader = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLFHeader").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLFHeader") IsNot Nothing Then
+              LoadedTextFileLFHeader = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLFHeader").Value
             End If
 
             Dim LoadedCutPaperESC As String = ""
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("CutPaperESC") IsNot Nothing Then
-              LoadedCutPaperESC = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("CutPaperESC").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("CutPaperESC") IsNot Nothing Then
+              LoadedCutPaperESC = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("CutPaperESC").Value
             End If
 
             Dim LoadedUseDirectPortTransfer As Boolean = False
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseDirectPortTransfer") IsNot Nothing Then
-              LoadedUseDirectPortTransfer = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseDirectPortTransfer").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseDirectPortTransfer") IsNot Nothing Then
+              LoadedUseDirectPortTransfer = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseDirectPortTransfer").Value
             End If
 
             Dim LoadedDirectPortName As String = ""
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DirectPortName") IsNot Nothing Then
-              LoadedDirectPortName = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DirectPortName").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DirectPortName") IsNot Nothing Then
+              LoadedDirectPortName = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DirectPortName").Value
             End If
 
             Dim LoadedPrintCopyType As PrintCopyTypes = PrintCopyTypes.UseGlobalSettings
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("PrintCopyType") IsNot Nothing Then
-              LoadedPrintCopyType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("PrintCopyType").Value)
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("PrintCopyType") IsNot Nothing Then
+              LoadedPrintCopyType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("PrintCopyType").Value)
             End If
             Dim LoadedDuplexType As DuplexType = DuplexType.Simplex
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DuplexType") IsNot Nothing Then
-              LoadedDuplexType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DuplexType").Value)
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DuplexType") IsNot Nothing Then
+              LoadedDuplexType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DuplexType").Value)
             End If
 
             Dim LoadedTargetTray As String = ""
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TargetTray") IsNot Nothing Then
-              LoadedTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TargetTray").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TargetTray") IsNot Nothing Then
+              LoadedTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TargetTray").Value
             End If
 
             Dim LoadedChangeTargetTray As Boolean = False
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ChangeTargetTray") IsNot Nothing Then
-              LoadedChangeTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ChangeTargetTray").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ChangeTargetTray") IsNot Nothing Then
+              LoadedChangeTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ChangeTargetTray").Value
             End If
 
-            LoadedMapping.Add(New VirtualPrint.Mapping(CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("IDReport").Value), XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ReportName").Value, XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("LocalPrinter").Value, CBool(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("GenerateTextOutput").Value), LoadedUseExternalApp, LoadedUseExternalAppCommand, LoadedTextFileLF, LoadedTextFileLFHeader, LoadedCutPaperESC, LoadedMappingLocked, LoadedUseDirectPortTransfer, LoadedDirectPortName, LoadedPrintCopyType, LoadedDuplexType, LoadedChangeTargetTray, LoadedTargetTray))
+            LoadedMapping.Add(New VirtualPrint.Mapping(CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("IDReport").Value), XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ReportName").Value, XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("LocalPrinter").Value, CBool(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("GenerateTextOutput").Value), LoadedUseExternalApp, LoadedUseExternalAppCommand, LoadedTextFileLF, LoadedTextFileLFHeader, LoadedCutPaperESC, LoadedMappingLocked, LoadedUseDirectPortTransfer, LoadedDirectPortName, LoadedPrintCopyType, LoadedDuplexType, LoadedChangeTargetTray, LoadedTargetTray))
           Next
 
           Return LoadedMapping
@@ -270,8 +270,8 @@ Namespace Printing.VirtualPrint
           ' Parsing from here matches the file loader, including the rule that a missing required
           ' attribute empties the whole result.
           Dim LastWriteDate As Date = Controler.NullDate ' Nastavím počáteční výchozí datum
-          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.Item("MappingsDate") IsNot Nothing Then
-            LastWriteDate = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.Item("MappingsDate").Value
+          If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.ItemOf("MappingsDate") IsNot Nothing Then
+            LastWriteDate = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").Attributes.ItemOf("MappingsDate").Value
           End If
 
           Dim LoadedMapping As New VirtualPrint.Mappings(LastWriteDate)
@@ -280,65 +280,65 @@ Namespace Printing.VirtualPrint
           Dim i As Integer = 0
           For i = 0 To XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Count - 1
             Dim LoadedMappingLocked As Boolean = False
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("MappingLocked") IsNot Nothing Then
-              LoadedMappingLocked = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("MappingLocked").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("MappingLocked") IsNot Nothing Then
+              LoadedMappingLocked = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("MappingLocked").Value
             End If
 
             Dim LoadedUseExternalApp As Boolean = False
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseExternalApp") IsNot Nothing Then
-              LoadedUseExternalApp = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseExternalApp").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseExternalApp") IsNot Nothing Then
+              LoadedUseExternalApp = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseExternalApp").Value
             End If
 
             Dim LoadedUseExternalAppCommand As String = ""
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ExternalAppCommand") IsNot Nothing Then
-              LoadedUseExternalAppCommand = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ExternalAppCommand").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ExternalAppCommand") IsNot Nothing Then
+              LoadedUseExternalAppCommand = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ExternalAppCommand").Value
             End If
 
             Dim LoadedTextFileLF As Integer = 0
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLF") IsNot Nothing Then
-              LoadedTextFileLF = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLF").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLF") IsNot Nothing Then
+              LoadedTextFileLF = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLF").Value
             End If
 
             Dim LoadedTextFileLFHeader As Integer = 0
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLFHeader") IsNot Nothing Then
-              LoadedTextFileLFHeader = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TextFileLFHeader").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLFHeader") IsNot Nothing Then
+              LoadedTextFileLFHeader = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TextFileLFHeader").Value
             End If
 
             Dim LoadedCutPaperESC As String = ""
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("CutPaperESC") IsNot Nothing Then
-              LoadedCutPaperESC = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("CutPaperESC").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("CutPaperESC") IsNot Nothing Then
+              LoadedCutPaperESC = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("CutPaperESC").Value
             End If
 
             Dim LoadedUseDirectPortTransfer As Boolean = False
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseDirectPortTransfer") IsNot Nothing Then
-              LoadedUseDirectPortTransfer = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("UseDirectPortTransfer").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseDirectPortTransfer") IsNot Nothing Then
+              LoadedUseDirectPortTransfer = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("UseDirectPortTransfer").Value
             End If
 
             Dim LoadedDirectPortName As String = ""
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DirectPortName") IsNot Nothing Then
-              LoadedDirectPortName = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DirectPortName").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DirectPortName") IsNot Nothing Then
+              LoadedDirectPortName = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DirectPortName").Value
             End If
 
             Dim LoadedPrintCopyType As PrintCopyTypes = PrintCopyTypes.UseGlobalSettings
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("PrintCopyType") IsNot Nothing Then
-              LoadedPrintCopyType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("PrintCopyType").Value)
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("PrintCopyType") IsNot Nothing Then
+              LoadedPrintCopyType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("PrintCopyType").Value)
             End If
             Dim LoadedDuplexType As DuplexType = DuplexType.Simplex
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DuplexType") IsNot Nothing Then
-              LoadedDuplexType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("DuplexType").Value)
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DuplexType") IsNot Nothing Then
+              LoadedDuplexType = CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("DuplexType").Value)
             End If
 
             Dim LoadedTargetTray As String = ""
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TargetTray") IsNot Nothing Then
-              LoadedTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("TargetTray").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TargetTray") IsNot Nothing Then
+              LoadedTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("TargetTray").Value
             End If
 
             Dim LoadedChangeTargetTray As Boolean = False
-            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ChangeTargetTray") IsNot Nothing Then
-              LoadedChangeTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ChangeTargetTray").Value
+            If XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ChangeTargetTray") IsNot Nothing Then
+              LoadedChangeTargetTray = XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ChangeTargetTray").Value
             End If
 
-            LoadedMapping.Add(New VirtualPrint.Mapping(CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("IDReport").Value), XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("ReportName").Value, XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("LocalPrinter").Value, CBool(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.Item("GenerateTextOutput").Value), LoadedUseExternalApp, LoadedUseExternalAppCommand, LoadedTextFileLF, LoadedTextFileLFHeader, LoadedCutPaperESC, LoadedMappingLocked, LoadedUseDirectPortTransfer, LoadedDirectPortName, LoadedPrintCopyType, LoadedDuplexType, LoadedChangeTargetTray, LoadedTargetTray))
+            LoadedMapping.Add(New VirtualPrint.Mapping(CInt(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("IDReport").Value), XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("ReportName").Value, XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("LocalPrinter").Value, CBool(XmlDoc.SelectSingleNode("Ixleza.VirtualPrintServer").SelectSingleNode("Mappings").SelectNodes("Mapping").Item(i).Attributes.ItemOf("GenerateTextOutput").Value), LoadedUseExternalApp, LoadedUseExternalAppCommand, LoadedTextFileLF, LoadedTextFileLFHeader, LoadedCutPaperESC, LoadedMappingLocked, LoadedUseDirectPortTransfer, LoadedDirectPortName, LoadedPrintCopyType, LoadedDuplexType, LoadedChangeTargetTray, LoadedTargetTray))
           Next
 
           Return LoadedMapping
