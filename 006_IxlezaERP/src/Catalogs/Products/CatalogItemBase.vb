@@ -200,6 +200,33 @@ Public MustInherit Class CatalogItemBase
 	End Property
 
 	''' <summary>
+	''' The products chained to the product (and to its parent, as in HasChainedItems), keyed by
+	''' link row. Links limited to a recipient country come only when it is the partner's country.
+	''' </summary>
+	Public Shared ReadOnly Property ChainedItems(ID As Integer, PouzeZbozi As Boolean, IDPartner As Integer, ChainedToSupplier As Boolean) As SortedList(Of Integer, ChainedItem)
+		Get
+			Dim Result As New SortedList(Of Integer, ChainedItem)
+			Using CMD As New SQLCommand
+				CMD.CommandText = "
+	SELECT		ID, ID_Produkt_Vazany, ID_Typ, Cena, Mnozstvi, ID_StatPrijemce 
+	FROM		SKLAD_Produkty_VazaneProdukty	with (nolock) 
+	WHERE		ID_Produkt IN (	SELECT " & CMD.AddParameter("@ID", SqlDbType.Int, ID) & " 
+								UNION ALL 
+								SELECT ID_Parent FROM SKLAD_Produkty with (nolock) WHERE ID = @ID AND ID_Parent > 0 ) 
+			AND (ISNULL(ID_StatPrijemce, -1) = -1 OR ID_StatPrijemce = (SELECT Stat FROM SYSTEM_Kontakty with (nolock) WHERE ID = " & CMD.AddParameter("@IDPartner", SqlDbType.Int, IDPartner) & ")) 
+			" & If(PouzeZbozi, " AND ID_Typ = " & CInt(ChainedItemType.Goods) & " ", "")
+				While CMD.Read
+					Dim Typ As ElvaLia.Catalogs.Products.TypKarty = If(CMD.ReadInt32("ID_Typ", -1) = ChainedItemType.Service, ElvaLia.Catalogs.Products.TypKarty.Sluzba, ElvaLia.Catalogs.Products.TypKarty.Produkt)
+					Dim Item As New ChainedItem(CMD.ReadInt32("ID_Produkt_Vazany", -1), Typ, CMD.ReadDouble("Mnozstvi", 1), CMD.ReadInt32("ID_StatPrijemce", -1), ChainedToSupplier)
+					Item.Cena = CMD.ReadDouble("Cena", 0)
+					Result.Add(CMD.ReadInt32("ID", -1), Item)
+				End While
+			End Using
+			Return Result
+		End Get
+	End Property
+
+	''' <summary>
 	''' Removes every link owned by the product.
 	''' </summary>
 	Public Shared Sub ChainedItemsClear(IDProdukt As Integer)
