@@ -198,7 +198,7 @@ Namespace Catalogs.TecDoc
 
                     'Pripojeni stromu
                     'Pripojeni stromu zkratkam (klikneme na obrazek a hned pokracuje podstrom
-                    c.CommandText = "Select IDCustom, IDTecdoc FROM [TECDOC_Tree_Connector] With (nolock) WHERE IDProfile=" & IDProfile & " And isnull(IDCustomType,0)=" & CInt(Ixleza.ElvaLia.Enumerations.CustomTreeNodeTypes.ShortcutAssembly)
+                    c.CommandText = "Select IDCustom, IDTecdoc FROM [TECDOC_Tree_Connector] With (nolock) WHERE IDProfile=" & IDProfile & " And isnull(IDCustomType,0)=" & CInt(Ixleza.ElvaLia.Catalogs.TecDOC.CustomTreeConnectionType.shortcut)
                     ' IDCustom is looked up as a shortcut ID and IDTecdoc as a custom node ID.
                     ' Rows that match neither side are skipped, which is why this runs after both
                     ' lists are filled.
