@@ -168,7 +168,7 @@ Namespace Partners
                         Next
                     End Using
                     If (l.Count = 0) Then
-                        Return Warehouse.ListOfWarehouse(True)
+                        Return Company.Warehouse.ListOfWarehouse(True)
                     End If
                 Catch ex As Exception : Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod) : End Try
                 Return l
@@ -1759,7 +1759,7 @@ Namespace Partners
                         End While
                     End Using
                 End If
-                For Each i As Integer In Warehouse.ListOfWarehouse(True)
+                For Each i As Integer In Company.Warehouse.ListOfWarehouse(True)
                     If Not l.ContainsKey(i) Then l.Add(i, New AssignedWarehousesItem(i, i = l.IDMainWhs, True, True, False))
                 Next
                 If Not l.ContainsKey(IDMainWhs) Then l.Add(IDMainWhs, New AssignedWarehousesItem(IDMainWhs, True, True, True, False))

@@ -13,7 +13,7 @@ Namespace Marketing.Promotions
                     Dim IDCatalogItem As Integer = Catalogs.Products.CatalogItemProduct.IDCatalogItem(IDProdukt)
                     ' Products without a catalog item are left untouched.
                     If IDCatalogItem > 0 Then
-                        Dim TMP As Catalogs.Products.WhsCardGroup = Nothing
+                        Dim TMP As Catalogs.Products.ZustatekSkladoveKarty = Nothing
                         TMP = Catalogs.Products.WhsCardGroup.MJZustatek(IDCatalogItem, IDSklad, IDSklad < 1)
                         ' Negative stock counts as sold out too.
                         If TMP.MJSkladem <= 0 Then

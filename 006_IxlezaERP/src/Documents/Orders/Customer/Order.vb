@@ -1341,7 +1341,7 @@ Public Class Order
 			Dim PriceParams As New PriceParams(ProdukID, IDOdberatel, IDPrijemce)
 			Dim oPriceCalc As New Prices.Product.Price(PriceParams)
 			Dim SystemBranchID As Integer = IDStredisko(OrderID)
-			Dim VATRate As VATRate = CatalogItem.VAT(CatalogItemProduct.IDCatalogItem(ProdukID), SystemBranchID)
+			Dim VATRate As VATRate = Catalogs.Products.CatalogItem.VAT(Catalogs.Products.CatalogItemProduct.IDCatalogItem(ProdukID), SystemBranchID)
 
 			NewCenaMJPoSleve = Math.Round(oPriceCalc.CustomerPrice, Configuration(Of Rounding).O.CurrencyDigits)
 			NewCenaMJ = Math.Round(oPriceCalc.RetailPrice, Configuration(Of Rounding).O.CurrencyDigits)
