@@ -54,7 +54,7 @@ Namespace FastColoredTextBoxNS
             Dim styles As New Dictionary(Of String, HighlightRule)(StringComparer.OrdinalIgnoreCase)
             For Each st As XmlElement In doc.SelectNodes("//style")
                 Dim r As New HighlightRule With {.Color = Me.ForeColor, .FontStyle = FontStyle.Regular}
-                If st.HasAttribute("color") Then r.Color = Color.FromName(st.GetAttribute("color"))
+                If st.HasAttribute("color") Then r.Color = ColorTranslator.FromHtml(st.GetAttribute("color"))
                 If st.HasAttribute("fontStyle") Then r.FontStyle = CType([Enum].Parse(GetType(FontStyle), st.GetAttribute("fontStyle"), True), FontStyle)
                 styles(st.GetAttribute("name")) = r
             Next
