@@ -30,9 +30,10 @@ Namespace Config
             ' type. Changing this attribute instance changes what property grids show for that
             ' property.
             Dim readOnlyCheck As System.ComponentModel.ReadOnlyAttribute = pdReadonly.Attributes(GetType(System.ComponentModel.ReadOnlyAttribute))
-            ' ReadOnlyAttribute has no setter, so its private isReadOnly field is written through
-            ' reflection.
+            ' ReadOnlyAttribute has no setter, so its private field is written through reflection:
+            ' isReadOnly on .NET Framework, the auto-property's backing field under Mono.
             Dim FieldIsReadOnly As System.Reflection.FieldInfo = readOnlyCheck.GetType().GetField("isReadOnly", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance)
+            If FieldIsReadOnly Is Nothing Then FieldIsReadOnly = readOnlyCheck.GetType().GetField("<IsReadOnly>k__BackingField", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance)
             FieldIsReadOnly.SetValue(readOnlyCheck, [readOnly])
         End Sub
 
