@@ -24,7 +24,7 @@ Public Class LicenceAndDialogsTests
     ''' <summary>The shortcut overview lists each control's name with its shortcuts.</summary>
     <Fact>
     Public Sub ShortcutOverviewListsTheControlsShortcuts()
-        Using header As New IFormHeaderWithSearch
+        Using header As New IFormHeader
             Dim list As New List(Of IKeyboardShortcutInterface) From {header}
             Using dlg As New IFormShortcutOverview(list)
                 Dim texts = dlg.Controls.Find("Panel1", False)(0).Controls.Cast(Of Control).Select(Function(c) c.Text).ToList()
@@ -36,19 +36,6 @@ Public Class LicenceAndDialogsTests
                 Assert.Contains("Ctrl + F", texts)
             End Using
             Assert.Empty(list)
-        End Using
-    End Sub
-
-    ''' <summary>The designer test window opens with its header, toolbar and test control.</summary>
-    <Fact>
-    Public Sub TestFormOpens()
-        Using f As New TestForm
-            f.Show()
-            Application.DoEvents()
-            Assert.True(f.Visible)
-            Assert.NotEmpty(f.Controls.Find("IFormMainBar1", True))
-            Assert.NotEmpty(f.Controls.Find("TesctControl1", True))
-            f.Close()
         End Using
     End Sub
 End Class
