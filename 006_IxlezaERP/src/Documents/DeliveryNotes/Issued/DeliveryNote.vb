@@ -468,7 +468,7 @@ Namespace Documents.DeliveryNotes.Issued
 					' Ziskání měny odběratele
 					Dim IDMena As System.Int32 = CInt(Partners.Partner.IDCurrency(IDOdberatel))
 					' The default is the customer's currency and its sell rate. With the
-					' TrueGlobal model and an origin document, both are replaced by that invoice's
+					' _Custom_ model and an origin document, both are replaced by that invoice's
 					' foreign currency and rate, so the note matches the invoice.
 					Dim Kurz As Double = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.SellInvoice, IDMena, IDOdberatel).exRateSell
 

@@ -30,7 +30,7 @@ Public Class CustomerOrderAmount
 
 #End Region
     Sub New(CustomerOrderID As Integer, PriceLevel As PriceLevels)
-        ' Only the Subcustomer level selects SPrice; every other price level falls back to IPrice.
+        ' Only the Subcustomer level selects CustomerOrderSubcustomer; every other price level falls back to CustomerOrder.
         MyBase.New(CustomerOrderID, If(PriceLevel = PriceLevels.Subcustomer, PriceDetailItemType.CustomerOrderSubcustomer, PriceDetailItemType.CustomerOrder))
     End Sub
 End Class
