@@ -21,4 +21,15 @@ Public Class SQLConfigurationTests
             SQLConfiguration.Configuration(DataSourceType.Secondary) = Nothing
         End Try
     End Sub
+
+    <Fact>
+    Public Sub CommandReachesTheConfiguredServerOverTheNetwork()
+        ' Nothing listens on port 1 of this machine, so opening fails in the network layer.
+        SQLConfiguration.Configuration(DataSourceType.Primary) = New SQLConfiguration("127.0.0.1,1", "Ixleza", "erp", "heslo")
+        Try
+            Assert.Throws(Of Microsoft.Data.SqlClient.SqlException)(Sub() Call New SQLCommand("SELECT 1").Dispose())
+        Finally
+            SQLConfiguration.Configuration(DataSourceType.Primary) = Nothing
+        End Try
+    End Sub
 End Class
