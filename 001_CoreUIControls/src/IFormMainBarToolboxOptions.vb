@@ -1,5 +1,4 @@
 Imports Infragistics.Win.UltraWinEditors
-Imports Infragistics.Win.Misc
 
 ''' <summary>
 ''' Options popup of the search toolbox: the text search method (starts with, ends with, contains,
