@@ -14,7 +14,8 @@ Module Program
             Case "api" : Api()
             Case "tecdoc" : TecDoc(args(1))
             Case "erp" : Erp(args(1), args(2), args(3), args(4), args(5), args(6))
-            Case Else : Console.WriteLine("Examples.exe amounts | api | tecdoc <service address> | erp <server> <database> <sql user> <sql password> <login> <password>")
+            Case "ui" : Ui()
+            Case Else : Console.WriteLine("Examples.exe amounts | api | tecdoc <service address> | erp <server> <database> <sql user> <sql password> <login> <password> | ui")
         End Select
     End Sub
 
@@ -86,6 +87,18 @@ Module Program
         Ixleza.ERP.Session.Info.User = auth.User
         Ixleza.ERP.Config.ConfigurationRepository.LoadAllConfiguration()
         Console.WriteLine(Ixleza.ERP.Session.Info.User.UserName & ": currency digits " & Ixleza.ERP.Config.Configuration(Of Ixleza.ERP.Config.Global.Localization.Rounding).O().CurrencyDigits)
+    End Sub
+
+    ''' <summary>001: the MDI main window with its main panel, and the shortcut overview dialog over it.</summary>
+    Sub Ui()
+        Dim main As New Core.UI.Controls.IMDIForm With {.Text = "Ixleza"}
+        main.Controls.Add(New Core.UI.Controls.IMDIFormMainPanel With {.Dock = Windows.Forms.DockStyle.Top})
+        AddHandler main.Shown, Sub()
+                                   Using dlg As New Core.UI.Controls.IFormShortcutOverview(New List(Of Core.UI.Controls.IKeyboardShortcutInterface) From {New Core.UI.Controls.IFormHeader})
+                                       dlg.ShowDialog(main)
+                                   End Using
+                               End Sub
+        Windows.Forms.Application.Run(main)
     End Sub
 
 End Module

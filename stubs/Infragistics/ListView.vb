@@ -252,6 +252,9 @@ Namespace Infragistics.Win.UltraWinListView
         Public Function Add(key As String, value As Object) As UltraListViewItem
             Return Add(New UltraListViewItem(key) With {.Value = value})
         End Function
+        Public Function Add(key As String) As UltraListViewItem
+            Return Add(New UltraListViewItem(key))
+        End Function
         Public Sub AddRange(items() As UltraListViewItem)
             owner.BeginUpdate()
             For Each i In items
@@ -524,6 +527,11 @@ Namespace Infragistics.Win.UltraWinListView
         Public ReadOnly Property Groups As UltraListViewGroupsCollection
         Public ReadOnly Property SubItemColumns As UltraListViewSubItemColumnsCollection
         Public ReadOnly Property SelectedItems As UltraListViewSelectedItemsCollection
+        Public ReadOnly Property CheckedItems As List(Of UltraListViewItem)
+            Get
+                Return Items.List.Where(Function(i) i.CheckState = CheckState.Checked).ToList
+            End Get
+        End Property
         Public ReadOnly Property MainColumn As New UltraListViewMainColumn
         Public ReadOnly Property ViewSettingsDetails As New UltraListViewDetailsSettings
         Public ReadOnly Property ViewSettingsTiles As New UltraListViewTilesSettings
