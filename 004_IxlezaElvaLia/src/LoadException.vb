@@ -5,8 +5,6 @@ Public Enum LoadException
     RecordNotFound = 1
     LoadFailed = 5
     AccessDenied = 9
-    NotFound = RecordNotFound
-    ContactDoNotExist = RecordNotFound
     ENTNotFound = RecordNotFound
 End Enum
 

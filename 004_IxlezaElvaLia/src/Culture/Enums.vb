@@ -66,7 +66,6 @@ Namespace Culture
         ShortTime
         LongDateTime
         ShortDateTime
-        DateTime = LongDateTime
     End Enum
 
     Public Enum GroupingNumbersTypes

@@ -3,28 +3,14 @@ Imports System.ComponentModel
 Namespace General
     Public Enum TextSearchDirection
         ''' <summary>
-        ''' Numbered 1 to 7; 0 is no member.
+        ''' Numbered 1 to 5; 0 is no member.
         ''' </summary>
         <Description("Starts with")> ZacatekPole = 1
         <Description("Ends with")> KonecPole = 2
         <Description("Contains")> Kdekoli = 3
         <Description("Exact match")> PresnaHodnota = 4
-        BeginsWith = ZacatekPole
-        EndsWith = KonecPole
-        Contains = Kdekoli
-        Both = Kdekoli
-        LeftRight = Kdekoli
-        Monostrane = Kdekoli
         Exact = PresnaHodnota
-        Match = PresnaHodnota
-        NoPercentWildcard = PresnaHodnota
-        NACHazeni = PresnaHodnota
-        ''' <summary>
-        ''' Left and Right name a side of the text; each caller decides where its wildcard goes.
-        ''' </summary>
-        Left = 5
-        Right = 6
-        StartsWithContains = 7
+        StartsWithContains = 5
     End Enum
 
     Public Enum UnitType

@@ -18,12 +18,6 @@ Namespace SQLClient
     End Enum
 
     Partial Public NotInheritable Class SQLCommand
-        ''' <summary>
-        ''' NoAnswer: the caller reads no result.
-        ''' </summary>
-        Public Enum exCommandType
-            NoAnswer = 1
-        End Enum
         Public Enum QueryReturnType
             NoValue = 1
         End Enum
@@ -60,7 +54,7 @@ Namespace SQLClient
 
         ''' <summary>
         ''' Runs the statement as ExecuteNonQuery() does; Kind only names the statement
-        ''' (exCommandType, eCommandTypes, QueryReturnType, CacheUsage, RegularQueries, ...).
+        ''' (eCommandTypes, QueryReturnType, CacheUsage, RegularQueries, ...).
         ''' </summary>
         Public Function ExecuteNonQuery(Of TKind As Structure)(Kind As TKind) As Integer
             Return ExecuteNonQuery()
@@ -137,11 +131,8 @@ End Namespace
 
 Namespace Data
     ''' <summary>
-    ''' Kinds of statement callers name when they run one; the kind does not change how it runs.
+    ''' Kind of statement callers name when they run one; the kind does not change how it runs.
     ''' </summary>
-    Public Enum SQLNonQueryType
-        Insert = 1
-    End Enum
     Public Enum CommandQueryType
         DELETE = 1
     End Enum

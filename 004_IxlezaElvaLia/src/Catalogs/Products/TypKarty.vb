@@ -6,9 +6,7 @@ Namespace Catalogs.Products
         _unknown = -1
         Produkt = 1
         Sluzba = 2
-        Stock = Produkt
         Zbozi = Produkt
-        Service = Sluzba
     End Enum
 
 End Namespace

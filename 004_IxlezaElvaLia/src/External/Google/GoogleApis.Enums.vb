@@ -19,6 +19,5 @@ Namespace External.Google
         <Description("Optimalizovaný")> _BestGuess = -1
         <Description("Pesimistický")> Pessimistic = 0
         <Description("Optimistický")> Optimistic = 1
-        NONE = _BestGuess
     End Enum
 End Namespace
