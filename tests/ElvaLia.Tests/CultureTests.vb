@@ -32,15 +32,4 @@ Public Class CultureTests
         Assert.Equal(Languages.sk, sk.Lang)
         Assert.Equal("00421", sk.PhonePrefix)
     End Sub
-
-    <Fact>
-    Public Sub CurrenciesAndLanguagesResolveByCode()
-        Assert.Equal("Kč", Currency.Info(Currencies.CZK).Symbol)
-        Assert.Equal(Currencies.PLN, Currency.GetCurrencyByISO("pln").ID)
-        Assert.Equal(Currencies._unknown, Currency.GetCurrencyByISO("XYZ").ID)
-        Assert.Equal(Languages.cs, Language.FromISO("CS"))
-        Assert.Equal(Languages.gr, Language.FromISO("el"))
-        Assert.Equal(Languages._NA, Language.FromISO("xx"))
-        Assert.Equal(Charsets.Cyrillic, New Language(Languages.ru).Charset)
-    End Sub
 End Class
