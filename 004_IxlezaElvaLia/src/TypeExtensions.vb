@@ -1204,10 +1204,6 @@ Public Module TypeExtensions
         Return SQLClient.Utils.Numeric.ToSQLFormat(num)
     End Function
     <Runtime.CompilerServices.Extension>
-    Public Function ToSQLFormat(num As Double, RoundDigits As Integer) As String
-        Return SQLClient.Utils.Numeric.ToSQLFormat(num, RoundDigits)
-    End Function
-    <Runtime.CompilerServices.Extension>
     Public Function ToSQLFormat(num As Integer) As String
         Return SQLClient.Utils.Numeric.ToSQLFormat(num)
     End Function

@@ -59,9 +59,6 @@ Namespace Culture
         Public Shared Function ToDate(d As Object) As Date
             Return d.ToDate()
         End Function
-        Public Shared Function ToDate(d As Object, DefaultValue As Date) As Date
-            Return d.ToDate(DefaultValue)
-        End Function
         ''' <summary>
         ''' Dates pass through; text must match one of Patterns; anything else gives DefaultValue.
         ''' </summary>
