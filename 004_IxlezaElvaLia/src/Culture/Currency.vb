@@ -2,13 +2,12 @@ Imports System.Reflection
 
 Namespace Culture
     ''' <summary>
-    ''' A currency's ID with its ISO code (Zkratka), symbol and display format from ACurrency.
+    ''' A currency's ID with its ISO code (Zkratka) and symbol from ACurrency.
     ''' </summary>
     Public Class CurrencyInfo
         Public ReadOnly Property ID As Currencies
         Public ReadOnly Property Zkratka As String
         Public ReadOnly Property Symbol As String
-        Public ReadOnly Property Format As String
         Public Sub New(ID As Currencies)
             _ID = ID
             _Zkratka = If(ID = Currencies._notset OrElse ID = Currencies._unknown, "", ID.ToString)
@@ -16,7 +15,6 @@ Namespace Culture
             Dim a = If(fi Is Nothing, Nothing, fi.GetCustomAttribute(Of ACurrency)())
             ' Without ACurrency the ISO code stands in for the symbol.
             _Symbol = If(a Is Nothing OrElse a.Symbol.Length = 0, _Zkratka, a.Symbol)
-            _Format = If(a Is Nothing, "# ### ##0.00", a.Format)
         End Sub
         Public Overrides Function ToString() As String
             Return Zkratka

@@ -37,8 +37,5 @@ Namespace Security
     ''' </summary>
     Public Class KeyCard
         Public Property Token As String = ""
-        Public Sub New(Token As String)
-            Me.Token = Token
-        End Sub
     End Class
 End Namespace
