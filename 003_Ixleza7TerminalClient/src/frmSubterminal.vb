@@ -7,15 +7,12 @@ Public Class frmSubterminal
     Inherits System.Windows.Forms.Form
 
     Private iSetting As TerminalConnectionSetting
-    ''' <summary>The toolbars manager of the list that opened this session.</summary>
-    Private MainTools As Infragistics.Win.UltraWinToolbars.UltraToolbarsManager
     Private WithEvents rdp As AxMSTSCLib.AxMsRdpClient9NotSafeForScripting
 
     Public Event StateChanged(ByVal c As TerminalConnectionSetting)
 
     Public Sub New(ByVal Setting As TerminalConnectionSetting, ByVal Tools As Infragistics.Win.UltraWinToolbars.UltraToolbarsManager)
         iSetting = Setting
-        MainTools = Tools
         rdp = New AxMSTSCLib.AxMsRdpClient9NotSafeForScripting With {.Dock = DockStyle.Fill}
         Me.Controls.Add(rdp)
         Me.Text = Setting.Name

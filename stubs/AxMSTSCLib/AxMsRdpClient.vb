@@ -8,10 +8,6 @@ Imports System.Threading.Tasks
 Namespace AxMSTSCLib
 
     Public Class IMsTscAxEvents_OnDisconnectedEvent
-        Public discReason As Integer
-        Public Sub New(ByVal discReason As Integer)
-            Me.discReason = discReason
-        End Sub
     End Class
 
     Public Delegate Sub IMsTscAxEvents_OnDisconnectedEventHandler(ByVal sender As Object, ByVal e As IMsTscAxEvents_OnDisconnectedEvent)
@@ -42,12 +38,6 @@ Namespace AxMSTSCLib
     Public Class AxMsRdpClient9NotSafeForScripting
         Inherits Control
 
-        ' Reasons as the real control reports them.
-        Public Const ReasonLocal As Integer = 1
-        Public Const ReasonByServer As Integer = 3
-        Public Const ReasonDnsLookupFailed As Integer = 260
-        Public Const ReasonSocketConnectFailed As Integer = 516
-
         Public Event OnConnecting As EventHandler
         Public Event OnConnected As EventHandler
         Public Event OnDisconnected As IMsTscAxEvents_OnDisconnectedEventHandler
@@ -67,13 +57,6 @@ Namespace AxMSTSCLib
             Me.BackColor = System.Drawing.Color.Black
         End Sub
 
-        ''' <summary>1 while connected, 0 otherwise (a Short, as in the real control).</summary>
-        Public ReadOnly Property Connected As Short
-            Get
-                Return If(iClient IsNot Nothing AndAlso iClient.Connected, 1S, 0S)
-            End Get
-        End Property
-
         Public Sub Connect()
             Dim host As String = Server
             Dim port As Integer = AdvancedSettings9.RDPPort
@@ -90,8 +73,7 @@ Namespace AxMSTSCLib
             c.ConnectAsync(host, port).ContinueWith(
                 Sub(t)
                     If t.Exception IsNot Nothing Then
-                        Dim se = TryCast(t.Exception.GetBaseException(), SocketException)
-                        Finish(c, If(se IsNot Nothing AndAlso se.SocketErrorCode = SocketError.HostNotFound, ReasonDnsLookupFailed, ReasonSocketConnectFailed))
+                        Finish(c)
                         Return
                     End If
                     Report(c, Sub() RaiseEvent OnConnected(Me, EventArgs.Empty))
@@ -102,7 +84,7 @@ Namespace AxMSTSCLib
                         Loop
                     Catch
                     End Try
-                    Finish(c, ReasonByServer)
+                    Finish(c)
                 End Sub)
         End Sub
 
@@ -110,13 +92,13 @@ Namespace AxMSTSCLib
         Public Sub Disconnect()
             Dim c = iClient
             If c Is Nothing Then Return
-            Finish(c, ReasonLocal)
+            Finish(c)
         End Sub
 
-        Private Sub Finish(ByVal c As TcpClient, ByVal reason As Integer)
+        Private Sub Finish(ByVal c As TcpClient)
             If Threading.Interlocked.CompareExchange(iClient, Nothing, c) IsNot c Then Return
             c.Close()
-            Report(Nothing, Sub() RaiseEvent OnDisconnected(Me, New IMsTscAxEvents_OnDisconnectedEvent(reason)))
+            Report(Nothing, Sub() RaiseEvent OnDisconnected(Me, New IMsTscAxEvents_OnDisconnectedEvent))
         End Sub
 
         ''' <summary>Raises an event later on the control's thread, if the session c still runs.</summary>
