@@ -3,7 +3,6 @@
 ' connection to the server and port (or to the gateway when one is set) and raises OnConnecting,
 ' OnConnected and OnDisconnected from what that connection does, on the control's own thread.
 Imports System.Net.Sockets
-Imports System.Threading.Tasks
 
 Namespace AxMSTSCLib
 
