@@ -53,22 +53,22 @@ Namespace Documents.DeliveryNotes.Received
                     Dim IDMena As Integer = CInt(Partners.Partner.IDCurrency(IDDodavatel))
                     Dim Kurz As Double = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.BuyInvoice, IDMena, IDDodavatel).exRate
 
-                    q.CommandText = "UPDATE DOKLADY_Prijemky SET ID_Typ=" & CInt(DruhPohybu.Prijem) &
+                    q.CommandText = "UPDATE DOKLADY_Prijemky SET ID_Typ=" & q.AddParameter("ID_Typ", SqlDbType.Int, CInt(DruhPohybu.Prijem)) &
                         ", Je_Interni=0" &
                         ", Cislo=" & q.AddParameter("Cislo", SqlDbType.NVarChar, Cislo.Number) &
                         ", ID_Doklad=-1" &
-                        ", ID_DruhPrijmu=" & CInt(IDDruhPrijmu) &
+                        ", ID_DruhPrijmu=" & q.AddParameter("ID_DruhPrijmu", SqlDbType.Int, CInt(IDDruhPrijmu)) &
                         ", ID_DruhVydeje=-1" &
-                        ", ID_Sklad=" & CSI.IDSklad &
-                        ", ID_Stredisko=" & CSI.IDStredisko &
-                        ", ID_Dodavatel=" & IDDodavatel &
-                        ", ID_Mena=" & CInt(Culture.Currency.Info.ID) &
-                        ", ID_Mena_Cizi=" & IDMena &
+                        ", ID_Sklad=" & q.AddParameter("ID_Sklad", SqlDbType.Int, CSI.IDSklad) &
+                        ", ID_Stredisko=" & q.AddParameter("ID_Stredisko", SqlDbType.Int, CSI.IDStredisko) &
+                        ", ID_Dodavatel=" & q.AddParameter("ID_Dodavatel", SqlDbType.Int, IDDodavatel) &
+                        ", ID_Mena=" & q.AddParameter("ID_Mena", SqlDbType.Int, CInt(Culture.Currency.Info.ID)) &
+                        ", ID_Mena_Cizi=" & q.AddParameter("ID_Mena_Cizi", SqlDbType.Int, IDMena) &
                         ", Kurz=" & q.AddParameter("Kurz", SqlDbType.Float, Kurz) &
                         ", Datum=" & q.AddParameter("Datum", SqlDbType.DateTime, Datum) &
-                        ", ID_Uzivatel=" & Session.Info.User.ID &
-                        ", ID_Objednavka=" & IDObjednavka &
-                        " WHERE ID=" & ID
+                        ", ID_Uzivatel=" & q.AddParameter("ID_Uzivatel", SqlDbType.Int, Session.Info.User.ID) &
+                        ", ID_Objednavka=" & q.AddParameter("ID_Objednavka", SqlDbType.Int, IDObjednavka) &
+                        " WHERE ID=" & q.AddParameter("ID", SqlDbType.Int, ID)
                     q.ExecuteNonQuery()
                     Return ID
                 Catch ex As Exception
@@ -92,12 +92,12 @@ Namespace Documents.DeliveryNotes.Received
                     Dim ToForeign = Function(v As Double) If(Divide, v * Kurz, v / Kurz)
 
                     Dim ID As Integer = CInt(Database.Table.AddRow("DOKLADY_Polozky"))
-                    q.CommandText = "UPDATE DOKLADY_Polozky SET ID_Produkt=" & IDProdukt &
-                        ", ID_Prijemka=" & IDPrijemka &
-                        ", ID_DruhPohybu=" & CInt(DruhPohybu.Prijem) &
-                        ", ID_SkladKarta=" & IDSkladKarta &
-                        ", ID_MJednotka=" & IDMJednotka &
-                        ", ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Zbozi) &
+                    q.CommandText = "UPDATE DOKLADY_Polozky SET ID_Produkt=" & q.AddParameter("ID_Produkt", SqlDbType.Int, IDProdukt) &
+                        ", ID_Prijemka=" & q.AddParameter("ID_Prijemka", SqlDbType.Int, IDPrijemka) &
+                        ", ID_DruhPohybu=" & q.AddParameter("ID_DruhPohybu", SqlDbType.Int, CInt(DruhPohybu.Prijem)) &
+                        ", ID_SkladKarta=" & q.AddParameter("ID_SkladKarta", SqlDbType.Int, IDSkladKarta) &
+                        ", ID_MJednotka=" & q.AddParameter("ID_MJednotka", SqlDbType.Int, IDMJednotka) &
+                        ", ID_Typ=" & q.AddParameter("ID_Typ", SqlDbType.Int, CInt(ElvaLia.Documents.DocumentItemType.Zbozi)) &
                         ", Mnozstvi_Prijem=" & q.AddParameter("Mnozstvi", SqlDbType.Float, Mnozstvi) &
                         ", Cena_MJ=" & q.AddParameter("Cena_MJ", SqlDbType.Float, CenaMJ) &
                         ", Cena_MJ_Cizi=" & q.AddParameter("Cena_MJ_Cizi", SqlDbType.Float, ToForeign(CenaMJ)) &
@@ -109,7 +109,7 @@ Namespace Documents.DeliveryNotes.Received
                         ", Cena_MJ_Nakupni=" & q.AddParameter("Cena_MJ_Nakupni", SqlDbType.Float, CenaMJPoSleve) &
                         ", Kurz=" & q.AddParameter("Kurz", SqlDbType.Float, Kurz) &
                         ", Poznamka=" & q.AddParameter("Poznamka", SqlDbType.NVarChar, Poznamka) &
-                        " WHERE ID=" & ID
+                        " WHERE ID=" & q.AddParameter("ID", SqlDbType.Int, ID)
                     q.ExecuteNonQuery()
                     Return ID
                 Catch ex As Exception
