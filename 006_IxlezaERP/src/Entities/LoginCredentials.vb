@@ -1,11 +1,9 @@
 Namespace Entities
 ''' <summary>
-''' A customer's e-shop login found by e-mail (IConnector.GetCustomerCredentialByEmail).
+''' A customer's e-shop login found by e-mail (IConnector.GetCustomerCredentialByEmail). No caller
+''' reads a member of it yet.
 ''' </summary>
 <Serializable()>
 Public Class LoginCredentials
-    Public Property CustomerID As Integer = -1
-    Public Property Login As String = ""
-    Public Property Password As String = ""
 End Class
 End Namespace
