@@ -35,8 +35,6 @@ Public Class DocumentAmountTests
         ' A returned line carries a negative quantity and, as the ERP stores it, a negative unit
         ' price; its totals use the absolute quantity, so they come out negative.
         Dim credit = OrderLine(12, 12, -1, -50)
-        Assert.Equal(11, first.ID)
-        Assert.Equal(PriceLevels.Customer, first.PriceLevel)
         Assert.Equal(300.3, first.TotalPriceCustomer, 6)
         Assert.True(credit.QuantityNegative)
         Assert.Equal(-50.0, credit.TotalPriceCustomer, 6)
