@@ -327,15 +327,6 @@ Namespace Infragistics.Win.UltraWinEditors
                 Box.PasswordChar = value
             End Set
         End Property
-        Public Property Multiline As Boolean
-            Get
-                Return Box.Multiline
-            End Get
-            Set(value As Boolean)
-                Box.Multiline = value
-                PerformLayout()
-            End Set
-        End Property
         Public Property SelectedText As String
             Get
                 Return Box.SelectedText
@@ -473,14 +464,10 @@ Namespace Infragistics.Win.UltraWinEditors
     Public Class UltraComboEditor
         Inherits EditorButtonControlBase
         Public Event ValueChanged As EventHandler
-        Public Event SelectionChanged As EventHandler
         Public Sub New()
             MyBase.New(New ComboBox With {.FlatStyle = FlatStyle.Flat, .DropDownStyle = ComboBoxStyle.DropDownList})
             Items = New ValueListItemsCollection(Combo)
-            AddHandler Combo.SelectedIndexChanged, Sub(s, e)
-                                                       RaiseEvent SelectionChanged(Me, EventArgs.Empty)
-                                                       RaiseEvent ValueChanged(Me, EventArgs.Empty)
-                                                   End Sub
+            AddHandler Combo.SelectedIndexChanged, Sub(s, e) RaiseEvent ValueChanged(Me, EventArgs.Empty)
         End Sub
         Friend ReadOnly Property Combo As ComboBox
             Get
@@ -659,7 +646,6 @@ Namespace Infragistics.Win.UltraWinEditors
         Inherits UltraControlBase
         Private ReadOnly box As New CheckBox With {.Dock = DockStyle.Fill, .BackColor = Color.Transparent}
         Public Event CheckedChanged As EventHandler
-        Public Event CheckedValueChanged As EventHandler
         Public Sub New()
             Controls.Add(box)
             AddHandler box.CheckedChanged, Sub(s, e)
@@ -677,7 +663,6 @@ Namespace Infragistics.Win.UltraWinEditors
         End Sub
         Protected Overridable Sub OnCheckedChanged(e As EventArgs)
             RaiseEvent CheckedChanged(Me, e)
-            RaiseEvent CheckedValueChanged(Me, e)
         End Sub
         Public Property Checked As Boolean
             Get

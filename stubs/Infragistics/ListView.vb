@@ -143,11 +143,6 @@ Namespace Infragistics.Win.UltraWinListView
                 iChecked = value = CheckState.Checked : Changed()
             End Set
         End Property
-        Public ReadOnly Property IsSelected As Boolean
-            Get
-                Return Owner IsNot Nothing AndAlso Owner.SelectedItems.Contains(Me)
-            End Get
-        End Property
         Friend Sub Changed()
             Owner?.Sync()
         End Sub

@@ -24,7 +24,6 @@ Namespace Infragistics.Win.Misc
         Public Property BorderStyleInner As UIElementBorderStyle
         Public Property InnerBorderPadding As Size
         Public Property UseHotTracking As DefaultableBoolean
-        Public Property WrapText As Boolean = True
         ''' <summary>Space between the border and the text, the same on both sides of each axis.</summary>
         Public Shadows Property Padding As Size
             Get
@@ -36,7 +35,7 @@ Namespace Infragistics.Win.Misc
             End Set
         End Property
         Public Overrides Function GetPreferredSize(proposedSize As Size) As Size
-            Dim s = TextRenderer.MeasureText(Text, Appearance.FontData.Apply(Font), New Size(If(Dock = DockStyle.Top OrElse Dock = DockStyle.Bottom OrElse Dock = DockStyle.Fill, Math.Max(Width - MyBase.Padding.Horizontal - 2, 1), Integer.MaxValue), Integer.MaxValue), If(WrapText, TextFormatFlags.WordBreak, TextFormatFlags.SingleLine))
+            Dim s = TextRenderer.MeasureText(Text, Appearance.FontData.Apply(Font), New Size(If(Dock = DockStyle.Top OrElse Dock = DockStyle.Bottom OrElse Dock = DockStyle.Fill, Math.Max(Width - MyBase.Padding.Horizontal - 2, 1), Integer.MaxValue), Integer.MaxValue), TextFormatFlags.WordBreak)
             Return New Size(s.Width + MyBase.Padding.Horizontal + 2 + 2 * InnerBorderPadding.Width, s.Height + MyBase.Padding.Vertical + 2 + 2 * InnerBorderPadding.Height)
         End Function
         Public ReadOnly Property HotTrackAppearance As New Appearance
@@ -57,7 +56,7 @@ Namespace Infragistics.Win.Misc
             Dim r = ClientRectangle
             r = Rectangle.FromLTRB(r.Left + MyBase.Padding.Left, r.Top + MyBase.Padding.Top, r.Right - MyBase.Padding.Right, r.Bottom - MyBase.Padding.Bottom)
             r.Inflate(-1 - InnerBorderPadding.Width, -1 - InnerBorderPadding.Height)
-            Dim t As New TextUIElement(root, r, Me) With {.WrapText = WrapText}
+            Dim t As New TextUIElement(root, r, Me) With {.WrapText = True}
             Return root
         End Function
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
@@ -107,32 +106,11 @@ Namespace Infragistics.Win.Misc
         Public Property UseOsThemes As DefaultableBoolean
         Public Property UseAppStyling As Boolean = True
         Public Property UseFlatMode As DefaultableBoolean
-        Public Property ShowFocusRect As Boolean = True
-        Public Property ShowOutline As Boolean = True
     End Class
 
     ''' <summary>A button that opens its popup item (a control container or any control) below itself.</summary>
     Public Class UltraDropDownButton
         Inherits UltraButton
-        Public Event DroppingDown As CancelEventHandler
-        Public Event ClosedUp As EventHandler
-        Public Property PopupItem As Object
-        Protected Overrides Sub OnClick(e As EventArgs)
-            MyBase.OnClick(e)
-            Dim ce As New CancelEventArgs
-            RaiseEvent DroppingDown(Me, ce)
-            If ce.Cancel Then Return
-            Dim pt = PointToScreen(New Point(0, Height))
-            Dim container = TryCast(PopupItem, UltraPopupControlContainer)
-            If container IsNot Nothing Then
-                container.Show(pt)
-            ElseIf TypeOf PopupItem Is Control Then
-                Dim host As New ToolStripDropDown
-                host.Items.Add(New ToolStripControlHost(DirectCast(PopupItem, Control)))
-                AddHandler host.Closed, Sub(s, a) RaiseEvent ClosedUp(Me, EventArgs.Empty)
-                host.Show(pt)
-            End If
-        End Sub
         Protected Overrides Sub OnPaint(pevent As PaintEventArgs)
             MyBase.OnPaint(pevent)
             Dim r As New Rectangle(Width - 14, (Height - 6) \ 2, 8, 6)
@@ -159,7 +137,6 @@ Namespace Infragistics.Win.Misc
             iAppearance.ApplyTo(Me)
         End Sub
         Public Property HeaderAppearance As New Appearance
-        Public Property ContentAreaAppearance As New Appearance
         Public Property UseOsThemes As DefaultableBoolean
         Public Property UseAppStyling As Boolean = True
     End Class
@@ -213,11 +190,6 @@ Namespace Infragistics.Win.Misc
         Public Property UseAppStyling As Boolean = True
         Public Property DropDownResizeHandleStyle As DropDownResizeHandleStyle
         Public ReadOnly Property DropDownResizeHandleAppearance As New Appearance
-        Public ReadOnly Property IsDisplayed As Boolean
-            Get
-                Return host IsNot Nothing AndAlso host.Visible
-            End Get
-        End Property
         Public Sub Show()
             Show(Cursor.Position)
         End Sub

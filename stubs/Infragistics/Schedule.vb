@@ -52,7 +52,6 @@ Namespace Infragistics.Win.UltraWinSchedule
     Public Class UltraCalendarCombo
         Inherits EditorButtonControlBase
         Public Event BeforeDropDown As CancelEventHandler
-        Public Event AfterDropDown As EventHandler
         Public Event ValueChanged As EventHandler
         Private iValue As Object
         Private iFormat As String
@@ -161,7 +160,6 @@ Namespace Infragistics.Win.UltraWinSchedule
             dd.Items.Add(New ToolStripControlHost(panel) With {.Padding = Padding.Empty, .Margin = Padding.Empty})
             AddHandler dd.Closed, Sub(s, e) dd.BeginInvoke(New Action(AddressOf dd.Dispose))
             dd.Show(Me, New Point(0, Height))
-            RaiseEvent AfterDropDown(Me, EventArgs.Empty)
         End Sub
     End Class
 End Namespace

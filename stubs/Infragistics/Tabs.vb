@@ -231,7 +231,6 @@ Namespace Infragistics.Win.UltraWinTabControl
     Public Class UltraTabControl
         Inherits UltraControlBase
         Friend ReadOnly Row As New UltraWinTabs.TabRow With {.Dock = DockStyle.Top}
-        Public Event SelectedTabChanged As EventHandler
         Public Sub New()
             Tabs = New UltraTabsCollection(Me)
             Controls.Add(Row)
@@ -258,15 +257,6 @@ Namespace Infragistics.Win.UltraWinTabControl
                 If value Is iSelected Then Return
                 iSelected = value
                 RefreshTabs()
-                RaiseEvent SelectedTabChanged(Me, EventArgs.Empty)
-            End Set
-        End Property
-        Public Property ActiveTab As UltraTab
-            Get
-                Return SelectedTab
-            End Get
-            Set(value As UltraTab)
-                SelectedTab = value
             End Set
         End Property
         Public Function TabFromPoint(pt As Point) As UltraTab

@@ -71,7 +71,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         Public Property DisplayStyle As ToolDisplayStyle
         Public Property Spring As Boolean
         Public Property MergeOrder As Integer
-        Public Property ToolTipText As String
         Public ReadOnly Property AppearancesSmall As New AppearancesHolder
         Public ReadOnly Property AppearancesLarge As New AppearancesHolder
     End Class
@@ -731,7 +730,7 @@ Namespace Infragistics.Win.UltraWinToolbars
             item.Image = sp.AppearancesSmall.Appearance.ImageValue
             item.Visible = sp.Visible
             item.Enabled = sp.Enabled
-            item.ToolTipText = If(sp.ToolTipText, sp.Caption)
+            item.ToolTipText = sp.Caption
             If tool.InstanceProps.Width > 0 Then item.AutoSize = False : item.Width = tool.InstanceProps.Width
             Select Case sp.DisplayStyle
                 Case ToolDisplayStyle.ImageOnly

@@ -220,8 +220,6 @@ Namespace Infragistics.Win.UltraWinTree
     Public Class UltraTree
         Inherits UltraControlBase
         Friend ReadOnly Inner As New TreeView With {.Dock = DockStyle.Fill, .BorderStyle = System.Windows.Forms.BorderStyle.None, .HideSelection = False}
-        Public Event AfterSelect As EventHandler
-        Public Event AfterCheck As EventHandler
         Public Sub New()
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint, True)
             Nodes = New UltraTreeNodesCollection(Inner.Nodes, Nothing)
@@ -233,22 +231,12 @@ Namespace Infragistics.Win.UltraWinTree
             AddHandler Inner.MouseUp, Sub(s, e) OnMouseUp(New MouseEventArgs(e.Button, e.Clicks, e.X + Inner.Left, e.Y + Inner.Top, e.Delta))
             AddHandler Inner.DoubleClick, Sub(s, e) OnDoubleClick(e)
             AddHandler Inner.KeyDown, Sub(s, e) OnKeyDown(e)
-            AddHandler Inner.AfterSelect, Sub(s, e) RaiseEvent AfterSelect(Me, EventArgs.Empty)
-            AddHandler Inner.AfterCheck, Sub(s, e) RaiseEvent AfterCheck(Me, EventArgs.Empty)
         End Sub
         Public ReadOnly Property Nodes As UltraTreeNodesCollection
         Public ReadOnly Property SelectedNodes As SelectedNodesCollection
         Public ReadOnly Property ColumnSettings As New UltraTreeColumnSettings
         Public ReadOnly Property Override As New UltraTreeOverride
         Public Property DataSource As Object
-        Public Property ActiveNode As UltraTreeNode
-            Get
-                Return TryCast(Inner.SelectedNode?.Tag, UltraTreeNode)
-            End Get
-            Set(value As UltraTreeNode)
-                Inner.SelectedNode = value?.View
-            End Set
-        End Property
         Public Property TopNode As UltraTreeNode
             Get
                 Return TryCast(Inner.TopNode?.Tag, UltraTreeNode)
@@ -470,29 +458,13 @@ Namespace Infragistics.Win.UltraWinExplorerBar
             owner.Invalidate()
         End Sub
     End Class
-    Public Class ItemEventArgs
-        Inherits EventArgs
-        Public Sub New(item As UltraExplorerBarItem)
-            Me.Item = item
-        End Sub
-        Public ReadOnly Property Item As UltraExplorerBarItem
-    End Class
-    Public Class GroupEventArgs
-        Inherits EventArgs
-        Public Sub New(group As UltraExplorerBarGroup)
-            Me.Group = group
-        End Sub
-        Public ReadOnly Property Group As UltraExplorerBarGroup
-    End Class
 
     ''' <summary>
     ''' Paints its visible groups, each a header over its visible items laid out in ColumnCount
-    ''' columns; clicking a header folds the group, clicking an item raises ItemClick.
+    ''' columns; clicking a header folds the group.
     ''' </summary>
     Public Class UltraExplorerBar
         Inherits UltraControlBase
-        Public Event ItemClick As EventHandler(Of ItemEventArgs)
-        Public Event GroupClick As EventHandler(Of GroupEventArgs)
         Public Sub New()
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint, True)
             Groups = New UltraExplorerBarGroupsCollection(Me)
@@ -547,16 +519,8 @@ Namespace Infragistics.Win.UltraWinExplorerBar
             Next
         End Sub
         Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
-            Dim i = ItemFromPoint(e.Location)
-            If i IsNot Nothing Then
-                RaiseEvent ItemClick(Me, New ItemEventArgs(i))
-            Else
-                Dim g = GroupFromPoint(e.Location)
-                If g IsNot Nothing Then
-                    g.Expanded = Not g.Expanded
-                    RaiseEvent GroupClick(Me, New GroupEventArgs(g))
-                End If
-            End If
+            Dim g = GroupFromPoint(e.Location)
+            If g IsNot Nothing Then g.Expanded = Not g.Expanded
             MyBase.OnMouseClick(e)
         End Sub
     End Class

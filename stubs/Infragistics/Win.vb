@@ -5,20 +5,14 @@ Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
 
 Namespace Infragistics.Shared
-    ''' <summary>Which property changed; FindPropId walks the chain of changes to find one id.</summary>
+    ''' <summary>Which property changed; FindPropId answers this change when it is of that id, else Nothing.</summary>
     Public Class PropChangeInfo
-        Public ReadOnly Property PropId As Object
-        Public ReadOnly Property Trigger As PropChangeInfo
-        Public Sub New(propId As Object, Optional trigger As PropChangeInfo = Nothing)
-            Me.PropId = propId : Me.Trigger = trigger
+        Private ReadOnly iPropId As Object
+        Public Sub New(propId As Object)
+            iPropId = propId
         End Sub
         Public Function FindPropId(propId As Object) As PropChangeInfo
-            Dim p = Me
-            While p IsNot Nothing
-                If Object.Equals(p.PropId, propId) Then Return p
-                p = p.Trigger
-            End While
-            Return Nothing
+            Return If(Object.Equals(iPropId, propId), Me, Nothing)
         End Function
     End Class
 End Namespace
@@ -115,12 +109,6 @@ Namespace Infragistics.Win
             Return New DefaultableInteger(value)
         End Operator
     End Structure
-
-    Friend Module DB
-        Public Function IsTrue(v As DefaultableBoolean, dflt As Boolean) As Boolean
-            Return If(v = DefaultableBoolean.Default, dflt, v = DefaultableBoolean.True)
-        End Function
-    End Module
 
     ''' <summary>Font settings of an appearance; Nothing/Default leaves the control's own font part.</summary>
     <TypeConverter(GetType(ExpandableObjectConverter))>
