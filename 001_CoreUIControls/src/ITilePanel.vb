@@ -20,12 +20,12 @@ Public Class ITilePanel
 
     Public ReadOnly Property Row As Integer
       Get
-        Return Index \ Owner.TileColumns
+        Return Index \ TileColumns
       End Get
     End Property
     Public ReadOnly Property Column As Integer
       Get
-        Return Index Mod Owner.TileColumns
+        Return Index Mod TileColumns
       End Get
     End Property
 
@@ -66,48 +66,17 @@ Public Class ITilePanel
     End Property
   End Class
 
-  Private iTileRows As Integer = 4
-  Private iTileColumns As Integer = 4
+  Public Const TileRows As Integer = 4
+  Public Const TileColumns As Integer = 4
   Private ReadOnly iTiles As New List(Of Tile)
   Private ReadOnly iContainers As New List(Of ITailPanelContainer)
 
   Public Sub New()
     MyBase.New()
     SetStyle(ControlStyles.ResizeRedraw Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint, True)
-    BuildTiles()
-  End Sub
-
-  <Category("Layout"), DefaultValue(4)>
-  Public Property TileRows As Integer
-    Get
-      Return iTileRows
-    End Get
-    Set(value As Integer)
-      iTileRows = Math.Max(1, value)
-      BuildTiles()
-    End Set
-  End Property
-
-  <Category("Layout"), DefaultValue(4)>
-  Public Property TileColumns As Integer
-    Get
-      Return iTileColumns
-    End Get
-    Set(value As Integer)
-      iTileColumns = Math.Max(1, value)
-      BuildTiles()
-    End Set
-  End Property
-
-  <Category("Appearance")>
-  Public Property GridColor As Color = Color.FromArgb(220, 220, 220)
-
-  Private Sub BuildTiles()
-    iTiles.Clear()
-    For i As Integer = 0 To iTileRows * iTileColumns - 1
+    For i As Integer = 0 To TileRows * TileColumns - 1
       iTiles.Add(New Tile(Me, i))
     Next
-    RefreshContianers()
   End Sub
 
   <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
@@ -117,17 +86,10 @@ Public Class ITilePanel
     End Get
   End Property
 
-  <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-  Public ReadOnly Property TileCount As Integer
-    Get
-      Return iTiles.Count
-    End Get
-  End Property
-
   ''' <summary>The tile at row r and column c, or Nothing outside the grid.</summary>
   Public Function TileAt(r As Integer, c As Integer) As Tile
-    If r < 0 OrElse c < 0 OrElse r >= iTileRows OrElse c >= iTileColumns Then Return Nothing
-    Return iTiles(r * iTileColumns + c)
+    If r < 0 OrElse c < 0 OrElse r >= TileRows OrElse c >= TileColumns Then Return Nothing
+    Return iTiles(r * TileColumns + c)
   End Function
 
   <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
@@ -143,8 +105,8 @@ Public Class ITilePanel
   ''' </summary>
   Public Function FitsAt(StartIndex As Integer, Rows As Integer, Columns As Integer, Ignore As ITailPanelContainer) As Boolean
     If StartIndex < 0 OrElse StartIndex >= iTiles.Count OrElse Rows < 1 OrElse Columns < 1 Then Return False
-    Dim r0 = StartIndex \ iTileColumns, c0 = StartIndex Mod iTileColumns
-    If r0 + Rows > iTileRows OrElse c0 + Columns > iTileColumns Then Return False
+    Dim r0 = StartIndex \ TileColumns, c0 = StartIndex Mod TileColumns
+    If r0 + Rows > TileRows OrElse c0 + Columns > TileColumns Then Return False
     Dim block As New Rectangle(c0, r0, Columns, Rows)
     For Each other In iContainers
       If other Is Ignore Then Continue For
@@ -192,7 +154,7 @@ Public Class ITilePanel
   ''' <summary>Bounds of a block of tiles in the client area.</summary>
   Public Function TileBounds(Row As Integer, Column As Integer, Rows As Integer, Columns As Integer) As Rectangle
     Dim cr = ClientRectangle
-    Dim w As Double = cr.Width / iTileColumns, h As Double = cr.Height / iTileRows
+    Dim w As Double = cr.Width / TileColumns, h As Double = cr.Height / TileRows
     Dim x1 = CInt(Math.Round(Column * w)), y1 = CInt(Math.Round(Row * h))
     Dim x2 = CInt(Math.Round((Column + Columns) * w)), y2 = CInt(Math.Round((Row + Rows) * h))
     Return New Rectangle(x1, y1, x2 - x1, y2 - y1)
@@ -213,7 +175,7 @@ Public Class ITilePanel
 
   Protected Overrides Sub OnPaint(e As PaintEventArgs)
     MyBase.OnPaint(e)
-    Using pn As New Pen(GridColor)
+    Using pn As New Pen(Color.FromArgb(220, 220, 220))
       For Each t In iTiles
         Dim b = t.Bounds
         e.Graphics.DrawRectangle(pn, b.X, b.Y, b.Width - 1, b.Height - 1)
@@ -247,8 +209,7 @@ Public Class ITailPanelContainer
   <Browsable(False)>
   Public ReadOnly Property TileBlock As Rectangle
     Get
-      Dim cols = If(Owner Is Nothing, 1, Owner.TileColumns)
-      Return New Rectangle(iStart Mod cols, iStart \ cols, iColumns, iRows)
+      Return New Rectangle(iStart Mod ITilePanel.TileColumns, iStart \ ITilePanel.TileColumns, iColumns, iRows)
     End Get
   End Property
 
