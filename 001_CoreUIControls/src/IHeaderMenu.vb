@@ -13,20 +13,6 @@ Public Class IHeaderMenu
   ''' <summary>Width of the arrow area of a drop-down menu.</summary>
   Public Const ButtonWidth As Integer = 18
 
-  Public Sub New()
-  End Sub
-
-  Public Sub New(Key As String, Text As String)
-    Me.Key = Key
-    Me.Text = Text
-  End Sub
-
-  Public Sub New(Key As String, Text As String, DropDownMenuKey As String)
-    Me.New(Key, Text)
-    Me.DropDownMenuKey = DropDownMenuKey
-    Me.IsDropDown = True
-  End Sub
-
   Public Property Key As String = ""
   Public Property Text As String = ""
   Public Property Visible As Boolean = True

@@ -8,11 +8,9 @@ Public Class IToolbarSet
 
   Public Const EntrySeparator As Char = "│"c
   Private ReadOnly Grid As New DataGridView
-  Private ReadOnly iValue As String
 
   Public Sub New(Value As String)
     MyBase.New()
-    iValue = If(Value, "")
     Text = "Tools licence levels"
     StartPosition = FormStartPosition.CenterParent
     MinimizeBox = False
@@ -37,7 +35,7 @@ Public Class IToolbarSet
       .Columns.Add(levels)
     End With
 
-    For Each entry In iValue.Split({EntrySeparator}, StringSplitOptions.RemoveEmptyEntries)
+    For Each entry In If(Value, "").Split({EntrySeparator}, StringSplitOptions.RemoveEmptyEntries)
       Dim f = entry.Split(";"c)
       Dim level As Integer = -1
       If f.Length > 1 AndAlso IsNumeric(f(1)) Then level = CInt(f(1))
