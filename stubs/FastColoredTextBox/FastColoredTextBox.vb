@@ -10,13 +10,14 @@ Namespace FastColoredTextBoxNS
         Inherits RichTextBox
 
         ''' <summary>One highlighting rule: a pattern and the colour and font style of its matches.</summary>
-        Public Class HighlightRule
+        Private Class HighlightRule
             Public Property Pattern As Regex
             Public Property Color As Color
             Public Property FontStyle As FontStyle
         End Class
 
         Private iDescriptionFile As String = ""
+        ''' <summary>The rules read from DescriptionFile, in file order (later rules paint over earlier ones).</summary>
         Private ReadOnly iRules As New List(Of HighlightRule)
         Private Highlighting As Boolean = False
 
@@ -27,13 +28,6 @@ Namespace FastColoredTextBoxNS
             Me.DetectUrls = False
             Me.Font = New Font(FontFamily.GenericMonospace, 9.75F)
         End Sub
-
-        ''' <summary>The rules read from DescriptionFile, in file order (later rules paint over earlier ones).</summary>
-        Public ReadOnly Property Rules As List(Of HighlightRule)
-            Get
-                Return iRules
-            End Get
-        End Property
 
         ''' <summary>Path of the XML syntax description; setting it loads the rules and highlights the text.</summary>
         Public Property DescriptionFile As String

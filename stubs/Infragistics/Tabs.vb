@@ -120,11 +120,6 @@ Namespace Infragistics.Win.UltraWinTabControl
 
     Public Class UltraTab
         Friend Owner As UltraTabControl
-        Public Sub New()
-        End Sub
-        Public Sub New(key As String)
-            Me.Key = key
-        End Sub
         Public Property Key As String = ""
         Private iText As String = "", iVisible As Boolean = True, iPage As UltraTabPageControl
         Public Property Text As String
@@ -170,16 +165,6 @@ Namespace Infragistics.Win.UltraWinTabControl
         Friend Sub New(owner As UltraTabControl)
             Me.owner = owner
         End Sub
-        Public Sub AddRange(tabs() As UltraTab)
-            For Each t In tabs
-                Add(t)
-            Next
-        End Sub
-        Public Overloads Function Add(key As String, text As String) As UltraTab
-            Dim t As New UltraTab(key) With {.Text = text}
-            Add(t)
-            Return t
-        End Function
         Protected Overrides Sub InsertItem(index As Integer, item As UltraTab)
             item.Owner = owner
             MyBase.InsertItem(index, item)

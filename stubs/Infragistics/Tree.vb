@@ -340,11 +340,6 @@ Namespace Infragistics.Win.UltraWinExplorerBar
                 Return If(iGroup Is Nothing, -1, iGroup.Items.IndexOf(Me))
             End Get
         End Property
-        Public Sub New()
-        End Sub
-        Public Sub New(key As String)
-            Me.Key = key
-        End Sub
         Public Property Key As String = ""
         Private iText As String = "", iVisible As Boolean = True
         Public Property Text As String
@@ -374,16 +369,6 @@ Namespace Infragistics.Win.UltraWinExplorerBar
         Friend Sub New(owner As UltraExplorerBarGroup)
             Me.owner = owner
         End Sub
-        Public Sub AddRange(items() As UltraExplorerBarItem)
-            For Each i In items
-                Add(i)
-            Next
-        End Sub
-        Public Overloads Function Add(key As String, text As String) As UltraExplorerBarItem
-            Dim i As New UltraExplorerBarItem(key) With {.Text = text}
-            Add(i)
-            Return i
-        End Function
         Protected Overrides Sub InsertItem(index As Integer, item As UltraExplorerBarItem)
             item.Group = owner
             MyBase.InsertItem(index, item)
@@ -394,10 +379,6 @@ Namespace Infragistics.Win.UltraWinExplorerBar
         Friend Owner As UltraExplorerBar
         Public Sub New()
             Items = New UltraExplorerBarItemsCollection(Me)
-        End Sub
-        Public Sub New(key As String)
-            Me.New()
-            Me.Key = key
         End Sub
         Public Property Key As String = ""
         Public ReadOnly Property Index As Integer
@@ -442,16 +423,6 @@ Namespace Infragistics.Win.UltraWinExplorerBar
         Friend Sub New(owner As UltraExplorerBar)
             Me.owner = owner
         End Sub
-        Public Sub AddRange(groups() As UltraExplorerBarGroup)
-            For Each g In groups
-                Add(g)
-            Next
-        End Sub
-        Public Overloads Function Add(key As String, text As String) As UltraExplorerBarGroup
-            Dim g As New UltraExplorerBarGroup(key) With {.Text = text}
-            Add(g)
-            Return g
-        End Function
         Protected Overrides Sub InsertItem(index As Integer, item As UltraExplorerBarGroup)
             item.Owner = owner
             MyBase.InsertItem(index, item)
