@@ -1,6 +1,6 @@
 ' Stands in for Infragistics WinForms (Infragistics.Win.UltraWinTree and UltraWinExplorerBar): a tree
 ' over a standard TreeView with a column header row it paints, and an explorer bar painting its
-' groups and their items and raising the click events.
+' groups and their items; a click on a group header folds it.
 Imports System.ComponentModel
 Imports Infragistics.Win
 
@@ -27,17 +27,11 @@ Namespace Infragistics.Win.UltraWinTree
         Implements IDisposable
         Friend ReadOnly View As New TreeNode
         Public Sub New()
-            Me.New(Nothing, Nothing)
-        End Sub
-        Public Sub New(key As String, text As String)
-            Me.Key = key
-            View.Text = text
             View.Tag = Me
             Nodes = New UltraTreeNodesCollection(View.Nodes, Me)
             Override.Owner = Me
         End Sub
         Public Property Key As String
-        Public Property Tag As Object
         Public ReadOnly Property Nodes As UltraTreeNodesCollection
         Public ReadOnly Property Override As New UltraTreeOverride
         Public Property Text As String
@@ -53,11 +47,6 @@ Namespace Infragistics.Win.UltraWinTree
                 Return View.Nodes.Count > 0
             End Get
         End Property
-        Public ReadOnly Property Parent As UltraTreeNode
-            Get
-                Return TryCast(View.Parent?.Tag, UltraTreeNode)
-            End Get
-        End Property
         Friend ReadOnly Property Tree As UltraTree
             Get
                 Return TryCast(View.TreeView?.Parent, UltraTree)
@@ -71,22 +60,6 @@ Namespace Infragistics.Win.UltraWinTree
                 View.Checked = value = CheckState.Checked
             End Set
         End Property
-        Public Property Expanded As Boolean
-            Get
-                Return View.IsExpanded
-            End Get
-            Set(value As Boolean)
-                If value Then View.Expand() Else View.Collapse()
-            End Set
-        End Property
-        Public Property Selected As Boolean
-            Get
-                Return View.TreeView IsNot Nothing AndAlso View.TreeView.SelectedNode Is View
-            End Get
-            Set(value As Boolean)
-                If View.TreeView IsNot Nothing Then View.TreeView.SelectedNode = If(value, View, Nothing)
-            End Set
-        End Property
         Public Sub Dispose() Implements IDisposable.Dispose
             View.Remove()
         End Sub
@@ -98,40 +71,14 @@ Namespace Infragistics.Win.UltraWinTree
         Friend Sub New(nodes As TreeNodeCollection, parent As UltraTreeNode)
             Me.nodes = nodes
         End Sub
-        Public Function Add(node As UltraTreeNode) As UltraTreeNode
-            nodes.Add(node.View)
-            Return node
-        End Function
-        Public Function Add(key As String, text As String) As UltraTreeNode
-            Return Add(New UltraTreeNode(key, text))
-        End Function
-        Public Function Add(text As String) As UltraTreeNode
-            Return Add(New UltraTreeNode(Nothing, text))
-        End Function
         Public Sub Clear()
             nodes.Clear()
-        End Sub
-        Public Sub Remove(node As UltraTreeNode)
-            nodes.Remove(node.View)
         End Sub
         Public ReadOnly Property Count As Integer
             Get
                 Return nodes.Count
             End Get
         End Property
-        Default Public ReadOnly Property Item(index As Integer) As UltraTreeNode
-            Get
-                Return DirectCast(nodes(index).Tag, UltraTreeNode)
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(key As String) As UltraTreeNode
-            Get
-                Return Me.First(Function(n) String.Equals(n.Key, key, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
-        Public Function Exists(key As String) As Boolean
-            Return Me.Any(Function(n) String.Equals(n.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
         Public Function GetEnumerator() As IEnumerator(Of UltraTreeNode) Implements IEnumerable(Of UltraTreeNode).GetEnumerator
             Return nodes.Cast(Of TreeNode).Select(Function(t) DirectCast(t.Tag, UltraTreeNode)).ToList.GetEnumerator
         End Function
@@ -187,33 +134,15 @@ Namespace Infragistics.Win.UltraWinTree
         End Sub
         Public ReadOnly Property Column As UltraTreeNodeColumn
     End Class
+    ''' <summary>The selected node of the tree (the standard TreeView holds one).</summary>
     Public Class SelectedNodesCollection
-        Implements IEnumerable(Of UltraTreeNode)
         Private ReadOnly owner As UltraTree
         Friend Sub New(owner As UltraTree)
             Me.owner = owner
         End Sub
-        Public ReadOnly Property Count As Integer
-            Get
-                Return If(owner.Inner.SelectedNode Is Nothing, 0, 1)
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(index As Integer) As UltraTreeNode
-            Get
-                Return Me.ElementAt(index)
-            End Get
-        End Property
         Public Sub Clear()
             owner.Inner.SelectedNode = Nothing
         End Sub
-        Public Function GetEnumerator() As IEnumerator(Of UltraTreeNode) Implements IEnumerable(Of UltraTreeNode).GetEnumerator
-            Dim l As New List(Of UltraTreeNode)
-            If owner.Inner.SelectedNode IsNot Nothing Then l.Add(DirectCast(owner.Inner.SelectedNode.Tag, UltraTreeNode))
-            Return l.GetEnumerator
-        End Function
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>A tree over a standard TreeView; with columns, it paints their header row above the nodes.</summary>
@@ -255,12 +184,6 @@ Namespace Infragistics.Win.UltraWinTree
         Public Sub ResetComponentSettings()
             Override.NodeStyle = NodeStyle.Default
             Appearance = New Appearance
-        End Sub
-        Public Sub BeginUpdate()
-            Inner.BeginUpdate()
-        End Sub
-        Public Sub EndUpdate()
-            Inner.EndUpdate()
         End Sub
         Friend Sub UpdateCheckBoxes()
             Inner.CheckBoxes = Override.NodeStyle = NodeStyle.CheckBox OrElse Override.NodeStyle = NodeStyle.CheckBoxTriState
