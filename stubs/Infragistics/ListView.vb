@@ -272,12 +272,6 @@ Namespace Infragistics.Win.UltraWinListView
             List.Clear()
             owner.Sync()
         End Sub
-        Public Function Contains(item As UltraListViewItem) As Boolean
-            Return List.Contains(item)
-        End Function
-        Public Function Exists(key As String) As Boolean
-            Return List.Any(Function(i) String.Equals(i.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
         Public ReadOnly Property Count As Integer
             Get
                 Return List.Count
@@ -399,9 +393,6 @@ Namespace Infragistics.Win.UltraWinListView
                 Return List(index)
             End Get
         End Property
-        Public Function Contains(item As UltraListViewItem) As Boolean
-            Return List.Contains(item)
-        End Function
         Public Sub Add(item As UltraListViewItem)
             Add(item, owner.ItemSettings.SelectionType = SelectionType.Single)
         End Sub
