@@ -213,14 +213,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         Public Function Exists(key As String) As Boolean
             Return Find(key) IsNot Nothing
         End Function
-        Public Sub Remove(tool As ToolBase)
-            list.Remove(tool)
-            Manager?.RefreshToolbars()
-        End Sub
-        Public Sub Clear()
-            list.Clear()
-            Manager?.RefreshToolbars()
-        End Sub
         Public ReadOnly Property Count As Integer
             Get
                 Return list.Count
