@@ -64,7 +64,7 @@ Namespace Persistence
                             SQL += vbNewLine + "            '" + Replace(Text, "'", "''") + "', "
                             SQL += vbNewLine + "            GetDate()  "
                             cmd.CommandText = SQL
-                            cmd.ExecuteNonQuery()
+                            cmd.ExecuteNonQuery(SQLCommand.exCommandType.NoAnswer)
                         End Using
                     End If
                 Catch ex As Exception
@@ -143,7 +143,7 @@ Namespace Persistence
 
                         End If
                         cmd.CommandText = SQL
-                        cmd.ExecuteNonQuery()
+                        cmd.ExecuteNonQuery(SQLCommand.exCommandType.NoAnswer)
                     End Using
                 End If
             Catch ex As Exception

@@ -40,7 +40,7 @@ Namespace Persistence
                                     "WHERE " +
                                     "     FormKey='" + Replace(Key, "'", "''") + "' AND " +
                                     "           IDUser=" + CStr(Session.Info.User.ID) + "  "
-                            cmd.ExecuteScalar()
+                            cmd.ExecuteScalar(SQLCommand.exCommandType.NoAnswer)
                         End Using
                     End If
                 Catch ex As Exception
@@ -61,7 +61,7 @@ Namespace Persistence
                                     "           ScreenWidth=" + CStr(Screen.Width) + "  AND " +
                                     "           ScreenHeight=" + CStr(Screen.Height) + "  AND " +
                                     "           IDUser=" + CStr(Session.Info.User.ID) + "  "
-                            cmd.ExecuteScalar()
+                            cmd.ExecuteScalar(SQLCommand.exCommandType.NoAnswer)
                         End Using
                     End If
                 Catch ex As Exception
@@ -105,7 +105,7 @@ Namespace Persistence
                                 "              ScreenHeight=" + CStr(Screen.Height) + "  AND " +
                                 "              IDUser=" + CStr(Session.Info.User.ID) + " END "
 
-                            cmd.ExecuteNonQuery()
+                            cmd.ExecuteNonQuery(SQLCommand.exCommandType.NoAnswer)
                         End Using
                     End If
                 Catch ex As Exception
