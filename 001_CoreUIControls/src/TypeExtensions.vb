@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Runtime.CompilerServices
 Imports Ixleza.ERP.Culture.Translation
 Imports Microsoft.Web.WebView2.WinForms
 Imports Newtonsoft.Json
@@ -13,7 +12,7 @@ Public Module TypeExtensions
     ''' FromArgb with three channels makes the result fully opaque, so the input alpha is
     ''' dropped. Example: (250, 100, 5) with 10 gives (255, 110, 15).
     ''' </summary>
-    <Extension>
+    <Runtime.CompilerServices.Extension>
     Public Function Shade(ByVal Value As Color, Offset As Integer) As Color
         If Offset > 0 Then
             Return Color.FromArgb(If(Value.R + Offset > 255, 255, Value.R + Offset),
@@ -32,7 +31,7 @@ Public Module TypeExtensions
     ''' </summary>
     ''' <param name="Value"></param>
     ''' <returns></returns>
-    <Extension>
+    <Runtime.CompilerServices.Extension>
     Public Function IxlezaLocation(ByVal Value As Control) As Ixleza.ERP.Culture.Translation.ObjectLocator
         ' A missing control yields a locator of three empty strings rather than the helpers'
         ' placeholder texts.
@@ -193,7 +192,7 @@ Public Module TypeExtensions
 #End Region
 
 #Region "Javascript Interop"
-    <Extension>
+    <Runtime.CompilerServices.Extension>
     Public Async Function ExecuteScriptFunctionAsync(ByVal webView2 As WebView2, ByVal functionName As String, ByVal ParamArray parameters() As Object) As Task(Of String)
         ' functionName is inserted verbatim, and each argument is JSON-serialized, so strings
         ' arrive quoted and escaped. Example: "setText" with "a" and 3 builds setText("a",
