@@ -1,6 +1,6 @@
 ' Stands in for Infragistics WinForms (Infragistics.Win.UltraWinTree and UltraWinExplorerBar): a tree
 ' over a standard TreeView with a column header row it paints, and an explorer bar painting its
-' groups and their items and raising the click events.
+' groups and their items; a click on a group header folds it.
 Imports System.ComponentModel
 Imports Infragistics.Win
 
@@ -27,17 +27,11 @@ Namespace Infragistics.Win.UltraWinTree
         Implements IDisposable
         Friend ReadOnly View As New TreeNode
         Public Sub New()
-            Me.New(Nothing, Nothing)
-        End Sub
-        Public Sub New(key As String, text As String)
-            Me.Key = key
-            View.Text = text
             View.Tag = Me
             Nodes = New UltraTreeNodesCollection(View.Nodes, Me)
             Override.Owner = Me
         End Sub
         Public Property Key As String
-        Public Property Tag As Object
         Public ReadOnly Property Nodes As UltraTreeNodesCollection
         Public ReadOnly Property Override As New UltraTreeOverride
         Public Property Text As String
@@ -53,11 +47,6 @@ Namespace Infragistics.Win.UltraWinTree
                 Return View.Nodes.Count > 0
             End Get
         End Property
-        Public ReadOnly Property Parent As UltraTreeNode
-            Get
-                Return TryCast(View.Parent?.Tag, UltraTreeNode)
-            End Get
-        End Property
         Friend ReadOnly Property Tree As UltraTree
             Get
                 Return TryCast(View.TreeView?.Parent, UltraTree)
@@ -71,22 +60,6 @@ Namespace Infragistics.Win.UltraWinTree
                 View.Checked = value = CheckState.Checked
             End Set
         End Property
-        Public Property Expanded As Boolean
-            Get
-                Return View.IsExpanded
-            End Get
-            Set(value As Boolean)
-                If value Then View.Expand() Else View.Collapse()
-            End Set
-        End Property
-        Public Property Selected As Boolean
-            Get
-                Return View.TreeView IsNot Nothing AndAlso View.TreeView.SelectedNode Is View
-            End Get
-            Set(value As Boolean)
-                If View.TreeView IsNot Nothing Then View.TreeView.SelectedNode = If(value, View, Nothing)
-            End Set
-        End Property
         Public Sub Dispose() Implements IDisposable.Dispose
             View.Remove()
         End Sub
@@ -98,40 +71,14 @@ Namespace Infragistics.Win.UltraWinTree
         Friend Sub New(nodes As TreeNodeCollection, parent As UltraTreeNode)
             Me.nodes = nodes
         End Sub
-        Public Function Add(node As UltraTreeNode) As UltraTreeNode
-            nodes.Add(node.View)
-            Return node
-        End Function
-        Public Function Add(key As String, text As String) As UltraTreeNode
-            Return Add(New UltraTreeNode(key, text))
-        End Function
-        Public Function Add(text As String) As UltraTreeNode
-            Return Add(New UltraTreeNode(Nothing, text))
-        End Function
         Public Sub Clear()
             nodes.Clear()
-        End Sub
-        Public Sub Remove(node As UltraTreeNode)
-            nodes.Remove(node.View)
         End Sub
         Public ReadOnly Property Count As Integer
             Get
                 Return nodes.Count
             End Get
         End Property
-        Default Public ReadOnly Property Item(index As Integer) As UltraTreeNode
-            Get
-                Return DirectCast(nodes(index).Tag, UltraTreeNode)
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(key As String) As UltraTreeNode
-            Get
-                Return Me.First(Function(n) String.Equals(n.Key, key, StringComparison.OrdinalIgnoreCase))
-            End Get
-        End Property
-        Public Function Exists(key As String) As Boolean
-            Return Me.Any(Function(n) String.Equals(n.Key, key, StringComparison.OrdinalIgnoreCase))
-        End Function
         Public Function GetEnumerator() As IEnumerator(Of UltraTreeNode) Implements IEnumerable(Of UltraTreeNode).GetEnumerator
             Return nodes.Cast(Of TreeNode).Select(Function(t) DirectCast(t.Tag, UltraTreeNode)).ToList.GetEnumerator
         End Function
@@ -187,41 +134,21 @@ Namespace Infragistics.Win.UltraWinTree
         End Sub
         Public ReadOnly Property Column As UltraTreeNodeColumn
     End Class
+    ''' <summary>The selected node of the tree (the standard TreeView holds one).</summary>
     Public Class SelectedNodesCollection
-        Implements IEnumerable(Of UltraTreeNode)
         Private ReadOnly owner As UltraTree
         Friend Sub New(owner As UltraTree)
             Me.owner = owner
         End Sub
-        Public ReadOnly Property Count As Integer
-            Get
-                Return If(owner.Inner.SelectedNode Is Nothing, 0, 1)
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(index As Integer) As UltraTreeNode
-            Get
-                Return Me.ElementAt(index)
-            End Get
-        End Property
         Public Sub Clear()
             owner.Inner.SelectedNode = Nothing
         End Sub
-        Public Function GetEnumerator() As IEnumerator(Of UltraTreeNode) Implements IEnumerable(Of UltraTreeNode).GetEnumerator
-            Dim l As New List(Of UltraTreeNode)
-            If owner.Inner.SelectedNode IsNot Nothing Then l.Add(DirectCast(owner.Inner.SelectedNode.Tag, UltraTreeNode))
-            Return l.GetEnumerator
-        End Function
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>A tree over a standard TreeView; with columns, it paints their header row above the nodes.</summary>
     Public Class UltraTree
         Inherits UltraControlBase
         Friend ReadOnly Inner As New TreeView With {.Dock = DockStyle.Fill, .BorderStyle = System.Windows.Forms.BorderStyle.None, .HideSelection = False}
-        Public Event AfterSelect As EventHandler
-        Public Event AfterCheck As EventHandler
         Public Sub New()
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint, True)
             Nodes = New UltraTreeNodesCollection(Inner.Nodes, Nothing)
@@ -233,22 +160,12 @@ Namespace Infragistics.Win.UltraWinTree
             AddHandler Inner.MouseUp, Sub(s, e) OnMouseUp(New MouseEventArgs(e.Button, e.Clicks, e.X + Inner.Left, e.Y + Inner.Top, e.Delta))
             AddHandler Inner.DoubleClick, Sub(s, e) OnDoubleClick(e)
             AddHandler Inner.KeyDown, Sub(s, e) OnKeyDown(e)
-            AddHandler Inner.AfterSelect, Sub(s, e) RaiseEvent AfterSelect(Me, EventArgs.Empty)
-            AddHandler Inner.AfterCheck, Sub(s, e) RaiseEvent AfterCheck(Me, EventArgs.Empty)
         End Sub
         Public ReadOnly Property Nodes As UltraTreeNodesCollection
         Public ReadOnly Property SelectedNodes As SelectedNodesCollection
         Public ReadOnly Property ColumnSettings As New UltraTreeColumnSettings
         Public ReadOnly Property Override As New UltraTreeOverride
         Public Property DataSource As Object
-        Public Property ActiveNode As UltraTreeNode
-            Get
-                Return TryCast(Inner.SelectedNode?.Tag, UltraTreeNode)
-            End Get
-            Set(value As UltraTreeNode)
-                Inner.SelectedNode = value?.View
-            End Set
-        End Property
         Public Property TopNode As UltraTreeNode
             Get
                 Return TryCast(Inner.TopNode?.Tag, UltraTreeNode)
@@ -267,12 +184,6 @@ Namespace Infragistics.Win.UltraWinTree
         Public Sub ResetComponentSettings()
             Override.NodeStyle = NodeStyle.Default
             Appearance = New Appearance
-        End Sub
-        Public Sub BeginUpdate()
-            Inner.BeginUpdate()
-        End Sub
-        Public Sub EndUpdate()
-            Inner.EndUpdate()
         End Sub
         Friend Sub UpdateCheckBoxes()
             Inner.CheckBoxes = Override.NodeStyle = NodeStyle.CheckBox OrElse Override.NodeStyle = NodeStyle.CheckBoxTriState
@@ -352,11 +263,6 @@ Namespace Infragistics.Win.UltraWinExplorerBar
                 Return If(iGroup Is Nothing, -1, iGroup.Items.IndexOf(Me))
             End Get
         End Property
-        Public Sub New()
-        End Sub
-        Public Sub New(key As String)
-            Me.Key = key
-        End Sub
         Public Property Key As String = ""
         Private iText As String = "", iVisible As Boolean = True
         Public Property Text As String
@@ -386,16 +292,6 @@ Namespace Infragistics.Win.UltraWinExplorerBar
         Friend Sub New(owner As UltraExplorerBarGroup)
             Me.owner = owner
         End Sub
-        Public Sub AddRange(items() As UltraExplorerBarItem)
-            For Each i In items
-                Add(i)
-            Next
-        End Sub
-        Public Overloads Function Add(key As String, text As String) As UltraExplorerBarItem
-            Dim i As New UltraExplorerBarItem(key) With {.Text = text}
-            Add(i)
-            Return i
-        End Function
         Protected Overrides Sub InsertItem(index As Integer, item As UltraExplorerBarItem)
             item.Group = owner
             MyBase.InsertItem(index, item)
@@ -406,10 +302,6 @@ Namespace Infragistics.Win.UltraWinExplorerBar
         Friend Owner As UltraExplorerBar
         Public Sub New()
             Items = New UltraExplorerBarItemsCollection(Me)
-        End Sub
-        Public Sub New(key As String)
-            Me.New()
-            Me.Key = key
         End Sub
         Public Property Key As String = ""
         Public ReadOnly Property Index As Integer
@@ -454,45 +346,19 @@ Namespace Infragistics.Win.UltraWinExplorerBar
         Friend Sub New(owner As UltraExplorerBar)
             Me.owner = owner
         End Sub
-        Public Sub AddRange(groups() As UltraExplorerBarGroup)
-            For Each g In groups
-                Add(g)
-            Next
-        End Sub
-        Public Overloads Function Add(key As String, text As String) As UltraExplorerBarGroup
-            Dim g As New UltraExplorerBarGroup(key) With {.Text = text}
-            Add(g)
-            Return g
-        End Function
         Protected Overrides Sub InsertItem(index As Integer, item As UltraExplorerBarGroup)
             item.Owner = owner
             MyBase.InsertItem(index, item)
             owner.Invalidate()
         End Sub
     End Class
-    Public Class ItemEventArgs
-        Inherits EventArgs
-        Public Sub New(item As UltraExplorerBarItem)
-            Me.Item = item
-        End Sub
-        Public ReadOnly Property Item As UltraExplorerBarItem
-    End Class
-    Public Class GroupEventArgs
-        Inherits EventArgs
-        Public Sub New(group As UltraExplorerBarGroup)
-            Me.Group = group
-        End Sub
-        Public ReadOnly Property Group As UltraExplorerBarGroup
-    End Class
 
     ''' <summary>
     ''' Paints its visible groups, each a header over its visible items laid out in ColumnCount
-    ''' columns; clicking a header folds the group, clicking an item raises ItemClick.
+    ''' columns; clicking a header folds the group.
     ''' </summary>
     Public Class UltraExplorerBar
         Inherits UltraControlBase
-        Public Event ItemClick As EventHandler(Of ItemEventArgs)
-        Public Event GroupClick As EventHandler(Of GroupEventArgs)
         Public Sub New()
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint, True)
             Groups = New UltraExplorerBarGroupsCollection(Me)
@@ -547,16 +413,8 @@ Namespace Infragistics.Win.UltraWinExplorerBar
             Next
         End Sub
         Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
-            Dim i = ItemFromPoint(e.Location)
-            If i IsNot Nothing Then
-                RaiseEvent ItemClick(Me, New ItemEventArgs(i))
-            Else
-                Dim g = GroupFromPoint(e.Location)
-                If g IsNot Nothing Then
-                    g.Expanded = Not g.Expanded
-                    RaiseEvent GroupClick(Me, New GroupEventArgs(g))
-                End If
-            End If
+            Dim g = GroupFromPoint(e.Location)
+            If g IsNot Nothing Then g.Expanded = Not g.Expanded
             MyBase.OnMouseClick(e)
         End Sub
     End Class
