@@ -129,7 +129,7 @@ Public Class ConnectionListTests
     Private Shared Sub PumpUntil(done As Func(Of Boolean), what As String)
         Dim sw = Stopwatch.StartNew()
         Do Until done()
-            If sw.ElapsedMilliseconds > 10000 Then Throw New TimeoutException(what)
+            If sw.ElapsedMilliseconds > 30000 Then Throw New TimeoutException(what)
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Loop

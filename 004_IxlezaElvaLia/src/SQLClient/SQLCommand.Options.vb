@@ -18,6 +18,12 @@ Namespace SQLClient
     End Enum
 
     Partial Public NotInheritable Class SQLCommand
+        ''' <summary>
+        ''' NoAnswer: the caller reads no result.
+        ''' </summary>
+        Public Enum exCommandType
+            NoAnswer = 1
+        End Enum
         Public Enum QueryReturnType
             NoValue = 1
         End Enum
@@ -54,7 +60,7 @@ Namespace SQLClient
 
         ''' <summary>
         ''' Runs the statement as ExecuteNonQuery() does; Kind only names the statement
-        ''' (eCommandTypes, QueryReturnType, CacheUsage, RegularQueries, ...).
+        ''' (exCommandType, eCommandTypes, QueryReturnType, CacheUsage, RegularQueries, ...).
         ''' </summary>
         Public Function ExecuteNonQuery(Of TKind As Structure)(Kind As TKind) As Integer
             Return ExecuteNonQuery()
