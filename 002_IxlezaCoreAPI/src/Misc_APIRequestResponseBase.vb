@@ -72,3 +72,19 @@ Public Class RequiredEnumFieldAttribute
               System.Enum.IsDefined(t, value))
     End Function
 End Class
+
+
+Public Class MinCountAttribute
+    Inherits MinLengthAttribute
+
+    Public Sub New(length As Integer)
+        MyBase.New(length)
+    End Sub
+
+    ''' <summary>
+    ''' MinLength, also for lists: on .NET Framework and Mono MinLength counts only strings and arrays.
+    ''' </summary>
+    Public Overrides Function IsValid(value As Object) As Boolean
+        Return If(TypeOf value Is ICollection, DirectCast(value, ICollection).Count >= Length, MyBase.IsValid(value))
+    End Function
+End Class

@@ -24,4 +24,13 @@ Public Class ApiRequestTests
         Assert.Equal("abc", back.Token)
         Assert.Equal(Languages.pl, back.Language)
     End Sub
+
+    <Fact>
+    Public Sub OrderRequestNeedsAtLeastOneItem()
+        Dim request As New Ixleza.Core.API.Orders.Request With {.Token = "abc", .Language = Languages.pl}
+        Assert.Equal({"Items"}, Errors(request))
+
+        request.Items.Add(New Ixleza.Core.API.Orders.RequestItem)
+        Assert.Empty(Errors(request))
+    End Sub
 End Class

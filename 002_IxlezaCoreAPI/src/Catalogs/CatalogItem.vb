@@ -145,7 +145,7 @@ Namespace Catalogs
             ''' When validated, at least one item must be sent.
             ''' </summary>
             <Required>
-            <MinLength(1)>
+            <MinCount(1)>
             Property Items As List(Of RequestItem) = New List(Of RequestItem)
 
         End Class

@@ -11,7 +11,7 @@ Namespace Orders
         ''' item is added.
         ''' </summary>
         <Required>
-        <MinLength(1)>
+        <MinCount(1)>
         Public Property Items As New List(Of RequestItem)
 
         ''' <summary>

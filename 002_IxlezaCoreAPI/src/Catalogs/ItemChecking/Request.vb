@@ -8,7 +8,7 @@ Public NotInheritable Class Request
     ''' <summary>
     ''' Validation needs at least one item; the search matches OE codes by default.
     ''' </summary>
-    <ComponentModel.DataAnnotations.Required, ComponentModel.DataAnnotations.MinLength(1)>
+    <ComponentModel.DataAnnotations.Required, MinCount(1)>
     Public Property Items As New List(Of RequestItem)
     Public Property SearchTarget As CatalogItemSearchTarget = CatalogItemSearchTarget.CodeOE
 End Class
