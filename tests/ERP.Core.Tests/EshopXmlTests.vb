@@ -1,5 +1,7 @@
 Imports System.Xml
+Imports Ixleza.ERP
 Imports Ixleza.ERP.Entities
+Imports Ixleza.ERP.Ecommerce.XMLFeed
 
 Public Class EshopXmlTests
 
@@ -18,6 +20,26 @@ Public Class EshopXmlTests
         Assert.Equal("OF-1", item.Attributes("GroupCode").Value)
         Assert.Equal("DL-1", item.Attributes("DeliveryNoteNumber").Value)
         Assert.False(inv.IsClosed)
+    End Sub
+
+    <Fact>
+    Public Sub StoredFeedEshopsAreReadBackWithTheirIDs()
+        ' The settings cache stands for a loaded configuration; nothing reaches the database.
+        Config.ConfigurationRepository.Loaded = True
+        Try
+            EshopConfigurations.List = New SortedList(Of Integer, EshopConfiguration) From {
+                {3, New EshopConfiguration With {.ID = 3, .Description = "B2C", .EshopVersion = Ecommerce.Version.Version9}},
+                {7, New EshopConfiguration With {.ID = 7, .Description = "B2B", .FTPPort = 990}}}
+
+            Dim back = EshopConfigurations.List
+            Assert.Equal({3, 7}, back.Keys)
+            Assert.Equal("B2C", back(3).Description)
+            Assert.Equal(Ecommerce.Version.Version9, back(3).EshopVersion)
+            Assert.Equal(990, back(7).FTPPort)
+            Assert.Equal(7, New EshopConfiguration With {.XML = back(7).XML}.ID)
+        Finally
+            Config.ConfigurationRepository.Loaded = False
+        End Try
     End Sub
 
 End Class

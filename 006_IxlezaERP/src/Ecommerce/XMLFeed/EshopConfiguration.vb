@@ -135,7 +135,7 @@ Namespace Ecommerce.XMLFeed
                                 ' A missing attribute or root element makes this throw. The catch
                                 ' then leaves the property at its current value and goes on with
                                 ' the next one.
-                                Dim pv As String = x.SelectSingleNode("EshopConfiguration").Attributes.Item(pi.Name.ToString).Value
+                                Dim pv As String = x.SelectSingleNode("EshopConfiguration").Attributes.ItemOf(pi.Name.ToString).Value
                                 Dim po As Object = Nothing
 
                                 If pType.IsEnum Then
@@ -191,8 +191,8 @@ Namespace Ecommerce.XMLFeed
                                     Dim pType As Type = pi.PropertyType
                                     ' Attributes absent from older saved XML are skipped, so the
                                     ' property keeps its default.
-                                    If node.Attributes.Item(pi.Name.ToString) IsNot Nothing Then
-                                        Dim pv As String = node.Attributes.Item(pi.Name.ToString).Value
+                                    If node.Attributes.ItemOf(pi.Name.ToString) IsNot Nothing Then
+                                        Dim pv As String = node.Attributes.ItemOf(pi.Name.ToString).Value
                                         Dim po As Object = Nothing
 
                                         If pType.IsEnum Then
