@@ -44,8 +44,8 @@ Namespace Documents.DeliveryNotes.Received
         ''' number or the write fails.
         ''' </summary>
         Public Shared Function Create(ByVal CSI As Session, ByVal IDDodavatel As Integer, ByVal IDObjednavka As Integer, ByVal IDDruhPrijmu As DruhPrijmu, ByVal Datum As Date) As Integer
-            Using q As New SQLCommand
-                Try
+            Try
+                Using q As New SQLCommand
                     Dim Cislo As Serie = Series.GetFinal(CSI, SeriesDocuments.SD_Prijemka, IDDodavatel)
                     If Not Cislo.Valid Then Return -1
 
@@ -71,11 +71,11 @@ Namespace Documents.DeliveryNotes.Received
                         " WHERE ID=" & q.AddParameter("ID", SqlDbType.Int, ID)
                     q.ExecuteNonQuery()
                     Return ID
-                Catch ex As Exception
-                    Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
-                    Return -1
-                End Try
-            End Using
+                End Using
+            Catch ex As Exception
+                Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+                Return -1
+            End Try
         End Function
 
         ''' <summary>
@@ -84,8 +84,8 @@ Namespace Documents.DeliveryNotes.Received
         ''' rate.
         ''' </summary>
         Public Shared Function CreateItem(ByVal IDPrijemka As Integer, ByVal IDProdukt As Integer, ByVal IDSkladKarta As Integer, ByVal IDMJednotka As Integer, ByVal Mnozstvi As Double, ByVal Poznamka As String, ByVal CenaMJ As Double, ByVal CenaMJPoSleve As Double, ByVal SlevaProcenta As Double) As Integer
-            Using q As New SQLCommand
-                Try
+            Try
+                Using q As New SQLCommand
                     Dim Kurz As Double = Database.Values.DBValue_Double(IDPrijemka, Database.TablesForValues.DOKLADY_Prijemky, "Kurz", 1.0)
                     If Kurz = 0.0 Then Kurz = 1.0
                     Dim Divide As Boolean = Config.Configuration(Of Config.Global.Currencies.Currency).O.RateDivide
@@ -112,11 +112,11 @@ Namespace Documents.DeliveryNotes.Received
                         " WHERE ID=" & q.AddParameter("ID", SqlDbType.Int, ID)
                     q.ExecuteNonQuery()
                     Return ID
-                Catch ex As Exception
-                    Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
-                    Return -1
-                End Try
-            End Using
+                End Using
+            Catch ex As Exception
+                Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+                Return -1
+            End Try
         End Function
 
     End Class
