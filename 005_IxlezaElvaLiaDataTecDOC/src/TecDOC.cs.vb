@@ -92,7 +92,7 @@ Public Class Client
         Get
             Dim myConnectionString As String = ""
 
-            myConnectionString &= " server=tcp:" & SQLServer
+            myConnectionString &= " server=tcp:" & SQLServer & "," & SQLPort
             myConnectionString &= ";Database=" & SQLDatabase
             myConnectionString &= ";User ID=" & SQLLogin
             myConnectionString &= ";password=" & SQLPwd
