@@ -651,14 +651,9 @@ Namespace Proxy
         Inherits requestData
     End Class
 
-    <Serializable(), XmlInclude(GetType(dynamicAddressResponse)), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
-    Public MustInherit Class dynamicAddressResponseSrc
-        Inherits responseData
-    End Class
-
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class dynamicAddressResponse
-        Inherits dynamicAddressResponseSrc
+        Inherits responseData
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
@@ -666,14 +661,9 @@ Namespace Proxy
         Inherits requestData
     End Class
 
-    <Serializable(), XmlInclude(GetType(dynamicAPIKeyResponse)), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
-    Public MustInherit Class dynamicAPIKeyResponseSrc
-        Inherits responseData
-    End Class
-
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
     Public Class dynamicAPIKeyResponse
-        Inherits dynamicAPIKeyResponseSrc
+        Inherits responseData
     End Class
 
     <Serializable(), XmlType([Namespace]:="http://server.cat.tecdoc.net")>
