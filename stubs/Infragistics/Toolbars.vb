@@ -95,7 +95,13 @@ Namespace Infragistics.Win.UltraWinToolbars
         Public ReadOnly Property InstanceProps As New InstanceProps
         Public Property ForceApplyResources As String
         Public Property Tag As Object
-        Friend Manager As UltraToolbarsManager
+        ''' <summary>The collection the tool was added to; its manager is the tool's, even when a menu reaches the manager after its tools.</summary>
+        Friend Parent As ToolsCollection
+        Friend ReadOnly Property Manager As UltraToolbarsManager
+            Get
+                Return Parent?.Manager
+            End Get
+        End Property
         Public ReadOnly Property SharedProps As SharedProps
             Get
                 Dim root = Manager?.Tools.Find(Key)
@@ -107,9 +113,7 @@ Namespace Infragistics.Win.UltraWinToolbars
         End Sub
         ''' <summary>A new instance of this tool for a toolbar or menu.</summary>
         Friend Overridable Function CreateInstance() As ToolBase
-            Dim t = CType(Activator.CreateInstance(Me.GetType, Key), ToolBase)
-            t.Manager = Manager
-            Return t
+            Return CType(Activator.CreateInstance(Me.GetType, Key), ToolBase)
         End Function
     End Class
     Public Class ButtonTool
@@ -194,7 +198,7 @@ Namespace Infragistics.Win.UltraWinToolbars
         End Function
         Public Function Add(tool As ToolBase) As ToolBase
             If IsRoot AndAlso Exists(tool.Key) Then Throw New ArgumentException("A tool with the key '" & tool.Key & "' already exists.")
-            If tool.Manager Is Nothing Then tool.Manager = Manager
+            tool.Parent = Me
             list.Add(tool)
             Manager?.RefreshToolbars()
             Return tool
@@ -268,9 +272,6 @@ Namespace Infragistics.Win.UltraWinToolbars
         Public Sub AddRange(toolbars() As UltraToolbar)
             For Each t In toolbars
                 t.Manager = manager
-                For Each tool In t.NonInheritedTools
-                    tool.Manager = manager
-                Next
                 list.Add(t)
             Next
             manager.RefreshToolbars()
@@ -756,6 +757,7 @@ Namespace Infragistics.Win.UltraWinToolbars
                                        dd.Items.Clear()
                                        FillItems(dd.Items, popup.Tools, True)
                                        MenuSettings.Appearance.ApplyTo(dd)
+                                       dd.PerformLayout()  ' sizes the menu to the items just added, shortcuts included
                                        e.Cancel = dd.Items.Count = 0
                                    End Sub
             AddHandler dd.Opened, Sub(s, e) RaiseEvent AfterToolDropdown(Me, New ToolDropdownEventArgs(popup))
@@ -782,7 +784,10 @@ Namespace Infragistics.Win.UltraWinToolbars
         End Sub
         ''' <summary>Shows the popup menu tool with this key at a screen point.</summary>
         Public Sub ShowPopup(key As String, screenPoint As Point, owner As Control)
-            Dim dd = CreateDropDown(PopupFor(key), True)
+            Dim popup = PopupFor(key)
+            Dim dd = CreateDropDown(popup, True)
+            dd.Items.Clear()
+            FillItems(dd.Items, popup.Tools, True)  ' sized before it is placed, so it opens on the screen
             AddHandler dd.Closed, Sub(s, e) dd.BeginInvoke(New Action(AddressOf dd.Dispose))
             dd.Show(screenPoint)
         End Sub
