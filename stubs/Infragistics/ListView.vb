@@ -530,7 +530,7 @@ Namespace Infragistics.Win.UltraWinListView
         Public Sub ResetActiveItem()
             ActiveItem = Nothing
         End Sub
-        Private iView As UltraListViewStyle = UltraListViewStyle.Icons, iGroupHeaders As Boolean = True
+        Private iView As UltraListViewStyle = UltraListViewStyle.Icons, iGroupHeaders As DefaultableBoolean
         Public Property View As UltraListViewStyle
             Get
                 Return iView
@@ -539,11 +539,11 @@ Namespace Infragistics.Win.UltraWinListView
                 iView = value : Sync()
             End Set
         End Property
-        Public Property GroupHeadersVisible As Boolean
+        Public Property GroupHeadersVisible As DefaultableBoolean
             Get
                 Return iGroupHeaders
             End Get
-            Set(value As Boolean)
+            Set(value As DefaultableBoolean)
                 iGroupHeaders = value : Sync()
             End Set
         End Property
@@ -619,7 +619,7 @@ Namespace Infragistics.Win.UltraWinListView
                 Inner.MultiSelect = ItemSettings.SelectionType <> SelectionType.Single
                 Inner.HideSelection = ItemSettings.HideSelection
                 Inner.HotTracking = False
-                Inner.ShowGroups = iGroupHeaders AndAlso Groups.Count > 0 AndAlso ShowGroups
+                Inner.ShowGroups = iGroupHeaders <> DefaultableBoolean.False AndAlso Groups.Count > 0 AndAlso ShowGroups
                 Dim cols = VisibleColumns()
                 Inner.Columns.Add(MainColumn.Text, MainColumn.Width)
                 For Each c In cols
