@@ -411,8 +411,17 @@ Namespace Infragistics.Win.UltraWinToolbars
         Public Sub New()
             SetStyle(ControlStyles.SupportsTransparentBackColor, True)
         End Sub
-        Private iManager As UltraToolbarsManager
+        Private iManager As UltraToolbarsManager, iPosition As DockedPosition
+        ''' <summary>The side of the container the area docks on.</summary>
         Public Property DockedPosition As DockedPosition
+            Get
+                Return iPosition
+            End Get
+            Set(value As DockedPosition)
+                iPosition = value
+                If value <> DockedPosition.Floating Then Dock = CType([Enum].Parse(GetType(DockStyle), value.ToString), DockStyle)
+            End Set
+        End Property
         Public Property UseAppStyling As Boolean = True
         Public Property ToolbarsManager As UltraToolbarsManager
             Get
@@ -659,7 +668,7 @@ Namespace Infragistics.Win.UltraWinToolbars
             Dim needed = Toolbars.Where(Function(t) t.Visible).Select(Function(t) t.DockedPosition).Distinct
             For Each pos In needed
                 If Not areas.Any(Function(a) a.DockedPosition = pos) AndAlso iContainer IsNot Nothing AndAlso pos <> DockedPosition.Floating Then
-                    Dim a As New UltraToolbarsDockArea With {.DockedPosition = pos, .Dock = CType([Enum].Parse(GetType(DockStyle), pos.ToString), DockStyle)}
+                    Dim a As New UltraToolbarsDockArea With {.DockedPosition = pos}
                     iContainer.Controls.Add(a)
                     a.ToolbarsManager = Me
                     areas.Add(a)
