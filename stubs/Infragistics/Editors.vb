@@ -92,6 +92,7 @@ Namespace Infragistics.Win.UltraWinEditors
         Friend Sub New(inner As Control)
             Me.Inner = inner
             ButtonsRight = New EditorButtonsCollection(Me)
+            Size = inner.Size  ' starts at the standard control's default size
             Controls.Add(inner)
             SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint, True)
             MyBase.BorderStyle = UIElementBorderStyle.Solid

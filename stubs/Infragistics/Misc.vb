@@ -199,7 +199,7 @@ Namespace Infragistics.Win.Misc
             RaiseEvent Opening(Me, e)
             If e.Cancel Then Return
             Close()
-            host = New ToolStripDropDown With {.Padding = Padding.Empty, .AutoClose = True}
+            host = New ToolStripDropDown With {.Padding = Padding.Empty, .AutoClose = True, .Font = PopupControl.Font}
             host.Items.Add(New ToolStripControlHost(PopupControl) With {.Margin = Padding.Empty, .Padding = Padding.Empty, .AutoSize = False, .Size = PopupControl.Size})
             Dim h = host
             AddHandler h.Closed, Sub(s, a)
