@@ -184,7 +184,7 @@ Namespace Transportation.LabelServices
             ''' </summary>
             Private Function FixJSONValue(ByVal SourceText As String) As String
                 Try
-                    Dim Res As String = SourceText.Replace("\", "\\").Replace("""", "\""").Replace(vbCrLf, "\n").Replace(vbCr, "\n").Replace(vbTab, "\t").Replace("&", "%26").Replace("'", "%27").Replace("""", "%22")
+                    Dim Res As String = SourceText.Replace("\", "\\").Replace("""", "\""").Replace(vbCrLf, "\n").Replace(vbCr, "\n").Replace(vbTab, "\t")
                     Res = Res.Trim
 
                     Return Res
@@ -306,7 +306,7 @@ Namespace Transportation.LabelServices
                 End If
 
 
-                Dim JSONRequest As String = "token=" & Me.APIToken & "&method=getCourierAccounts&parameters={""courier_code"":""" & CourierCode & """}"
+                Dim JSONRequest As String = "token=" & WebUtility.UrlEncode(Me.APIToken) & "&method=getCourierAccounts&parameters=" & WebUtility.UrlEncode("{""courier_code"":""" & CourierCode & """}")
 
                 Dim RequestBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(JSONRequest)
                 Dim uri As New Uri(ServiceURL)
@@ -363,7 +363,7 @@ Namespace Transportation.LabelServices
                 End If
 
                 Dim JSONRequestPar As String = "{""courier_code"":""" & CourierCode & """}"
-                Dim JSONRequest As String = "token=" & Me.APIToken & "&method=getCourierFields&parameters=" & JSONRequestPar
+                Dim JSONRequest As String = "token=" & WebUtility.UrlEncode(Me.APIToken) & "&method=getCourierFields&parameters=" & WebUtility.UrlEncode(JSONRequestPar)
 
                 Dim RequestBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(JSONRequest)
                 Dim uri As New Uri(ServiceURL)
@@ -520,7 +520,7 @@ Namespace Transportation.LabelServices
                     Return False
                 End If
 
-                Dim JSONRequest As String = "token=" & Me.APIToken & "&method=deleteCourierPackage&parameters={""courier_code"":""" & CourierCode & """,""package_number"":""" & PackageNo & """}"
+                Dim JSONRequest As String = "token=" & WebUtility.UrlEncode(Me.APIToken) & "&method=deleteCourierPackage&parameters=" & WebUtility.UrlEncode("{""courier_code"":""" & CourierCode & """,""package_number"":""" & PackageNo & """}")
 
                 Dim RequestBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(JSONRequest)
                 Dim uri As New Uri(ServiceURL)
@@ -640,7 +640,7 @@ Namespace Transportation.LabelServices
                                                    ]
                                      }"
 
-                Dim JSONRequest As String = "token=" & Me.APIToken & "&method=createPackage&parameters=" & JSONRequestPar
+                Dim JSONRequest As String = "token=" & WebUtility.UrlEncode(Me.APIToken) & "&method=createPackage&parameters=" & WebUtility.UrlEncode(JSONRequestPar)
 
                 Dim RequestBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(JSONRequest)
                 Dim uri As New Uri(ServiceURL)
@@ -689,7 +689,7 @@ Namespace Transportation.LabelServices
                                         }"
 
 
-                Dim JSONRequest As String = "token=" & Me.APIToken & "&method=getLabel&parameters=" & JSONRequestData
+                Dim JSONRequest As String = "token=" & WebUtility.UrlEncode(Me.APIToken) & "&method=getLabel&parameters=" & WebUtility.UrlEncode(JSONRequestData)
 
                 Dim RequestBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(JSONRequest)
                 Dim uri As New Uri(ServiceURL)
@@ -730,7 +730,7 @@ Namespace Transportation.LabelServices
 
                 Dim JSONRequestData As String = OrderInfo.GetOrderRequest
 
-                Dim JSONRequest As String = "token=" & Me.APIToken & "&method=addOrder&parameters=" & JSONRequestData
+                Dim JSONRequest As String = "token=" & WebUtility.UrlEncode(Me.APIToken) & "&method=addOrder&parameters=" & WebUtility.UrlEncode(JSONRequestData)
 
                 Dim RequestBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(JSONRequest)
                 Dim uri As New Uri(ServiceURL)
