@@ -85,11 +85,8 @@ Public Class frmSubterminal
         If Not Me.IsDisposed Then Me.Close()
     End Sub
 
+    ''' <summary>Offline follows later, when the control reports the disconnection.</summary>
     Private Sub frmSubterminal_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         rdp.Disconnect()
-    End Sub
-
-    Private Sub frmSubterminal_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
-        SetState(TerminalConnectionSetting.ConnectionStatusList.Offline)
     End Sub
 End Class
