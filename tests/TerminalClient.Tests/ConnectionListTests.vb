@@ -12,6 +12,7 @@ Public Class ConnectionListTests
     Private ReadOnly Kept As String = ListFile & ".kept-by-tests"
     Private ReadOnly Opened As New List(Of Form)
     Private Shared ReadOnly Waiting As New List(Of Timer)
+    Private ReadOnly Listeners As New List(Of TcpListener)
 
     Public Sub New()
         If IO.File.Exists(ListFile) Then IO.File.Move(ListFile, Kept)
@@ -26,6 +27,9 @@ Public Class ConnectionListTests
         Waiting.Clear()
         For Each f In Opened
             f.Dispose()
+        Next
+        For Each l In Listeners
+            l.Stop()
         Next
         IO.File.Delete(ListFile)
         If IO.File.Exists(Kept) Then IO.File.Move(Kept, ListFile)
@@ -134,6 +138,14 @@ Public Class ConnectionListTests
             Threading.Thread.Sleep(10)
         Loop
     End Sub
+
+    ''' <summary>A listener on 127.0.0.1 that stands for the session's server until the test ends.</summary>
+    Private Function Listen() As TcpListener
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        Listeners.Add(l)
+        Return l
+    End Function
 
     Private Shared Function FreePort() As Integer
         Dim l As New TcpListener(IPAddress.Loopback, 0)
@@ -251,38 +263,47 @@ Public Class ConnectionListTests
 
     <Fact>
     Public Sub ConnectShowsOnlineAndDisconnectOffline()
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Try
-            Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-            Dim ctl = Open(Session("1", "Local", "127.0.0.1", port),
-                           Session("2", "Closed", "127.0.0.1", FreePort()),
-                           Session("3", "ViaGateway", "no-such-host.invalid", 1, more:=String.Format("UseRDGateway=""True"" Gateway=""127.0.0.1"" GatewayPort=""{0}""", port)))
+        Dim listener = Listen()
+        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        Dim ctl = Open(Session("1", "Local", "127.0.0.1", port),
+                       Session("2", "Closed", "127.0.0.1", FreePort()),
+                       Session("3", "ViaGateway", "no-such-host.invalid", 1, more:=String.Format("UseRDGateway=""True"" Gateway=""127.0.0.1"" GatewayPort=""{0}""", port)))
 
-            ctl.Connect(Setting(ctl, "Local"))
-            PumpUntil(Function() Setting(ctl, "Local").ConnectionStatus = TerminalConnectionSetting.ConnectionStatusList.Online, "online")
-            Assert.Equal("Connected", Item(ctl, "Local").SubItems("State").Value)
-            Dim server = listener.AcceptTcpClient()
-            ctl.Disconnect(Setting(ctl, "Local"))
-            PumpUntil(Function() Setting(ctl, "Local").ConnectionStatus = TerminalConnectionSetting.ConnectionStatusList.Offline, "offline")
-            Assert.Equal("Disconnected", Item(ctl, "Local").SubItems("State").Value)
+        ctl.Connect(Setting(ctl, "Local"))
+        PumpUntil(Function() Setting(ctl, "Local").ConnectionStatus = TerminalConnectionSetting.ConnectionStatusList.Online, "online")
+        Assert.Equal("Connected", Item(ctl, "Local").SubItems("State").Value)
+        Dim server = listener.AcceptTcpClient()
+        ctl.Disconnect(Setting(ctl, "Local"))
+        PumpUntil(Function() Setting(ctl, "Local").ConnectionStatus = TerminalConnectionSetting.ConnectionStatusList.Offline, "offline")
+        Assert.Equal("Disconnected", Item(ctl, "Local").SubItems("State").Value)
 
-            ctl.Connect(Setting(ctl, "ViaGateway"))
-            PumpUntil(Function() Setting(ctl, "ViaGateway").ConnectionStatus = TerminalConnectionSetting.ConnectionStatusList.Online, "online through the gateway")
-            ' The server ends the session: the list shows it offline and its window closes.
-            listener.AcceptTcpClient().Close()
-            PumpUntil(Function() Setting(ctl, "ViaGateway").ConnectionStatus = TerminalConnectionSetting.ConnectionStatusList.Offline, "ended by the server")
+        ctl.Connect(Setting(ctl, "ViaGateway"))
+        PumpUntil(Function() Setting(ctl, "ViaGateway").ConnectionStatus = TerminalConnectionSetting.ConnectionStatusList.Online, "online through the gateway")
+        ' The server ends the session: the list shows it offline and its window closes.
+        listener.AcceptTcpClient().Close()
+        PumpUntil(Function() Setting(ctl, "ViaGateway").ConnectionStatus = TerminalConnectionSetting.ConnectionStatusList.Offline, "ended by the server")
 
-            server.Close()
+        server.Close()
 
-            ' A refused connection ends the session: its window closes and the list shows it offline.
-            ctl.Connect(Setting(ctl, "Closed"))
-            PumpUntil(Function() Not Opened(0).MdiChildren.OfType(Of frmSubterminal)().Any(), "session window closed")
-            Assert.Equal(TerminalConnectionSetting.ConnectionStatusList.Offline, Setting(ctl, "Closed").ConnectionStatus)
-            Assert.Equal("Disconnected", Item(ctl, "Closed").SubItems("State").Value)
-        Finally
-            listener.Stop()
-        End Try
+        ' A refused connection ends the session: its window closes and the list shows it offline.
+        ctl.Connect(Setting(ctl, "Closed"))
+        PumpUntil(Function() Not Opened(0).MdiChildren.OfType(Of frmSubterminal)().Any(), "session window closed")
+        Assert.Equal(TerminalConnectionSetting.ConnectionStatusList.Offline, Setting(ctl, "Closed").ConnectionStatus)
+        Assert.Equal("Disconnected", Item(ctl, "Closed").SubItems("State").Value)
+    End Sub
+
+    <Fact>
+    Public Sub DisconnectAllClosesTwoFullScreenSessions()
+        Dim port = CType(Listen().LocalEndpoint, IPEndPoint).Port
+        Dim full = "FullScreen=""True"" MultiMon=""True"""
+        Dim ctl = Open(Session("1", "One", "127.0.0.1", port, more:=full), Session("2", "Two", "127.0.0.1", port, more:=full))
+        ctl.Connect(Setting(ctl, "One"))
+        ctl.Connect(Setting(ctl, "Two"))
+        PumpUntil(Function() {"One", "Two"}.All(Function(n) Setting(ctl, n).ConnectionStatus = TerminalConnectionSetting.ConnectionStatusList.Online), "both online")
+
+        ClickTool(ctl, "DisconnectAll")
+        PumpUntil(Function() Not Application.OpenForms.OfType(Of frmSubterminal)().Any(), "both session windows closed")
+        PumpUntil(Function() {"One", "Two"}.All(Function(n) CStr(Item(ctl, n).SubItems("State").Value) = "Disconnected"), "both shown offline")
     End Sub
 
 End Class
