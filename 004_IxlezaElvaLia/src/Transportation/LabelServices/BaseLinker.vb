@@ -421,7 +421,7 @@ Namespace Transportation.LabelServices
                     Return New SortedList(Of String, CourierClass)
                 End If
 
-                Dim JSONRequest As String = "token=" & Me.APIToken & "&method=getCouriersList&parameter="
+                Dim JSONRequest As String = "token=" & WebUtility.UrlEncode(Me.APIToken) & "&method=getCouriersList&parameter="
 
                 Dim RequestBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(JSONRequest)
                 Dim uri As New Uri(ServiceURL)
@@ -472,7 +472,7 @@ Namespace Transportation.LabelServices
                     Return New SortedList(Of Integer, String)
                 End If
 
-                Dim JSONRequest As String = "token=" & Me.APIToken & "&method=getOrderStatusList&parameter="
+                Dim JSONRequest As String = "token=" & WebUtility.UrlEncode(Me.APIToken) & "&method=getOrderStatusList&parameter="
 
                 Dim RequestBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(JSONRequest)
                 Dim uri As New Uri(ServiceURL)
