@@ -342,7 +342,9 @@ Public Class GoogleMap
             ' InitMap call with another key does not reach the page.
             If String.IsNullOrEmpty(Webpage) Then
                 InitPage()
-                WBForPlanning.NavigateToString(Webpage)
+                If WBForPlanning.CoreWebView2 IsNot Nothing Then
+                    WBForPlanning.NavigateToString(Webpage)
+                End If
             End If
         Catch ex As Exception
 
@@ -588,6 +590,7 @@ Public Class GoogleMap
                 If value IsNot Nothing Then
                     result = CType(Convert.ToInt32(value), BrowserEmulationVersion)
                 End If
+                key.Close()
             End If
         Catch ex As Exception
         End Try
@@ -610,13 +613,14 @@ Public Class GoogleMap
             ' If the key is missing, it is created and there is no value to remove.
             If key Is Nothing Then
                 'The FEATURE_BROWSER_EMULATION Key or the sub key doesn't exists, create it
-                Registry.CurrentUser.CreateSubKey(BrowserEmulationKey, True)
+                Registry.CurrentUser.CreateSubKey(BrowserEmulationKey, True).Close()
                 key = Registry.CurrentUser.OpenSubKey(BrowserEmulationKey, True)
             Else
                 'Delete the key instead of setting a value, will automatically use the highest document mode 
                 'available and avoid some neat tricks of the userAgent. (Opt for this instead if possible.)
                 key.DeleteValue(Path.GetFileName(Environment.GetCommandLineArgs()(0)), False)
             End If
+            If key IsNot Nothing Then key.Close()
         Catch ex As Exception
         End Try
     End Sub
@@ -630,7 +634,7 @@ Public Class GoogleMap
             Dim key = Registry.CurrentUser.OpenSubKey(BrowserEmulationKey, True)
             If key Is Nothing Then
                 'The FEATURE_BROWSER_EMULATION Key or the sub key doesn't exists, create it
-                Registry.CurrentUser.CreateSubKey(BrowserEmulationKey, True)
+                Registry.CurrentUser.CreateSubKey(BrowserEmulationKey, True).Close()
                 key = Registry.CurrentUser.OpenSubKey(BrowserEmulationKey, True)
             End If
 
@@ -647,6 +651,7 @@ Public Class GoogleMap
                 End Select
 
                 result = True
+                key.Close()
             End If
         Catch ex As Exception
         End Try
@@ -729,7 +734,7 @@ Public Class GoogleMap
 
     ''' <summary>
     ''' This runs only when called through a GoogleMap reference. Disposal through a container goes
-    ''' through Dispose(Boolean), which neither suspends the browser nor deletes the folder.
+    ''' through Dispose(Boolean), which does not suspend the browser; the Disposed handler deletes the folder.
     ''' </summary>
     Public Overloads Sub Dispose()
         Try
@@ -747,6 +752,15 @@ Public Class GoogleMap
         Catch ex As Exception
         End Try
         MyBase.Dispose()
+    End Sub
+
+    Private Sub GoogleMap_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        Try
+            If UserDataFolder.Length > 0 AndAlso Directory.Exists(UserDataFolder) Then
+                Directory.Delete(UserDataFolder, True)
+            End If
+        Catch ex As Exception
+        End Try
     End Sub
 
 
@@ -772,8 +786,7 @@ Public Class GoogleMap
             End If
 
 
-            Dim ergg As String = Regex.Unescape(serializer.Serialize(coll))
-            Dim essa As String = ergg.Replace("\", "\\")
+            Dim essa As String = serializer.Serialize(coll)
 
             Return essa
 
@@ -839,6 +852,9 @@ Public Class GoogleMap
             ' Page script reaches this control under its Name, so renaming the control changes the
             ' host object name the page must use.
             WBForPlanning.CoreWebView2.AddHostObjectToScript(Me.Name, Me)
+            If Not String.IsNullOrEmpty(Webpage) Then
+                WBForPlanning.NavigateToString(Webpage)
+            End If
         Catch ex As Exception
         End Try
 
