@@ -110,7 +110,7 @@ Partial Public Class ICustomerCreditInfo
                 If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     If rText.Contains(e.Location) Then
                         Using m As New frmTranslator(Me, "Text", OriginValueText)
-                            If m.ShowDialog = Windows.Forms.DialogResult.OK Then Me.Text = LoadObjectOnDemand(Me.IxlezaLocation, "text", OriginValueText, ActiveLanguage, True)
+                            If m.ShowDialog = Windows.Forms.DialogResult.OK Then Me.Text = LoadObjectOnDemand(Me.IxlezaLocation, "Text", OriginValueText, ActiveLanguage, True)
                         End Using
                     End If
                     If rValueCreditBefore.Contains(e.Location) Then
@@ -160,7 +160,7 @@ Partial Public Class ICustomerCreditInfo
                     End If
                 End If
             Else
-                If AutoTranslate And e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then MsgBox("Dynamic control. Can't be translated outside a code.")
+                If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then MsgBox("Dynamic control. Can't be translated outside a code.")
             End If
         End If
     End Sub
@@ -194,6 +194,7 @@ Partial Public Class ICustomerCreditInfo
     ''' </summary>
     Private IDCustomer As Integer = -1
     Private Loading As Boolean = False
+    Private ReloadPending As Boolean = False
     ''' <summary>
     ''' Synchronous load. The caller supplies the data already fetched, and it replaces the current
     ''' Data wholesale.
@@ -219,8 +220,8 @@ Partial Public Class ICustomerCreditInfo
         BG.Dispose()
     End Sub
     ''' <summary>
-    ''' While a load is already running, this call only stores IDCustomer and sets Loading. No
-    ''' second run is queued.
+    ''' While a load is already running, this call stores IDCustomer, sets Loading and queues one
+    ''' more run after the current one.
     ''' </summary>
     Public Sub InitAsync(IDCustomer As Integer)
         Loading = True
@@ -230,6 +231,8 @@ Partial Public Class ICustomerCreditInfo
 
         If Not BG.IsBusy Then
             BG.RunWorkerAsync()
+        Else
+            ReloadPending = True
         End If
 
     End Sub
@@ -248,7 +251,18 @@ Partial Public Class ICustomerCreditInfo
     ''' </summary>
     Private Sub BG_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles BG.RunWorkerCompleted
 
-        Me.Data = e.Result
+        If ReloadPending Then
+            ReloadPending = False
+            BG.RunWorkerAsync()
+            Exit Sub
+        End If
+
+        If e.Error IsNot Nothing Then
+            Me.Data = Nothing
+            MsgBox(e.Error.Message)
+        Else
+            Me.Data = e.Result
+        End If
 
         Loading = False
         Me.Invalidate()
@@ -466,7 +480,7 @@ Partial Public Class ICustomerCreditInfo
                 Exit Sub
             Else
                 If Loading Then
-                    Dim rLoading As New Rectangle(Me.rText.X, Me.rText.Y + Me.rText.Height, Me.rText.Width, Me.Height - Me.rText.Y + Me.rText.Height - Me.Padding.Bottom)
+                    Dim rLoading As New Rectangle(Me.rText.X, Me.rText.Y + Me.rText.Height, Me.rText.Width, Me.Height - (Me.rText.Y + Me.rText.Height) - Me.Padding.Bottom)
                     Style = FontStyle.Regular
                     Flags = TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.WordEllipsis
                     Using f As New System.Drawing.Font("Calibri", 9, Style, GraphicsUnit.Point)
