@@ -146,7 +146,7 @@ Public Class ICustomerOverview
                 End If
               End Using
             End If
-            If Me.rValueBonusProgram.Contains(e.Location) Then
+            If Me.Data.BonusProgramEnabled AndAlso Me.rValueBonusProgram.Contains(e.Location) Then
               Using t As New frmTranslator(Me, "TextBonusPoints", Me.OriginValueTextBonusPoints)
                 If t.ShowDialog() = Windows.Forms.DialogResult.OK Then
                   Me.TextBonusPoints = Translator.LoadObjectOnDemand(Me.IxlezaLocation(), "TextBonusPoints", Me.OriginValueTextBonusPoints, Translator.ActiveLanguage, True)
@@ -154,7 +154,7 @@ Public Class ICustomerOverview
               End Using
             End If
           End If
-        ElseIf [AutoTranslate] And e.Button = MouseButtons.Left And ModifierKeys = Keys.Control Then
+        ElseIf Not [AutoTranslate] And e.Button = MouseButtons.Left And ModifierKeys = Keys.Control Then
           MsgBox("Dynamic control. Can't be translated outside a code.", , Nothing)
         End If
       End If
@@ -210,6 +210,7 @@ Public Class ICustomerOverview
     End Sub
 
     Private WithEvents BG As New BackgroundWorker
+    Private LoadingIDCustomer As Integer = -1
 
     Private Sub Me_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
         BG.Dispose()
@@ -231,21 +232,33 @@ Public Class ICustomerOverview
 
         Me.IDCustomer = IDCustomer
         ' A call while the worker is busy only stores the new IDCustomer and starts no second
-        ' load. DoWork uses whatever IDCustomer holds at the moment it raises GetData.
-        If Not BG.IsBusy Then BG.RunWorkerAsync()
+        ' load. When the running load completes for another IDCustomer, it is started again.
+        If Not BG.IsBusy Then
+            LoadingIDCustomer = IDCustomer
+            BG.RunWorkerAsync(IDCustomer)
+        End If
     End Sub
     Private Sub BG_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BG.DoWork
         Dim Data As New ICustomerOverviewData
         ' GetData is raised on the worker thread, so handlers must not touch UI controls.
         ' Through ByRef the handler may fill this instance or replace it.
-        RaiseEvent GetData(Me.IDCustomer, Data)
+        RaiseEvent GetData(CInt(e.Argument), Data)
         e.Result = Data
     End Sub
     Private Sub BG_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BG.RunWorkerCompleted
         ' RunWorkerCompleted is raised on the synchronization context of the thread that
         ' called RunWorkerAsync. When InitAsync is called from the UI thread, Data is
         ' therefore replaced and repainted there.
-        Me.Data = CType(e.Result, ICustomerOverviewData)
+        If Me.Loading AndAlso Me.LoadingIDCustomer <> Me.IDCustomer Then
+            Me.LoadingIDCustomer = Me.IDCustomer
+            BG.RunWorkerAsync(Me.IDCustomer)
+            Return
+        End If
+        If e.Error Is Nothing Then
+            Me.Data = CType(e.Result, ICustomerOverviewData)
+        Else
+            Me.Data = New ICustomerOverviewData
+        End If
         Me.Loading = False
         Invalidate()
     End Sub
@@ -420,7 +433,7 @@ Public Class ICustomerOverview
         If Loading Then
 
             ' Nahrávání dat
-            Dim rLoadingData As New Rectangle(Me.rText.X, Me.rText.Y + Me.rText.Height, Me.rText.Width, Me.Height - Me.rText.Y + Me.rText.Height - Me.Padding.Bottom)
+            Dim rLoadingData As New Rectangle(Me.rText.X, Me.rText.Y + Me.rText.Height, Me.rText.Width, Me.Height - (Me.rText.Y + Me.rText.Height) - Me.Padding.Bottom)
             ctFontStyle = FontStyle.Regular
             ctTextFormatFLags = TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.WordEllipsis
             Using f As New Font("Calibri", 9, ctFontStyle, GraphicsUnit.Point)
