@@ -217,7 +217,7 @@ Public Class IDateEditor
     Public Sub Translate() Implements ITranslatable.Translate
         Dim isDynamic = True
         Translated = True
-        If DesignMode Or Not AutoTranslate Or DynamicValue Then Exit Sub
+        If DesignMode Or Not AutoTranslate Then Exit Sub
         Select Case DynamicValue
             Case isDynamic
                 If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then
@@ -258,7 +258,7 @@ Public Class IDateEditor
 
     ''' <summary>
     ''' The first non-empty NullText set before translation becomes OriginValue. A second one marks
-    ''' the value dynamic, and Translate then leaves it alone. An empty first value leaves
+    ''' the value dynamic, and Translate then only marks it in DynamicOutput mode. An empty first value leaves
     ''' OriginValue empty, so the next change counts as the first.
     ''' </summary>
     Private Sub Me_NullTextChanged() Handles Me.NullTextChanged
@@ -277,7 +277,7 @@ Public Class IDateEditor
 
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         If Not Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then Exit Sub
-        If AutoTranslate Then
+        If AutoTranslate And Not DynamicValue Then
             ' Ctrl+left click opens the translator for the "nulltext" entry. On OK, the text for
             ' the active language is reloaded.
             If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
