@@ -75,13 +75,13 @@ Public Class IFormButton
     End Sub
 
     ''' <summary>
-    ''' In OnDemand mode with AutoTranslate on, Ctrl+left click opens the translator for the
+    ''' In OnDemand mode with AutoTranslate on and a static caption, Ctrl+left click opens the translator for the
     ''' original caption. On OK it reloads the caption for the active language.
     ''' CaptionButton_MouseDown handles the same event and sets the pressed state too.
     ''' </summary>
     Private Sub ILabel_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
         If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
-            If AutoTranslate Then
+            If AutoTranslate And Not DynamicValue Then
                 If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     Using translatorForm As New frmTranslator(Me, "text", OriginValue)
                         If translatorForm.ShowDialog = DialogResult.OK Then
@@ -262,6 +262,7 @@ Public Class IFormButton
     Private Sub MyButton_Click(sender As Object, e As EventArgs) Handles Me.MouseClick
 
         If Me.IsDisposed = True Then Exit Sub
+        If TypeOf e Is MouseEventArgs AndAlso DirectCast(e, MouseEventArgs).Button <> MouseButtons.Left Then Exit Sub
 
 
         Try
@@ -269,8 +270,9 @@ Public Class IFormButton
             Application.DoEvents()
             RaiseEvent Click(sender, e)
         Catch ex As Exception
+            Throw
         Finally
-            ' This runs even when a handler throws, and exceptions from handlers are not passed
+            ' This runs even when a handler throws, and exceptions from handlers are passed
             ' on. The control always ends enabled, even if a handler disabled it.
             Me.Enabled = True
         End Try
@@ -517,6 +519,7 @@ Public Class IFormButton
     Private Sub SetImages(ForceSet As Boolean)
 
         If ImagesNotSet Or ForceSet Then
+            If [Enum].IsDefined(GetType(ColorModels), iColorModel) Then IFormButton_Disposed(Me, EventArgs.Empty)
             ' A value outside these cases keeps the current bitmaps and colours but still clears
             ' ImagesNotSet.
             Select Case iColorModel
