@@ -103,7 +103,7 @@ Public Class IFormButtonSpecial
 
     Private Sub ILabel_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
-            If AutoTranslate Then
+            If AutoTranslate And Not DynamicValue Then
                 ' ModifierKeys must equal Control exactly, so Ctrl+Shift or Ctrl+Alt with a
                 ' left click does not open the translator.
                 If e.Button = Windows.Forms.MouseButtons.Left And ModifierKeys = Windows.Forms.Keys.Control Then
@@ -119,7 +119,7 @@ Public Class IFormButtonSpecial
                     Return
                 End If
             Else
-                If AutoTranslate And e.Button = Windows.Forms.MouseButtons.Left And ModifierKeys = Windows.Forms.Keys.Control Then
+                If e.Button = Windows.Forms.MouseButtons.Left And ModifierKeys = Windows.Forms.Keys.Control Then
                     MsgBox("Dynamic control. Can't be translated outside a code.")
                 End If
             End If
@@ -545,7 +545,7 @@ Public Class IFormButtonSpecial
                 .AddButtonRectangle = New Rectangle(0, 0, 0, 0)
             End If
             'Obtain the rectangle of main button
-            .MainButtonRectangle = New Rectangle(rect.X + 4, 0, rect.Width - 8 - .AddButtonRectangle.Width + 2, 27)
+            .MainButtonRectangle = New Rectangle(rect.X + 4, 0, rect.Width - 8 - .AddButtonRectangle.Width, 27)
             'Obtain the ractangles of main button image and main button caption
             If Image IsNot Nothing Then
                 .MainButtonImageRectangle = New Rectangle(rect.X + 4, 0, 20, 27)
@@ -566,7 +566,10 @@ Public Class IFormButtonSpecial
             .RightBorderRectangle = New Rectangle(rect.Width - 4, 0, 4, 27)
 
             'MeasureText smaler then it is rendered by GDI
-            Dim txtWidth As Integer = TextRenderer.MeasureText(Text, TextFont).Width + 4
+            Dim txtWidth As Integer
+            Using measureFont As Font = TextFont
+                txtWidth = TextRenderer.MeasureText(Text, measureFont).Width + 4
+            End Using
             ' Example: caption measured at 50 gives txtWidth 54. With image, indicator and add
             ' section shown and no right padding: 4 + 20 + 54 + 24 + 20 + 4 = 126.
             .OptimalWidth = .LetfBorderRectangle.Width + .MainButtonImageRectangle.Width + txtWidth + .MainButtonIndicatorRectangle.Width + .AddButtonRectangle.Width + .RightBorderRectangle.Width + PaddingRight
@@ -625,7 +628,7 @@ Public Class IFormButtonSpecial
         ' control is disposed.
         If Me.IsDisposed Then Return
         ' Click carries no location, so the cursor position at the time the event is handled
-        ' decides which part was clicked. In the overlap both events are raised.
+        ' decides which part was clicked. The two parts do not overlap, so one event is raised.
         If ButtonRectInfo.MainButtonRectangle.Contains(PointToClient(MousePosition)) Then
             RaiseEvent Click(sender, e)
         End If
