@@ -34,9 +34,6 @@ Public Class IFormDialogPanel
         ' A high tab index puts the panel after the dialog's own controls in the tab order.
         Me.TabIndex = 10000
 
-
-        SetButtons()
-
         Me.Dock = DockStyle.Bottom
         ' Minimum and maximum height are both 38, which fits a 28 high button at y 6 with 4
         ' pixels below it.
@@ -64,6 +61,8 @@ Public Class IFormDialogPanel
         End With
 
         Controls.Add(Me.CancelButton)
+
+        SetButtons()
 
         Me.ResumeLayout(False)
 
@@ -432,7 +431,7 @@ Public Class IFormDialogPanel
 #Region "Move Control"
 
     Private Sub me_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
-        If Parent IsNot Nothing Then
+        If Parent IsNot Nothing AndAlso TypeOf Parent Is IForm Then
             ' A FormWindowState value of 0 is Normal; a maximized or minimized form cannot be
             ' resized from the grip, so the press is ignored.
             If CType(Parent, IForm).WindowState <> 0 Then
