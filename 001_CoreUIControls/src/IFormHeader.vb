@@ -1131,7 +1131,7 @@ Public Class IFormHeader
           Dim Description2Text As Integer = TextRenderer.MeasureText(Description2, fnt, New Size(Me.Width, Me.Height), GetFlags()).Width + 6
           If Description2Text > dLen Then Description2Text = dLen
           Dim Descriptio2nRect As Rectangle = New Rectangle(desR + 6, 0, Description2Text - 6, HeightHeader - 3)
-          DescriptionWidth = Description2Text + 3
+          DescriptionWidth += Description2Text + 3
 
           If Description2Text > 15 Then
             TextRenderer.DrawText(e.Graphics, Description2, fnt, Descriptio2nRect, IStyle.BaseForeColor, GetFlags())
@@ -1409,14 +1409,22 @@ Public Class IFormHeader
   ''' </summary>
   Private Sub SizeChanged_FormController(sender As Object, e As EventArgs) Handles ParentForm.SizeChanged
     If ParentForm.WindowState = FormWindowState.Maximized Then
+      DisposeRestoreImages()
       ButtonRestore.Image = My.Resources.restore_16x16_a
       ButtonRestore.ImageHover = My.Resources.restore_16x16_a
       ButtonRestore.ImagePressed = My.Resources.restore_16x16_a
     ElseIf ParentForm.WindowState = FormWindowState.Normal Then
+      DisposeRestoreImages()
       ButtonRestore.Image = My.Resources.maximize_16x16_a
       ButtonRestore.ImageHover = My.Resources.maximize_16x16_a
       ButtonRestore.ImagePressed = My.Resources.maximize_16x16_a
     End If
+  End Sub
+
+  Private Sub DisposeRestoreImages()
+    If ButtonRestore.Image IsNot Nothing Then ButtonRestore.Image.Dispose()
+    If ButtonRestore.ImageHover IsNot Nothing Then ButtonRestore.ImageHover.Dispose()
+    If ButtonRestore.ImagePressed IsNot Nothing Then ButtonRestore.ImagePressed.Dispose()
   End Sub
 
   Private Sub ICSOverviewButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ICSOverviewButton.Click
@@ -1625,10 +1633,10 @@ Public Class IFormHeader
     End Sub
 
     Private Sub CaptionButton_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
-      ' Centers the image in the clip rectangle: 32 x 35 with a 16 x 16 image gives x = 8 and y =
+      ' Centers the image in the button: 32 x 35 with a 16 x 16 image gives x = 8 and y =
       ' 9 + 1 = 10. Pressed images are drawn one pixel further right and down.
-      Dim x As Single = (e.ClipRectangle.Width - ImageSize.Width) \ 2
-      Dim y As Single = ((e.ClipRectangle.Height - ImageSize.Height) \ 2) + 1
+      Dim x As Single = (Me.Width - ImageSize.Width) \ 2
+      Dim y As Single = ((Me.Height - ImageSize.Height) \ 2) + 1
 
       Dim p As Point = New Point(x, y)
       Dim pd As Point = New Point(p.X + 1, p.Y + 1)
