@@ -12,6 +12,7 @@ Public Class IFormHeaderWithSearch
     Private WithEvents EditorsBoxPanel As New IFormMainBarPanel
     Private WithEvents SearchToolbox As New IFormMainBarToolbox
     Private WithEvents DropDownGrid As New IFormButtonDropdown
+    Private DropDownGridVisible As Boolean = False
 
     ''' <summary>
     ''' Stays False while the constructor adds its own controls, so only controls added later are
@@ -256,9 +257,10 @@ Public Class IFormHeaderWithSearch
 
     Public Property ViewGridLayoutButton() As Boolean
         Get
-            Return DropDownGrid.Visible
+            Return DropDownGridVisible
         End Get
         Set(ByVal value As Boolean)
+            DropDownGridVisible = value
             DropDownGrid.Visible = value
             SetSize()
         End Set
@@ -333,7 +335,7 @@ Public Class IFormHeaderWithSearch
     ''' </summary>
     Private Sub SetSize()
         Dim w As Integer = 0
-        If DropDownGrid.Visible Then w += DropDownGrid.Width
+        If DropDownGridVisible Then w += DropDownGrid.Width
         w += SearchToolbox.Width + 15
         If EditorsBox.Width <> w Then EditorsBox.Width = w
     End Sub
