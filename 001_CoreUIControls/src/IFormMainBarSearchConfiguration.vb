@@ -53,14 +53,14 @@ Public Class IFormMainBarSearchConfiguration
                 ' Each column name becomes an attribute name, with 1 for active and 0 for
                 ' inactive. Appending a name already present replaces it, so a column in both
                 ' lists is saved as inactive.
-                attr = Document.CreateAttribute(SearchColumn)
+                attr = Document.CreateAttribute(XmlConvert.EncodeLocalName(SearchColumn))
                 attr.Value = 1
                 XMLTextSearchColumns.Attributes.Append(attr)
             Next
 
             '//Deactivated////////////////////////////////////
             For Each SearchColumn In InActiveTextSearchColumns
-                attr = Document.CreateAttribute(SearchColumn)
+                attr = Document.CreateAttribute(XmlConvert.EncodeLocalName(SearchColumn))
                 attr.Value = 0
                 XMLTextSearchColumns.Attributes.Append(attr)
             Next
@@ -72,14 +72,14 @@ Public Class IFormMainBarSearchConfiguration
 
             '//Activated///////////////////////////////////////
             For Each SearchColumn In ActiveDateSearchColumns
-                attr = Document.CreateAttribute(SearchColumn)
+                attr = Document.CreateAttribute(XmlConvert.EncodeLocalName(SearchColumn))
                 attr.Value = 1
                 XMLDateSearchColumns.Attributes.Append(attr)
             Next
 
             '//Deactivated////////////////////////////////////
             For Each SearchColumn In InActiveDateSearchColumns
-                attr = Document.CreateAttribute(SearchColumn)
+                attr = Document.CreateAttribute(XmlConvert.EncodeLocalName(SearchColumn))
                 attr.Value = 0
                 XMLDateSearchColumns.Attributes.Append(attr)
             Next
@@ -120,9 +120,9 @@ Public Class IFormMainBarSearchConfiguration
                         ' Only a value of 1 counts as active; any other number is inactive, and a
                         ' non-numeric value throws during the comparison.
                         If ColumnAttribute.Value = 1 Then
-                            ActiveTextSearchColumns.Add(ColumnAttribute.Name)
+                            ActiveTextSearchColumns.Add(XmlConvert.DecodeName(ColumnAttribute.Name))
                         Else
-                            InActiveTextSearchColumns.Add(ColumnAttribute.Name)
+                            InActiveTextSearchColumns.Add(XmlConvert.DecodeName(ColumnAttribute.Name))
                         End If
                     Next
                 End If
@@ -133,9 +133,9 @@ Public Class IFormMainBarSearchConfiguration
                     '//Active/Inactive///////////////////////////////////////
                     For Each ColumnAttribute As XmlAttribute In ColumnsElement.Attributes
                         If ColumnAttribute.Value = 1 Then
-                            ActiveDateSearchColumns.Add(ColumnAttribute.Name)
+                            ActiveDateSearchColumns.Add(XmlConvert.DecodeName(ColumnAttribute.Name))
                         Else
-                            InActiveDateSearchColumns.Add(ColumnAttribute.Name)
+                            InActiveDateSearchColumns.Add(XmlConvert.DecodeName(ColumnAttribute.Name))
                         End If
                     Next
                 End If
