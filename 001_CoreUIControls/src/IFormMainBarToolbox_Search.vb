@@ -62,7 +62,7 @@ Partial Public Class IFormMainBarToolbox
         Try
 
             For Each col As SearchColumn In SearchColumnsText
-                If col.Key = ColumnName Then
+                If col.Key = ColumnKey Then
                     Return
                 End If
             Next
@@ -87,7 +87,7 @@ Partial Public Class IFormMainBarToolbox
 
     Public Sub AddDateColumn(ColumnName As String, ColumnKey As String, Checked As Boolean)
         For Each col As SearchColumn In SearchColumnsDate
-            If col.Key = ColumnName Then
+            If col.Key = ColumnKey Then
                 Return
             End If
         Next
@@ -261,7 +261,7 @@ Partial Public Class IFormMainBarToolbox
                     End If
                 Next
 
-                Return "(" & mQry & ")"
+                Return If(mQry.Length = 0, "", "(" & mQry & ")")
             End If
         End If
 
@@ -320,8 +320,8 @@ Partial Public Class IFormMainBarToolbox
                 End If
             Next
             ' Outer parentheses only when more than one date column is defined, counting inactive
-            ' ones too.
-            If SearchColumnsDate.Count > 1 Then
+            ' ones too, and at least one term was built.
+            If SearchColumnsDate.Count > 1 AndAlso mQry.Length > 0 Then
                 Return "(" & mQry & ")"
             Else
                 Return mQry
