@@ -195,8 +195,8 @@ Partial Public Class IFormSearchField
     End Sub
 
     Private Sub me_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
-        ' The history popup is kept as wide as the control.
-        Lst.Width = Me.Width
+        ' With AutoPopUpWidth on, the history popup is kept as wide as the control.
+        If AutoPopUpWidth Then Lst.Width = Me.Width
         SetPadding()
     End Sub
 
@@ -240,7 +240,7 @@ Partial Public Class IFormSearchField
                 HistoryAdd(New PopUpHistoryItem("", SearchText))
             End If
         End If
-        If GetDropDownRectangle.Contains(Me.PointToClient(System.Windows.Forms.Control.MousePosition)) Then
+        If ViewDropDown AndAlso GetDropDownRectangle.Contains(Me.PointToClient(System.Windows.Forms.Control.MousePosition)) Then
             RaiseEvent DropdownClick()
         End If
     End Sub
