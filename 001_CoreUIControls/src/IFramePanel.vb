@@ -61,7 +61,7 @@ Public Class IFramePanel
     ''' Draws a one pixel border around the panel.
     ''' </summary>
     Private Sub IFramePanel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-        Using p1 As New Pen(Color.FromArgb(170, 170, 170))
+        Using p1 As New Pen(iBorderColor)
             ' DrawRectangle covers width + 1 pixels, so a 100 pixel wide panel is outlined from x
             ' = 0 to x = 99.
             e.Graphics.DrawRectangle(p1, New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
