@@ -304,10 +304,13 @@ Public Class IHeaderMessagePanel
 		If e.Button = Windows.Forms.MouseButtons.Left Then
 			' The rectangles do not overlap, so at most one button reacts to a press.
 			If BtnCloseRect.Contains(e.Location) Then
+				BtnClosePressed = True
 				RaiseEvent ClickClose()
 			ElseIf BtnUnlockRect.Contains(e.Location) Then
+				BtnUnlockPressed = True
 				RaiseEvent ClickUnlock()
 			ElseIf BtnLinkRect.Contains(e.Location) Then
+				BtnLinkPressed = True
 				RaiseEvent ClickLink()
 			End If
 			Invalidate()
