@@ -52,7 +52,7 @@ Public Class IMDIDockableControl
 					Select Case Translator.EnableTranslationMode
 						Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
 							' Loading dialogu
-							TextCaption = Translator.LoadObject(Me.IxlezaLocation, "TextCaption", TextCaption)
+							TextCaption = Translator.LoadObject(Me.IxlezaLocation, "TextCaption", If(OriginValue.Length > 0, OriginValue, TextCaption))
 						Case Translator.TranslatorMode._WriteUntranslated
 							' Ukladani vychoziho nastaveni do slovniku
 							Translator.SaveObject(Me.IxlezaLocation, "TextCaption", TextCaption)
