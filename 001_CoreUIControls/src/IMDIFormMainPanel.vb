@@ -303,35 +303,35 @@ Public Class IMDIFormMainPanel
     ''' </summary>
     Public ReadOnly Property RGMenuHelp As Rectangle
         Get
-            Dim w As Integer = TextRenderer.MeasureText(MenuHelp, GetMenuFont, Me.Size, GetMenuFlags).Width + RGMenuSpacing
+            Dim w As Integer = MeasureMenuText(MenuHelp) + RGMenuSpacing
             Dim x As Integer = Me.Width - RGMenuOffset - w
             Return New Rectangle(x, Me.Height - RGMenuHeight, w, RGMenuHeight)
         End Get
     End Property
     Public ReadOnly Property RGMenuView As Rectangle
         Get
-            Dim w As Integer = TextRenderer.MeasureText(MenuView, GetMenuFont, Me.Size, GetMenuFlags).Width + RGMenuSpacing
+            Dim w As Integer = MeasureMenuText(MenuView) + RGMenuSpacing
             Dim x As Integer = Me.Width - RGMenuOffset - w - RGMenuHelp.Width
             Return New Rectangle(x, Me.Height - RGMenuHeight, w, RGMenuHeight)
         End Get
     End Property
     Public ReadOnly Property RGMenuTools As Rectangle
         Get
-            Dim w As Integer = TextRenderer.MeasureText(MenuTools, GetMenuFont, Me.Size, GetMenuFlags).Width + RGMenuSpacing
+            Dim w As Integer = MeasureMenuText(MenuTools) + RGMenuSpacing
             Dim x As Integer = Me.Width - RGMenuOffset - w - RGMenuHelp.Width - RGMenuView.Width
             Return New Rectangle(x, Me.Height - RGMenuHeight, w, RGMenuHeight)
         End Get
     End Property
     Public ReadOnly Property RGMenuPanels As Rectangle
         Get
-            Dim w As Integer = TextRenderer.MeasureText(MenuPanels, GetMenuFont, Me.Size, GetMenuFlags).Width + RGMenuSpacing
+            Dim w As Integer = MeasureMenuText(MenuPanels) + RGMenuSpacing
             Dim x As Integer = Me.Width - RGMenuOffset - w - RGMenuHelp.Width - RGMenuView.Width - RGMenuTools.Width
             Return New Rectangle(x, Me.Height - RGMenuHeight, w, RGMenuHeight)
         End Get
     End Property
     Public ReadOnly Property RGMenuProgram As Rectangle
         Get
-            Dim w As Integer = TextRenderer.MeasureText(MenuProgram, GetMenuFont, Me.Size, GetMenuFlags).Width + RGMenuSpacing
+            Dim w As Integer = MeasureMenuText(MenuProgram) + RGMenuSpacing
             ' Every access re-measures all captions to the right of this one, so Program measures
             ' five strings each time it is read.
             Dim x As Integer = Me.Width - RGMenuOffset - w - RGMenuHelp.Width - RGMenuView.Width - RGMenuTools.Width - RGMenuPanels.Width
@@ -469,6 +469,11 @@ Public Class IMDIFormMainPanel
         Dim aFontStyle As FontStyle = FontStyle.Regular
         Dim vFont As New Font("Calibri", 10, aFontStyle, GraphicsUnit.Point)
         Return vFont
+    End Function
+    Private Function MeasureMenuText(ByVal text As String) As Integer
+        Using f As Font = GetMenuFont()
+            Return TextRenderer.MeasureText(text, f, Me.Size, GetMenuFlags).Width
+        End Using
     End Function
     Private Function GetMenuFlags() As TextFormatFlags
         ' Right alignment keeps each caption against its arrow. WordEllipsis trims any text that
