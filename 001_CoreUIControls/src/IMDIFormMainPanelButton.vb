@@ -419,6 +419,13 @@ Public Class IMDIFormMainPanelButton
         End Set
     End Property
     <Browsable(False)> <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> Public Shadows Property TabIndex() As Integer
+        Get
+            Return MyBase.TabIndex
+        End Get
+        Set(ByVal value As Integer)
+            MyBase.TabIndex = value
+        End Set
+    End Property
     <Browsable(False)> <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> Public Shadows Property Size() As Size
         Get
             Return MyBase.Size
