@@ -533,14 +533,14 @@ Public Class IMDIFormMainPanelButtonList
             If .Visible Then X = X + .Width + 10
         End With
         With Favorites
-            .Shortcut = Keys.P
+            .Shortcut = Keys.B
             .ShortcutControl = True
             .Top = 9
             .Left = X
             If .Visible Then X = X + .Width + 10
         End With
         With Catalogs
-            .Shortcut = Keys.P
+            .Shortcut = Keys.K
             .ShortcutControl = True
             .Top = 9
             .Left = X
