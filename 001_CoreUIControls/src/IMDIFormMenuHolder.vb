@@ -101,7 +101,7 @@ Public Class IMDIFormMenuHolder
 
         ' The middle part is tiled from x 30 to the right edge, and every other tile is
         ' mirrored. The right image is drawn last, over the end.
-        Using br = New TextureBrush(My.Resources.S_menu_search_middle, WrapMode.TileFlipX)
+        Using middleBmp = My.Resources.S_menu_search_middle, br = New TextureBrush(middleBmp, WrapMode.TileFlipX)
             e.Graphics.FillRectangle(br, New Rectangle(New Point(30, 0), New Size(Me.Width - 30, 72)))
         End Using
 
