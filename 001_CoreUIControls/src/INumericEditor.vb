@@ -132,7 +132,7 @@ Public Class INumericEditor
                     nEditor.Dispose()
                 End If
             Else
-                If AutoTranslate And e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
+                If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     Call MsgBox("Dynamic control. Can't be translated outside a code.")
                 End If
             End If
@@ -303,9 +303,9 @@ Public Class INumericEditor
                 If IsCurrencyEditor Then
                     Me.NumericType = NumericType.Double
                     If iAcceptNegative Then
-                        Me.MaskInput = "-nnnnnnnn." & "".PadRight(Config.Configuration(Of Config.Global.Localization.Rounding).O.CurrencyDigits, "n"c)
+                        MyBase.MaskInput = "-nnnnnnnn." & "".PadRight(Config.Configuration(Of Config.Global.Localization.Rounding).O.CurrencyDigits, "n"c)
                     Else
-                        Me.MaskInput = "nnnnnnnn." & "".PadRight(Config.Configuration(Of Config.Global.Localization.Rounding).O.CurrencyDigits, "n"c)
+                        MyBase.MaskInput = "nnnnnnnn." & "".PadRight(Config.Configuration(Of Config.Global.Localization.Rounding).O.CurrencyDigits, "n"c)
                     End If
                     Me.MaskClipMode = UltraWinMaskedEdit.MaskMode.Raw
                     Me.MaskDisplayMode = UltraWinMaskedEdit.MaskMode.Raw
