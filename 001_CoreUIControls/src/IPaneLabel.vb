@@ -51,7 +51,7 @@ Public Class IPaneLabel
     End Sub
 
     ''' <summary>
-    ''' Raised only by the Text setter, not by the HeaderText setter.
+    ''' Raised by the Text setter and by the HeaderText setter.
     ''' </summary>
     Private Sub Me_TextChanged() Handles Me.HeaderTextChanged
         If Me.DesignMode Or Not AutoTranslate Then Exit Sub
@@ -109,6 +109,7 @@ Public Class IPaneLabel
         Set(value As String)
             iHeaderText = value
             Invalidate()
+            RaiseEvent HeaderTextChanged()
         End Set
     End Property
     Public Property HeaderDescription As String
@@ -243,6 +244,7 @@ Public Class IPaneLabel
             ' most.
             While TextRenderer.MeasureText(Text, stringFont).Width <= width And size <= MaxSize
                 size += 1
+                stringFont.Dispose()
                 stringFont = New Font("Calibri", size, style, GraphicsUnit.Point)
 
             End While
