@@ -73,7 +73,7 @@ Public Class IPanel
     Private Sub IPanel_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         If BorderStyle = Windows.Forms.BorderStyle.FixedSingle Then
             Using Pen As New Pen(BorderColor)
-                Dim CRect As New Rectangle(New Point(e.ClipRectangle.Location.X, e.ClipRectangle.Location.Y), New Size(e.ClipRectangle.Width, e.ClipRectangle.Height))
+                Dim CRect As Rectangle = Me.ClientRectangle
                 ControlPaint.DrawBorder(e.Graphics, CRect, BorderColor, ButtonBorderStyle.Solid)
             End Using
         End If
