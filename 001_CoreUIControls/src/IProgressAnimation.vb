@@ -3,6 +3,7 @@ Public Class IProgressAnimation
 
     Private AnimationIsRunning As Boolean = False
     Private AnimationIndex As Integer = 0
+    Private AnimationThread As Threading.Thread = Nothing
 
 #Region "Control Override & Paint"
 
@@ -29,13 +30,18 @@ Public Class IProgressAnimation
         AnimationIsRunning = True
         ' Define a new thread to animate the progress bar.
         Dim iThread As New Threading.Thread(AddressOf Animate)
+        ' Let the process exit even if the animation is never stopped.
+        iThread.IsBackground = True
+        ' Only the most recently started thread keeps animating.
+        AnimationThread = iThread
 
         ' Start the new progress animation thread.
         iThread.Start()
     End Sub
 
     Private Sub Animate()
-        While AnimationIsRunning
+        While AnimationIsRunning AndAlso Threading.Thread.CurrentThread Is AnimationThread
+            If Me.IsDisposed OrElse Me.Disposing Then Exit While
             ' Increment the animation index.
             AnimationIndex += 1
 
@@ -45,7 +51,17 @@ Public Class IProgressAnimation
                 AnimationIndex = 0
             End If
 
-            Me.Value = AnimationIndex
+            Dim current As Integer = AnimationIndex
+            Try
+                If Me.InvokeRequired Then
+                    Me.BeginInvoke(New Action(Sub() Me.Value = current))
+                Else
+                    Me.Value = current
+                End If
+            Catch ex As InvalidOperationException
+                ' The window handle is gone or not there yet; skip this step. A disposed control
+                ' ends the loop at the next check.
+            End Try
             ' Sleep for a quarter of a second
             Threading.Thread.Sleep(250)
         End While
