@@ -58,6 +58,8 @@ Public Class IStandardButton
                     End If
             End Select
         End If
+        ' Later changes made by code are taken as dynamic text again.
+        Translated = False
 
 
     End Sub
@@ -85,7 +87,7 @@ Public Class IStandardButton
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         ' The editor opens only in debug mode, on a Ctrl + left click.
         If Culture.Translation.Translator.EnableTranslationMode = Culture.Translation.Translator.TranslatorMode._TranslateOnDemand Then
-            If AutoTranslate Then
+            If AutoTranslate And Not DynamicValue Then
                 If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys() = Keys.Control Then
 
                     ' The dialog edits the original caption, not the text currently displayed.
@@ -93,7 +95,9 @@ Public Class IStandardButton
 
                     If tempTranslator.ShowDialog() = DialogResult.OK Then
                         'Retranslate object
+                        Translated = True
                         Text = Culture.Translation.Translator.LoadObjectOnDemand(Me.IxlezaLocation(), "text", Me.OriginValue, Culture.Translation.Translator.ActiveLanguage, True)
+                        Translated = False
                     End If
 
                     ' A form shown with ShowDialog is not disposed when it closes.
