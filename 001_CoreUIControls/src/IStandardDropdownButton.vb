@@ -106,7 +106,7 @@ Public Class IStandardDropdownButton
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             'Ak bol vybraný Autopreklad
-            If AutoTranslate Then
+            If AutoTranslate And Not DynamicValue Then
                 ' ModifierKeys must equal Keys.Control exactly, so Ctrl+Shift+click does not open
                 ' the editor.
                 If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
