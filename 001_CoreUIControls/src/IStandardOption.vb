@@ -62,7 +62,7 @@ Public Class IStandardOption
     End Sub
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode._TranslateOnDemand Then
-            If AutoTranslate Then
+            If AutoTranslate And Not DynamicValue Then
                 If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     ' The translator edits the captured original caption, not the caption
                     ' currently displayed.
