@@ -118,6 +118,7 @@ Public Class ITabControl
                         Dim selectedTab As Infragistics.Win.UltraWinTabControl.UltraTab = Me.TabFromPoint(e.Location)
                         If selectedTab.Key.Length = 0 Then
                             Dim key As String = ("Tab_index" & selectedTab.Index)
+                            If Not Me.OriginValues.ContainsKey(key) Then Me.OriginValues.Add(key, selectedTab.Text)
                             ' The key must be built exactly as in Translate, or the dialog edits a
                             ' different entry.
                             Dim ft As New frmTranslator(Me, key, Me.OriginValues.Item(key))
@@ -134,6 +135,7 @@ Public Class ITabControl
 
                         Else
                             Dim key As String = ("Tab_" & selectedTab.Key)
+                            If Not Me.OriginValues.ContainsKey(key) Then Me.OriginValues.Add(key, selectedTab.Text)
                             Dim ft As New frmTranslator(Me, key, Me.OriginValues.Item(key))
                             If ft.ShowDialog = Windows.Forms.DialogResult.OK Then
                                 selectedTab.Text = Ixleza.ERP.Culture.Translation.Translator.LoadObjectOnDemand(Me.IxlezaLocation(), key, Me.OriginValues.Item(key), Ixleza.ERP.Culture.Translation.Translator.ActiveLanguage, True)
