@@ -11,7 +11,7 @@ Public Class ITextBoxDrawFilter
         If drawPhase = Infragistics.Win.DrawPhase.BeforeDrawFocus And TypeOf drawParams.Element Is IUIElementTextProvider Then
             Return True
         End If
-        Return True
+        Return False
     End Function
 
     Public Function GetPhasesToFilter(ByRef drawParams As Infragistics.Win.UIElementDrawParams) As Infragistics.Win.DrawPhase Implements Infragistics.Win.IUIElementDrawFilter.GetPhasesToFilter
@@ -21,9 +21,9 @@ Public Class ITextBoxDrawFilter
             drawParams.Graphics.TextRenderingHint = TextRenderingHint.ClearTypeGridFit
             drawParams.Graphics.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
         End If
-        ' Only the AfterDrawElement phase is requested, so DrawElement is called for no other
+        ' The AfterDrawElement and BeforeDrawFocus phases are requested, so DrawElement is called for no other
         ' phase.
-        Return Infragistics.Win.DrawPhase.AfterDrawElement
+        Return Infragistics.Win.DrawPhase.AfterDrawElement Or Infragistics.Win.DrawPhase.BeforeDrawFocus
     End Function
 
 #End Region
