@@ -104,7 +104,7 @@ Public Class ITextEditor
 
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles MyClass.MouseDown
         If Translator.EnableTranslationMode = 9 Then
-            If AutoTranslate = True Then
+            If AutoTranslate = True And DynamicValue = False Then
                 ' In mode 9, Ctrl plus a left click opens the translator for OriginValue. The
                 ' placeholder is reloaded only if the dialog returns OK.
                 If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
