@@ -216,6 +216,10 @@ Public Class ITilePanelEditor : Inherits IForm
 
             Dim Parent As ITailPanelContainer = DirectCast(PropertyGrid1.SelectedObject, ITailPanelContainer)
 
+            For Each it As Infragistics.Win.UltraWinListView.UltraListViewItem In lstTiles.Items
+                If it.Tag Is Parent Then it.SubItems("StartIndex").Value = "Square: " & Parent.StartTileIndex
+            Next
+
             ' All buttons start disabled. A move button is turned back on only when the
             ' neighbouring square exists and IsAvailable reports it free for this container.
             If Parent.Owner.Tiles(Parent.StartTileIndex).NextInRow IsNot Nothing Then
