@@ -76,7 +76,7 @@ Public Class ITimeEditor
         ' Set before any NullText assignment below. This way the NullTextChanged handler ignores
         ' translated text instead of taking it as the origin or marking the control dynamic.
         Translated = True
-        If Not DesignMode And AutoTranslate And Not DynamicValue Then
+        If Not DesignMode And AutoTranslate Then
             Select Case DynamicValue
                 Case True
                     If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then
@@ -146,7 +146,7 @@ Public Class ITimeEditor
     ''' </summary>
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
-            If AutoTranslate Then
+            If AutoTranslate And Not DynamicValue Then
                 If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     Dim frmT As New frmTranslator(Me, "nulltext", OriginValue)
 
@@ -156,7 +156,7 @@ Public Class ITimeEditor
                     frmT.Dispose()
                 End If
             Else
-                If AutoTranslate And e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
+                If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     MsgBox("Dynamic control. Can't be translated outside a code.")
                 End If
             End If
