@@ -73,13 +73,19 @@ Public Class ITimeLineUIEditor
             Select Case e.Tool.Key
                 Case "Add"
                     ' Create a new item
-                    Dim newITem As New Core.UI.Controls.ITimelineItem("NewItem_" & Owner.Items.Count + 1, "New item label", "", "", False)
+                    Dim newIndex As Integer = Owner.Items.Count + 1
+                    While KeyExists("NewItem_" & newIndex)
+                        newIndex += 1
+                    End While
+                    Dim newITem As New Core.UI.Controls.ITimelineItem("NewItem_" & newIndex, "New item label", "", "", False)
                     Owner.Items.Add(newITem)
+                    RaiseEvent ItemAdded(sender, newITem)
                     loaditems()
                     setbuttonlayout()
                 Case "Delete"
                     ' delete selected
-                    For Each LItem As Infragistics.Win.UltraWinListView.UltraListViewItem In lstItems.SelectedItems
+                    For i As Integer = lstItems.SelectedItems.Count - 1 To 0 Step -1
+                        Dim LItem As Infragistics.Win.UltraWinListView.UltraListViewItem = lstItems.SelectedItems(i)
                         Owner.Items.Remove(CType(LItem.Tag, Core.UI.Controls.ITimelineItem))
                         ' Listeners get the entry after it has left Owner.Items. The sender is the
                         ' toolbar, not this form.
@@ -92,6 +98,7 @@ Public Class ITimeLineUIEditor
                     For Each LItem As Core.UI.Controls.ITimelineItem In Owner.Items
                         RaiseEvent ItemRemoved(sender, LItem)
                     Next
+                    Owner.Items.Clear()
                     lstItems.Items.Clear()
                     SetButtonLayout()
             End Select
@@ -103,6 +110,13 @@ Public Class ITimeLineUIEditor
     Private Sub SetButtons()
 
     End Sub
+
+    Private Function KeyExists(ByVal key As String) As Boolean
+        For Each IITem As Core.UI.Controls.ITimelineItem In Owner.Items
+            If IITem.Key = key Then Return True
+        Next
+        Return False
+    End Function
 
     Private Sub ITimeLineUIEditor_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If Me.DialogResult = DialogResult.OK Then
