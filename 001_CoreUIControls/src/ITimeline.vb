@@ -592,7 +592,7 @@ Public Class ITimeline
                 End If
             Else
                 'translate nothing here because you could use this element as custom element (e.g. LabelMaker)
-                If Me.AutoTranslate And Control.MouseButtons = Windows.Forms.MouseButtons.Left And ModifierKeys = System.Windows.Forms.Keys.Control Then MsgBox("Dynamic control. Can't be translated outside a code.")
+                If Control.MouseButtons = Windows.Forms.MouseButtons.Left And ModifierKeys = System.Windows.Forms.Keys.Control Then MsgBox("Dynamic control. Can't be translated outside a code.")
             End If
         End If
 
@@ -660,9 +660,12 @@ Public Class ITimelineConverter
     End Function
 
     Public Overrides Function ConvertTo(context As System.ComponentModel.ITypeDescriptorContext, culture As System.Globalization.CultureInfo, value As Object, destinationType As System.Type) As Object
-        ' The summary string is returned whatever destinationType is asked for. A failed cast is
-        ' rethrown as InvalidCastException.
+        ' The list itself is returned when the list type is asked for, and the summary string for
+        ' any other destinationType. A failed cast is rethrown as InvalidCastException.
         Dim collection As List(Of ITimelineItem) = CType(value, List(Of ITimelineItem))
+        If destinationType Is GetType(List(Of ITimelineItem)) Then
+            Return collection
+        End If
 
         Try
             Dim cellText As String = ""
