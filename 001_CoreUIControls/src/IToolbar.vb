@@ -273,7 +273,7 @@ Public Class IToolbar
             ' form's designer file, where ApplyToolsSettings reads it at run time.
             ToolsLicenceLevel = toolLevelStr
         Catch ex As Exception
-            MsgBox("CheckFoundTools " & ex.InnerException.Message)
+            MsgBox("CheckFoundTools " & ex.Message)
         End Try
     End Sub
 #End Region
@@ -284,10 +284,9 @@ Public Class IToolbar
             Try
                 If Not Me.DesignMode Then
                     ' di is taken from DockWithinContainer only once, the first time that
-                    ' property changes at run time with AutoTranslate on. Translate and the
-                    ' Ctrl-click handlers read di.IxlezaLocation. If di was never set, those
-                    ' calls throw, and their Catch blocks (where present) leave captions
-                    ' unchanged.
+                    ' property changes at run time with AutoTranslate on. Translate reads
+                    ' di.IxlezaLocation. If di was never set, it throws, and its Catch leaves
+                    ' captions unchanged. The Ctrl-click handlers set di themselves if needed.
                     If di Is Nothing Then
                         Dim pinfo As Infragistics.Shared.PropChangeInfo = e.ChangeInfo.FindPropId(Infragistics.Win.UltraWinToolbars.PropertyIds.DockWithinContainer)
                         If pinfo IsNot Nothing Then
@@ -306,6 +305,7 @@ Public Class IToolbar
             ' Requires Ctrl alone. Ctrl+Shift or Ctrl+Alt does not open the translator.
             If System.Windows.Forms.Control.ModifierKeys = Keys.Control Then
                 If Not DynamicKeys.Contains(e.Tool.Key) Then
+                    If Me.di Is Nothing Then Me.di = Me.DockWithinContainer
                     Using fr As frmTranslator = New frmTranslator(Me.di, Me.iTranslationID & "_Tool_" & e.Tool.Key, e.Tool.SharedProps.Caption)
                         If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
                             ' After the dialog is confirmed, the caption is reloaded for the
@@ -327,6 +327,7 @@ Public Class IToolbar
         If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             If System.Windows.Forms.Control.ModifierKeys = Keys.Control And Not DynamicKeys.Contains(e.Tool.Key) Then
                 If Not DynamicKeys.Contains(e.Tool.Key) Then
+                    If Me.di Is Nothing Then Me.di = Me.DockWithinContainer
                     Using fr As frmTranslator = New frmTranslator(Me.di, Me.iTranslationID & "_Tool_" & e.Tool.Key, e.Tool.SharedProps.Caption)
                         If fr.ShowDialog() = Windows.Forms.DialogResult.OK Then
                             e.Tool.SharedProps.Caption = Translator.LoadObjectOnDemand(Me.di.IxlezaLocation, Me.iTranslationID & "_Tool_" & e.Tool.Key, e.Tool.SharedProps.Caption, Translator.ActiveLanguage, True)
