@@ -191,9 +191,9 @@ Public Class ITreeView
             Dim Selections As New List(Of UltraTreeNode)()
 
             For Each n As UltraTreeNode In Me.Nodes
-                ' Top-level nodes must also have a checkable node style. Subnodes are checked only
-                ' by their state.
-                If n.CheckedState = CheckState.Checked And (n.Override.NodeStyle = NodeStyle.Standard Or n.Override.NodeStyle = NodeStyle.CheckBox Or n.Override.NodeStyle = NodeStyle.CheckBoxTriState) Then
+                ' Top-level nodes must also have a checkable or inherited (Default) node style.
+                ' Subnodes are checked only by their state.
+                If n.CheckedState = CheckState.Checked And (n.Override.NodeStyle = NodeStyle.Default Or n.Override.NodeStyle = NodeStyle.Standard Or n.Override.NodeStyle = NodeStyle.CheckBox Or n.Override.NodeStyle = NodeStyle.CheckBoxTriState) Then
                     Selections.Add(n)
                 End If
 
