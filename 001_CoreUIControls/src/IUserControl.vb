@@ -19,6 +19,7 @@ Public Class IUserControl
 
     Private AnimationIsRunning As Boolean = False
     Private AnimationIndex As Integer = 0
+    Private AnimationThread As System.Threading.Thread = Nothing
 #End Region
 
     Public Sub New()
@@ -133,6 +134,8 @@ Public Class IUserControl
         AnimationIndex = 0
         AnimationIsRunning = True
         Dim work As System.Threading.Thread = New System.Threading.Thread(AddressOf Animate)
+        work.IsBackground = True
+        AnimationThread = work
         work.Start()
     End Sub
 
@@ -141,10 +144,17 @@ Public Class IUserControl
     ''' ms = 25 s.
     ''' </summary>
     Private Sub Animate()
-        While (AnimationIsRunning)
+        While (AnimationIsRunning AndAlso System.Threading.Thread.CurrentThread Is AnimationThread)
             AnimationIndex += 1
             If AnimationIndex >= 100 Then AnimationIndex = 0
-            InternalProgress.Value = AnimationIndex
+            Dim value As Integer = AnimationIndex
+            Try
+                InternalProgress.BeginInvoke(New Action(Sub()
+                                                            If Not InternalProgress.IsDisposed Then InternalProgress.Value = value
+                                                        End Sub))
+            Catch ex As InvalidOperationException
+                ' No window handle available; skip this step.
+            End Try
             System.Threading.Thread.Sleep(250)
         End While
     End Sub
@@ -159,6 +169,7 @@ Public Class IUserControl
     ''' call.
     ''' </summary>
     Private Sub IUserControl_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        AnimationStop()
         If Not Me.InternalProgress Is Nothing Then Me.InternalProgress.Dispose()
         If Not Me.InternalProgressCover Is Nothing Then Me.InternalProgressCover.Dispose()
         If Not Me.NoDataLabel Is Nothing Then Me.NoDataLabel.Dispose()
