@@ -5,6 +5,7 @@ Imports Microsoft.Web.WebView2.WinForms
 
 Public Class IWebBrowser
     Private CoreEnv As CoreWebView2Environment = Nothing
+    Private CoreEnvTask As Task(Of CoreWebView2Environment) = Nothing
     Private WithEvents CoreWebView As CoreWebView2 = Nothing
     Private UserDataFolder As String = ""
     Private iCoreInitialized As Boolean = False
@@ -19,7 +20,7 @@ Public Class IWebBrowser
         ' This call is required by the designer.
         Try
             InitializeComponent()
-            ' The environment must exist before InitBrowser passes it to EnsureCoreWebView2Async.
+            ' Environment creation must start before InitBrowser awaits it and passes it to EnsureCoreWebView2Async.
             InitWebBrowserObject()
             InitBrowser()
         Catch ex As Exception
@@ -36,7 +37,7 @@ Public Class IWebBrowser
             End If
 
             'Create Core WebView2 Environment, tell the location of the runtime, otherwise program execution will be failed
-            CoreEnv = CoreWebView2Environment.CreateAsync("runtimes\win-x86\native", UserDataFolder).Result
+            CoreEnvTask = CoreWebView2Environment.CreateAsync("runtimes\win-x86\native", UserDataFolder)
         Catch ex As Exception
 
         End Try
@@ -237,11 +238,21 @@ Public Class IWebBrowser
     End Sub
 
     ''' <summary>
-    ''' Async Sub started from the constructor without awaiting, so the settings below take effect
-    ''' only after initialization finishes.
+    ''' Started from the constructor without awaiting, so the settings below take effect only after
+    ''' initialization finishes. A failure is passed to the returned task: a caller that awaits it
+    ''' gets the error, and the constructor, which swallows errors, does not crash the form.
     ''' </summary>
-    Public Async Sub InitBrowser()
+    Public Async Function InitBrowser() As Task
         Try
+            If CoreEnvTask IsNot Nothing Then
+                ' On failure CoreEnv stays Nothing, and EnsureCoreWebView2Async uses the default environment.
+                Try
+                    CoreEnv = Await CoreEnvTask
+                    '//remove the per-instance user data folder once the browser processes have exited
+                    AddHandler CoreEnv.BrowserProcessExited, AddressOf CoreEnv_BrowserProcessExited
+                Catch ex As Exception
+                End Try
+            End If
             Await WebView21.EnsureCoreWebView2Async(CoreEnv)
 
             '//enables or disables all default context menus of webview2
@@ -249,7 +260,17 @@ Public Class IWebBrowser
             AccelerationKeysEnabled = False
             ContentMenuEnabled = False
         Catch ex As Exception
+            Throw
+        End Try
+    End Function
 
+    Private Sub CoreEnv_BrowserProcessExited(sender As Object, e As CoreWebView2BrowserProcessExitedEventArgs)
+        Try
+            If (UserDataFolder.Length > 0 AndAlso System.IO.Directory.Exists(UserDataFolder)) Then
+                System.IO.Directory.Delete(UserDataFolder, True)
+            End If
+        Catch ex As Exception
+            System.Diagnostics.Debug.WriteLine(ex.Message)
         End Try
     End Sub
 
@@ -273,11 +294,17 @@ Public Class IWebBrowser
         Try
             ' Awaiting here ensures CoreWebView2 exists before navigating. It is given the same
             ' CoreEnv as InitBrowser, so a second call reuses the existing core.
+            If CoreEnvTask IsNot Nothing Then
+                Try
+                    CoreEnv = Await CoreEnvTask
+                Catch ex As Exception
+                End Try
+            End If
             Await WebView21.EnsureCoreWebView2Async(CoreEnv)
 
-            ' 2097152 is 2 * 1024 * 1024, the 2 MB limit of NavigateToString. Length counts UTF-16
-            ' characters, not encoded bytes.
-            If value.Length < 2097152 Then
+            ' 2097152 is 2 * 1024 * 1024, the 2 MB limit of NavigateToString. The limit is checked
+            ' against the UTF-8 encoded byte count.
+            If System.Text.Encoding.UTF8.GetByteCount(value) < 2097152 Then
                 WebView21.NavigateToString(value)
             Else
                 '// WebView2 NavigateToString has limit that is 2 MB. therefore if the size is bigger than that we should write it as a temporary file and show it from the temp folder
