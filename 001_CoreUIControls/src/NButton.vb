@@ -95,7 +95,7 @@ Public Class NButton
                     dialogTranslator.Dispose()
                 End If
             Else
-                If Me.AutoTranslate And e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
+                If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     MsgBox("Dynamic control. Can't be translated outside a code.")
                 End If
             End If
