@@ -60,8 +60,8 @@ Public Class RequiredEnumFieldAttribute
     Inherits RequiredAttribute
 
     ''' <summary>
-    ''' Returns False for Nothing, for non-enum values and for numbers that match no declared
-    ''' member.
+    ''' Returns False for Nothing, for non-enum values, for numbers that match no declared
+    ''' member and for the _NA member, which the constructor sets for a value that was never set.
     ''' </summary>
     Public Overrides Function IsValid(value As Object) As Boolean
         If value Is Nothing Then Return False
@@ -69,7 +69,8 @@ Public Class RequiredEnumFieldAttribute
         Dim t = value.GetType
 
         Return (t.IsEnum AndAlso
-              System.Enum.IsDefined(t, value))
+              System.Enum.IsDefined(t, value) AndAlso
+              System.Enum.GetName(t, value) <> "_NA")
     End Function
 End Class
 
