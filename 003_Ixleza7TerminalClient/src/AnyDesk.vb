@@ -31,7 +31,8 @@ Public Class AnyDesk
                 .WindowStyle = ProcessWindowStyle.Normal
             }
             Process.Start(psi)
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -39,8 +40,9 @@ Public Class AnyDesk
         Get
             Try
                 Using wb = New WebClient
-                    wb.OpenRead("https://downloads.example/Upload/Files/1/VzdalenaPomoc.exe")
-                    Return CInt(If(wb.ResponseHeaders("Content-Length"), ""))
+                    Using lStream = wb.OpenRead("https://downloads.example/Upload/Files/1/VzdalenaPomoc.exe")
+                        Return CInt(If(wb.ResponseHeaders("Content-Length"), ""))
+                    End Using
                 End Using
             Catch
                 Return 0
