@@ -70,7 +70,11 @@ Partial Public Class frmTerminalMulti
         CtlConnections1.SavePanelWidth()
         Try
             For Each piece As Process In GlobalSettings.ExternalProcesses
-                piece.Kill()
+                Try
+                    piece.Kill()
+                Catch ex As Exception
+
+                End Try
                 piece.Close()
             Next
         Catch ex As Exception
