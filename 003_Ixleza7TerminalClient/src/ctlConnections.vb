@@ -9,6 +9,10 @@ Public Class ctlConnections
     ''' children, so the MdiChildren loops never find them. It stays Nothing until InitControl runs.
     ''' </summary>
     Private FullScreenFormsCollection As Collection = Nothing
+    ''' <summary>
+    ''' True only when the last LoadConnectionList call read the whole file.
+    ''' </summary>
+    Private LoadSucceeded As Boolean = False
 
     ''' <summary>
     ''' The search box's placeholder text follows the OS language. It is shown only while the box is
@@ -362,6 +366,10 @@ Public Class ctlConnections
                     x.Filter += "XML file (*.xml)|*.xml"
                     If x.ShowDialog = Windows.Forms.DialogResult.OK Then
                         LoadConnectionList(x.FileName)
+                        If Not LoadSucceeded Then
+                            LoadConnectionList()
+                            Exit Sub
+                        End If
                     End If
                     SaveConnectionList()
                 End If
@@ -407,6 +415,7 @@ Public Class ctlConnections
     ''' </summary>
     Private Sub LoadConnectionList(Optional CustomFile As String = "")
         Try
+            LoadSucceeded = False
             ' This also clears the designer's sample items. They carry no Tag, and the search and
             ' button code casts Tag.
             lstConnections.Items.Clear()
@@ -551,6 +560,7 @@ Public Class ctlConnections
                     AddConnectionToList(c)
                     xnd = Nothing
                 Next
+                LoadSucceeded = True
             End With
         Catch ex As Exception
             MsgBox("Error : " & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCrLf _
