@@ -177,14 +177,15 @@ Public Class frmConnection
     Try
       ' Gateway values go into iSetting as soon as this sub-dialog returns OK, even if this dialog
       ' is later cancelled.
-      Dim frmRDP As New frmRDGateway(iSetting.Gateway, iSetting.GatewayPort, iSetting.GatewayUser, iSetting.GatewayPWD, iSetting.GatewayUseUserLogin)
-      If frmRDP.ShowDialog = DialogResult.OK Then
-        iSetting.Gateway = frmRDP.GatewayServer
-        iSetting.GatewayPort = frmRDP.GatewayPort
-        iSetting.GatewayUser = frmRDP.GatewayLogin
-        iSetting.GatewayPWD = frmRDP.GatewayPassword
-        iSetting.GatewayUseUserLogin = frmRDP.GatewayUseUserLogin
-      End If
+      Using frmRDP As New frmRDGateway(iSetting.Gateway, iSetting.GatewayPort, iSetting.GatewayUser, iSetting.GatewayPWD, iSetting.GatewayUseUserLogin)
+        If frmRDP.ShowDialog = DialogResult.OK Then
+          iSetting.Gateway = frmRDP.GatewayServer
+          iSetting.GatewayPort = frmRDP.GatewayPort
+          iSetting.GatewayUser = frmRDP.GatewayLogin
+          iSetting.GatewayPWD = frmRDP.GatewayPassword
+          iSetting.GatewayUseUserLogin = frmRDP.GatewayUseUserLogin
+        End If
+      End Using
     Catch ex As Exception
     End Try
   End Sub
