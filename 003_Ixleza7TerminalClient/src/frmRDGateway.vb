@@ -73,7 +73,7 @@ Public Class frmRDGateway
         ' non-numeric text gives 0. The Double result is rounded into the Integer.
         Me.iGatewayPort = Val(Me.txtGatewayPort.Text)
         Me.iGatewayLogin = Trim(Me.txtGatewayJmeno.Text)
-        Me.iGatewayPassword = Trim(Me.txtGatewayHeslo.Text)
+        Me.iGatewayPassword = Me.txtGatewayHeslo.Text
         Me.iGatewayUseUserLogin = Me.chkUseUserLogin.Checked
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
