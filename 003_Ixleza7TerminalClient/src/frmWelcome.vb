@@ -112,12 +112,14 @@ Public Class frmWelcome
                 If Frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     AddConnectionToList(Frm.TerminalSetting)
                 End If
+                Frm.Dispose()
                 SaveConnectionList()
             Case "Edit"
                 Dim Frm As New frmConnection(CType(lstConnections.SelectedItems(0).Tag, TerminalConnectionSetting))
                 If Frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     UpdateConnectionToList(Frm.TerminalSetting)
                 End If
+                Frm.Dispose()
                 SaveConnectionList()
             Case "Connect"
                 Connect(CType(lstConnections.SelectedItems(0).Tag, TerminalConnectionSetting))
