@@ -123,10 +123,10 @@ Public NotInheritable Class ArticleAttribute
                 ' An empty UnitName leaves a trailing space, e.g. "Color: Red ".
                 Return Me.Name & ": " & Me.Value & " " & Me.UnitName
             Case InlineAttributeFormatting.Html
-                Return "<span>" & Me.Name & "</span>" & ": " & Me.Value & " " & Me.Unit
+                Return "<span>" & Me.Name & "</span>" & ": " & Me.Value & " " & Me.UnitName
         End Select
 
-        Return Me.Name & ": " & Me.Value & " " & Me.Unit
+        Return Me.Name & ": " & Me.Value & " " & Me.UnitName
 
     End Function
 #End Region
