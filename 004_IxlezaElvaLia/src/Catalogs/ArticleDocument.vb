@@ -52,9 +52,8 @@ Public MustInherit Class ArticleDocument
             Using WC As New WebClient()
                 Dim data As Byte() = WC.DownloadData(URL.Trim)
 
-                Using mem As New MemoryStream(data)
-                    Return Image.FromStream(mem)
-                End Using
+                Dim mem As New MemoryStream(data)
+                Return Image.FromStream(mem)
 
             End Using
         Catch ex As Exception
