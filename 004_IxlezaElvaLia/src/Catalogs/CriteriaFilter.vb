@@ -307,12 +307,12 @@ Namespace Catalogs
                     ' Screen critieria filters.
                     For Each CriteriaAttribute In CriteriaArticle.CriteriaAttributes.Values
                         For Each ArticleAttribute In Articolo.Attributes
-                            ' Values are matched by exact string equality on ValueKey.
+                            ' Values are matched by string equality on ValueKey, numeric keys in their two-decimal form.
                             If CriteriaAttribute.Key = ArticleAttribute.Key Then
                                 ' Get article attribute.
                                 For Each CriteriaValue In CriteriaAttribute.Values
                                     ' Match article attribuet key element with critieria filter value key.
-                                    If Not Articolo.HiddenByBrand And ArticleAttribute.ValueKey.Equals(CriteriaValue.ValueKey) Then
+                                    If Not Articolo.HiddenByBrand And (ArticleAttribute.ValueKey.Equals(CriteriaValue.ValueKey) OrElse (ArticleAttribute.Type = AttributeType.Numeric AndAlso ArticleAttribute.ValueKey.ToDouble().ToString("#0.00").Equals(CriteriaValue.ValueKey))) Then
                                         ' Article brand and criteria shown.
                                         CriteriaValue.Count += 1 ' Increase criteria value count.
                                     End If
@@ -424,20 +424,24 @@ Namespace Catalogs
                         ' This overload does not hide unlisted criteria first, so it adds to the
                         ' current selection.
                         Caratteristica = Items.Find(Function(x) x.Key = pcount)
+                        If Caratteristica Is Nothing Then Exit For
                         Caratteristica.Visible = True
                     Else
                         Dim attributi As List(Of String) = pcount.NxSplit(";").ToList
-                        Dim Attributo = Caratteristica.CriteriaAttributes.First(Function(x) x.Key = attributi(0))
+                        Dim Attributo = Caratteristica.CriteriaAttributes.FirstOrDefault(Function(x) x.Key = attributi(0))
+                        If Attributo.Value Is Nothing Then Continue For
                         ' An attribute listed with no values is still marked Filtered.
                         Attributo.Value.Filtered = True
                         For ia As Integer = 1 To attributi.Count - 1
                             ' Numeric values are compared as numbers, so "3" and "3.00" select the
                             ' same value. Other values are compared by their hash.
+                            Dim Valore As CriteriaFilterArticleAttributeValue = Nothing
                             If Attributo.Value.Type = AttributeType.Numeric Then
-                                Attributo.Value.Values.Find(Function(x) x.ValueKey.ToDouble() = attributi(ia).ToDouble()).Selected = True
+                                Valore = Attributo.Value.Values.Find(Function(x) x.ValueKey.ToDouble() = attributi(ia).ToDouble())
                             Else
-                                Attributo.Value.Values.Find(Function(x) x.ValueKeyHash = CDbl(attributi(ia))).Selected = True
+                                Valore = Attributo.Value.Values.Find(Function(x) x.ValueKeyHash = CDbl(attributi(ia)))
                             End If
+                            If Valore IsNot Nothing Then Valore.Selected = True
                         Next
                     End If
                 Next
@@ -479,14 +483,17 @@ Namespace Catalogs
                                 first = False
                             Else
                                 Dim vArray As List(Of String) = sv.NxSplit(";").ToList
-                                Dim aIter As KeyValuePair(Of String, CriteriaFilterArticleAttribute) = crIter.CriteriaAttributes.First(Function(x) x.Key = vArray(0))
+                                Dim aIter As KeyValuePair(Of String, CriteriaFilterArticleAttribute) = crIter.CriteriaAttributes.FirstOrDefault(Function(x) x.Key = vArray(0))
+                                If aIter.Value Is Nothing Then Continue For
                                 aIter.Value.Filtered = True
                                 For i As Integer = 1 To vArray.Count - 1
+                                    Dim vIter As CriteriaFilterArticleAttributeValue = Nothing
                                     If aIter.Value.Type = AttributeType.Numeric Then
-                                        aIter.Value.Values.Find(Function(x) x.ValueKey.ToDouble() = vArray(i).ToDouble()).Selected = True
+                                        vIter = aIter.Value.Values.Find(Function(x) x.ValueKey.ToDouble() = vArray(i).ToDouble())
                                     Else
-                                        aIter.Value.Values.Find(Function(x) x.ValueKeyHash = CType(vArray(i), Double)).Selected = True
+                                        vIter = aIter.Value.Values.Find(Function(x) x.ValueKeyHash = CType(vArray(i), Double))
                                     End If
+                                    If vIter IsNot Nothing Then vIter.Selected = True
                                 Next
                             End If
                         Next
