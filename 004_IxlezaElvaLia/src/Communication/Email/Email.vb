@@ -110,10 +110,10 @@ Public MustInherit Class Email
                     End If
                 Next
 
-                Msg.AttachmentText = Msg.AttachmentText.Replace(",", ";")
                 If Msg.AttachmentText Is Nothing Then
                     Msg.AttachmentText = New String("")
                 End If
+                Msg.AttachmentText = Msg.AttachmentText.Replace(",", ";")
                 ' AttachmentText takes precedence. AttachmentFileNames is used only when
                 ' AttachmentText is empty.
                 Dim File As String = Msg.AttachmentText
@@ -168,10 +168,16 @@ Public MustInherit Class Email
 
                 Client.ServerCertificateValidationCallback = Function(mysender As Object, certificate As System.Security.Cryptography.X509Certificates.X509Certificate, chain As X509Chain, policyErrors As SslPolicyErrors) policyErrors = SslPolicyErrors.None
                 Client.CheckCertificateRevocation = False
+                ' ConnectTimeout is in seconds and Timeout in milliseconds, so the default 30
+                ' becomes 30000.
+                Client.Timeout = Msg.ConnectTimeout * 1000
 
-                ' SSL and STARTTLS both map to Auto, which lets MailKit choose by port. Port 465
-                ' gets SSL on connect; other ports use STARTTLS when the server offers it.
-                If Msg.Sender.SMTPUseSSL Or Msg.Sender.SMTPStartTLS Then
+                ' SSL maps to Auto, which lets MailKit choose by port. Port 465 gets SSL on
+                ' connect; other ports use STARTTLS when the server offers it. STARTTLS on a port
+                ' other than 465 is required.
+                If Msg.Sender.SMTPStartTLS And Msg.Sender.SMTPServerPort <> 465 Then
+                    Client.Connect(Msg.Sender.SMTPServer, Msg.Sender.SMTPServerPort, SecureSocketOptions.StartTls)
+                ElseIf Msg.Sender.SMTPUseSSL Or Msg.Sender.SMTPStartTLS Then
                     Client.Connect(Msg.Sender.SMTPServer, Msg.Sender.SMTPServerPort, SecureSocketOptions.Auto)
                 Else
                     Client.Connect(Msg.Sender.SMTPServer, Msg.Sender.SMTPServerPort, SecureSocketOptions.None)
@@ -182,9 +188,6 @@ Public MustInherit Class Email
                 If Msg.Sender.SMTPServerLogin.Length > 0 And Msg.Sender.SMTPServerPass.Length > 0 Then
                     Client.Authenticate(Msg.Sender.SMTPServerLogin, Msg.Sender.SMTPServerPass)
                 End If
-                ' ConnectTimeout is in seconds and Timeout in milliseconds, so the default 30
-                ' becomes 30000.
-                Client.Timeout = Msg.ConnectTimeout * 1000
 
                 Client.Send(m)
 
