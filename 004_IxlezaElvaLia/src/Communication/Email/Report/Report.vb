@@ -104,8 +104,8 @@ Public Class Report
                 H &= "</table>"
             Next
 
-            H &= "</tr>"
             H &= "</td>" & vbTab
+            H &= "</tr>"
             H &= "</table> " & vbCrLf
 
             H &= "</body>" & vbCrLf
