@@ -24,7 +24,7 @@ Public NotInheritable Class CountryInfo
                     ' Entries whose first code is this country's ISOAlpha2 name its neighbours.
                     ' The match is case-sensitive, so ISOAlpha2 must be upper case like the names
                     ' here. For DE it keeps the nine entries DE_AT through DE_CH.
-                    If v.ToString.StartsWith(ISOAlpha2) Then
+                    If v.ToString.StartsWith(ISOAlpha2 & "_") Then
                         ' The part after the underscore is the neighbour's code.
                         Dim a As String = v.ToString().NxSplit("_")(1)
                         Dim TmpCountry As Countries = GetCountryFromISO(a)
