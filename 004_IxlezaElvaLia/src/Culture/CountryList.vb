@@ -68,6 +68,7 @@ Public MustInherit Class CountryList
                 ' preferred non-neighbour gets "1_1_0_1_" + Name + "_" + member name.
                 Dim s As String = ""
 
+                info.Flag = CountryInfoFlags.other
                 If info.Country = Countries._notset Then s += "0_" Else s += "1_"
 
                 If info.Country = Primary Then
