@@ -190,7 +190,7 @@ Namespace Culture
         <Description("Ukraina")> Ukraine = 6
         <Description("Ruská federace")> Russia = 7
         <Description("Estonsko")> Estonia = 8
-        <Description("Litva")> Latvia = 9
+        <Description("Lotyšsko")> Latvia = 9
         <Description("Řecko")> Grrece = 10
         <Description("Bulharsko")> Bulgaria = 11
         <Description("Francie")> France = 12
@@ -203,7 +203,7 @@ Namespace Culture
         <Description("Finsko")> Finland = 19
         <Description("Irsko")> Ireland = 20
         <Description("Itálie")> Italy = 21
-        <Description("Lotyšsko")> Lithuania = 22
+        <Description("Litva")> Lithuania = 22
         <Description("Lucembursko")> Luxembourg = 23
         <Description("Malta")> Malta = 24
         <Description("Portugalsko")> Portugal = 25
