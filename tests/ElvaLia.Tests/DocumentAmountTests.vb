@@ -54,10 +54,11 @@ Public Class DocumentAmountTests
         Assert.Equal(350.3D, doc.TotalWithoutVAT)
         Assert.Equal(69.06D, doc.TotalVAT)
         Assert.Equal(419.36D, doc.TotalWithVAT)
-        Assert.Equal(16.77D, doc.TotalWithVATForeign)
-        ' The EUR total rounds to 17.00; the 0.23 EUR difference is 5.75 CZK.
+        ' EUR with VAT keeps three decimals per line (12.012 x 1.21 = 14.535, 2.000 x 1.12 = 2.240).
+        Assert.Equal(16.78D, doc.TotalWithVATForeign)
+        ' The EUR total rounds to 17.00; the 0.22 EUR difference is 5.50 CZK.
         Assert.Equal(17D, doc.TotalForeign)
-        Assert.Equal(5.75D, doc.RoundingsWithVAT)
-        Assert.Equal(425.11D, doc.Total)
+        Assert.Equal(5.5D, doc.RoundingsWithVAT)
+        Assert.Equal(424.86D, doc.Total)
     End Sub
 End Class

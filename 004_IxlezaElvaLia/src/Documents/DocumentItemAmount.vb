@@ -906,16 +906,16 @@ Namespace Documents
             VATFromBrutto(False)
 
           Case ValueColumns.ForeignCurrency
-            iUnitPriceCustomerForeign = Math.Round(iUnitPriceRetailForeign - ((iUnitPriceRetailForeign / 100) * iDiscountPercent), RoundDigits)
-            iTotalPriceCustomerForeign = Math.Round(iUnitPriceCustomerForeign * Quantity, RoundDigits)
+            iUnitPriceCustomerForeign = Math.Round(iUnitPriceRetailForeign - ((iUnitPriceRetailForeign / 100) * iDiscountPercent), RoundDigitsForeign)
+            iTotalPriceCustomerForeign = Math.Round(iUnitPriceCustomerForeign * Quantity, RoundDigitsForeign)
             iUnitDiscountValueForeign = iUnitPriceRetailForeign - iUnitPriceCustomerForeign
             iTotalDiscountValueForeign = iTotalPriceRetailForeign - iTotalPriceCustomerForeign
             FromForeignToBase(False, False)
             VATFromNetto(False)
 
           Case ValueColumns.ForeignCurrencyIncVAT
-            iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceRetailIncVATForeign - ((iUnitPriceRetailIncVATForeign / 100) * iDiscountPercent), RoundDigits)
-            iTotalPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerIncVATForeign * Quantity, RoundDigits)
+            iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceRetailIncVATForeign - ((iUnitPriceRetailIncVATForeign / 100) * iDiscountPercent), RoundDigitsForeign)
+            iTotalPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerIncVATForeign * Quantity, RoundDigitsForeign)
             iUnitDiscountValueIncVATForeign = iUnitPriceRetailIncVATForeign - iUnitPriceCustomerIncVATForeign
             iTotalDiscountValueIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign
             FromForeignToBase(False, True)
@@ -1118,13 +1118,13 @@ Namespace Documents
     iTotalPriceCustomerIncVAT = Math.Round(iTotalPriceCustomer * IncludeVAT, RoundDigits)
 
     If IncludeRetailPrice Then
-      iTotalPriceRetailIncVATForeign = Math.Round(iTotalPriceRetailForeign * IncludeVAT, RoundDigits)
-      iUnitPriceRetailIncVATForeign = Math.Round(iUnitPriceRetailForeign * IncludeVAT, RoundDigits)
+      iTotalPriceRetailIncVATForeign = Math.Round(iTotalPriceRetailForeign * IncludeVAT, RoundDigitsForeign)
+      iUnitPriceRetailIncVATForeign = Math.Round(iUnitPriceRetailForeign * IncludeVAT, RoundDigitsForeign)
     End If
-    iUnitDiscountValueIncVATForeign = Math.Round(iUnitDiscountValueForeign * IncludeVAT, RoundDigits)
-    iTotalDiscountValueIncVATForeign = Math.Round(iTotalDiscountValueForeign * IncludeVAT, RoundDigits)
-    iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerForeign * IncludeVAT, RoundDigits)
-    iTotalPriceCustomerIncVATForeign = Math.Round(iTotalPriceCustomerForeign * IncludeVAT, RoundDigits)
+    iUnitDiscountValueIncVATForeign = Math.Round(iUnitDiscountValueForeign * IncludeVAT, RoundDigitsForeign)
+    iTotalDiscountValueIncVATForeign = Math.Round(iTotalDiscountValueForeign * IncludeVAT, RoundDigitsForeign)
+    iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerForeign * IncludeVAT, RoundDigitsForeign)
+    iTotalPriceCustomerIncVATForeign = Math.Round(iTotalPriceCustomerForeign * IncludeVAT, RoundDigitsForeign)
   End Sub
 
   ' vypocita DPH z brutto - zvnitrni
@@ -1143,13 +1143,13 @@ Namespace Documents
     iTotalPriceCustomer = Math.Round(iTotalPriceCustomerIncVAT / IncludeVAT, RoundDigits)
 
     If IncludeRetailPrice Then
-      iTotalPriceRetailForeign = Math.Round(iTotalPriceRetailIncVATForeign / IncludeVAT, RoundDigits)
-      iUnitPriceRetailForeign = Math.Round(iUnitPriceRetailIncVATForeign / IncludeVAT, RoundDigits)
+      iTotalPriceRetailForeign = Math.Round(iTotalPriceRetailIncVATForeign / IncludeVAT, RoundDigitsForeign)
+      iUnitPriceRetailForeign = Math.Round(iUnitPriceRetailIncVATForeign / IncludeVAT, RoundDigitsForeign)
     End If
-    iUnitDiscountValueForeign = Math.Round(iUnitDiscountValueIncVATForeign / IncludeVAT, RoundDigits)
-    iTotalDiscountValueForeign = Math.Round(iTotalDiscountValueIncVATForeign / IncludeVAT, RoundDigits)
-    iUnitPriceCustomerForeign = Math.Round(iUnitPriceCustomerIncVATForeign / IncludeVAT, RoundDigits)
-    iTotalPriceCustomerForeign = Math.Round(iTotalPriceCustomerIncVATForeign / IncludeVAT, RoundDigits)
+    iUnitDiscountValueForeign = Math.Round(iUnitDiscountValueIncVATForeign / IncludeVAT, RoundDigitsForeign)
+    iTotalDiscountValueForeign = Math.Round(iTotalDiscountValueIncVATForeign / IncludeVAT, RoundDigitsForeign)
+    iUnitPriceCustomerForeign = Math.Round(iUnitPriceCustomerIncVATForeign / IncludeVAT, RoundDigitsForeign)
+    iTotalPriceCustomerForeign = Math.Round(iTotalPriceCustomerIncVATForeign / IncludeVAT, RoundDigitsForeign)
   End Sub
 
   ' provede vypocet DPH
