@@ -10,7 +10,7 @@ Namespace General
                 Dim tab As New DataTable
                 Try
                     tab.BeginLoadData()
-                    Dim dat As DataTable = Table
+                    Dim dat As DataTable = Me.Table
                     tab.Columns.Add("GroupKeyField", GetType(String))
                     ' Names are split on commas without trimming and must match columns of the
                     ' flat table exactly.
