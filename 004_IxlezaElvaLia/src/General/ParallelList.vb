@@ -120,13 +120,16 @@ Namespace General
         ''' for the next run.
         ''' </summary>
         Protected Sub RunActions()
-            ' WaitAll throws an AggregateException if any task faulted, and the lines after it are
-            ' then not reached.
-            Task.WaitAll(Actions.ToArray)
-            For Each t In Actions
-                t.Dispose()
-            Next
-            Actions.Clear()
+            ' WaitAll throws an AggregateException if any task faulted; the tasks are still
+            ' disposed and the list emptied before it propagates.
+            Try
+                Task.WaitAll(Actions.ToArray)
+            Finally
+                For Each t In Actions
+                    t.Dispose()
+                Next
+                Actions.Clear()
+            End Try
         End Sub
         <TypeConverter(GetType(ExpandableObjectConverter))>
         Private Class NxTask
@@ -149,10 +152,10 @@ Namespace General
 
             Private Sub Timer()
                 Dim iStart As Long = DateTime.Now.Ticks
-                Do While Me.Status = TaskStatus.Running
+                Do While Not Me.IsCompleted
                     Threading.Thread.Sleep(1)
                 Loop
-                ' This reports once the task leaves Running, whether it completed, faulted or was
+                ' This reports once the task has ended, whether it completed, faulted or was
                 ' cancelled.
                 Owner.TaskFinished(Me, New TimeSpan(DateTime.Now.Ticks - iStart))
                 ' Dropping the owner lets the finished task stop holding the list.
