@@ -70,7 +70,7 @@ Namespace Logistics
                         target.SortId = 1
                         'If the Id was not inserted at the end of the list, the Id in the list (SortID) must be increased 1 unit
                         For Each currentTarget As Target In _colTarget
-                            currentTarget.SortId = IdSort
+                            currentTarget.SortId = currentTarget.SortId + 1
                             IdSort = IdSort + 1
                         Next
                     End If
