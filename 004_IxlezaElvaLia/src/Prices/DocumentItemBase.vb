@@ -765,8 +765,8 @@ Public MustInherit Class DocumentItemBase
                         VATFromBrutto(False)
 
                     Case ValueColumns.ForeignCurrency
-                        iUnitPriceCustomerForeign = Math.Round(iUnitPriceRetailForeign - ((iUnitPriceRetailForeign / 100) * iDiscountPercent), RoundDigits)
-                        iTotalPriceCustomerForeign = Math.Round(iUnitPriceCustomerForeign * logQuantity, RoundDigits)
+                        iUnitPriceCustomerForeign = Math.Round(iUnitPriceRetailForeign - ((iUnitPriceRetailForeign / 100) * iDiscountPercent), RoundDigitsForeign)
+                        iTotalPriceCustomerForeign = Math.Round(iUnitPriceCustomerForeign * logQuantity, RoundDigitsForeign)
                         iUnitDiscountValueForeign = iUnitPriceRetailForeign - iUnitPriceCustomerForeign
                         iTotalDiscountValueForeign = iTotalPriceRetailForeign - iTotalPriceCustomerForeign
 
@@ -774,8 +774,8 @@ Public MustInherit Class DocumentItemBase
                         VATFromNetto(False)
 
                     Case ValueColumns.ForeignCurrencyIncVAT
-                        iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceRetailIncVATForeign - ((iUnitPriceRetailIncVATForeign / 100) * iDiscountPercent), RoundDigits)
-                        iTotalPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerIncVATForeign * logQuantity, RoundDigits)
+                        iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceRetailIncVATForeign - ((iUnitPriceRetailIncVATForeign / 100) * iDiscountPercent), RoundDigitsForeign)
+                        iTotalPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerIncVATForeign * logQuantity, RoundDigitsForeign)
                         iUnitDiscountValueIncVATForeign = iUnitPriceRetailIncVATForeign - iUnitPriceCustomerIncVATForeign
                         iTotalDiscountValueIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign
 
@@ -803,7 +803,7 @@ Public MustInherit Class DocumentItemBase
                         iTotalDiscountValueIncVAT = iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT
 
                         FromBaseToForeign(True, True)
-                        VATFromNetto(True)
+                        VATFromBrutto(True)
 
                     Case ValueColumns.ForeignCurrency
                         iTotalPriceRetailForeign = Math.Round(iUnitPriceRetailForeign * logQuantity, RoundDigitsForeign)
