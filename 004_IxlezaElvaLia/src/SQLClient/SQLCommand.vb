@@ -214,11 +214,11 @@ Namespace SQLClient
                 Else
                     rowCount = _cm.ExecuteNonQuery()
                 End If
-                If TransactionEnabled = True Then tr.Commit()
+                If tr IsNot Nothing Then tr.Commit()
 
                 Return rowCount
             Catch ex As Exception
-                If TransactionEnabled = True Then tr.Rollback()
+                If tr IsNot Nothing Then tr.Rollback()
 
                 ' Attempts is the total number of runs. The default of 3 executes at most three
                 ' times, and each retry starts a fresh transaction.
@@ -414,17 +414,15 @@ Namespace SQLClient
         Private THRCanceled As Boolean = False
         Private ExecuteScalarResult As Object = Nothing
         ''' <summary>
-        ''' Runs on a separate thread, but the caller still blocks, polling every 1 ms until the
-        ''' worker leaves the Running state. The worker exists so that Cancel can stop the query.
+        ''' Runs on a separate thread, but the caller still blocks until the worker finishes.
+        ''' The worker exists so that Cancel can stop the query.
         ''' </summary>
         Public Function ExecuteScalarAsync() As Object
 
             Try
                 THR = New Thread(AddressOf ExecuteScalarInternal)
                 THR.Start()
-                While THR.ThreadState = ThreadState.Running
-                    Thread.Sleep(1)
-                End While
+                THR.Join()
                 If THRException IsNot Nothing Then Throw THRException
 
                 Return ExecuteScalarResult
@@ -562,9 +560,8 @@ Namespace SQLClient
                 Return DefaultValue
             Else
                 Dim b As Byte() = DirectCast(DataReader.Item(Column), Byte())
-                Using MS As New IO.MemoryStream(b)
-                    Return Image.FromStream(MS)
-                End Using
+                Dim MS As New IO.MemoryStream(b)
+                Return Image.FromStream(MS)
             End If
         End Function
         Public Function ReadInt32(ByVal Column As String) As Integer
@@ -671,9 +668,7 @@ Namespace SQLClient
             Try
                 THR = New Thread(AddressOf ExecuteReaderInternal)
                 THR.Start()
-                While THR.ThreadState = ThreadState.Running
-                    Thread.Sleep(1)
-                End While
+                THR.Join()
                 If THRException IsNot Nothing Then Throw THRException
 
                 Return ExecuteReaderResult
@@ -801,8 +796,8 @@ Namespace SQLClient
         ''' runs again to fetch the rows.
         ''' </summary>
         Private Function ExecuteTableInternal(ByVal TableName As String) As DataTable
+            Dim dr As SqlDataReader = Nothing
             Try
-                Dim dr As SqlDataReader = Nothing
                 dr = _cm.ExecuteReader(CommandBehavior.SchemaOnly)
                 Dim tblSchema As DataTable = dr.GetSchemaTable()
                 dr.Close()
@@ -825,6 +820,7 @@ Namespace SQLClient
                 dr.Close()
                 Return rValue
             Catch ex As Exception
+                If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
                 Throw ex
             End Try
 
@@ -834,10 +830,10 @@ Namespace SQLClient
         ''' rebuilt here.
         ''' </summary>
         Private Sub ReloadTableInternal(ByRef Table As DataTable)
+            Dim dr As SqlDataReader = Nothing
             Try
 
 
-                Dim dr As SqlDataReader = Nothing
                 Table.BeginLoadData()
                 ' Rows are cleared before the query runs, so a failure leaves the table empty.
                 Table.Rows.Clear()
@@ -850,6 +846,7 @@ Namespace SQLClient
                 Loop
                 dr.Close()
             Catch ex As Exception
+                If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
                 Throw ex
             Finally
                 ' EndLoadData runs even on failure, so the table does not stay in load mode.
@@ -872,18 +869,19 @@ Namespace SQLClient
         End Function
 
         ''' <summary>
-        ''' Replaces _cm.Connection with a fresh one whenever it is not open, without going through
-        ''' CheckConnection. The Connection property keeps its old wrapper.
+        ''' Replaces the connection with a fresh one whenever it is not open, without going through
+        ''' CheckConnection. The Connection property takes the new wrapper.
         ''' </summary>
         Private Function ExecuteReaderRepeated(Attempts As Integer, Attempt As Integer) As SqlDataReader
             iIsExecuting = True
             Try
 
                 If _cm.Connection Is Nothing Then
-                    _cm.Connection = New SQLConnection(Source).cn
+                    Connection = New SQLConnection(Source)
                 Else
                     If _cm.Connection.State <> ConnectionState.Open Then
-                        _cm.Connection = New SQLConnection(Source).cn
+                        If Connection IsNot Nothing Then Connection.Dispose()
+                        Connection = New SQLConnection(Source)
                     End If
                 End If
 
@@ -1249,23 +1247,20 @@ Namespace SQLClient
                 Else
                     RowCount = Await _cm.ExecuteNonQueryAsync()
                 End If
-                If TransactionEnabled = True Then tr.Commit()
+                If tr IsNot Nothing Then tr.Commit()
 
                 Return RowCount
             Catch ex As Exception
-                If TransactionEnabled = True Then tr.Rollback()
+                If tr IsNot Nothing Then tr.Rollback()
 
-                If Attempt < Attempts Then
-                    ' A retry blocks on .Result inside the catch instead of awaiting.
-                    Return ExecuteNonQueryAsync(Attempts, Attempt + 1).Result
-                Else
-                    Throw ex
-                End If
+                ' A retry awaits the next attempt after the catch, as VB allows no Await inside it.
+                If Attempt >= Attempts Then Throw ex
             Finally
                 iIsExecuting = False
                 If tr IsNot Nothing Then tr.Dispose()
 
             End Try
+            Return Await ExecuteNonQueryAsync(Attempts, Attempt + 1)
         End Function
 
         Public Async Function ScalarInt32Async() As Task(Of Integer)
@@ -1308,7 +1303,7 @@ Namespace SQLClient
                     Dim t As New TimeSpan(Date.Now.Ticks - msStart.Ticks)
                     RaiseSQLEvent(t)
                 Else
-                    obj = _cm.ExecuteScalar()
+                    obj = Await _cm.ExecuteScalarAsync()
                 End If
                 If obj Is Nothing Then Return DBNull.Value
                 Return obj
@@ -1343,13 +1338,10 @@ Namespace SQLClient
                 If DataReader Is Nothing Then DataReader = ExecuteReaderAsync()
                 Return Await DataReader.ReadAsync()
             Catch ex As Exception
-                If Attempt <= 5 Then
-                    Return ReadAsync(Attempt + 1).Result
-                Else
-                    Throw ex
-                End If
+                If Attempt > 5 Then Throw ex
 
             End Try
+            Return Await ReadAsync(Attempt + 1)
         End Function
 #End Region
     End Class
