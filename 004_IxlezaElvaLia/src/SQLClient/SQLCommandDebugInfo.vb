@@ -34,9 +34,9 @@ Namespace SQLClient
                     Dim Method As System.Reflection.MethodBase = Frame.GetMethod()
                     ' Only frames whose type name contains "Ixleza" or "Core." are listed;
                     ' framework frames are skipped.
-                    If Method.ReflectedType.FullName.Contains("Ixleza") Or Method.ReflectedType.FullName.Contains("Core.") Then
+                    If Method IsNot Nothing AndAlso Method.ReflectedType IsNot Nothing AndAlso (Method.ReflectedType.FullName.Contains("Ixleza") Or Method.ReflectedType.FullName.Contains("Core.")) Then
                         Callers &= Method.ReflectedType.FullName & "." & Method.Name & vbCrLf
-                        If Not Method.ReflectedType.FullName.Contains("SQLCommand") And Not Method.ReflectedType.FullName.Contains(".get_DBValue") Then
+                        If Not Method.ReflectedType.FullName.Contains("SQLCommand") And Not Method.Name.Contains("get_DBValue") Then
                             ' Frames run from the innermost call outward, so this keeps the
                             ' nearest caller outside the SQLCommand types.
                             If FirstCaller.Length = 0 Then FirstCaller = Method.ReflectedType.FullName
