@@ -87,9 +87,8 @@ Namespace SQLClient
                         ReturnValue &= ";Database=" & .Database
                         ReturnValue &= ";User ID=" & .User
                         ReturnValue &= ";password=" & .Password
-                        ' The connect timeout is fixed at 5 seconds whatever the configuration
-                        ' holds.
-                        ReturnValue &= ";Connection Timeout=5"
+                        ' The connect timeout comes from the configuration.
+                        ReturnValue &= ";Connection Timeout=" & .ConnectionTimeout
                         If .Pooling Then
                             ReturnValue &= ";Pooling=true"
                             ReturnValue &= ";Min Pool Size=" & .PoolMinSize
@@ -122,7 +121,7 @@ Namespace SQLClient
                     ReturnValue &= ";Database=" & .Database
                     ReturnValue &= ";User ID=" & .User
                     ReturnValue &= ";password=" & .Password
-                    ReturnValue &= ";Connection Timeout=5"
+                    ReturnValue &= ";Connection Timeout=" & .ConnectionTimeout
                     If .Pooling Then
                         ReturnValue &= ";Pooling=true"
                         ReturnValue &= ";Min Pool Size=" & .PoolMinSize
@@ -181,7 +180,7 @@ Namespace SQLClient
         Public Property Pooling As Boolean = True
         Public Property PoolMinSize As Integer = 0
         Public Property PoolMaxSize As Integer = 10
-        Public Property ConnectionTimeout As Integer = 15
+        Public Property ConnectionTimeout As Integer = 5
 
 
         ''' <summary>
