@@ -130,7 +130,7 @@ Namespace SQLClient.Utils
             ' num.ToString uses the current culture, so a separator means a fractional part. The
             ' comma-to-dot replace makes the decimal point culture-independent. Whole numbers
             ' ignore Digits and get two decimals.
-            If chr.Contains(".") Or chr.Contains(",") Then Return num.ToString("F" & Digits).PadRight(Digits + 4, "0"c).Replace(",", ".")
+            If chr.Contains(".") Or chr.Contains(",") Then Return If(Digits > 0, num.ToString("F" & Digits).PadRight(Digits + 4, "0"c), num.ToString("F0")).Replace(",", ".")
             Return num.ToString("#0.00").Replace(",", ".")
         End Function
         Public Shared Function ToSQLFormat(num As Double) As String
@@ -229,7 +229,7 @@ Namespace SQLClient.Utils
             ' slashes: "AB-12/3" becomes "AB123".
             If ExtractUnsupportedChars Then s = s.Replace(" ", "").Replace(".", "").Replace(",", "").Replace("-", "").Replace("_", "").Replace("/", "")
             Dim neco As String = s.Replace("'", "''").Replace("[", "").Replace("]", "")
-            If neco.Length > MaxLen And MaxLen > 0 Then neco = neco.Left(MaxLen)
+            If neco.Length > MaxLen And MaxLen > 0 Then neco = TrimUnpairedQuote(neco.Left(MaxLen))
             Return neco
         End Function
 
@@ -240,8 +240,13 @@ Namespace SQLClient.Utils
             If s Is Nothing Then Return ""
             If s.Length = 0 Then Return s
             Dim neco As String = s.Replace("'", "''")
-            If neco.Length > MaxLen And MaxLen > 0 Then neco = neco.Left(MaxLen)
+            If neco.Length > MaxLen And MaxLen > 0 Then neco = TrimUnpairedQuote(neco.Left(MaxLen))
             Return neco
+        End Function
+        Private Shared Function TrimUnpairedQuote(t As String) As String
+            Dim n As Integer = t.Length - t.TrimEnd("'"c).Length
+            If n Mod 2 = 1 Then Return t.Substring(0, t.Length - 1)
+            Return t
         End Function
         ''' <summary>
         ''' Undoes the doubling: "''" goes back to "'". MaxLen applies to the unescaped text.
