@@ -351,7 +351,7 @@ Public Module TypeExtensions
             If Double.IsNaN(braw) Or braw = Double.PositiveInfinity Or braw = Double.NegativeInfinity Then Return 0
             Return braw
         Else
-            Return 0
+            Return DefaultValue
         End If
 
     End Function
@@ -808,7 +808,7 @@ Public Module TypeExtensions
                 ' double spaces.
                 If (i > 0) AndAlso (value.Chars(i - 1) <> " ") Then str &= " "
                 str &= value.Chars(i)
-                If (i < (value.Length - 2)) AndAlso (value.Chars(i + 1) <> " ") Then str &= " "
+                If (i < (value.Length - 1)) AndAlso (value.Chars(i + 1) <> " ") Then str &= " "
             Else
                 str &= value.Chars(i)
             End If
@@ -1039,7 +1039,7 @@ Public Module TypeExtensions
         ' first match wins, so a currency shared by several cultures takes its digits from the
         ' first culture listed.
         Dim cultureInfo As Globalization.CultureInfo = Globalization.CultureInfo.GetCultures(Globalization.CultureTypes.SpecificCultures) _
-  .FirstOrDefault(Function(x As CultureInfo) New RegionInfo(x.LCID).ISOCurrencySymbol = currencySymbol)
+  .FirstOrDefault(Function(x As CultureInfo) New RegionInfo(x.Name).ISOCurrencySymbol = currencySymbol)
         Return cultureInfo
     End Function
 
@@ -1235,17 +1235,21 @@ Public Module TypeExtensions
             Text = If(Text, "").ToString.Trim : If Text.Length <= 0 Then Return Value
             If Value Is Nothing = False Then
                 ' Graphics.FromImage throws for images with an indexed pixel format.
-                Dim g As Graphics = Graphics.FromImage(bmp)
+                Using g As Graphics = Graphics.FromImage(bmp)
                 g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                 g.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
-                Dim StringFormat As StringFormat = New StringFormat
+                Using StringFormat As StringFormat = New StringFormat
                 StringFormat.Alignment = StringAlignment.Center
                 StringFormat.LineAlignment = StringAlignment.Center
                 StringFormat.FormatFlags = StringFormatFlags.NoWrap
                 Dim rectf As Rectangle = New Rectangle(0, 0, bmp.Width - 1, bmp.Height - 1)
                 ' The text is a fixed 24 pt bold Arial in white, centred and not scaled to the
                 ' image size. An Opacity outside 0–255 throws ArgumentException.
-                g.DrawString(Text, New Font("Arial", 24, FontStyle.Bold, GraphicsUnit.Point), New SolidBrush(System.Drawing.Color.FromArgb(Opacity, Color.White)), rectf, StringFormat)
+                Using fnt As New Font("Arial", 24, FontStyle.Bold, GraphicsUnit.Point), brush As New SolidBrush(System.Drawing.Color.FromArgb(Opacity, Color.White))
+                g.DrawString(Text, fnt, brush, rectf, StringFormat)
+                End Using
+                End Using
+                End Using
 
             End If
             Return bmp
