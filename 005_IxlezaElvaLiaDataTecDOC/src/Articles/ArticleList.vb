@@ -77,6 +77,7 @@ Namespace Articles
         End Function
 
         Protected Overrides Sub ProcessInternal()
+            ValueKeyInfoList.Clear()
             If Not ProcessCustom() Then
                 If TypeOf Options Is ParamsByCode Then
                     LoadArticlesByCode()
@@ -176,6 +177,7 @@ Namespace Articles
                                 Cmd.CommandText = " DECLARE @IDLanguage int; SET @IDLanguage = isnull((SELECT SprachNr FROM [020_Language] with (nolock) WHERE isocode='" & Options.Language.ToString & "'),-1)  " &
                                               " SELECT       artIDs.*
                                 ,v.Marke
+                                ,a.ID_Pomocne
                                 ,g.GenArtNr
                                 ,isnull(t.Bez,'') as nazev  
   FROM        (SELECT        ArtNr
@@ -200,7 +202,8 @@ Namespace Articles
                                     Marke = Cmd.ReadString("Marke")
                                     nazev = Cmd.ReadString("nazev")
                                     GenArtNr = Cmd.ReadInt32("GenArtNr", -1)
-                                    Dim Item As New Article(Me, GenArtNr, ArticleStates.Active, DLNr, ArtNr, nazev, Marke, GenArtNr, "", -1)
+                                    Dim ID_Pomocne As Integer = Cmd.ReadInt32("ID_Pomocne", -1)
+                                    Dim Item As New Article(Me, ID_Pomocne, ArticleStates.Active, DLNr, ArtNr, nazev, Marke, GenArtNr, "", -1)
                                     TryAdd(Item.ID, Item)
                                     C += 1
                                 End While
@@ -276,6 +279,7 @@ Namespace Articles
                                 Cmd.CommandText = " DECLARE @IDLanguage int; SET @IDLanguage = isnull((SELECT SprachNr FROM [020_Language] with (nolock) WHERE isocode='" & Me.Options.Language.ToString & "'),-1)  " &
                                               " SELECT       artIDs.*
                                     ,v.Marke
+                                    ,a.ID_Pomocne
                                     ,g.GenArtNr
                                     ,isnull(t.Bez,'') as nazev  " &
 " FROM        (SELECT        ArtNr
@@ -300,7 +304,8 @@ Namespace Articles
                                     Marke = Cmd.ReadString("Marke")
                                     nazev = Cmd.ReadString("nazev")
                                     GenArtNr = Cmd.ReadInt32("GenArtNr", -1)
-                                    Dim Item As New Article(Me, GenArtNr, ArticleStates.Active, DLNr, ArtNr, nazev, Marke, GenArtNr, .Code,
+                                    Dim ID_Pomocne As Integer = Cmd.ReadInt32("ID_Pomocne", -1)
+                                    Dim Item As New Article(Me, ID_Pomocne, ArticleStates.Active, DLNr, ArtNr, nazev, Marke, GenArtNr, .Code,
                                                         Catalogs.TecDOC.CodeSearchType.DirectNumber)
                                     TryAdd(Item.ID, Item)
                                     C += 1
@@ -516,7 +521,6 @@ Namespace Articles
         End Sub
 
         Protected Sub LoadArticleCriteriaByCode(GenericArticleID As Integer)
-            ValueKeyInfoList.Clear()
             Try
                 Select Case Client.Source
                     Case TecDocDataSource.OnLineCloud
@@ -533,8 +537,10 @@ Namespace Articles
                         For Each Row In Result.data
                             For Each Att In Row.attributeValues
                                 If Att.type = "K" AndAlso Att.keyValueText Is Nothing = False Then
-                                    ValueKeyInfoList.Add(
-                                        New ValueKeyInfo(Att.attributeId.ToString.ToInt32, Att.keyValueText, Att.keyValue))
+                                    SyncLock ValueKeyInfoList
+                                        ValueKeyInfoList.Add(
+                                            New ValueKeyInfo(Att.attributeId.ToString.ToInt32, Att.keyValueText, Att.keyValue))
+                                    End SyncLock
                                 End If
                             Next
                         Next
@@ -639,7 +645,6 @@ Namespace Articles
         End Sub
 
         Protected Sub LoadArticleCriteriaByCar(GenericArticleID As Integer)
-            ValueKeyInfoList.Clear()
             Try
                 Select Case Client.Source
                     Case TecDocDataSource.OnLineCloud
@@ -659,8 +664,10 @@ Namespace Articles
                         For Each Row In Result.data
                             For Each Att In Row.attributeValues
                                 If Att.type = "K" AndAlso Att.keyValueText Is Nothing = False Then
-                                    ValueKeyInfoList.Add(
-                                        New ValueKeyInfo(Att.attributeId.ToString.ToInt32, Att.keyValueText, Att.keyValue))
+                                    SyncLock ValueKeyInfoList
+                                        ValueKeyInfoList.Add(
+                                            New ValueKeyInfo(Att.attributeId.ToString.ToInt32, Att.keyValueText, Att.keyValue))
+                                    End SyncLock
                                 End If
                             Next
                         Next
@@ -1021,7 +1028,7 @@ Namespace Articles
                 End With
                 Item.Documents.Add(ArtDocument)
             Else
-                If Doc.docTypeId <> 1 And Doc.docTypeId <> 2 And Doc.docTypeId <> 3 And Doc.docTypeId <> 5 Then
+                If Doc.docTypeId <> 1 And Doc.docTypeId <> 2 And Doc.docTypeId <> 3 And Doc.docTypeId <> 4 And Doc.docTypeId <> 5 Then
                     Dim ArtDocument As New ArticleDocument(Doc.docId, Doc.docTypeName, DocumentSource.TecDOC, DocumentCategory.Document,
                                                            Doc.docFileName, Doc.docTypeId.ToString)
                     With ArtDocument
@@ -1247,9 +1254,9 @@ Namespace Articles
         End Enum
 
         Public Function GetImage(ID As String) As Drawing.Image
-            Using MS As IO.MemoryStream = GetDocument(ID)
-                Return Drawing.Image.FromStream(MS)
-            End Using
+            Dim MS As IO.MemoryStream = GetDocument(ID)
+            If MS Is Nothing Then Return Nothing
+            Return Drawing.Image.FromStream(MS)
         End Function
 
         Public Function GetDocument(ID As String) As IO.MemoryStream
