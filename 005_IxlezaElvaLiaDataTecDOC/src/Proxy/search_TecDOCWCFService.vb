@@ -342,11 +342,11 @@ Namespace Proxy
 
         ''' <summary>
         ''' Every member here without an explicit name takes its element name from the property
-        ''' name. Renaming the property makes the serializer look for a different element, so this
-        ''' value stays Nothing even though it uses the same DataSupplierFacetCounts type as
+        ''' name. This property's name differs from its element, so the element name is given
+        ''' explicitly, matching the dataSupplierFacets element and DataSupplierFacetCounts type of
         ''' articlesResponse.
         ''' </summary>
-        <System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, Order:=2)>
+        <System.Xml.Serialization.XmlElementAttribute("dataSupplierFacets", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, Order:=2)>
         Public Property aftermarketDataSupplierFacets() As DataSupplierFacetCounts
             Get
                 Return Me.aftermarketDataSupplierFacetsField
