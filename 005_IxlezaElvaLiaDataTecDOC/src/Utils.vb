@@ -6,7 +6,7 @@ Friend Class Utils
 	''' Null or not positive gives "(now)"; otherwise "200503" becomes "2005.03".
 	''' </summary>
 	Public Shared Function ReformatContructionDate(d As String) As String
-		If d IsNot Nothing AndAlso d > 0 Then
+		If d IsNot Nothing AndAlso d <> "" AndAlso d > 0 Then
 			Return Left(d, 4) & "." & d.Substring(4, 2)
 		Else
 			Return "(now)"
