@@ -55,6 +55,7 @@ Namespace Accounting
         ''' RightSide is set.
         ''' </summary>
         Public Shared Async Function ReplaceAccountAsync(params As ReplaceAccountParams) As Task(Of Integer)
+            Dim result As Integer = -1
             Try
                 Using cmd As New ElvaLia.SQLClient.SQLCommand
                     If params.LeftSide Then
@@ -65,7 +66,7 @@ Namespace Accounting
                         "            " & If(params.FiscalMonth > 0, " AND FiscalMonth=" & params.FiscalMonth, "") &
                         "            " & If(params.IDBranch <> -1, " AND IDBranch=" & params.IDBranch, "") & " " & ""
 
-                        Return Await cmd.ExecuteNonQueryAsync(ElvaLia.SQLClient.SQLCommand.AffectedRecords.variable)
+                        result = Await cmd.ExecuteNonQueryAsync(ElvaLia.SQLClient.SQLCommand.AffectedRecords.variable)
                     End If
                     If params.RightSide Then
                         cmd.CommandText = "UPDATE     ACCOUNTING_Book" & " " &
@@ -75,7 +76,7 @@ Namespace Accounting
                         "            " & If(params.FiscalMonth > 0, " AND FiscalMonth=" & params.FiscalMonth, "") &
                         "            " & If(params.IDBranch <> -1, " AND IDBranch=" & params.IDBranch, "") & " " & ""
 
-                        Return Await cmd.ExecuteNonQueryAsync(ElvaLia.SQLClient.SQLCommand.AffectedRecords.variable)
+                        result = Math.Max(result, 0) + Await cmd.ExecuteNonQueryAsync(ElvaLia.SQLClient.SQLCommand.AffectedRecords.variable)
                     End If
                 End Using
             Catch ex As Exception
@@ -83,7 +84,7 @@ Namespace Accounting
                 Return 0
             End Try
 
-            Return -1
+            Return result
         End Function
 
         ''' <summary>
