@@ -140,8 +140,8 @@ Namespace Accounting.CZ_EET
                             If FileLoggerActive Then UI.EETFileLogger(DOCRequest.IDDoc, "CORE: SendTaxDocSingle", "Opakované odeslání", RepeatCounter)
                             RepeatCounter += 1
                             ' The nested attempt finishes, including its own database update,
-                            ' before this call writes its own Result at the update step below.
-                            SendTaxDocSingleBase(DOCRequest, UIActive, ForceEETDisable, RepeatCounter)
+                            ' before this call takes over its Result and writes it at the update step below.
+                            Result = SendTaxDocSingleBase(DOCRequest, UIActive, ForceEETDisable, RepeatCounter)
                         End If
                     End If
 
