@@ -49,7 +49,7 @@ Public Class GTUCodes
 				End Using
 			Catch Exc As Exception
 				Logger.LogEx(Exc, System.Reflection.MethodBase.GetCurrentMethod)
-				Exit Property
+				Throw
 			End Try
 		End Set
 	End Property
