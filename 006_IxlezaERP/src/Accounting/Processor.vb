@@ -359,9 +359,10 @@ Namespace Accounting
                 End Using
 
             Catch ex As Exception
-                ' The error is logged and not rethrown. The caller sees a normal end, and items
+                ' The error is logged and rethrown, so the caller sees the run fail; items
                 ' after the failing one are not rebuilt.
                 Ixleza.ERP.Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
+                Throw
             End Try
 
         End Sub
