@@ -57,6 +57,7 @@ Namespace BI.Scheduller
 				' The database name is used as a suffix for the temp table name, so it is cut to
 				' 20 characters to keep that name short.
 				If DatabaseName.Length > 20 Then DatabaseName = DatabaseName.Right(20)
+				DatabaseName = System.Text.RegularExpressions.Regex.Replace(DatabaseName, "[^A-Za-z0-9_]", "_")
 
 				Using Command As New ElvaLia.SQLClient.SQLCommand
 					Dim Query As New Database.Query
