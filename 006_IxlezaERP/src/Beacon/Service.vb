@@ -338,7 +338,9 @@ Namespace Beacon
                     ' WorkerReportsProgress.
                     BG.WorkerSupportsCancellation = True
                     BG.WorkerReportsProgress = True
-                    BG.RunWorkerAsync()
+                    ' A worker still finishing after StopControl keeps polling, or is started again
+                    ' in BG_RunWorkerCompleted.
+                    If Not BG.IsBusy Then BG.RunWorkerAsync()
                     GenerateEvent_eStartHandling()
                     GenerateEvent_eStateChanged(SyseventsHandlerState.Activated)
                 End If
@@ -473,8 +475,15 @@ Namespace Beacon
             End Sub
 
             Private Sub BG_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BG.RunWorkerCompleted
-                ' Resets to Stoped so that StartControl can start the worker again.
-                iState = SyseventsHandlerState.Stoped
+                ' If StartControl ran again while the worker was finishing, polling starts again.
+                ' Otherwise it resets to Stoped so that StartControl can start the worker again.
+                ' A worker that StartControl already started again is left running.
+                If BG.IsBusy Then Exit Sub
+                If e.Error Is Nothing AndAlso iState <> SyseventsHandlerState.Stoped Then
+                    BG.RunWorkerAsync()
+                Else
+                    iState = SyseventsHandlerState.Stoped
+                End If
             End Sub
 
             Public Sub AddEvent(ByVal EventID As Events, ByVal AsyncSave As Boolean)
