@@ -118,7 +118,7 @@ Namespace Catalogs
 				' EnginesList.Values.First throws when IDEngine resolves to no engine. This
 				' happens before any article lookup.
 				Dim ArticleParams As New Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleList.ParamsByArticleIDs("", Lang, IDs, False, EnginesList.Values.First, ArticleListParams.Presets.detail)
-				Dim ArticleList As New Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleList(ArticleParams)
+				Using ArticleList As New Ixleza.ElvaLia.Data.TecDOC.Articles.ArticleList(ArticleParams)
 				With ArticleList
 					.Options.ApplyPreset(ArticleListParams.Presets.detail)
 					.Process()
@@ -151,6 +151,7 @@ Namespace Catalogs
 				Else
 					Throw New Exception("According to given parameters hasn't been found any article.")
 				End If
+				End Using
 			Else
 				Throw New Exception("TCD article ID hasn't been provided.")
 			End If
@@ -165,7 +166,7 @@ Namespace Catalogs
 				Dim EnginesList As New EngineList(New EngineList.ParamsByKType("", Lang, TecDocTargetType.CarsAndTrucks, IDEngine))
 				EnginesList.Process()
 				Dim ArticleParams As New Articles.ArticleList.ParamsByCode("", Lang, ArticleNo, -1, IDBrand, "", CodeSearchType.FullNumber, ArticleListParams.Presets.detail)
-				Dim ArticleList As New Articles.ArticleList(ArticleParams)
+				Using ArticleList As New Articles.ArticleList(ArticleParams)
 				With ArticleList
 					.Options.ApplyPreset(ArticleListParams.Presets.detail)
 					.Process()
@@ -204,6 +205,7 @@ Namespace Catalogs
 				Else
 					Throw New Exception("According to given parameters hasn't been found any article.")
 				End If
+				End Using
 			Else
 				Throw New Exception("TCD article ID hasn't been provided.")
 			End If
@@ -637,7 +639,7 @@ Namespace Catalogs
 
 				Dim List As New Dictionary(Of String, Ixleza.ERP.Entities.DeliveryTimes)
 
-				If Me.DeliveryTimes IsNot Nothing AndAlso Me.CatalogItem.Products IsNot Nothing AndAlso Me.CatalogItem.Products.Count > 0 Then
+				If Me.DeliveryTimes IsNot Nothing AndAlso Me.CatalogItem IsNot Nothing AndAlso Me.CatalogItem.Products IsNot Nothing AndAlso Me.CatalogItem.Products.Count > 0 Then
 
 					For Each DT In Me.DeliveryTimes.Items
 
