@@ -678,8 +678,9 @@ Namespace Catalogs
         End Sub
 
         Private Sub ProcessData()
-            ' Counts are computed only while Processed is False. CountPreffered and CountConnected
-            ' add every catalogue code hit without a priority check. For ID, full-text and
+            ' Counts are computed only while Processed is False. CountConnected adds every
+            ' catalogue code hit without a priority check, and CountPreffered leaves out loaded
+            ' hits below PrefferedItemPriority. For ID, full-text and
             ' UniParts lists all three counts stay 0, because neither a connector nor a code
             ' search exists.
             If Me.Processed = False Then
@@ -716,6 +717,17 @@ Namespace Catalogs
                          End Sub, "FillCatalogItems")
 
             Me.RunActions()
+            If Me.Processed = False AndAlso Not Me.CatalogSearch Is Nothing Then
+                For Each Current In Me.CatalogSearch.Items
+                    If Me.CatalogArtitcles.ContainsKey(Current.ID) Then
+                        Dim CR As New CombinedArticle(InformationSourcePrefference.TecDoc)
+                        CR.SetItemInternal(Me.CatalogArtitcles(Current.ID))
+                        If CR.Priority < Me.PrefferedItemPriority Then
+                            Me.CountPreffered -= 1
+                        End If
+                    End If
+                Next
+            End If
             Me.CombineResult()
 
 
@@ -952,7 +964,7 @@ Namespace Catalogs
                                     Dim CR As New CombinedArticle(InformationSourcePrefference.TecDoc)
                                     With CR
                                         .SetItemInternal(Me.CatalogArtitcles(Current.ID))
-                                        .Source = ArticleSource.TecDOC
+                                        .Source = ArticleSource.Fulltext
                                     End With
 
                                     If CR.Priority >= Me.PrefferedItemPriority Then
@@ -991,7 +1003,7 @@ Namespace Catalogs
                                     Dim CR As New CombinedArticle(InformationSourcePrefference.TecDoc)
                                     With CR
                                         .SetItemInternal(Me.CatalogArtitcles(Current.ID))
-                                        .Source = ArticleSource.TecDOC
+                                        .Source = ArticleSource.Fulltext
                                     End With
                                     Me.TryAdd(CR.Key, CR)
 
@@ -1042,7 +1054,7 @@ Namespace Catalogs
                                     Dim CR As New CombinedArticle(InformationSourcePrefference.TecDoc)
                                     With CR
                                         .SetItemInternal(Me.CatalogArtitcles(Current.ID))
-                                        .Source = ArticleSource.TecDOC
+                                        .Source = ArticleSource.Fulltext
                                     End With
                                     Me.TryAdd(CR.Key, CR)
 
