@@ -22,8 +22,8 @@ Public Class CombinedArticleListCache(Of TList As CombinedArticleList)
                     Dim Oldest = CType(Nothing, TList)
 
                     ' We don't care if the automatism skims the first entry away that was just about to be deleted, as long as we do
-                    Cache(Cache.Keys(0)).Dispose()
-                    Cache.TryRemove(Cache.Keys(0), Oldest)
+                    Dim OldestKey = Cache.Keys(0)
+                    If Cache.TryRemove(OldestKey, Oldest) Then Oldest.Dispose()
                 End While
             End If
         End If
@@ -33,10 +33,11 @@ Public Class CombinedArticleListCache(Of TList As CombinedArticleList)
         If Cache.ContainsKey(KeyHash) Then Return True Else Return False
     End Function
     Public Shared Function Retrieve(KeyHash As Integer) As TList
-        If Cache.ContainsKey(KeyHash) Then
+        Dim Found As TList = Nothing
+        If Cache.TryGetValue(KeyHash, Found) Then
             ' Resets General criteria that a previous caller set on the shared list.
-            Cache(KeyHash).CriteriaFilter(CombinedArticleList.ItemsSource.General).ResetCriteria
-            Return Cache(KeyHash)
+            Found.CriteriaFilter(CombinedArticleList.ItemsSource.General).ResetCriteria
+            Return Found
         Else
             Return Nothing
         End If
