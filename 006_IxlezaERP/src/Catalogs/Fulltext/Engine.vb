@@ -200,6 +200,8 @@ Namespace Catalogs.Fulltext
 
                 Next
 
+                If lSql.Length = 0 Then Return New SearchResult(New Generic.List(Of Integer), LimitRecords, 0)
+
                 ' TOP is applied to the intersected IDs before the joins and WHERE below, so after
                 ' filtering fewer than LimitRecords rows can come back.
                 If LimitRecords > 0 Then
