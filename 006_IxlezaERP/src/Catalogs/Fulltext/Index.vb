@@ -233,7 +233,7 @@ Namespace Catalogs.Fulltext
 
                             End If
 
-                            If Words.Length = 0 Then Continue Do
+                            If Words.Length = 0 Then Continue For
 
 
                             For Each txtword As String In Words
@@ -786,17 +786,15 @@ Namespace Catalogs.Fulltext
 
         Private AsyncTrackType As RecordType = RecordType.CatalogueCard
 
+        Private ReadOnly TrackLock As New Object
+
         ''' <summary>
-        ''' Returns at once. The new thread reads the ID and type from the instance fields, and
+        ''' Returns at once. The new thread passes the ID and type to TrackChange, and
         ''' TrackChange logs any error there.
         ''' </summary>
         Public Sub TrackChangeAsync(ByVal ID As Integer, ByVal Type As RecordType)
 
-            Me.AsyncTrackID = ID
-
-            Me.AsyncTrackType = Type
-
-            Dim CT As New Thread(AddressOf Me.TrackChange)
+            Dim CT As New Thread(New ThreadStart(Sub() Me.TrackChange(ID, Type)))
 
             CT.Start()
 
@@ -805,14 +803,18 @@ Namespace Catalogs.Fulltext
 
         Public Sub TrackChange(ByVal ID As Integer, ByVal Type As RecordType)
 
-            AsyncTrackID = ID
+            SyncLock TrackLock
 
-            AsyncTrackType = Type
+                AsyncTrackID = ID
 
-            TrackChange()
+                AsyncTrackType = Type
 
-            ' Reset so that a later parameterless call does nothing.
-            AsyncTrackID = -1
+                TrackChange()
+
+                ' Reset so that a later parameterless call does nothing.
+                AsyncTrackID = -1
+
+            End SyncLock
 
         End Sub
 
@@ -860,8 +862,8 @@ Namespace Catalogs.Fulltext
 
             Try
 
-                ' Removes log rows whose IDRecord is not a level-1 product ID before they are
-                ' counted.
+                ' Removes log rows whose IDRecord is not a level-1 product ID, or for name rows
+                ' (IDType 2) not a name used by a level-1 product, before they are counted.
                 Me.MaintenanceRemoveLogInvalidItems()
 
                 ' TotalCount counts log rows, not products, so Cnt need not reach it. The report
@@ -922,7 +924,7 @@ Namespace Catalogs.Fulltext
 
                     Command.CommandTimeout = 600
 
-                    Command.CommandText = "DELETE GLOBAL_FullTextChangeTrack WHERE IDRecord not in (SELECT ID FROM SKLAD_Produkty WHERE ID_Level=1)"
+                    Command.CommandText = "DELETE GLOBAL_FullTextChangeTrack WHERE (IDType<>2 AND IDRecord not in (SELECT ID FROM SKLAD_Produkty WHERE ID_Level=1)) OR (IDType=2 AND IDRecord not in (SELECT ID_Nazev FROM SKLAD_Produkty WHERE ID_Level=1 AND ID_Nazev IS NOT NULL))"
 
                     Command.ExecuteNonQuery(ElvaLia.SQLClient.SQLCommand.CacheUsage.ClearCache)
 
@@ -1041,7 +1043,7 @@ Namespace Catalogs.Fulltext
 
                         Case Charsets.Cyrilic
 
-                            AlfaNumText = txtword.CyrilicToLatin()
+                            AlfaNumText = txtword
 
                     End Select
 
