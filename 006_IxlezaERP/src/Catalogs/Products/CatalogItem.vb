@@ -358,10 +358,9 @@ Namespace Catalogs.Products
         ''' </summary>
         Public Overrides Property Price As Price
             Get
-                ' The default rule never returns Nothing, so this always reads the variant's
-                ' price, and an item without variants reads the price of a new
-                ' CatalogItemProduct(-1).
-                If Me.ProductPriorized IsNot Nothing Then
+                ' An item with variants reads the prioritised variant's price, and an item
+                ' without variants reads the base price.
+                If Me.Products.Count > 0 Then
                     Return Me.ProductPriorized.Price
                 End If
 
@@ -369,7 +368,8 @@ Namespace Catalogs.Products
             End Get
             Set(value As Price)
                 ' The value assigned here goes to the base, while the getter reads from
-                ' ProductPriorized, so reading Price back does not return what was set.
+                ' ProductPriorized when variants exist, so then reading Price back does not
+                ' return what was set.
                 MyBase.Price = value
             End Set
         End Property
@@ -789,12 +789,11 @@ Namespace Catalogs.Products
         ''' <param name="IDSkupina">ID položky</param>
         Public Shared ReadOnly Property HasBonusPurchasePriceSetting(ByVal IDSkupina As Int32) As Boolean
             Get
-                ' CInt rounds half to even, so 0.4 and 0.5 points become 0 and the result is
-                ' False. 1.5 points become 2.
-                Dim P As Int32 = CInt(CatalogItem.BonusOutPoints(IDSkupina))
+                ' Fractional points are kept, so 0.5 points with a positive price give True.
+                Dim P As Double = CatalogItem.BonusOutPoints(IDSkupina)
                 Dim C As Double = CatalogItem.BonusOutPrice(IDSkupina)
 
-                If P > 0 And C > 0.0 Then Return True
+                If P > 0.0 And C > 0.0 Then Return True
                 Return False
             End Get
         End Property
