@@ -284,8 +284,8 @@ Public MustInherit Class CatalogItemBase
 	End Function
 
 	''' <summary>
-	''' The getter reads the row whose ID comes from CatalogItemProduct.IDCatalogItem(ID), while the
-	''' setter writes the row with ID as given.
+	''' The getter and the setter both use the row whose ID comes from
+	''' CatalogItemProduct.IDCatalogItem(ID).
 	''' </summary>
 	Public Shared Property MultipleOrderQuantity(ID As Integer) As Double
 		Get
@@ -305,7 +305,7 @@ Public MustInherit Class CatalogItemBase
 		End Get
 		Set(value As Double)
 			Using CMD As New SQLCommand
-				CMD.CommandText = "UPDATE SKLAD_Produkty SET MinOrderMJ=" & CMD.AddParameter("MinOrderMJ", SqlDbType.Decimal, value) & " where ID=" & ID
+				CMD.CommandText = "UPDATE SKLAD_Produkty SET MinOrderMJ=" & CMD.AddParameter("MinOrderMJ", SqlDbType.Decimal, value) & " where ID=" & CatalogItemProduct.IDCatalogItem(ID)
 				CMD.ExecuteNonQuery()
 			End Using
 		End Set
@@ -326,7 +326,7 @@ Public MustInherit Class CatalogItemBase
     ''' </summary>
     Public Function ToAPI(ByRef Result As Core.API.Catalogs.CatalogItem) As Core.API.Catalogs.CatalogItem
 
-        ' Any exception is only logged, so the caller gets Result filled up to the failing step.
+        ' Any exception is logged and passed on to the caller.
         Try
             Select Case Type
                 Case CatalogItemTypes.Goods
@@ -492,6 +492,7 @@ Public MustInherit Class CatalogItemBase
 
         Catch ex As Exception
             Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod())
+            Throw
         End Try
 
         Return Result
