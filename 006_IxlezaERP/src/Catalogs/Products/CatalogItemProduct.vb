@@ -228,8 +228,8 @@ Namespace Catalogs.Products
                         ' The insert runs only when no level-2 row exists yet for this group and
                         ' supplier, so an existing variant is reused and its ID returned. The new
                         ' ID is the current maximum ID plus 1.
-                        comm.CommandText = "DECLARE @ID int ; " &
-                        "SET @ID = isnull((SELECT Max(ID) FROM SKLAD_Produkty),0)  + 1 " &
+                        comm.CommandText = "SET XACT_ABORT ON ; BEGIN TRAN ; DECLARE @ID int ; " &
+                        "SET @ID = isnull((SELECT Max(ID) FROM SKLAD_Produkty WITH (UPDLOCK, HOLDLOCK)),0)  + 1 " &
                         "IF NOT EXISTS (SELECT isnull(ID,-1) from SKLAD_Produkty WHERE ID_Level=2 AND ID_Parent=" & IDSkupina & " AND ID_Dodavatel=" & IDDodavatel & ") " &
                         "BEGIN " &
                         vbTab & vbTab & "INSERT INTO SKLAD_Produkty (ID) SELECT @ID " &
@@ -244,7 +244,7 @@ Namespace Catalogs.Products
                         vbTab & vbTab & vbTab & vbTab & vbTab & "Kod_Zbozi='" & prefix & "' + right(replicate('" & "".PadLeft(cc, "0"c) & "', " & cc & ") + convert(nvarchar(12), ID), " & cc & ") " &
                         "WHERE" &
                         vbTab & vbTab & vbTab & vbTab & "ID=@ID " &
-                        " END" &
+                        " END COMMIT TRAN SET XACT_ABORT OFF " &
                         vbTab & vbTab & "SELECT" &
                         vbTab & vbTab & "isnull(ID,-1) from SKLAD_Produkty WHERE ID_Level=2 AND ID_Parent=" & IDSkupina & " AND ID_Dodavatel=" & IDDodavatel
                         Dim IDProduktu As Integer = comm.ExecuteScalar(50).ToString.ToInt32(-1)
