@@ -277,7 +277,7 @@ Namespace Catalogs.Products
         Public Property GetCatalogItemAvailabilityProduction As Boolean = True
         <DefaultValue(False)>
         Public Property GetCatalogItemBonusInfo As Boolean = False
-        <DefaultValue(False)>
+        <DefaultValue(True)>
         Public Property GetCatalogItemConditions As Boolean = True
 
 #End Region
