@@ -61,9 +61,10 @@ Namespace Catalogs.Products
                     Loop
                 End Using
             Catch ex As Exception
-                ' Errors are logged and swallowed, so a failure mid-read can leave the list partly
-                ' filled.
+                ' Errors are logged and passed on to the caller, since a failure mid-read can leave
+                ' the list partly filled.
                 Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
+                Throw
             End Try
         End Sub
 
