@@ -81,16 +81,18 @@ Namespace Catalogs.Products.DeliveryTimes
                     'vypocet nepracovnich dni pokud jsou otevrena v nepracajici dny
                     If SupplierDeliveryTimes.NonBussinesDaysExtendDelivery Then
                         If delta.TotalDays > 0 Then
-                            ' Days 0 through CInt(TotalDays) are checked, both ends inclusive, and
-                            ' each invalid weekday adds one day. Example: threshold Friday 10:00
-                            ' and 2 days transit give Sunday 10:00. Saturday and Sunday are
-                            ' invalid, so the result is Tuesday 10:00. CInt rounds, so 1 day 12
-                            ' hours is checked as 2 days.
-                            For i As Integer = 0 To CInt(delta.TotalDays)
-                                If Not ValidDaysOfWeek.Contains(nearestDayByTreshold.AddDays(i).DayOfWeek) Then
+                            ' Each calendar day after the threshold up to the delivery date is
+                            ' checked, including days already added, and each invalid weekday adds
+                            ' one day. Example: threshold Friday 10:00 and 2 days transit give
+                            ' Sunday 10:00. Saturday and Sunday are invalid, so the result is
+                            ' Tuesday 10:00. Partial days are counted by calendar date.
+                            Dim checkedDay As Date = nearestDayByTreshold.Date.AddDays(1)
+                            While checkedDay <= deliveryDate.Date
+                                If Not ValidDaysOfWeek.Contains(checkedDay.DayOfWeek) Then
                                     deliveryDate = deliveryDate.AddDays(1)
                                 End If
-                            Next
+                                checkedDay = checkedDay.AddDays(1)
+                            End While
                         End If
                     End If
 
