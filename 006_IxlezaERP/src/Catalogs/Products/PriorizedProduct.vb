@@ -133,7 +133,8 @@ Namespace Catalogs.Products
                     Command.CommandText = Query
                     Reader = Command.ExecuteReader
                     While Reader.Read
-                        ' The group key is the product's ID_Parent.
+                        ' The group key is the product's ID_Parent; rows without one are skipped.
+                        If (Reader("ID_Skupina") Is DBNull.Value) Then Continue While
                         Dim PriorizedProduct As PriorizedProduct = New PriorizedProduct(CInt(Reader("ID_Skupina")))
                         If (Reader("ID") IsNot DBNull.Value) Then
                             With PriorizedProduct
