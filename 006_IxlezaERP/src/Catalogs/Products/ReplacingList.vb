@@ -146,7 +146,7 @@ Namespace Catalogs.Products
                                     If (Command.ReadInt32("ID_Nahrada", -1) > 0 And Command.ReadInt32("ID_Nahrada", -1) <> subitem) Then
                                         value = Command.ReadInt32("ID_Nahrada", -1)
                                     End If
-                                    If (value > 0) Then
+                                    If (value > 0 And value <> IDCatalogItem) Then
                                         If (Not ListCatalogSubitems.Contains(value)) Then
                                             ListCatalogSubitems.Add(value)
                                         End If
