@@ -45,6 +45,7 @@ Namespace Catalogs.Products
                     Next
                     If prhaseList.Count > 0 Then
                         _PhraseTrimmed = prhaseList(0)
+                        _PhraseExact = _PhraseTrimmed.Replace(" ", "")
                     End If
                 End If
 
@@ -97,6 +98,7 @@ Namespace Catalogs.Products
                     c += vbCrLf + "        ) DTBL "
                     c += vbCrLf + "WHERE   ID != -1 "
                     If Me.Options.ExcludeOverPriority > -1 Then c += " And Priority >=" & Me.Options.ExcludeOverPriority
+                    If Me.Options.ExcludeOverQuality > -1 Then c += " And Quality >=" & cmd.AddParameter("ExcludeOverQuality", SqlDbType.Int, Me.Options.ExcludeOverQuality)
                     If Me.Options.ExludeHidden Then c += " And EshopHidden=0 "
 
 
