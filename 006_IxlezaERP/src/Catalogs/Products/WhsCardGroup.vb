@@ -30,7 +30,7 @@ Namespace Catalogs.Products
 							' A negative available quantity is stored as 0 rather than skipped, so
 							' every card with stock stays in the list.
 							If cmd.Reader("MJ_FIFO").ToString.ToDouble >= 0 Then
-								rtnsl.Add(cmd.Reader("ID").ToString.ToInt32(-1), CType(cmd.Reader("MJ_FIFO").ToString.ToInt32, Double))
+								rtnsl.Add(cmd.Reader("ID").ToString.ToInt32(-1), cmd.Reader("MJ_FIFO").ToString.ToDouble)
 							Else
 								rtnsl.Add(cmd.Reader("ID").ToString.ToInt32, 0) '0 - toto jsou ty karty, u kterych se MJFIFO rovna 0
 							End If
@@ -107,8 +107,13 @@ GROUP BY		SKLAD_Produkty.ID_Parent
 HAVING			SKLAD_Produkty.ID_Parent=" & IDSkupina
 						End If
 						rtn.MJSkladem = cmd.ScalarDouble
-						' Reservations are read with IDSklad in both branches.
-						rtn.MJRezervace = MJRezervace(IDSkupina, IDSklad)
+						' Reservations cover the same warehouses as the stock sum.
+						If VsechnySklady Then
+							cmd.CommandText = "SELECT isnull(SUM(isnull(SKLAD_Karty.MJ_Rezervace,0)),0) FROM SKLAD_Karty with (nolock) INNER JOIN SKLAD_Produkty with (nolock) ON SKLAD_Karty.ID_Produkt = SKLAD_Produkty.ID WHERE SKLAD_Produkty.ID_Parent=" & cmd.AddParameter("IDSkupina", SqlDbType.Int, IDSkupina) & " And SKLAD_Produkty.ID_Level=2"
+							rtn.MJRezervace = cmd.ScalarDouble
+						Else
+							rtn.MJRezervace = MJRezervace(IDSkupina, IDSklad)
+						End If
 						' Available is stock minus reservations: 12 on stock with 5 reserved gives
 						' 7.
 						rtn.MJDispozice = rtn.MJSkladem - rtn.MJRezervace
@@ -150,7 +155,7 @@ HAVING			SKLAD_Produkty.ID_Parent=" & IDSkupina
 						' ID plus 1, or 1 if the table is empty, and only MJ_Min is set. On
 						' update, the CASE compares against the old MJ_Min, so the date and user
 						' change only when the value really changes.
-						cmd.CommandText = "IF Not EXISTS (SELECT ID FROM SKLAD_Produkty_MinMax with (nolock) WHERE ID_Sklad=" & IDSklad & " And ID_Skupina=" & IDSkupina & ") " &
+						cmd.CommandText = "SET XACT_ABORT ON; BEGIN TRAN; IF Not EXISTS (SELECT ID FROM SKLAD_Produkty_MinMax with (tablockx, holdlock) WHERE ID_Sklad=" & IDSklad & " And ID_Skupina=" & IDSkupina & ") " &
 																			"BEGIN " &
 																			"             INSERT INTO SKLAD_Produkty_MinMax (ID,ID_Skupina, ID_Sklad,MJ_Min,ModifiedDate,ModifiedIDUser) " &
 																			"            SELECT      isnull((SELECT Max(ID) FROM SKLAD_Produkty_MinMax with (nolock)),0) +1 ," & IDSkupina & ", " & IDSklad & ", " & value.ToSQLFormat & ",GetDate()," & Session.Info.User.ID &
@@ -162,12 +167,12 @@ HAVING			SKLAD_Produkty.ID_Parent=" & IDSkupina
 																			"					ModifiedDate = (CASE WHEN MJ_Min <> " & value.ToSQLFormat & " THEN GetDate() ELSE ModifiedDate END) , " &
 																			"					ModifiedIDUser = (CASE WHEN MJ_Min <> " & value.ToSQLFormat & " THEN " & Session.Info.User.ID & " ELSE ModifiedIDUser END) " &
 																			"WHERE		ID_Sklad=" & IDSklad & " And ID_Skupina=" & IDSkupina &
-																			" END "
+																			" END; COMMIT TRAN; "
 						cmd.ExecuteNonQuery()
 					Catch ex As Exception
-						' Errors are logged and not rethrown, so a failed save gives the caller no
-						' sign.
+						' Errors are logged and rethrown to the caller.
 						Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
+						Throw
 					End Try
 				End Using
 			End Set
@@ -191,7 +196,7 @@ HAVING			SKLAD_Produkty.ID_Parent=" & IDSkupina
 					Try
 						' Same upsert as Minimum, but for MJ_Max; a newly inserted row sets only
 						' MJ_Max.
-						cmd.CommandText = "IF Not EXISTS (SELECT ID FROM SKLAD_Produkty_MinMax with (nolock) WHERE ID_Sklad=" & IDSklad & " And ID_Skupina=" & IDSkupina & ") " & _
+						cmd.CommandText = "SET XACT_ABORT ON; BEGIN TRAN; IF Not EXISTS (SELECT ID FROM SKLAD_Produkty_MinMax with (tablockx, holdlock) WHERE ID_Sklad=" & IDSklad & " And ID_Skupina=" & IDSkupina & ") " & _
 																			"BEGIN " & _
 																			"             INSERT INTO SKLAD_Produkty_MinMax (ID,ID_Skupina, ID_Sklad,MJ_Max,ModifiedDate,ModifiedIDUser) " & _
 																			"            SELECT      isnull((SELECT Max(ID) FROM SKLAD_Produkty_MinMax with (nolock)),0) +1 ," & IDSkupina & ", " & IDSklad & ", " & value.ToSQLFormat & ",GetDate()," & Session.Info.User.ID & _
@@ -203,7 +208,7 @@ HAVING			SKLAD_Produkty.ID_Parent=" & IDSkupina
 																			"					ModifiedDate = (CASE WHEN MJ_Max <> " & value.ToSQLFormat & " THEN GetDate() ELSE ModifiedDate END) , " & _
 																			"					ModifiedIDUser = (CASE WHEN MJ_Max <> " & value.ToSQLFormat & " THEN " & Session.Info.User.ID & " ELSE ModifiedIDUser END) " & _
 																			"WHERE		ID_Sklad=" & IDSklad & " And ID_Skupina=" & IDSkupina & _
-																			" END "
+																			" END; COMMIT TRAN; "
 
 						cmd.ExecuteNonQuery()
 					Catch ex As Exception
