@@ -40,12 +40,14 @@ Namespace Catalogs.TecDoc
                     End If
                 Next
 
-                SQL.CommandText = "SELECT ManufacturerID FROM SHOP_TecDoc_PrefferedManufacturers with (nolock) WHERE TecDocVehicleType='" & Options.Target.ToString & "' and  CustomerID=" & Options.IDCustomer
-                For Each ID In SQL.ExecuteList("ManufacturerID")
-                    If Me.ContainsKey(ID) Then
-                        Me(ID).Favoring = ManufacturerFavoring.Customer
-                    End If
-                Next
+                If Options.IDCustomer <> -1 Then
+                    SQL.CommandText = "SELECT ManufacturerID FROM SHOP_TecDoc_PrefferedManufacturers with (nolock) WHERE TecDocVehicleType='" & Options.Target.ToString & "' and  CustomerID=" & Options.IDCustomer
+                    For Each ID In SQL.ExecuteList("ManufacturerID")
+                        If Me.ContainsKey(ID) Then
+                            Me(ID).Favoring = ManufacturerFavoring.Customer
+                        End If
+                    Next
+                End If
 
             End Using
 
