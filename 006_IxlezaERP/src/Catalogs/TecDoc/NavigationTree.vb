@@ -187,8 +187,8 @@ Namespace Catalogs.TecDoc
                             If c.ReadDouble("ImageSize") > 0 Then
                                 m = c.ReadImage("ImageData")
                             Else
-                                Using md As New System.IO.MemoryStream(My.Resources.noiamge)
-                                    m = Image.FromStream(md)
+                                Using md As New System.IO.MemoryStream(My.Resources.noiamge), placeholder As Image = Image.FromStream(md)
+                                    m = New Bitmap(placeholder)
                                 End Using
                             End If
                             sc = New Vehicles.NavigationTreeShortcut(Me, c.ReadInt32("ID", -1), c.ReadString("Name"), c.ReadString("Description"), m)
