@@ -27,8 +27,9 @@ Public Class FtpClientClass
             iPasssiveMode = PassiveMode
             iHostname = Hostname
             iPort = Port
+            If iHostname.ToLower().StartsWith("ftp://") Then iHostname = iHostname.Substring(6)
             iHostname = iHostname.Replace("/", "")
-            If iHostname.ToLower().StartsWith("ftp:") = False Then iHostname = "ftp://" & iHostname & ":" & iPort
+            iHostname = "ftp://" & iHostname & ":" & iPort
             ' Nothing becomes an empty string; surrounding whitespace is trimmed.
             iUsername = If(Username, "").ToString.Trim
             iPassword = If(Password, "").ToString.Trim
@@ -97,13 +98,13 @@ Public Class FtpClientClass
     ''' <param name="LocalFilePath">Local file path to be saved to.</param>
     ''' <param name="RemoteFilePath">FTP file path that should be downloaded.</param>
     Public Sub DownloadFile(ByVal LocalFilePath As String, ByVal RemoteFilePath As String)
-        ' Passive mode is not set here, so NXWebClient's default of True applies whatever the
-        ' constructor received. Errors reach the caller.
+        ' Uses the constructor's passive setting. Errors reach the caller.
         Try
             Dim SaveTo As String = LocalFilePath
             RemoteFilePath = FixPath(RemoteFilePath)
             Dim FTP As String = iHostname & RemoteFilePath
             Using webClient As New NXWebClient
+                webClient.UsePassive = iPasssiveMode
                 webClient.Credentials = New NetworkCredential(iUsername, iPassword)
                 webClient.DownloadFile(FTP, SaveTo)
             End Using
@@ -120,7 +121,8 @@ Public Class FtpClientClass
         ' Lists the root directory. Any failure is reported as CommandSyntaxError, so that value
         ' means "failed", not only a syntax error.
         Try
-            Dim request As WebRequest = WebRequest.Create(iHostname)
+            Dim request As FtpWebRequest = DirectCast(WebRequest.Create(iHostname), FtpWebRequest)
+            request.UsePassive = iPasssiveMode
             request.Method = WebRequestMethods.Ftp.ListDirectoryDetails
             request.Credentials = New NetworkCredential(iUsername, iPassword)
             Using resp As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
@@ -204,19 +206,21 @@ Public Class FtpClientClass
             request.UsePassive = iPasssiveMode
             request.Credentials = New NetworkCredential(iUsername, iPassword)
             request.Method = WebRequestMethods.Ftp.ListDirectory
-            Dim response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
-            Dim reader As New StreamReader(response.GetResponseStream())
-            Dim tmplines As New List(Of String)
-            Dim line As String = reader.ReadLine()
-            ' Reading stops at the end of the stream or at the first blank line.
-            Do While (Not String.IsNullOrEmpty(line))
-                Dim lineParts As String() = line.Split("/"c)
-                line = lineParts(lineParts.Count - 1)
-                tmplines.Add(line)
-                line = reader.ReadLine()
-            Loop
-            reader.Close()
-            Return tmplines
+            Using response As FtpWebResponse = DirectCast(request.GetResponse(), FtpWebResponse)
+                Using reader As New StreamReader(response.GetResponseStream())
+                    Dim tmplines As New List(Of String)
+                    Dim line As String = reader.ReadLine()
+                    ' Reading stops at the end of the stream or at the first blank line.
+                    Do While (Not String.IsNullOrEmpty(line))
+                        Dim lineParts As String() = line.Split("/"c)
+                        line = lineParts(lineParts.Count - 1)
+                        tmplines.Add(line)
+                        line = reader.ReadLine()
+                    Loop
+                    reader.Close()
+                    Return tmplines
+                End Using
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
