@@ -33,7 +33,7 @@ Public Class OpenVoxDirect
             ' trimmed and URL-encoded.
             Dim requ As System.Net.WebRequest = System.Net.WebRequest.Create(Config.Configuration(Of OpenVoxGSMGatewy).O.APIHTTPUrl & "/sendsms?username=" & HttpUtility.UrlEncode(Config.Configuration(Of OpenVoxGSMGatewy).O.APISMSLogin.Trim) & "&password=" & HttpUtility.UrlEncode(Config.Configuration(Of OpenVoxGSMGatewy).O.APISMSPassword.Trim) & "&phonenumber=" & HttpUtility.UrlEncode(msg.Phone.Trim) & "&message=" & HttpUtility.UrlEncode(msg.Text.Trim) & "&report=NO" & AddParam.Trim)
             ' The response body is not read: any response that does not throw counts as Sent.
-            requ.GetResponse()
+            requ.GetResponse().Close()
             response.StatusCode = NS.SMSGateResponseCode.Sent
         Catch ex As Exception
             response.StatusCode = NS.SMSGateResponseCode.ServiceError
