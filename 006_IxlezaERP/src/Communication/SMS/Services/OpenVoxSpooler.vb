@@ -17,8 +17,8 @@ Namespace Communication.SMS.Services
                 SaveSMSToSpooler(msg.Phone.Trim, msg.Text.Trim, OpenVoxParams)
 
                 With response
-                    ' Database failures are caught and logged inside SaveSMSToSpooler and never
-                    ' reach this Catch, so Submitted is returned even when the insert fails.
+                    ' Database failures are logged inside SaveSMSToSpooler and rethrown to the
+                    ' Catch below, so Submitted is returned only when the insert succeeds.
                     .StatusCode = Ixleza.ElvaLia.Communication.SMSGateResponseCode.Submitted
                 End With
             Catch ex As Exception
@@ -32,7 +32,7 @@ Namespace Communication.SMS.Services
         End Function
 
         ''' <summary>
-        ''' Exceptions are logged and never rethrown, so callers cannot tell a failed insert from a
+        ''' Exceptions are logged and rethrown, so callers can tell a failed insert from a
         ''' stored one.
         ''' </summary>
         Private Sub SaveSMSToSpooler(Recipients As String, Message As String, OpenVoxParams As String)
@@ -50,6 +50,7 @@ Namespace Communication.SMS.Services
                 Beacon.Controler.UIPublic.AddEvent(Beacon.Events.OpenVoxSMSSpooled)
             Catch ex As Exception
                 Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+                Throw
             End Try
         End Sub
 
