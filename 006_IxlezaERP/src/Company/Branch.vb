@@ -155,7 +155,7 @@ Namespace Company
 					End Using
 				Catch ex As Exception
 					Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
-					Return False
+					Return ""
 				End Try
 			End Get
 		End Property
@@ -338,7 +338,7 @@ Namespace Company
 		Public Shared ReadOnly Property BankAccountIDForCashOnDelivery(SystemBranchID As Integer, CurrencyCode As String) As Integer
 			Get
 				Try
-					Dim Cmd As ElvaLia.SQLClient.SQLCommand = New ElvaLia.SQLClient.SQLCommand
+					Using Cmd As ElvaLia.SQLClient.SQLCommand = New ElvaLia.SQLClient.SQLCommand
 					Cmd.CommandText = " 
 	SELECT		TOP 1 GLOBAL_BankovniUcty.ID 
 	FROM		GLOBAL_BankovniUcty		WITH (NOLOCK) 
@@ -348,6 +348,7 @@ Namespace Company
 			AND Je_Platny = 1 
 			AND UPPER(Val_2) = " & Cmd.AddParameter("CurrencyCode", SqlDbType.NVarChar, CurrencyCode.Trim.ToUpper) & " "
 					Return Cmd.ScalarInt32
+					End Using
 				Catch ex As Exception
 					Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
 					Return -1
