@@ -82,12 +82,13 @@ Namespace Company
 			Set(value As Integer)
 				Try
 					' With no WHERE clause, every row in the table gets the new value. Failures
-					' are only logged, so the caller gets no sign of them.
+					' are logged and then passed on to the caller.
 					Using shc As New SQLCommand("UPDATE GLOBAL_SidloFirmy SET ADR_IDStat=" & value)
 						shc.ExecuteNonQuery()
 					End Using
 				Catch ex As Exception
 					Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+					Throw
 				End Try
 			End Set
 		End Property
