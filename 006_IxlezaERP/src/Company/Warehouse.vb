@@ -31,11 +31,13 @@ Namespace Company
         ''' </summary>
         Public Shared Sub PovolitPristupStrediska(ByVal IDSklad As Integer, ByVal IDStredisko As Integer)
             Try
-                Using cmd As SQLCommand = New SQLCommand("UPDATE PROVOZOVNY_Strediska_Sklady SET ID_Stredisko=" & IDStredisko & ", ID_Sklad=" & IDSklad & " WHERE ID=" & Database.Table.AddRow("PROVOZOVNY_Strediska_Sklady"))
-                    ' The link row is written only when this branch/warehouse pair is not linked
-                    ' yet, so the pair is not recorded twice.
-                    If MaPristupStredisko(IDStredisko, IDSklad) = False Then cmd.ExecuteNonQuery()
-                End Using
+                ' The link row is written only when this branch/warehouse pair is not linked
+                ' yet, so the pair is not recorded twice.
+                If MaPristupStredisko(IDStredisko, IDSklad) = False Then
+                    Using cmd As SQLCommand = New SQLCommand("UPDATE PROVOZOVNY_Strediska_Sklady SET ID_Stredisko=" & IDStredisko & ", ID_Sklad=" & IDSklad & " WHERE ID=" & Database.Table.AddRow("PROVOZOVNY_Strediska_Sklady"))
+                        cmd.ExecuteNonQuery()
+                    End Using
+                End If
             Catch ex As Exception
                 Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
             End Try
