@@ -35,6 +35,9 @@ Namespace Company
 
 
 					.Append("WHERE      ID_Level=1 ")
+					If (Options.IDWarehouses IsNot Nothing AndAlso Options.IDWarehouses.Count > 0) Then
+						.Append("       AND PROVOZOVNY_CIS_Sklady.ID in (" & String.Join(",", Options.IDWarehouses.Select(Function(id, i) Command.AddParameter("IDWarehouse" & i, SqlDbType.Int, id))) & ") ")
+					End If
 					.Append("ORDER BY   Number ")
 					Command.CommandText = .Text
 				End With
