@@ -166,8 +166,9 @@ Public MustInherit Class ConfigurationRepository
                 Dim R As SqlDataReader = Nothing
 
 
-                ' The global cache is cleared before reading. If a query fails, the error is only
-                ' logged and Loaded is not set by this call.
+                ' Loaded is reset and the global cache is cleared before reading. If a query fails,
+                ' the error is only logged and Loaded stays False.
+                Loaded = False
                 AllPropertiesList.Clear()
 
                 ' Rows with a NULL branch count as global because of the isnull(...,-1).
@@ -846,7 +847,7 @@ Jump:
     ''' Replaces every stored item for this SET_ID and branch: all rows are deleted, then only the
     ''' non-inherited items are inserted. Passing Nothing just deletes them. Deletes and inserts are
     ''' separate statements, so a failed insert leaves the earlier deletes in place; the error is
-    ''' only logged.
+    ''' logged and rethrown.
     ''' </summary>
     Public Shared Sub SetValueFile(ID As Long, File As File, IDBranch As Int32)
         Try
@@ -903,6 +904,7 @@ Jump:
             End Using
         Catch ex As Exception
             Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod())
+            Throw
         End Try
     End Sub
 
@@ -989,6 +991,7 @@ Jump:
             End Using
         Catch ex As Exception
             Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod())
+            Throw
         End Try
     End Sub
 
@@ -1002,7 +1005,8 @@ Jump:
         Return CStr(GetValue(ID, DefaultVal))
     End Function
     Protected Function GetValueNString(ID As Long, Optional DefaultVal As String = "") As String
-        Return CStr(GetValueN(ID))
+        Dim S As String = CStr(GetValueN(ID))
+        Return If(String.IsNullOrEmpty(S), DefaultVal, S)
     End Function
     Protected Function GetValueDouble(ID As Long, Optional DefaultVal As Double = 0) As Double
         Return Utils.Numeric.ToDouble(GetValue(ID, DefaultVal))
