@@ -98,6 +98,7 @@ Public MustInherit Class ExtendedConfiguration
                 Cmd.CommandText = "SELECT PropertyName, isnull(SET_VALUE,'') as SET_VALUE, SET_VALUE_N  From EXTENSION_Settings with (nolock) WHERE PropertyName is not null AND ClassName='" & Replace(Key, "'", "''") & "' "
                 Dim rec As Microsoft.Data.SqlClient.SqlDataReader = Cmd.ExecuteReader
                 Do While rec.Read
+                    SyncLock AllPropertiesList
                     If AllPropertiesList.ContainsKey(rec("PropertyName")) Then
                         With AllPropertiesList(rec("PropertyName"))
                             .Modified = False
@@ -107,6 +108,7 @@ Public MustInherit Class ExtendedConfiguration
                     Else
                         AllPropertiesList.Add(rec("PropertyName"), New StoredValue(rec("PropertyName"), rec("SET_VALUE"), rec("SET_VALUE_N").ToString().Trim()))
                     End If
+                    End SyncLock
                 Loop
                 rec.Close()
             End Using
@@ -148,6 +150,7 @@ Public MustInherit Class ExtendedConfiguration
         Try
             Using Cmd As New ElvaLia.SQLClient.SQLCommand
                 Dim Index As Integer = 0
+                SyncLock AllPropertiesList
                 For Each Prop In AllPropertiesList.Keys
                     If AllPropertiesList(Prop).Modified Or (ModifiedOnly = False) Then
                         ' Inserts the row for this ClassName and PropertyName if it is missing,
@@ -160,6 +163,7 @@ Public MustInherit Class ExtendedConfiguration
                     RaiseEvent ConfigurationSaving(AllPropertiesList.Count, Index)
                     Index += 1
                 Next
+                End SyncLock
             End Using
         Catch ex As Exception
 
@@ -175,49 +179,59 @@ Public MustInherit Class ExtendedConfiguration
     ''' Every setter marks the entry Modified so a ModifiedOnly save writes it.
     ''' </summary>
     Public Sub SetValueInteger(ByVal Val As Integer, <CallerMemberName> Optional ByVal PropertyName As String = "")
-        If AllPropertiesList.ContainsKey(PropertyName) Then
-            AllPropertiesList(PropertyName).Value = Val.ToString()
-        Else
-            AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, Val.ToString(), ""))
-        End If
-        AllPropertiesList(PropertyName).Modified = True
+        SyncLock AllPropertiesList
+            If AllPropertiesList.ContainsKey(PropertyName) Then
+                AllPropertiesList(PropertyName).Value = Val.ToString()
+            Else
+                AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, Val.ToString(), ""))
+            End If
+            AllPropertiesList(PropertyName).Modified = True
+        End SyncLock
     End Sub
     Public Sub SetValueBoolean(ByVal Val As Boolean, <CallerMemberName> Optional ByVal PropertyName As String = "")
-        If AllPropertiesList.ContainsKey(PropertyName) Then
-            ' Flags are stored as 1 or 0; GetValueBoolean treats only 1 as True.
-            AllPropertiesList(PropertyName).Value = If(Val, 1, 0)
-        Else
-            AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, If(Val, 1, 0), ""))
-        End If
-        AllPropertiesList(PropertyName).Modified = True
+        SyncLock AllPropertiesList
+            If AllPropertiesList.ContainsKey(PropertyName) Then
+                ' Flags are stored as 1 or 0; GetValueBoolean treats only 1 as True.
+                AllPropertiesList(PropertyName).Value = If(Val, 1, 0)
+            Else
+                AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, If(Val, 1, 0), ""))
+            End If
+            AllPropertiesList(PropertyName).Modified = True
+        End SyncLock
     End Sub
     Public Sub SetValueString(ByVal Val As String, <CallerMemberName> Optional ByVal PropertyName As String = "")
-        If AllPropertiesList.ContainsKey(PropertyName) Then
-            AllPropertiesList(PropertyName).Value = Val
-        Else
-            AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, Val, ""))
-        End If
-        AllPropertiesList(PropertyName).Modified = True
+        SyncLock AllPropertiesList
+            If AllPropertiesList.ContainsKey(PropertyName) Then
+                AllPropertiesList(PropertyName).Value = Val
+            Else
+                AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, Val, ""))
+            End If
+            AllPropertiesList(PropertyName).Modified = True
+        End SyncLock
     End Sub
 
     ''' <summary>
     ''' Long text goes into ValueN. A new entry gets an empty Value.
     ''' </summary>
     Public Sub SetValueLongString(ByVal Val As String, <CallerMemberName> Optional ByVal PropertyName As String = "")
-        If AllPropertiesList.ContainsKey(PropertyName) Then
-            AllPropertiesList(PropertyName).ValueN = Val
-        Else
-            AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, "", Val))
-        End If
-        AllPropertiesList(PropertyName).Modified = True
+        SyncLock AllPropertiesList
+            If AllPropertiesList.ContainsKey(PropertyName) Then
+                AllPropertiesList(PropertyName).ValueN = Val
+            Else
+                AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, "", Val))
+            End If
+            AllPropertiesList(PropertyName).Modified = True
+        End SyncLock
     End Sub
     Public Sub SetValueDouble(ByVal Val As Double, <CallerMemberName> Optional ByVal PropertyName As String = "")
-        If AllPropertiesList.ContainsKey(PropertyName) Then
-            AllPropertiesList(PropertyName).Value = Val.ToString()
-        Else
-            AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, Val.ToString(), ""))
-        End If
-        AllPropertiesList(PropertyName).Modified = True
+        SyncLock AllPropertiesList
+            If AllPropertiesList.ContainsKey(PropertyName) Then
+                AllPropertiesList(PropertyName).Value = Val.ToString()
+            Else
+                AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, Val.ToString(), ""))
+            End If
+            AllPropertiesList(PropertyName).Modified = True
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Dates are stored as text in the SQL pattern so that GetValueDate can parse them back with
@@ -227,12 +241,14 @@ Public MustInherit Class ExtendedConfiguration
         Dim x = ElvaLia.Culture.DateTime.ToDate(Val)
         Dim v As String = x.ToString(ElvaLia.SQLClient.Utils.DateTime.SQLPattern)
 
-        If AllPropertiesList.ContainsKey(PropertyName) Then
-            AllPropertiesList(PropertyName).Value = v
-        Else
-            AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, v, ""))
-        End If
-        AllPropertiesList(PropertyName).Modified = True
+        SyncLock AllPropertiesList
+            If AllPropertiesList.ContainsKey(PropertyName) Then
+                AllPropertiesList(PropertyName).Value = v
+            Else
+                AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, v, ""))
+            End If
+            AllPropertiesList(PropertyName).Modified = True
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -250,12 +266,14 @@ Public MustInherit Class ExtendedConfiguration
                 End If
             End If
         Next
-        If AllPropertiesList.ContainsKey(PropertyName) Then
-            AllPropertiesList(PropertyName).ValueN = sRet
-        Else
-            AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, "", sRet))
-        End If
-        AllPropertiesList(PropertyName).Modified = True
+        SyncLock AllPropertiesList
+            If AllPropertiesList.ContainsKey(PropertyName) Then
+                AllPropertiesList(PropertyName).ValueN = sRet
+            Else
+                AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, "", sRet))
+            End If
+            AllPropertiesList(PropertyName).Modified = True
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Joined with "|", e.g. {1, 2, 3} becomes "1|2|3". An empty list is stored as an empty string.
@@ -269,12 +287,14 @@ Public MustInherit Class ExtendedConfiguration
                 sRet &= "|" & sRep
             End If
         Next
-        If AllPropertiesList.ContainsKey(PropertyName) Then
-            AllPropertiesList(PropertyName).ValueN = sRet
-        Else
-            AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, "", sRet))
-        End If
-        AllPropertiesList(PropertyName).Modified = True
+        SyncLock AllPropertiesList
+            If AllPropertiesList.ContainsKey(PropertyName) Then
+                AllPropertiesList(PropertyName).ValueN = sRet
+            Else
+                AllPropertiesList.Add(PropertyName, New StoredValue(PropertyName, "", sRet))
+            End If
+            AllPropertiesList(PropertyName).Modified = True
+        End SyncLock
     End Sub
 
     Public Function GetValueInteger(ByVal DefaultVal As Integer, <CallerMemberName> Optional ByVal PropertyName As String = "") As Integer
@@ -287,7 +307,13 @@ Public MustInherit Class ExtendedConfiguration
         Return GetValue(PropertyName, DefaultVal)
     End Function
     Public Function GetValueLongString(Optional ByVal DefaultVal As String = "", <CallerMemberName> Optional ByVal PropertyName As String = "") As String
-        Return GetValueN(PropertyName)
+        If Loaded = False Then
+            Return LoadValueSpecific(PropertyName, DefaultVal).ValueN
+        ElseIf AllPropertiesList.ContainsKey(PropertyName) Then
+            Return AllPropertiesList(PropertyName).ValueN
+        Else
+            Return DefaultVal
+        End If
     End Function
     Public Function GetValueDouble(Optional ByVal DefaultVal As Double = 0.0, <CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Return ElvaLia.SQLClient.Utils.Numeric.ToDouble(GetValue(PropertyName, DefaultVal))
