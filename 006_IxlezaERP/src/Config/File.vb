@@ -43,6 +43,7 @@ Namespace Config
         ''' <summary>
         ''' Zálohování odkazu na vlastníka
         ''' </summary>
+        <NonSerialized> _
         Private ownerBck As File = Nothing
 
         ''' <summary>
@@ -115,12 +116,15 @@ Namespace Config
 
             'nataháme obsah souboru
             Dim fl As Stream = New FileStream(File, FileMode.Open, FileAccess.Read)
-            Dim br As New BinaryReader(fl)
-            ' CInt limits the file to Integer.MaxValue bytes (about 2 GB); a larger file throws
-            ' OverflowException.
-            Me.File = br.ReadBytes(CInt(fl.Length))
-            br.Close()
-            fl.Close()
+            Try
+                Dim br As New BinaryReader(fl)
+                ' CInt limits the file to Integer.MaxValue bytes (about 2 GB); a larger file throws
+                ' OverflowException.
+                Me.File = br.ReadBytes(CInt(fl.Length))
+                br.Close()
+            Finally
+                fl.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -166,8 +170,11 @@ Namespace Config
                 ' cleared File.
                 Dim Ft As String = FileName
                 Dim F As New FileStream(Ft, FileMode.Create)
-                F.Write(Me.File, 0, Me.File.Length)
-                F.Close()
+                Try
+                    F.Write(Me.File, 0, Me.File.Length)
+                Finally
+                    F.Close()
+                End Try
                 Return FileName
             Catch ex As Exception
                 Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
