@@ -210,10 +210,10 @@ Public Class ReverseTecDocModel
     <CustomConverter(CustomConverters.LocalizedStringConverter)>
     Public Property ContentTitle As SortedList(Of Languages, String)
         Get
-            Return GetValueLocalizedString(8110606)
+            Return GetValueLocalizedString(8110933)
         End Get
         Set(value As SortedList(Of Languages, String))
-            SetValueLocalizedString(8110606, value)
+            SetValueLocalizedString(8110933, value)
         End Set
     End Property
 End Class
