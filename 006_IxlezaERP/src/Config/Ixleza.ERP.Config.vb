@@ -78,13 +78,16 @@ Public MustInherit Class ConfigurationRepositoryUser
     ''' the same data whatever their IDUser.
     ''' </summary>
     Private Shared AllUsersPropertiesList As New SortedList(Of Integer, SortedList(Of Long, StoredValue))
+    Private Shared ReadOnly CacheLock As New Object
     Protected Shared Loaded As Boolean = False
     Public Shared Sub LoadAllConfiguration()
+        SyncLock CacheLock
         Try
             Using cmd As SQLCommand = New SQLCommand
                 Dim reader As Microsoft.Data.SqlClient.SqlDataReader = Nothing
                 ' Clearing first makes this a full rebuild, so in-memory changes that were not
                 ' saved yet are discarded.
+                Loaded = False
                 AllUsersPropertiesList.Clear()
                 ' The query reads every user's settings in one pass. Rows with a null key or user
                 ' are skipped. A null SET_VALUE arrives as an empty string, and a null SET_VALUE_N
@@ -107,13 +110,14 @@ Public MustInherit Class ConfigurationRepositoryUser
                 Loop
                 reader.Close()
                 ' Set only after the whole result set is read. If the query fails, the error is
-                ' logged and Loaded keeps its previous value, so getters go on querying each value
+                ' logged and Loaded stays False, so getters go on querying each value
                 ' directly.
                 Loaded = True
             End Using
         Catch ex As Exception
             Logger.LogEx(ex, MethodBase.GetCurrentMethod())
         End Try
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -134,6 +138,7 @@ Public MustInherit Class ConfigurationRepositoryUser
                 cmd.CommandText = "SELECT SET_ID, SET_IDUser, isnull(SET_VALUE,'') as SET_VALUE, SET_VALUE_N  From GLOBAL_Setting_User with (nolock) WHERE SET_ID is not null AND SET_IDUser is not null "
                 reader = cmd.ExecuteReader()
                 Do While reader.Read
+                    SyncLock CacheLock
                     Dim UserID As Integer = reader.Item("SET_IDUser")
                     Dim UserDictionary As SortedList(Of Long, StoredValue) = Nothing
                     If AllUsersPropertiesList.ContainsKey(UserID) Then
@@ -153,6 +158,7 @@ Public MustInherit Class ConfigurationRepositoryUser
                     Else
                         UserDictionary.Add(reader.Item("SET_ID"), New StoredValue(reader.Item("SET_ID"), reader.Item("SET_IDUser"), reader.Item("SET_VALUE"), reader.Item("SET_VALUE_N").ToString.Trim()))
                     End If
+                    End SyncLock
                 Loop
                 reader.Close()
             End Using
@@ -202,6 +208,7 @@ Public MustInherit Class ConfigurationRepositoryUser
     End Sub
 
     Public Shared Sub SaveAllConfiguration(ModifiedOnly As Boolean)
+        SyncLock CacheLock
         ' The cache is the only source written back, so a full load must have completed first.
         If Not Loaded Then Throw New Exception("Configuration not loaded! Can't save non-loaded configurations.")
         Try
@@ -239,6 +246,7 @@ Public MustInherit Class ConfigurationRepositoryUser
             ' Raised in Finally, so listeners are notified even when the save stopped partway.
             Beacon.Controler.UIPrivate.AddEvent(Beacon.EventsPrivate.UserSettingChanged)
         End Try
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -246,7 +254,9 @@ Public MustInherit Class ConfigurationRepositoryUser
     ''' defaults until the next load.
     ''' </summary>
     Public Shared Sub ResetToDefault(Permanent As Boolean)
+        SyncLock CacheLock
         AllUsersPropertiesList.Clear()
+        End SyncLock
         If Permanent Then SaveAllConfiguration(True)
     End Sub
 
@@ -257,6 +267,7 @@ Public MustInherit Class ConfigurationRepositoryUser
     ''' untouched.
     ''' </summary>
     Protected Sub SetValueInteger(ID As Long, Val As Integer)
+        SyncLock CacheLock
         If Me.ResetPropertyMode Then
             ResetProperty(ID)
             Exit Sub
@@ -275,9 +286,11 @@ Public MustInherit Class ConfigurationRepositoryUser
             UserDictionary.Add(ID, New StoredValue(ID, Me.IDUser, Val.ToString, ""))
         End If
         UserDictionary.Item(ID).Modified = True
+        End SyncLock
     End Sub
 
     Protected Sub SetValueBoolean(ID As Long, Val As Boolean)
+        SyncLock CacheLock
         If Me.ResetPropertyMode Then
             ResetProperty(ID)
             Exit Sub
@@ -297,9 +310,11 @@ Public MustInherit Class ConfigurationRepositoryUser
             UserDictionary.Add(ID, New StoredValue(ID, Me.IDUser, If(Val, 1, 0), ""))
         End If
         UserDictionary.Item(ID).Modified = True
+        End SyncLock
     End Sub
 
     Protected Sub SetValueString(ID As Long, Val As String)
+        SyncLock CacheLock
         If Me.ResetPropertyMode Then
             ResetProperty(ID)
             Exit Sub
@@ -317,9 +332,11 @@ Public MustInherit Class ConfigurationRepositoryUser
             UserDictionary.Add(ID, New StoredValue(ID, Me.IDUser, Val, ""))
         End If
         UserDictionary.Item(ID).Modified = True
+        End SyncLock
     End Sub
 
     Protected Sub SetValueNString(ID As Long, Val As String)
+        SyncLock CacheLock
         If Me.ResetPropertyMode Then
             ResetProperty(ID)
             Exit Sub
@@ -337,9 +354,11 @@ Public MustInherit Class ConfigurationRepositoryUser
             UserDictionary.Add(ID, New StoredValue(ID, Me.IDUser, "", Val))
         End If
         UserDictionary.Item(ID).Modified = True
+        End SyncLock
     End Sub
 
     Protected Sub SetValueDouble(ID As Long, Val As Double)
+        SyncLock CacheLock
         If Me.ResetPropertyMode Then
             ResetProperty(ID)
             Exit Sub
@@ -359,9 +378,11 @@ Public MustInherit Class ConfigurationRepositoryUser
             UserDictionary.Add(ID, New StoredValue(ID, Me.IDUser, Val.ToString, ""))
         End If
         UserDictionary.Item(ID).Modified = True
+        End SyncLock
     End Sub
 
     Protected Sub SetValueDate(ID As Long, Val As Object)
+        SyncLock CacheLock
         If Me.ResetPropertyMode Then
             ResetProperty(ID)
             Exit Sub
@@ -383,9 +404,11 @@ Public MustInherit Class ConfigurationRepositoryUser
             UserDictionary.Add(ID, New StoredValue(ID, Me.IDUser, pp, ""))
         End If
         UserDictionary.Item(ID).Modified = True
+        End SyncLock
     End Sub
 
     Protected Sub SetValueStringList(ID As Long, Value As List(Of String))
+        SyncLock CacheLock
         If Me.ResetPropertyMode Then
             ResetProperty(ID)
             Exit Sub
@@ -416,9 +439,11 @@ Public MustInherit Class ConfigurationRepositoryUser
             UserDictionary.Add(ID, New StoredValue(ID, Me.IDUser, "", v))
         End If
         UserDictionary.Item(ID).Modified = True
+        End SyncLock
     End Sub
 
     Protected Sub SetValueIntegerList(ID As Long, Value As List(Of Integer))
+        SyncLock CacheLock
         If Me.ResetPropertyMode Then
             ResetProperty(ID)
             Exit Sub
@@ -446,9 +471,11 @@ Public MustInherit Class ConfigurationRepositoryUser
             UserDictionary.Add(ID, New StoredValue(ID, Me.IDUser, "", v))
         End If
         UserDictionary.Item(ID).Modified = True
+        End SyncLock
     End Sub
 
     Protected Sub SetValueLocalizedString(ID As Long, Value As SortedList(Of Languages, String))
+        SyncLock CacheLock
         If Me.ResetPropertyMode Then
             ResetProperty(ID)
             Exit Sub
@@ -472,6 +499,7 @@ Public MustInherit Class ConfigurationRepositoryUser
             UserDictionary.Add(ID, New StoredValue(ID, Me.IDUser, "", v))
         End If
         UserDictionary.Item(ID).Modified = True
+        End SyncLock
     End Sub
 
 #End Region
@@ -483,12 +511,14 @@ Public MustInherit Class ConfigurationRepositoryUser
     ''' their caller passes.
     ''' </summary>
     Protected Sub ResetProperty(ID As Long)
+        SyncLock CacheLock
         If AllUsersPropertiesList.ContainsKey(Me.IDUser) Then
             Dim UserDictionary As SortedList(Of Long, StoredValue) = AllUsersPropertiesList(Me.IDUser)
             If UserDictionary.ContainsKey(ID) Then
                 UserDictionary.Remove(ID)
             End If
         End If
+        End SyncLock
     End Sub
 
 #End Region
@@ -573,6 +603,7 @@ Public MustInherit Class ConfigurationRepositoryUser
     ''' cache.
     ''' </summary>
     Protected Function GetValue(ID As Long, DefaultVal As Object) As Object
+        SyncLock CacheLock
         If Not Loaded Then Return LoadValueSpecific(ID, DefaultVal).Value
         Dim UserDictionary As SortedList(Of Long, StoredValue) = Nothing
         If AllUsersPropertiesList.ContainsKey(Me.IDUser) Then
@@ -587,12 +618,14 @@ Public MustInherit Class ConfigurationRepositoryUser
         Else
             Return DefaultVal
         End If
+        End SyncLock
     End Function
 
     ''' <summary>
     ''' Same lookup as GetValue but for SET_VALUE_N. A missing entry gives "".
     ''' </summary>
     Protected Function GetValueN(ID As Long) As Object
+        SyncLock CacheLock
         If Not Loaded Then Return LoadValueSpecific(ID, "").ValueN
         Dim UserDictionary As SortedList(Of Long, StoredValue) = Nothing
         If AllUsersPropertiesList.ContainsKey(Me.IDUser) Then
@@ -607,6 +640,7 @@ Public MustInherit Class ConfigurationRepositoryUser
         Else
             Return ""
         End If
+        End SyncLock
     End Function
 
 #End Region
