@@ -42,9 +42,9 @@ Public Class Language
             If CImage Is Nothing Then Return Nothing
 
             ' A new Image is decoded on every access, and the caller owns it.
-            Using MS As New IO.MemoryStream(CImage)
-                Return Image.FromStream(MS)
-            End Using
+            ' The stream stays open for the image's lifetime, as the decoder may read from it later.
+            Dim MS As New IO.MemoryStream(CImage)
+            Return Image.FromStream(MS)
         End Get
     End Property
 
