@@ -371,7 +371,7 @@ Public Class Translator
                 xmlControl.Attributes("LastModify").Value = System.DateTime.Now
             Else
                 If ActiveLanguage = BasicLanguage Then
-                    If xmlControl.Attributes(Lang.ToString) IsNot Nothing Then
+                    If xmlControl.Attributes(BasicLanguage.ToString) IsNot Nothing Then
                         If xmlControl.Attributes(BasicLanguage.ToString).Value <> Label Then _
                             xmlControl.Attributes("LastModify").Value = System.DateTime.Now
                     End If
