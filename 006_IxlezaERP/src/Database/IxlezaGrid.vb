@@ -159,7 +159,7 @@ Namespace Database
             Public ReadOnly Property TotalPageCount As Integer
                 Get
                     If TotalRows = 0 Then Return 1
-                    If TotalRows < PageSize Then Return 0
+                    If TotalRows < PageSize Then Return 1
                     If TotalRows Mod PageSize = 0 Then Return (TotalRows / PageSize)
 
                     Dim MaxPage As Integer = TotalRows \ PageSize
