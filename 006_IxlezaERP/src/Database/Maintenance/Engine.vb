@@ -989,7 +989,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex extensions")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'EXT_%' OR TABLE_NAME Like '_EXT_%'ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			(TABLE_NAME Like 'EXT_%' OR TABLE_NAME Like '_EXT_%') ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read()
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), Config.ReindexWarehouseTimeout)
@@ -1110,7 +1110,7 @@ Namespace Database.Maintenance
                     ' USE inside EXEC runs the shrink in the context of the connection's database.
                     ' Type 1 in sys.database_files is the log file. The scalar subquery expects
                     ' exactly one such file.
-                    Cmd.CommandText = "EXEC ( 'USE " & Cmd.Connection.Database & " ; DECLARE @LogID int; SET @LogID = (SELECT file_id FROM sys.database_files WHERE  type = 1) ;  DBCC SHRINKFILE(@LogID) ');"
+                    Cmd.CommandText = "EXEC ( 'USE [" & Cmd.Connection.Database.Replace("]", "]]").Replace("'", "''") & "] ; DECLARE @LogID int; SET @LogID = (SELECT file_id FROM sys.database_files WHERE  type = 1) ;  DBCC SHRINKFILE(@LogID) ');"
                     Cmd.ExecuteNonQuery(3)
                     AppendLog("TSQL Auto shrink database log: completed successfull")
                 End Using
@@ -1126,7 +1126,7 @@ Namespace Database.Maintenance
                     Cmd.CommandTimeout = Config.AutoShrinkDBTimeout
                     ' Type 0 in sys.database_files is the data file. As with the log, the scalar
                     ' subquery expects exactly one such file.
-                    Cmd.CommandText = "EXEC ( 'USE " & Cmd.Connection.Database & " ; DECLARE @DataID int; SET @DataID = (SELECT file_id FROM sys.database_files WHERE  type = 0) ;  DBCC SHRINKFILE(@DataID) ');"
+                    Cmd.CommandText = "EXEC ( 'USE [" & Cmd.Connection.Database.Replace("]", "]]").Replace("'", "''") & "] ; DECLARE @DataID int; SET @DataID = (SELECT file_id FROM sys.database_files WHERE  type = 0) ;  DBCC SHRINKFILE(@DataID) ');"
                     Cmd.ExecuteNonQuery(3)
                     AppendLog("TSQL Auto shrink database data: completed successfull")
                 End Using
@@ -1184,7 +1184,7 @@ Namespace Database.Maintenance
                                     Cmd.CommandTimeout = TimeoutSec
                                     ' FILLFACTOR = 80 leaves 20% free space in the rebuilt leaf
                                     ' pages.
-                                    Cmd.CommandText = "ALTER INDEX " & Index.IndexName & " ON [" & Table & "] REBUILD WITH (FILLFACTOR = 80) "
+                                    Cmd.CommandText = "ALTER INDEX [" & Index.IndexName & "] ON [" & Table & "] REBUILD WITH (FILLFACTOR = 80) "
                                     Cmd.ExecuteNonQuery(3)
                                     AppendLog("'---OK----- FULL REBUILD INDEX [" & Index.IndexName & " (" & Index.IndexFragmentationPercent & "%)] - Finished")
                                 End If
@@ -1246,7 +1246,7 @@ Namespace Database.Maintenance
 
                         If CancelPending Then Exit Sub
 
-                        StatisticsUpdate(Table:=Cmd.Reader("TableName", ""), Statistic:=Cmd.Reader("StatName", ""), Options:=Config.UpdateStatisticsOption)
+                        StatisticsUpdate(Table:=Cmd.Reader("TableName", ""), Statistic:=Cmd.Reader("StatName", ""), Options:=Options)
 
                     Loop
 
@@ -1307,7 +1307,7 @@ Namespace Database.Maintenance
 
                         If CancelPending Then Exit Sub
 
-                        StatisticsUpdate(Table:=Cmd.Reader("TableName", ""), Statistic:=Cmd.Reader("StatName", ""), Options:=Config.UpdateStatisticsOption)
+                        StatisticsUpdate(Table:=Cmd.Reader("TableName", ""), Statistic:=Cmd.Reader("StatName", ""), Options:=Options)
 
                     Loop
 
@@ -1378,7 +1378,7 @@ Namespace Database.Maintenance
             Try
                 Using Cmd = New SQLCommand
                     Cmd.CommandTimeout = 300
-                    Cmd.CommandText = "DROP STATISTICS " & TableName & "." & StatName
+                    Cmd.CommandText = "DROP STATISTICS [" & TableName & "].[" & StatName & "]"
                     Cmd.ExecuteNonQuery(5)
                 End Using
             Catch ex As Exception
