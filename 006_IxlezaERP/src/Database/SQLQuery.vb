@@ -94,9 +94,10 @@ Namespace Database
                 End Using
 
             Catch ex As Exception
-                ' Failures are only logged, so callers get no signal that the update did not
+                ' Failures are logged and then rethrown, so callers know the update did not
                 ' happen.
                 Logger.LogEx(ex, MethodInfo.GetCurrentMethod)
+                Throw
 
             End Try
         End Sub
@@ -483,7 +484,7 @@ Namespace Database
                         ' rethrown, unlike in Rebuild.
                         SQLCommand.CommandText = "SELECT		isnull(indexstats.avg_fragmentation_in_percent,0.00) as FragPercent " &
                                                 "FROM		sys.dm_db_index_physical_stats (DB_ID(), " &
-                                                " OBJECT_ID(N'" & Replace(Table, "'", "''") & "'), OBJECT_ID(N'" & Replace(Index, "'", "''") & "'), NULL, 'SAMPLED') AS indexstats " &
+                                                " OBJECT_ID(N'" & Replace(Table, "'", "''") & "'), NULL, NULL, 'SAMPLED') AS indexstats " &
                                                 "			INNER JOIN " &
                                                 "			sys.indexes AS dbindexes ON dbindexes.[object_id] = indexstats.[object_id] AND indexstats.index_id = dbindexes.index_id " &
                                                 "WHERE		indexstats.database_id = DB_ID() and " &
