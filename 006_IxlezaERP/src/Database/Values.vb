@@ -108,7 +108,7 @@ Namespace Database
         Public Shared Property DBValue_Double(ID As Integer, Table As TablesForValues, Column As String, Optional DefaultValue As Double = 0) As Double
             Get
                 Try
-                    Return SQLClient.Utils.Numeric.ToDouble(Values.DBValue(ID, Table, "ISNULL(" & Column & "," & CStr(DefaultValue) & ")", DefaultValue))
+                    Return SQLClient.Utils.Numeric.ToDouble(Values.DBValue(ID, Table, "ISNULL(" & Column & "," & SQLClient.Utils.Numeric.ToSQLFormat(DefaultValue) & ")", DefaultValue))
                 Catch ex As Exception
                     Return DefaultValue
                 End Try
@@ -290,28 +290,34 @@ Namespace Database
                                 '--------------------------------
                             Case TablesForValues.DOKLADY_CustomInfo
                                 cmd.CommandText = "
- IF EXISTS(select ID from DOKLADY_CustomInfo with(nolock) where ID_Doklad = " & CStr(ID) & ") 
+ SET XACT_ABORT ON 
+ BEGIN TRAN 
+ IF EXISTS(select ID from DOKLADY_CustomInfo with(updlock, holdlock) where ID_Doklad = " & CStr(ID) & ") 
      BEGIN 
          UPDATE DOKLADY_CustomInfo SET " & Column & " = " & value & " WHERE ID_Doklad = " & CStr(ID) & " 
      END 
  ELSE 
      BEGIN 
-         INSERT INTO DOKLADY_CustomInfo(ID, ID_Doklad, " & Column & ") VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_CustomInfo)+1, " & CStr(ID) & ", " & value & ") 
-     END "
+         INSERT INTO DOKLADY_CustomInfo(ID, ID_Doklad, " & Column & ") VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_CustomInfo with(updlock, holdlock))+1, " & CStr(ID) & ", " & value & ") 
+     END 
+ COMMIT TRAN "
                                 '--------------------------------
                             Case TablesForValues.DOKLADY_Polozky
                                 cmd.CommandText = " UPDATE DOKLADY_Polozky SET " & Column & " = " & value & " WHERE ID = " & CStr(ID) & " "
                                 '--------------------------------
                             Case TablesForValues.DOKLADY_Polozky_CustomInfo
                                 cmd.CommandText = "
- IF EXISTS(select ID from DOKLADY_Polozky_CustomInfo with(nolock) where ID_Polozka = " & CStr(ID) & ") 
+ SET XACT_ABORT ON 
+ BEGIN TRAN 
+ IF EXISTS(select ID from DOKLADY_Polozky_CustomInfo with(updlock, holdlock) where ID_Polozka = " & CStr(ID) & ") 
      BEGIN 
          UPDATE DOKLADY_Polozky_CustomInfo SET " & Column & " = " & value & " WHERE ID_Polozka = " & CStr(ID) & " 
      END 
  ELSE 
      BEGIN 
-         INSERT INTO DOKLADY_Polozky_CustomInfo(ID, ID_Polozka, " & Column & ") VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_Polozky_CustomInfo)+1, " & CStr(ID) & ", " & value & ") 
-     END "
+         INSERT INTO DOKLADY_Polozky_CustomInfo(ID, ID_Polozka, " & Column & ") VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_Polozky_CustomInfo with(updlock, holdlock))+1, " & CStr(ID) & ", " & value & ") 
+     END 
+ COMMIT TRAN "
                                 '--------------------------------
                             Case TablesForValues.DOKLADY_Settings
                                 cmd.CommandText = "
@@ -338,14 +344,17 @@ Namespace Database
                                 '--------------------------------
                             Case TablesForValues.DOKLADY_Prijemky_CustomInfo
                                 cmd.CommandText = "
- IF EXISTS(select ID from DOKLADY_Prijemky_CustomInfo with(nolock) where ID_Vydejka = " & CStr(ID) & ") 
+ SET XACT_ABORT ON 
+ BEGIN TRAN 
+ IF EXISTS(select ID from DOKLADY_Prijemky_CustomInfo with(updlock, holdlock) where ID_Vydejka = " & CStr(ID) & ") 
      BEGIN 
          UPDATE DOKLADY_Prijemky_CustomInfo SET " & Column & " = " & value & " WHERE ID_Vydejka = " & CStr(ID) & " 
      END 
  ELSE 
      BEGIN 
-         INSERT INTO DOKLADY_Prijemky_CustomInfo(ID, ID_Vydejka, " & Column & ") VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_Prijemky_CustomInfo)+1, " & CStr(ID) & ", " & value & ") 
-     END "
+         INSERT INTO DOKLADY_Prijemky_CustomInfo(ID, ID_Vydejka, " & Column & ") VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_Prijemky_CustomInfo with(updlock, holdlock))+1, " & CStr(ID) & ", " & value & ") 
+     END 
+ COMMIT TRAN "
                                 '--------------------------------
                             Case TablesForValues.PROVOZOVNY_CIS_Sklady
                                 cmd.CommandText = " UPDATE PROVOZOVNY_CIS_Sklady SET " & Column & " = " & value & " WHERE ID = " & CStr(ID) & " "
@@ -384,14 +393,17 @@ Namespace Database
                                 '--------------------------------
                             Case TablesForValues.SKLAD_Produkty_CustomInfo
                                 cmd.CommandText = "
- IF EXISTS(select ID from SKLAD_Produkty_CustomInfo with(nolock) where ID_SkladProdukty = " & CStr(ID) & ") 
+ SET XACT_ABORT ON 
+ BEGIN TRAN 
+ IF EXISTS(select ID from SKLAD_Produkty_CustomInfo with(updlock, holdlock) where ID_SkladProdukty = " & CStr(ID) & ") 
      BEGIN 
          UPDATE SKLAD_Produkty_CustomInfo SET " & Column & " = " & value & " WHERE ID_SkladProdukty = " & CStr(ID) & " 
      END 
  ELSE 
      BEGIN 
-         INSERT INTO SKLAD_Produkty_CustomInfo(ID, ID_SkladProdukty, " & Column & ") VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SKLAD_Produkty_CustomInfo)+1, " & CStr(ID) & ", " & value & ") 
-     END "
+         INSERT INTO SKLAD_Produkty_CustomInfo(ID, ID_SkladProdukty, " & Column & ") VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SKLAD_Produkty_CustomInfo with(updlock, holdlock))+1, " & CStr(ID) & ", " & value & ") 
+     END 
+ COMMIT TRAN "
                                 '--------------------------------
                             Case TablesForValues.OBJEDNAVKY
                                 cmd.CommandText = " UPDATE OBJEDNAVKY SET " & Column & " = " & value & " WHERE ID = " & CStr(ID) & " "
@@ -406,6 +418,7 @@ Namespace Database
                         cmd.ExecuteNonQuery(5)
                     Catch ex As Exception
                         Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+                        Throw
                     End Try
                 End Using
             End Set
