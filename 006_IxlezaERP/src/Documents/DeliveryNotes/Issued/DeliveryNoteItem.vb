@@ -97,10 +97,13 @@ Namespace Documents.DeliveryNotes.Issued
                         If Mnozstvi < 0 Then Negated = True
                     End If
 
-                    ' The rate comes from the document linked through ID_Doklad, read as an issued
-                    ' invoice, and not from the delivery note. It is written back to Kurz below,
-                    ' so the row records the rate used.
-                    Dim _kurz = Documents.Invoices.Issued.Invoice.Kurz(IDDoklad(ID))
+                    ' The rate comes from the invoice linked through ID_Doklad when it is set,
+                    ' otherwise from the delivery note linked through ID_Prijemka, as in
+                    ' DocumentItemAmount. It is written back to Kurz below, so the row records the
+                    ' rate used.
+                    Dim IDDokladPolozky As Integer = IDDoklad(ID)
+                    Dim _kurz = If(IDDokladPolozky > 0, Documents.Invoices.Issued.Invoice.Kurz(IDDokladPolozky), DeliveryNote.Kurz(Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Polozky, "ID_Prijemka", -1, True)))
+                    If _kurz = 0.0 Then _kurz = 1.0
                     Dim dpo As Boolean = Configuration(Of Config.Global.Currencies.Currency).O.RateDivide
                     Dim cenaMJ_zaklad = CenaMJ / _kurz
                     Dim cenaMJ_pult_zaklad = CenaMJ_Pult / _kurz
@@ -632,14 +635,21 @@ Namespace Documents.DeliveryNotes.Issued
                     )
                     ' Given prices are rounded to the currency digits before use.
                     If HasDifferentPrice Then
+                        Dim IDMenaVydejka As Integer = DeliveryNote.IDMena(IDVydejka)
+                        If IDMenaCeny > 0 AndAlso IDMenaCeny <> IDMenaVydejka Then
+                            Dim _kurzCeny As Double = If(IDMenaCeny = DeliveryNote.IDMenaCizi(IDVydejka), _kurz, Culture.ExRates.ExchangeRate.GetExRate(ExRatePurposes.BuyPriceCalculation, IDMenaCeny, -1).exRate)
+                            MOC = If(Not _dpo, MOC * _kurzCeny, MOC / _kurzCeny)
+                            PC = If(Not _dpo, PC * _kurzCeny, PC / _kurzCeny)
+                        End If
                         newPrice.RetailPrice = Math.Round(MOC, Configuration(Of Config.Global.Localization.Rounding).O.CurrencyDigits) 'cenu za MJ s dphs
                         newPrice.CustomerPrice = Math.Round(PC, Configuration(Of Config.Global.Localization.Rounding).O.CurrencyDigits) 'cenu za MJ s dph po sleve při nákupu
                         newPrice.DiscountPercent = SlevaProcenta
                     End If
 
-                    ' VAT is computed here, from the customer price before the sign change and
-                    ' rounding below. The sign flip for a negative quantity therefore does not
-                    ' reach the VAT amounts.
+                    If Negate Then Mnozstvi = Math.Abs(Mnozstvi) * -1
+
+                    ' VAT is computed here, from the customer price before rounding below. For a
+                    ' negative quantity it is computed again after the sign change.
                     Dim dph As structure_DPH = NUMERIC_DPH_Vypocet(newPrice.CustomerPrice, CInt(_vat.Sazba))
                     Dim _mernaJednotkaZakladni As Integer = CatalogItemService.MernaJednotka_Zakladni(IDSluzba)
 
@@ -663,6 +673,7 @@ Namespace Documents.DeliveryNotes.Issued
                     If Mnozstvi < 0 Then
                         newPrice.RetailPrice = Math.Abs(newPrice.RetailPrice) * -1
                         newPrice.CustomerPrice = Math.Abs(newPrice.CustomerPrice) * -1
+                        dph = NUMERIC_DPH_Vypocet(newPrice.CustomerPrice, CInt(_vat.Sazba))
                         Mnozstvi = Math.Abs(Mnozstvi)
                     End If
                     newPrice.RetailPrice = Math.Round(newPrice.RetailPrice, Configuration(Of Config.Global.Localization.Rounding).O.CurrencyDigits)
@@ -788,9 +799,9 @@ Namespace Documents.DeliveryNotes.Issued
                         dphP = 0.0
                     End If
 
-                    ' VAT is computed from the price as passed, before the sign change and
-                    ' rounding below. CInt rounds a fractional rate to a whole number, with halves
-                    ' going to even.
+                    ' VAT is computed from the price before rounding below, and again after the
+                    ' sign change for a negative quantity. CInt rounds a fractional rate to a
+                    ' whole number, with halves going to even.
                     Dim dph As structure_DPH = NUMERIC_DPH_Vypocet(CenaMJ, CInt(dphP))
 
                     Dim sql As String = ""
@@ -811,6 +822,7 @@ Namespace Documents.DeliveryNotes.Issued
                     ' the minus and the quantity is positive.
                     If Mnozstvi < 0 Then
                         CenaMJ = Math.Abs(CenaMJ) * -1
+                        dph = NUMERIC_DPH_Vypocet(CenaMJ, CInt(dphP))
                         Mnozstvi = Math.Abs(Mnozstvi)
                     End If
 
