@@ -199,15 +199,14 @@ Namespace Documents.DeliveryNotes
             Try
                 Using Comm As New SQLCommand
                     ' A NULL Je_Zaokrouhleni counts as 0, so only rows flagged as rounding are
-                    ' left out. On error this logs and returns an empty list, which looks the same
-                    ' as a note with no items.
+                    ' left out. On error this logs the exception and passes it on to the caller.
                     Comm.CommandText = "SELECT ID FROM DOKLADY_Polozky with (nolock) WHERE ID_Prijemka = " & DeliveryNoteID & " AND isnull(Je_Zaokrouhleni,0) = 0 "
                     Return Comm.ExecuteList
 
                 End Using
             Catch ex As Exception
                 Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
-                Return New List(Of Integer)
+                Throw
             End Try
         End Function
 
@@ -236,7 +235,7 @@ Namespace Documents.DeliveryNotes
 
         ''' <summary>
         ''' Only issued notes get a real amount. For received notes, a ReceiptOfGoodsAmount is built
-        ''' with -1 rather than ID, and PriceLevel is ignored. Any other position returns Nothing,
+        ''' for ID, and PriceLevel is ignored. Any other position returns Nothing,
         ''' so callers must handle a null result.
         ''' </summary>
         Public Shared Function GetAmount(ID As Integer, PriceLevel As Documents.PriceLevels) As DeliveryNoteAmount
@@ -244,7 +243,7 @@ Namespace Documents.DeliveryNotes
                 Case Documents.DocumentPosition.Issued
                     Return Issued.DeliveryNote.GetAmount(ID, PriceLevel)
                 Case Documents.DocumentPosition.Received
-                    Return New ReceiptOfGoodsAmount(-1)
+                    Return New ReceiptOfGoodsAmount(ID)
             End Select
             Return Nothing
         End Function
