@@ -48,7 +48,7 @@ Namespace Documents
                                 CMDText &= "FROM       DOKLADY_Polozky "
                                 CMDText &= "WHERE      ID_Prijemka=" & IDDocument & " "
 
-                            Case GetType(Invoices.Issued.Invoice)
+                            Case GetType(Invoices.Issued.InvoiceItem)
                                 CMDText &= "SELECT     ID "
                                 CMDText &= "FROM       DOKLADY_Polozky "
                                 CMDText &= "WHERE      ID_Doklad=" & IDDocument & " "
