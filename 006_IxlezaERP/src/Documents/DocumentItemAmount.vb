@@ -1071,9 +1071,12 @@ Namespace Documents
                                 Throw New Exception("The target document currency does not equal to the item currency")
                             End If
                         Case Documents.PriceDetailItemType.IssuedDeliveryNote, Documents.PriceDetailItemType.IssuedDeliveryNoteSubcustomer
-                            ' For delivery notes the currency is checked against DOKLADY_Prijemky,
-                            ' reached through the item's ID_Prijemka.
-                            cmd.CommandText += vbNewLine & "SELECT  isnull(ID_Mena_Cizi,-1) FROM DOKLADY_Prijemky with (nolock) WHERE ID=(SELECT ID_Prijemka FROM DOKLADY_Polozky with (nolock) WHERE ID=" & ID & ") "
+                            ' For delivery notes the currency is checked against DOKLADY when the
+                            ' item's ID_Doklad is set, otherwise against DOKLADY_Prijemky through
+                            ' ID_Prijemka, as in the load.
+                            cmd.CommandText += vbNewLine & "SELECT  CASE WHEN isnull(Items.ID_Doklad,-1) != -1 THEN (SELECT isnull(ID_Mena_Cizi,-1) FROM DOKLADY with (nolock) WHERE ID=Items.ID_Doklad) " &
+                                "ELSE (SELECT isnull(ID_Mena_Cizi,-1) FROM DOKLADY_Prijemky with (nolock) WHERE ID=Items.ID_Prijemka) END " &
+                                "FROM DOKLADY_Polozky Items with (nolock) WHERE Items.ID=" & ID & " "
                             Dim i_tmp As Integer = cmd.ScalarInt32
                             If i_tmp <> IDCurrencyForeign Then
                                 Throw New Exception("The target document currency does not equal to the item currency")
@@ -1102,7 +1105,7 @@ Namespace Documents
 	FROM		SHOP_Basket		with (nolock)  
 	LEFT JOIN	SYSTEM_Kontakty		CentralaNeboPodrizeny	with (nolock)	ON	CentralaNeboPodrizeny.ID = SHOP_Basket.ID_Zakaznik_Provozovna 
 	LEFT JOIN	SYSTEM_Kontakty		Materska				with (nolock)	ON	Materska.ID = CentralaNeboPodrizeny.ID_Materska 
-	WHERE ID=" & Me.ID & " 
+	WHERE SHOP_Basket.ID=" & Me.ID & " 
 "
                             Dim i_tmp As Integer = cmd.ScalarInt32
                             If i_tmp <> IDCurrencyForeign Then
