@@ -73,6 +73,7 @@ Namespace Documents.EshopBasket
 
 		Protected Function CreateInternal(p As CreateParams) As CreateResult
 			Using sc As New SQLClient.SQLCommand
+				Dim IsNewRow As Boolean = p.ID <= 0
 				Try
 					' If no row could be reserved, the result keeps ID -1, so callers must treat
 					' -1 as failure.
@@ -140,6 +141,17 @@ Namespace Documents.EshopBasket
 					Return New CreateResult With {.ID = p.ID}
 				Catch ex As Exception
 					Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
+					If IsNewRow AndAlso p.ID > 0 Then
+						Using dc As New SQLClient.SQLCommand
+							Try
+								dc.CommandText = "DELETE FROM SHOP_Basket WHERE ID = " & dc.AddParameter("ID", SqlDbType.Int, p.ID)
+								dc.ExecuteNonQuery(10)
+								p.ID = -1
+							Catch exDel As Exception
+								Errors.Logger.LogEx(exDel, System.Reflection.MethodBase.GetCurrentMethod())
+							End Try
+						End Using
+					End If
 				End Try
 				Return New CreateResult
 			End Using
