@@ -92,7 +92,8 @@ Public Class ITilePanelEditor : Inherits IForm
                 Owner.RefreshContianers()
                 SetButtonLayout()
             Case "Delete"
-                For Each itm As Infragistics.Win.UltraWinListView.UltraListViewItem In lstTiles.SelectedItems
+                For i As Integer = lstTiles.SelectedItems.Count - 1 To 0 Step -1
+                    Dim itm As Infragistics.Win.UltraWinListView.UltraListViewItem = lstTiles.SelectedItems(i)
                     Owner.Removecontainer(itm.Tag)
                     ' ItemRemoved fires after Removecontainer, with the same container that was in
                     ' the item's Tag.
