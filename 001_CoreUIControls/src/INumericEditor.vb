@@ -77,7 +77,7 @@ Public Class INumericEditor
     ''' </summary>
     Public Sub Translate() Implements ITranslatable.Translate
         Translated = True
-        If Not Me.DesignMode And AutoTranslate And Not DynamicValue Then
+        If Not Me.DesignMode And AutoTranslate Then
             Select Case DynamicValue
                 Case False
                     ' In the basic language the captured text is restored and no lookup is made.
@@ -121,7 +121,7 @@ Public Class INumericEditor
     End Sub
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         If Translation.Translator.EnableTranslationMode = Translation.Translator.TranslatorMode._TranslateOnDemand Then
-            If AutoTranslate Then
+            If AutoTranslate And Not DynamicValue Then
                 If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                     ' OriginValue is the lookup key, so the translator always edits the
                     ' untranslated text and not the text currently shown.
