@@ -49,7 +49,7 @@ Public Class ITextEditor
         ' would treat the translated text as a second design value and mark the control as
         ' dynamic.
         Translated = True
-        If Me.DesignMode = False And AutoTranslate = True And DynamicValue = False Then
+        If Me.DesignMode = False And AutoTranslate = True Then
             Select Case DynamicValue
                 Case False
                     If Translator.BasicLanguage = Translator.ActiveLanguage Then
