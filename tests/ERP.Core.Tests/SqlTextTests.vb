@@ -36,4 +36,10 @@ Public Class SqlTextTests
                      band.GetQueryRecordUpdate(New List(Of Integer) From {5, 7}))
     End Sub
 
+    <Fact>
+    Public Sub ABandWithFewerRowsThanOnePageHasOnePage()
+        Dim band As New IxlezaGrid.IxlezaGridBand("SELECT ID FROM Orders", "", "ID") With {.PagingEnabled = True, .PageSize = 10000, .TotalRows = 5000}
+        Assert.Equal(1, band.TotalPageCount)
+    End Sub
+
 End Class

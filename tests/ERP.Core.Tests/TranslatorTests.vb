@@ -28,4 +28,21 @@ Public Class TranslatorTests
         Assert.Equal("Ano", Texts.Yes.Translate(Languages.cs))
     End Sub
 
+    <Fact>
+    Public Sub AnOnDemandTranslationCanBeSavedAgainWhileTheBasicLanguageIsActive()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "lt-" & Guid.NewGuid().ToString("N"))
+        Dim before As Languages = Translator.ActiveLanguage(False)
+        Translator.TranslationLocation = dir
+        Translator.ActiveLanguage(False) = Languages.cs
+        Try
+            ' The first save creates the element with the Polish text only; the second changes it.
+            Translator.SaveObjectOnDemand(New ObjectLocator("Tests", "FormA.LabelA", "FormA"), "Text", "Pierwszy", Languages.pl)
+            Translator.SaveObjectOnDemand(New ObjectLocator("Tests", "FormA.LabelA", "FormA"), "Text", "Drugi", Languages.pl)
+            Assert.Equal("Drugi", Translator.LoadObjectOnDemand(New ObjectLocator("Tests", "FormA.LabelA", "FormA"), "Text", "První", Languages.pl, True))
+        Finally
+            Translator.ActiveLanguage(False) = before
+            If Directory.Exists(dir) Then Directory.Delete(dir, True)
+        End Try
+    End Sub
+
 End Class
