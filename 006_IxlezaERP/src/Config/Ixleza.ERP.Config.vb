@@ -539,10 +539,11 @@ Public MustInherit Class ConfigurationRepositoryUser
     End Function
 
     ''' <summary>
-    ''' DefaultVal is not used, so a missing setting reads as "".
+    ''' A missing or empty setting reads as DefaultVal.
     ''' </summary>
     Protected Function GetValueNString(ID As Long, Optional DefaultVal As String = "") As String
-        Return GetValueN(ID)
+        Dim S As String = CStr(GetValueN(ID))
+        Return If(String.IsNullOrEmpty(S), DefaultVal, S)
     End Function
 
     Protected Function GetValueDouble(ID As Long, Optional DefaultVal As Double = 0.0) As Double
