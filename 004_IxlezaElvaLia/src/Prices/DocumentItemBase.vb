@@ -1008,15 +1008,15 @@ Public MustInherit Class DocumentItemBase
         iTotalPriceCustomerIncVAT = Math.Round(iTotalPriceCustomer * logVATRate, RoundDigits)
 
         If IncludeRetailPrice Then
-            iTotalPriceRetailIncVATForeign = Math.Round(iTotalPriceRetailForeign * logVATRate, RoundDigits)
-            iUnitPriceRetailIncVATForeign = Math.Round(iUnitPriceRetailForeign * logVATRate, RoundDigits)
+            iTotalPriceRetailIncVATForeign = Math.Round(iTotalPriceRetailForeign * logVATRate, RoundDigitsForeign)
+            iUnitPriceRetailIncVATForeign = Math.Round(iUnitPriceRetailForeign * logVATRate, RoundDigitsForeign)
         End If
 
-        iUnitDiscountValueIncVATForeign = Math.Round(iUnitDiscountValueForeign * logVATRate, RoundDigits)
-        iTotalDiscountValueIncVATForeign = Math.Round(iTotalDiscountValueForeign * logVATRate, RoundDigits)
+        iUnitDiscountValueIncVATForeign = Math.Round(iUnitDiscountValueForeign * logVATRate, RoundDigitsForeign)
+        iTotalDiscountValueIncVATForeign = Math.Round(iTotalDiscountValueForeign * logVATRate, RoundDigitsForeign)
 
-        iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerForeign * logVATRate, RoundDigits)
-        iTotalPriceCustomerIncVATForeign = Math.Round(iTotalPriceCustomerForeign * logVATRate, RoundDigits)
+        iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerForeign * logVATRate, RoundDigitsForeign)
+        iTotalPriceCustomerIncVATForeign = Math.Round(iTotalPriceCustomerForeign * logVATRate, RoundDigitsForeign)
 
     End Sub
 
@@ -1039,15 +1039,15 @@ Public MustInherit Class DocumentItemBase
         iTotalPriceCustomer = Math.Round(iTotalPriceCustomerIncVAT / logVATRate, RoundDigits)
 
         If IncludeRetailPrice Then
-            iTotalPriceRetailForeign = Math.Round(iTotalPriceRetailIncVATForeign / logVATRate, RoundDigits)
-            iUnitPriceRetailForeign = Math.Round(iUnitPriceRetailIncVATForeign / logVATRate, RoundDigits)
+            iTotalPriceRetailForeign = Math.Round(iTotalPriceRetailIncVATForeign / logVATRate, RoundDigitsForeign)
+            iUnitPriceRetailForeign = Math.Round(iUnitPriceRetailIncVATForeign / logVATRate, RoundDigitsForeign)
         End If
 
-        iUnitDiscountValueForeign = Math.Round(iUnitDiscountValueIncVATForeign / logVATRate, RoundDigits)
-        iTotalDiscountValueForeign = Math.Round(iTotalDiscountValueIncVATForeign / logVATRate, RoundDigits)
+        iUnitDiscountValueForeign = Math.Round(iUnitDiscountValueIncVATForeign / logVATRate, RoundDigitsForeign)
+        iTotalDiscountValueForeign = Math.Round(iTotalDiscountValueIncVATForeign / logVATRate, RoundDigitsForeign)
 
-        iUnitPriceCustomerForeign = Math.Round(iUnitPriceCustomerIncVATForeign / logVATRate, RoundDigits)
-        iTotalPriceCustomerForeign = Math.Round(iTotalPriceCustomerIncVATForeign / logVATRate, RoundDigits)
+        iUnitPriceCustomerForeign = Math.Round(iUnitPriceCustomerIncVATForeign / logVATRate, RoundDigitsForeign)
+        iTotalPriceCustomerForeign = Math.Round(iTotalPriceCustomerIncVATForeign / logVATRate, RoundDigitsForeign)
 
     End Sub
 
