@@ -116,7 +116,7 @@ Namespace Catalogs
                 Next
             Case AttributeType.Numeric
                 For Each V As Catalogs.CriteriaFilterArticleAttributeValue In Values
-                    If V.Selected = True And V.ValueKey.Trim.ToUpperInvariant.Equals(Attribute.ValueKey.Trim.ToUpperInvariant) Then Return True
+                    If V.Selected = True And (V.ValueKey.Trim.ToUpperInvariant.Equals(Attribute.ValueKey.Trim.ToUpperInvariant) OrElse V.ValueKey.Equals(Attribute.ValueKey.ToDouble().ToString("#0.00"))) Then Return True
                 Next
             Case Catalogs.AttributeType.DateValue
                 For Each V As Catalogs.CriteriaFilterArticleAttributeValue In Values
