@@ -23,6 +23,17 @@ Public Class SQLConfigurationTests
     End Sub
 
     <Fact>
+    Public Sub ConnectionStringCarriesTheConfiguredTimeout()
+        SQLConfiguration.Configuration(DataSourceType.Primary) = New SQLConfiguration("db.local", "Ixleza", "erp", "heslo") With {.ConnectionTimeout = 30}
+        Try
+            Assert.Contains(";Connection Timeout=30;", SQLConfiguration.ConnectionString(DataSourceType.Primary))
+            Assert.Contains(";Connection Timeout=30;", SQLConfiguration.ConnectionString(SQLConfiguration.Configuration(DataSourceType.Primary)))
+        Finally
+            SQLConfiguration.Configuration(DataSourceType.Primary) = Nothing
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CommandReachesTheConfiguredServerOverTheNetwork()
         ' Nothing listens on port 1 of this machine, so opening fails in the network layer.
         SQLConfiguration.Configuration(DataSourceType.Primary) = New SQLConfiguration("127.0.0.1,1", "Ixleza", "erp", "heslo")
