@@ -84,4 +84,57 @@ Public Class CustomerControlsTests
             End Using
         End Using
     End Sub
+
+    ''' <summary>A second InitAsync while the first customer still loads shows the second customer's data.</summary>
+    <Fact>
+    Public Sub CreditInfoShowsTheCustomerAskedLast()
+        Using f As New Form With {.ClientSize = New Size(320, 420)}, info As New ICustomerCreditInfo With {.Dock = DockStyle.Fill}, gate As New Threading.ManualResetEventSlim(False)
+            f.Controls.Add(info)
+            f.Show()
+            Dim asked As Integer = -1
+            AddHandler info.GetData, Sub(id As Integer, ByRef d As ICustomerCreditInfoData)
+                                         asked = id
+                                         If id = 1 Then gate.Wait(5000)
+                                         d.Currency = "CZK"
+                                         d.CreditBeforeDueDate = 200000 : d.DebtsTotal = 50000
+                                         d.CreditAfterDueDate = 100000 : d.DebtsOverdue = If(id = 1, 150000, 0)
+                                     End Sub
+            info.InitAsync(1)
+            PumpUntil(Function() asked = 1)
+            info.InitAsync(2)
+            gate.Set()
+            PumpUntil(Function() asked = 2) : PumpFor(500)
+            Using bmp = Render(info)
+                Assert.Equal(2, asked)
+                Assert.Equal(0, CountPixels(bmp, Color.Crimson))
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>A second InitAsync while the first customer still loads shows the second customer's turnover.</summary>
+    <Fact>
+    Public Sub OverviewShowsTheCustomerAskedLast()
+        Using f As New Form With {.ClientSize = New Size(320, 420)}, ov As New ICustomerOverview With {.Dock = DockStyle.Fill}, gate As New Threading.ManualResetEventSlim(False)
+            f.Controls.Add(ov)
+            f.Show()
+            Dim asked As Integer = -1
+            AddHandler ov.GetData, Sub(id As Integer, ByRef d As ICustomerOverviewData)
+                                       asked = id
+                                       If id = 1 Then gate.Wait(5000)
+                                       d.Currency = "CZK"
+                                       d.ValueHigh = 1000 : d.ValueAverage = 500 : d.ValueLow = 100 : d.CurrentValue = 800 : d.ValueSummary = 1900
+                                       d.Turnover.Add(New Date(2024, 1, 1), 1000)
+                                       If id = 1 Then d.Turnover.Add(New Date(2024, 2, 1), 100)
+                                   End Sub
+            ov.InitAsync(1)
+            PumpUntil(Function() asked = 1)
+            ov.InitAsync(2)
+            gate.Set()
+            PumpUntil(Function() asked = 2) : PumpFor(500)
+            Using bmp = Render(ov)
+                Assert.Equal(2, asked)
+                Assert.Equal(0, CountPixels(bmp, Color.Crimson))
+            End Using
+        End Using
+    End Sub
 End Class

@@ -32,4 +32,13 @@ Public Class SearchConfigurationTests
         Assert.Empty(loaded.ActiveTextSearchColumns)
         Assert.Equal({"dCislo"}, loaded.InActiveTextSearchColumns)
     End Sub
+
+    ''' <summary>A column whose name is no XML name (a space in it) is stored and comes back as it went in.</summary>
+    <Fact>
+    Public Sub ColumnNameWithASpaceSurvivesTheXml()
+        Dim saved As New IFormMainBarSearchConfiguration
+        saved.ActiveTextSearchColumns.Add("Cislo dokladu")
+        Dim loaded As New IFormMainBarSearchConfiguration With {.XML = saved.XML}
+        Assert.Equal({"Cislo dokladu"}, loaded.ActiveTextSearchColumns)
+    End Sub
 End Class

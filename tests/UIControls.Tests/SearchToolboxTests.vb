@@ -28,4 +28,18 @@ Public Class SearchToolboxTests
             Assert.Equal("  (dDatum >= '05.03.2024 00:00:00'  AND dDatum <= '09.03.2024 23:59:59') ", box.SQL_GetDateQry())
         End Using
     End Sub
+
+    ''' <summary>With no active column to search, the list query stays as it is instead of getting an empty WHERE ().</summary>
+    <Fact>
+    Public Sub SearchOverNoActiveColumnLeavesTheQueryAlone()
+        Using box As New IFormMainBarToolbox
+            box.AddSearchColumn("Číslo", "dCislo", False)
+            box.SearchText = "abc"
+            Assert.Equal("SELECT * FROM Doklady", box.SQL_GetTextQry("SELECT * FROM Doklady"))
+            box.DateSelectorType = IFormMainBarToolbox.DateSelectorTypes.FromToDate
+            box.AddDateColumn("Vystaveno", "dDatum", False)
+            box.AddDateColumn("Splatnost", "dSplatnost", False)
+            Assert.Equal("SELECT * FROM Doklady", box.SQL_GetDateQry("SELECT * FROM Doklady"))
+        End Using
+    End Sub
 End Class
