@@ -13,7 +13,8 @@ Public Class CloudTests
     Private Const Body As String = "<s:Envelope xmlns:s=""http://schemas.xmlsoap.org/soap/envelope/""><s:Body><ns:{0}Response xmlns:ns=""http://server.cat.tecdoc.net"">{1}</ns:{0}Response></s:Body></s:Envelope>"
     Private ReadOnly Answers As New Dictionary(Of String, String) From {
         {"getLanguages", "<data><array><languageCode>de</languageCode><languageName>Deutsch</languageName></array><array><languageCode>cs</languageCode></array></data><status>200</status>"},
-        {"getArticleDirectSearchAllNumbersWithState", "<data><array><articleId>7001</articleId><articleName>Ölfilter</articleName><articleNo>OC 90</articleNo><articleSearchNo>OC90</articleSearchNo><articleStateId>1</articleStateId><brandName>KNECHT</brandName><brandNo>30</brandNo><genericArticleId>7</genericArticleId><numberType>0</numberType></array></data><status>200</status>"}}
+        {"getArticleDirectSearchAllNumbersWithState", "<data><array><articleId>7001</articleId><articleName>Ölfilter</articleName><articleNo>OC 90</articleNo><articleSearchNo>OC90</articleSearchNo><articleStateId>1</articleStateId><brandName>KNECHT</brandName><brandNo>30</brandNo><genericArticleId>7</genericArticleId><numberType>0</numberType></array></data><status>200</status>"},
+        {"getOEArticlesByVIN", "<totalMatchingOEArticles>0</totalMatchingOEArticles><dataSupplierFacets><total>3</total></dataSupplierFacets><status>200</status>"}}
     Private ReadOnly Requests As New List(Of String)
 
     ''' <summary>
@@ -77,6 +78,17 @@ Public Class CloudTests
             byPair.Process()
             Assert.Equal(7001, Assert.Single(byPair.Values).ID)
             Assert.Contains(">30</brandId>", Requests.Last())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AVINReplyKeepsItsDataSupplierFacets()
+        Dim address As String = Nothing
+        Using listener = StartService(address)
+            Manager.InitializeCloud(address, 99, "CZ", "", Languages.de, "cloud-vin", "", "")
+            Dim reply = Manager.Clients("cloud-vin").SOAP.getOEArticlesByVIN(New Proxy.oEArticlesByVINRequest With {.provider = 99, .vin = "WVWZZZ1JZXW000001"})
+            Assert.Equal(200, reply.status)
+            Assert.Equal(3, reply.aftermarketDataSupplierFacets.total)
         End Using
     End Sub
 
