@@ -16,4 +16,18 @@ Public Class BeaconTests
         Assert.Equal({"_textinfo:Zahájeno"}, got)
     End Sub
 
+    <Fact>
+    Public Sub TheWatcherStartsAgainRightAfterAPause()
+        Controler.Init()
+        Controler.Start()
+        Try
+            Controler.Pause()
+            Controler.Start()
+            Threading.Thread.Sleep(2000)
+            Assert.Equal(SyseventsHandlerState.Activated, New Controler.UIPublic().State)
+        Finally
+            Controler.Pause()
+        End Try
+    End Sub
+
 End Class
