@@ -93,6 +93,21 @@ Public Class CloudTests
     End Sub
 
     <Fact>
+    Public Sub AVideoDocumentIsFiledAsAVideo()
+        Answers.Add("getDirectArticlesByIds7", "<data><array><articleDocuments><array><docFileName>clip</docFileName><docId>55</docId><docTypeId>4</docTypeId><docTypeName>Video</docTypeName></array></articleDocuments><directArticle><articleId>7001</articleId><brandNo>30</brandNo></directArticle></array></data><status>200</status>")
+        Answers.Add("getCriteriaDialogAttributs", "<data><array><attributeValues></attributeValues></array></data>")
+        Dim address As String = Nothing
+        Using listener = StartService(address)
+            Manager.InitializeCloud(address, 99, "CZ", "", Languages.de, "cloud-docs", "", "")
+            Dim list As New ArticleList(New ArticleList.ParamsByCode("cloud-docs", Languages.de, "OC 90", CodeSearchType.Article, ArticleListParams.Presets.detail))
+            list.Process()
+            Dim article = Assert.Single(list.Values)
+            Assert.Equal({"55"}, article.Documents(Ixleza.ElvaLia.Catalogs.DocumentCategory.Video).Select(Function(d) d.ID))
+            Assert.Empty(article.Documents(Ixleza.ElvaLia.Catalogs.DocumentCategory.Document))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UnreachableServiceKeepsTheErrorAndTheDefaultLanguage()
         Dim address As String = Nothing
         StartService(address).Close()
