@@ -281,7 +281,7 @@ Public Class IExplorerBar
                 Else
 
                     'Dynamické overlay
-                    If AutoTranslate And e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
+                    If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                         MsgBox("Dynamic control. Can't be translated outside a code.")
                     End If
 
@@ -313,7 +313,7 @@ Public Class IExplorerBar
                     End If
                 Else
                     'Dynamické overlay
-                    If AutoTranslate And e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
+                    If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                         MsgBox("Dynamic control. Can't be translated outside a code.")
                     End If
 
