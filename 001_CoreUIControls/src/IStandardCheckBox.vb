@@ -170,13 +170,10 @@ Public Class IStandardCheckBox
 
             Else
 
-                If Me.AutoTranslate = True Then
-                    '-- Adding CTRL + LeftClick control for Translators
-                    If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = System.Windows.Forms.Keys.Control Then
+                '-- Adding CTRL + LeftClick control for Translators
+                If e.Button = Windows.Forms.MouseButtons.Left And Control.ModifierKeys = System.Windows.Forms.Keys.Control Then
 
-                        MsgBox("Dynamic control. Can't be translated outside a code.")
-
-                    End If
+                    MsgBox("Dynamic control. Can't be translated outside a code.")
 
                 End If
 
