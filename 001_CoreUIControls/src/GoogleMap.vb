@@ -443,6 +443,7 @@ Public Class GoogleMap
 
     Dim UserDataFolder As String = ""
     Private CoreEnv As CoreWebView2Environment = Nothing
+    Private CoreEnvTask As Task(Of CoreWebView2Environment) = Nothing
 
     Public Sub InitWebBrowserObject()
         Try
@@ -452,9 +453,9 @@ Public Class GoogleMap
             If Not Directory.Exists(UserDataFolder) Then
                 Directory.CreateDirectory(UserDataFolder)
             End If
-            ' .Result blocks the constructor until the environment exists. On failure CoreEnv
-            ' stays Nothing, and EnsureCoreWebView2Async then uses the default environment.
-            CoreEnv = CoreWebView2Environment.CreateAsync("runtimes\win-x86\native", UserDataFolder).Result
+            ' InitializeAsync awaits the environment. On failure CoreEnv stays Nothing, and
+            ' EnsureCoreWebView2Async then uses the default environment.
+            CoreEnvTask = CoreWebView2Environment.CreateAsync("runtimes\win-x86\native", UserDataFolder)
         Catch ex As Exception
 
         End Try
@@ -846,6 +847,12 @@ Public Class GoogleMap
     Async Public Sub InitializeAsync()
 
         Try
+            Try
+                If CoreEnvTask IsNot Nothing Then CoreEnv = Await CoreEnvTask
+                ' The folder is deleted once the browser processes have let go of it.
+                If CoreEnv IsNot Nothing Then AddHandler CoreEnv.BrowserProcessExited, AddressOf GoogleMap_Disposed
+            Catch ex As Exception
+            End Try
             Await WBForPlanning.EnsureCoreWebView2Async(CoreEnv)
 
             Thread.Sleep(20)
