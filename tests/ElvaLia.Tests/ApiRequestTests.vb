@@ -12,7 +12,7 @@ Public Class ApiRequestTests
     <Fact>
     Public Sub RequestWithoutTokenFailsValidationAndGoesToJsonAsAnObject()
         Dim request As New Ixleza.Core.API.Partners.Credit.Request
-        Assert.Equal({"Token"}, Errors(request))
+        Assert.Equal({"Token", "Language"}, Errors(request))
 
         request.Token = "abc"
         request.Language = Languages.pl
@@ -23,6 +23,15 @@ Public Class ApiRequestTests
         Dim back = JsonConvert.DeserializeObject(Of Ixleza.Core.API.Partners.Credit.Request)(json)
         Assert.Equal("abc", back.Token)
         Assert.Equal(Languages.pl, back.Language)
+    End Sub
+
+    <Fact>
+    Public Sub RequestWithoutLanguageFailsValidation()
+        Dim request As New Ixleza.Core.API.Partners.Credit.Request With {.Token = "abc"}
+        Assert.Equal({"Language"}, Errors(request))
+
+        request.Language = Languages.cs
+        Assert.Empty(Errors(request))
     End Sub
 
     <Fact>
