@@ -276,6 +276,7 @@ Public Class ctlConnections
                     AddConnectionToList(frm_con.TerminalSetting)
                     SaveConnectionList()
                 End If
+                frm_con.Dispose()
 
             Case "Copy"
                 Dim guid_ As System.Guid = System.Guid.NewGuid()
@@ -312,6 +313,7 @@ Public Class ctlConnections
                     AddConnectionToList(frm_con.TerminalSetting)
                     SaveConnectionList()
                 End If
+                frm_con.Dispose()
 
             Case "Delete"
                 Dim s As String = ""
@@ -333,6 +335,7 @@ Public Class ctlConnections
                 If frm_con.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     UpdateConnectionToList(frm_con.TerminalSetting)
                 End If
+                frm_con.Dispose()
                 SaveConnectionList()
 
             Case "Konec"
