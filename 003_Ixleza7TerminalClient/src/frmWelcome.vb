@@ -2,6 +2,8 @@ Public Class frmWelcome
     'property MDI Window Controler
     Public Property MDIController As Form = Nothing
     Dim MDITools As Infragistics.Win.UltraWinToolbars.UltraToolbarsManager = Nothing
+    'True only when the last LoadConnectionList call read the whole file
+    Dim LoadSucceeded As Boolean = False
 
     Public Sub New(ByVal MDI As Form, ByVal MainTools As Infragistics.Win.UltraWinToolbars.UltraToolbarsManager)
         ' This call is required by the designer.
@@ -151,6 +153,10 @@ Public Class frmWelcome
                     fldr.Filter &= "XML file (*.xml)|*.xml"
                     If fldr.ShowDialog = Windows.Forms.DialogResult.OK Then
                         LoadConnectionList(fldr.FileName)
+                        If Not LoadSucceeded Then
+                            LoadConnectionList()
+                            Exit Sub
+                        End If
                     End If
                     SaveConnectionList()
                 End If
@@ -171,6 +177,7 @@ Public Class frmWelcome
     End Sub
     Private Sub LoadConnectionList(Optional CustomFile As String = "")
         Try
+            LoadSucceeded = False
             'nastav prazdny seznam
             lstConnections.Items.Clear()
             lstConnections.Groups.Clear()
@@ -200,6 +207,7 @@ Public Class frmWelcome
                 'add session to listbox
                 AddConnectionToList(S)
             Next
+            LoadSucceeded = True
         Catch ex As Exception
             If GlobalSettings.IsCzechOS Then
                 MsgBox("Chyba v: " & Reflection.MethodBase.GetCurrentMethod.ToString & vbCrLf & ex.Message.ToString)
