@@ -262,6 +262,58 @@ Public Class ConnectionListTests
     End Sub
 
     <Fact>
+    Public Sub ImportOfAFileWithAnotherRootKeepsTheList()
+        Dim ctl = Open(Session("1", "Alpha", "alpha.local"), Session("2", "Beta", "beta.local"))
+        Dim other = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".xml")
+        Try
+            IO.File.WriteAllText(other, "<?xml version=""1.0"" encoding=""UTF-8""?><Configuration><Session ID=""9"" Name=""Other"" /></Configuration>")
+            ' Yes to the question, the file in the file dialog, OK to the error message it brings.
+            WhenShown(Function(f) f.GetType().Name = "MessageBoxForm",
+                      Sub(q)
+                          WhenShown(Function(f) f.GetType().Name = "DialogForm",
+                                    Sub(d)
+                                        WhenShown(Function(f) f.GetType().Name = "MessageBoxForm", Sub(m) m.DialogResult = DialogResult.OK)
+                                        d.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = other
+                                        d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                                    End Sub)
+                          q.DialogResult = DialogResult.Yes
+                      End Sub)
+            ClickTool(ctl, "Import")
+            Assert.Equal({"Alpha", "Beta"}, VisibleNames(ctl))
+            Assert.Equal({"Alpha", "Beta"}, Saved("Name").Keys.OrderBy(Function(n) n).ToArray())
+        Finally
+            IO.File.Delete(other)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GatewayPasswordKeepsItsSpaces()
+        Dim d As New frmRDGateway("gw.local", 443, "user", "", False)
+        Opened.Add(d)
+        d.Show()
+        d.txtGatewayHeslo.Text = " heslo "
+        d.btnOk.PerformClick()
+        Assert.Equal(DialogResult.OK, d.DialogResult)
+        Assert.Equal(" heslo ", d.GatewayPassword)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindowEndsTheHelpersAfterOneThatHasEnded()
+        Dim ended = Process.Start("sleep", "0")
+        ended.WaitForExit()
+        Dim running = Process.Start("sleep", "60")
+        Dim watch = Process.GetProcessById(running.Id)
+        Try
+            GlobalSettings.ExternalProcesses.AddRange({ended, running})
+            Open()
+            Opened(0).Close()
+            Assert.True(watch.WaitForExit(5000), "the second helper still runs")
+        Finally
+            If Not watch.HasExited Then watch.Kill()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ConnectShowsOnlineAndDisconnectOffline()
         Dim listener = Listen()
         Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
