@@ -713,7 +713,7 @@ Namespace Database.Maintenance
                             ' TABLE_CATALOG limits the list to the connection's database. In LIKE,
                             ' "_" matches any single character, so 'a_Ciselnik%' accepts any
                             ' second character.
-                            Cmd.CommandText = "Select		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'a_Ciselnik%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "Select		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'a_Ciselnik%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ' ReindexTable catches its own errors, so one failing table does
@@ -730,7 +730,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex banks")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'BANKA%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'BANKA%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), 300)
@@ -745,7 +745,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex cross")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'CROSS%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'CROSS%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), 300)
@@ -760,7 +760,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex documents")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'DOKLADY%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'DOKLADY%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), Config.ReindexDocumentsTimeout)
@@ -775,7 +775,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex transports")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'DOPRAVA%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'DOPRAVA%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), 300)
@@ -790,7 +790,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex DMS")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'FILES%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'FILES%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), Config.ReindexFilesTimeout)
@@ -805,7 +805,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex globals")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'GLOBAL%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'GLOBAL%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), 300)
@@ -820,7 +820,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex intrastat")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'INTRASTAT%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'INTRASTAT%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), 300)
@@ -835,7 +835,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex properties")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'MAJETEK%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'MAJETEK%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), 300)
@@ -850,7 +850,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex mobiles")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'MOBILE%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'MOBILE%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), 300)
@@ -864,7 +864,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex netcom")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'NETCOM%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'NETCOM%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), 300)
@@ -879,7 +879,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex orders")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'OBJEDNAVKY%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'OBJEDNAVKY%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), Config.ReindexOrdersTimeout)
@@ -894,7 +894,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex printing")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'PRINT%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'PRINT%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), 300)
@@ -909,7 +909,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex project")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'PROJECT%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'PROJECT%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), 300)
@@ -924,7 +924,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex shop")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'SHOP%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'SHOP%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), 300)
@@ -939,7 +939,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex partners")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'SYSTEM_Kontakty%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'SYSTEM_Kontakty%' ORDER BY	TABLE_NAME "
 
                             ' SYSTEM_Kontakty% also covers SYSTEM_Kontakty_Cross, which the
                             ' minicross step cleans earlier. This group gets 3600 seconds per
@@ -957,7 +957,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex accounting")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'UCTO%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'UCTO%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), Config.ReindexAccountingTimeout)
@@ -974,7 +974,7 @@ Namespace Database.Maintenance
 
                             ' SKLAD% covers every warehouse table, including the product, price
                             ' and replacement tables cleaned above.
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			TABLE_NAME Like 'SKLAD%' ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			TABLE_NAME Like 'SKLAD%' ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), Config.ReindexWarehouseTimeout)
@@ -989,7 +989,7 @@ Namespace Database.Maintenance
                             ReportProgress(ProcTotal, ProcIndex, "Reindex extensions")
                             ProcIndex += 1
 
-                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database & "' and 			(TABLE_NAME Like 'EXT_%' OR TABLE_NAME Like '_EXT_%') ORDER BY	TABLE_NAME "
+                            Cmd.CommandText = "SELECT		TABLE_NAME FROM		INFORMATION_SCHEMA.TABLES WHERE		TABLE_TYPE = 'BASE TABLE' AND 			TABLE_CATALOG='" & Cmd.Connection.Database.Replace("'", "''") & "' and 			(TABLE_NAME Like 'EXT_%' OR TABLE_NAME Like '_EXT_%') ORDER BY	TABLE_NAME "
 
                             Do While Cmd.Read()
                                 ReindexTable(Cmd.Reader("TABLE_NAME"), Config.ReindexWarehouseTimeout)
@@ -1086,7 +1086,7 @@ Namespace Database.Maintenance
                         Cmd.CommandTimeout = 5
                         ' Each entry is "kill N;" with at most 5 digits, so at most 11 characters.
                         ' varchar(8000) therefore holds about 727 sessions.
-                        Cmd.CommandText = "declare @kill varchar(8000) = ''select @kill=@kill+'kill '+convert(varchar(5),spid)+';' from master..sysprocesses where ltrim(rtrim(cmd)) != 'BACKUP DATABASE' AND dbid=db_id('" & Cmd.Connection.Database & "') and spid not in (select @@spid) ; exec (@kill) "
+                        Cmd.CommandText = "declare @kill varchar(8000) = ''select @kill=@kill+'kill '+convert(varchar(5),spid)+';' from master..sysprocesses where ltrim(rtrim(cmd)) != 'BACKUP DATABASE' AND dbid=db_id('" & Cmd.Connection.Database.Replace("'", "''") & "') and spid not in (select @@spid) ; exec (@kill) "
                         Cmd.ExecuteNonQuery(10)
                         System.Threading.Thread.Sleep(1000)
                         AppendLog("TSQL KillProcesses: Completed successfull")
