@@ -3,7 +3,6 @@ Imports System.Drawing.Text
 Imports System.Globalization
 Imports System.IO
 Imports System.Net
-Imports System.Text.RegularExpressions
 Imports System.Threading
 Imports System.Web.Script.Serialization
 Imports Microsoft.Web.WebView2.Core

@@ -269,8 +269,6 @@ Public Class IFormButton
             Me.Enabled = False
             Application.DoEvents()
             RaiseEvent Click(sender, e)
-        Catch ex As Exception
-            Throw
         Finally
             ' This runs even when a handler throws, and exceptions from handlers are passed
             ' on. The control always ends enabled, even if a handler disabled it.

@@ -243,25 +243,21 @@ Public Class IWebBrowser
     ''' gets the error, and the constructor, which swallows errors, does not crash the form.
     ''' </summary>
     Public Async Function InitBrowser() As Task
-        Try
-            If CoreEnvTask IsNot Nothing Then
-                ' On failure CoreEnv stays Nothing, and EnsureCoreWebView2Async uses the default environment.
-                Try
-                    CoreEnv = Await CoreEnvTask
-                    '//remove the per-instance user data folder once the browser processes have exited
-                    AddHandler CoreEnv.BrowserProcessExited, AddressOf CoreEnv_BrowserProcessExited
-                Catch ex As Exception
-                End Try
-            End If
-            Await WebView21.EnsureCoreWebView2Async(CoreEnv)
+        If CoreEnvTask IsNot Nothing Then
+            ' On failure CoreEnv stays Nothing, and EnsureCoreWebView2Async uses the default environment.
+            Try
+                CoreEnv = Await CoreEnvTask
+                '//remove the per-instance user data folder once the browser processes have exited
+                AddHandler CoreEnv.BrowserProcessExited, AddressOf CoreEnv_BrowserProcessExited
+            Catch ex As Exception
+            End Try
+        End If
+        Await WebView21.EnsureCoreWebView2Async(CoreEnv)
 
-            '//enables or disables all default context menus of webview2
-            ScriptDialogEnabled = False
-            AccelerationKeysEnabled = False
-            ContentMenuEnabled = False
-        Catch ex As Exception
-            Throw
-        End Try
+        '//enables or disables all default context menus of webview2
+        ScriptDialogEnabled = False
+        AccelerationKeysEnabled = False
+        ContentMenuEnabled = False
     End Function
 
     Private Sub CoreEnv_BrowserProcessExited(sender As Object, e As CoreWebView2BrowserProcessExitedEventArgs)

@@ -60,7 +60,6 @@ Namespace Logistics
                             End If
                         End If
                     Next
-                    Dim IdSort As Integer = 2
 
                     If isUserPointOrHasBiggerPrio = 1 Then
                         ' Appending gives SortId one past the count, which matches only if the
@@ -71,7 +70,6 @@ Namespace Logistics
                         'If the Id was not inserted at the end of the list, the Id in the list (SortID) must be increased 1 unit
                         For Each currentTarget As Target In _colTarget
                             currentTarget.SortId = currentTarget.SortId + 1
-                            IdSort = IdSort + 1
                         Next
                     End If
 

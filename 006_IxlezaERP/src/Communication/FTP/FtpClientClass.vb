@@ -217,7 +217,6 @@ Public Class FtpClientClass
                         tmplines.Add(line)
                         line = reader.ReadLine()
                     Loop
-                    reader.Close()
                     Return tmplines
                 End Using
             End Using
