@@ -33,8 +33,8 @@ Namespace Documents.Invoices.Received
 
 
         ''' <summary>
-        ''' Inputs for a new received invoice line. The identity and VAT fields are fixed by a
-        ''' constructor. Prices, discounts, exchange rate, session and note can be set afterwards.
+        ''' Inputs for a new received invoice line. Identity and default VAT are fixed by a constructor.
+        ''' VATFree, prices, discounts, exchange rate, session and note can be set afterwards.
         ''' </summary>
         Public Class CreateParams
 
@@ -49,8 +49,22 @@ Namespace Documents.Invoices.Received
             Public ReadOnly Property SupplierItemBrand As String = ""
             Public ReadOnly Property SupplierItemText As String = ""
 
-            Public ReadOnly Property IDVATRate As Integer = -1
-            Public ReadOnly Property VATRate As Double = 0
+            Private _defaultIDVATRate As Integer = -1
+            Private _defaultVATRate As Double = 0
+
+            Public ReadOnly Property IDVATRate As Integer
+                Get
+                    If Me.VATFree Then Return Accounting.VATRate.GetDPHIDByValue(0, Me.IDBranch)
+                    Return _defaultIDVATRate
+                End Get
+            End Property
+
+            Public ReadOnly Property VATRate As Double
+                Get
+                    If Me.VATFree Then Return 0
+                    Return _defaultVATRate
+                End Get
+            End Property
             Public Property VATFree As Boolean = False
 
             Public Property Session As Session = Nothing
@@ -89,15 +103,10 @@ Namespace Documents.Invoices.Received
                 Me.SupplierItemBrand = ItemBrand
                 Me.SupplierItemText = ItemText
 
-                ' The VAT rate and its value are read-only and fixed here, so setting VATFree
-                ' later does not recompute them.
-                If Me.VATFree = False Then
-                    Me.IDVATRate = CatalogItem.VAT(Me.IDCatalogItem, Me.IDBranch).IDSazba
-                    Me.VATRate = Accounting.VATRate.GetDPHValue(Me.IDVATRate, Me.IDBranch)
-                Else
-                    Me.IDVATRate = Accounting.VATRate.GetDPHIDByValue(0, Me.IDBranch)
-                    Me.VATRate = 0
-                End If
+                ' The default VAT rate and its value are fixed here; VATFree, even when set
+                ' later, selects the zero rate instead when they are read.
+                Me._defaultIDVATRate = CatalogItem.VAT(Me.IDCatalogItem, Me.IDBranch).IDSazba
+                Me._defaultVATRate = Accounting.VATRate.GetDPHValue(Me._defaultIDVATRate, Me.IDBranch)
 
             End Sub
 
@@ -121,13 +130,8 @@ Namespace Documents.Invoices.Received
                 Me.SupplierItemBrand = ""
                 Me.SupplierItemText = ItemText
 
-                If Me.VATFree = False Then
-                    Me.IDVATRate = Config.Configuration(Of Config.[Global].Products.General).O.KartaProduktuDPHSazba
-                    Me.VATRate = Accounting.VATRate.GetDPHValue(Me.IDVATRate, Me.IDBranch)
-                Else
-                    Me.IDVATRate = Accounting.VATRate.GetDPHIDByValue(0, Me.IDBranch)
-                    Me.VATRate = 0
-                End If
+                Me._defaultIDVATRate = Config.Configuration(Of Config.[Global].Products.General).O.KartaProduktuDPHSazba
+                Me._defaultVATRate = Accounting.VATRate.GetDPHValue(Me._defaultIDVATRate, Me.IDBranch)
 
             End Sub
 
