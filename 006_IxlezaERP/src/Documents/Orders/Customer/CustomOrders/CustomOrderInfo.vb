@@ -23,10 +23,13 @@ Namespace Documents.Orders.Customer.CustomOrders
             If HourTo < 0 Or MinuteTo < 0 Then
                 IsOnlyFrom = True
             End If
-            ' Parsed as (Not IsOnlyFrom And HourTo > 0) Or MinuteTo > 0. An end of 00:00, or a
-            ' negative HourTo with MinuteTo not above zero, returns True without testing the
-            ' start.
-            If Not IsOnlyFrom And HourTo > 0 Or MinuteTo > 0 Then
+            ' A negative end tests only the start. An end of 00:00 returns True without testing
+            ' the start.
+            If IsOnlyFrom Then
+                If HourToTest * 60 + MinuteToTest < HourFrom * 60 + MinuteFrom Then
+                    Return False
+                End If
+            ElseIf HourTo > 0 Or MinuteTo > 0 Then
                 Dim TotestInMinutes As Integer = HourToTest * 60 + MinuteToTest
 
                 Dim FromHourInMinutes As Integer = HourFrom * 60 + MinuteFrom
