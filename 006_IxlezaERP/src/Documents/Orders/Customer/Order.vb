@@ -1391,7 +1391,7 @@ Public Class Order
 		Catch ex As Exception
 
 			Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
-			Return New Prices.Product.Price
+			Return Nothing
 		End Try
 	End Function
 
@@ -1418,8 +1418,8 @@ Public Class Order
 					If itemID > 0 Then
 
 						Dim InvoiceItemPrice As Prices.Product.Price = UpdateItemPrice(itemID)
-						If InvoiceItemPrice.IDCurrencyForeign <> MenaZalohovehoListu Then MenaZakaznika = InvoiceItemPrice.IDCurrencyForeign
-						If KurzZL <> InvoiceItemPrice.ExRate Then KurzZakaznika = InvoiceItemPrice.ExRate
+						If InvoiceItemPrice IsNot Nothing AndAlso InvoiceItemPrice.IDCurrencyForeign <> MenaZalohovehoListu Then MenaZakaznika = InvoiceItemPrice.IDCurrencyForeign
+						If InvoiceItemPrice IsNot Nothing AndAlso KurzZL <> InvoiceItemPrice.ExRate Then KurzZakaznika = InvoiceItemPrice.ExRate
 
 					End If
 
@@ -2176,7 +2176,8 @@ Public Class Order
 	Public Overloads Shared Function GetAmount(ID As Integer, PriceLevel As PriceLevels, IncludeTemporaryPayments As Boolean) As CustomerOrderAmount
 
 		' Loads the whole order with prices, items and item prices to read Amount.
-		Dim p As LoadParams = New LoadParams(Session.Info.Language, True, True, True, True, False, False, False)
+		Dim p As LoadParams = New LoadParams(Session.Info.Language, True, True, IncludeTemporaryPayments, True, False, False, False)
+		p.PriceLevel = PriceLevel
 		Return Load(ID, p).Amount
 
 	End Function
