@@ -537,7 +537,8 @@ Namespace Documents.Orders.Customer
                     If IDParentItem > 0 Then
                         result = CatalogItemBase.Code(IDParentItem) & " " & CatalogItem.BrandName(IDParentItem) & " - " & CatalogItem.Nazev(IDParentItem)
                     Else
-                        result = CatalogItemBase.Code(IDParentItem) & " " & CatalogItem.BrandName(IDParentItem) & " - " & CatalogItem.Nazev(IDParentItem)
+                        Dim IDProductItem As Integer = Values.DBValue_Integer(ID, TablesForValues.OBJEDNAVKY_Polozky, "ID_Produkt", -1, True)
+                        result = CatalogItemBase.Code(IDProductItem) & " " & CatalogItem.BrandName(IDProductItem) & " - " & CatalogItem.Nazev(IDProductItem)
                     End If
 
                     If WithParentOrderInfo Then
