@@ -166,6 +166,7 @@ Namespace Documents.Orders.Customer.OrderRequest
       Try
         Dim result As New List(Of OrderItem.CreateParams)
         For Each it In Validator.ValidatedItems
+          If it.EshopBasketItemCreateParams Is Nothing Then Continue For
           Dim ItemCreateParams = it.EshopBasketItemCreateParams
           Dim newItem As OrderItem.CreateParams = Nothing
 
