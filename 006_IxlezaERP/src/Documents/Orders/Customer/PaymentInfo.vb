@@ -182,9 +182,9 @@ Public Class PaymentInfo
                              BaselinkerPaymentState.Created,
                              BaselinkerPaymentState.PaymentMethodChosen,
                              BaselinkerPaymentState.Authorized
-                            Return SimpleGlobalState.Other
-                        Case Else
                             Return SimpleGlobalState.NotPaid
+                        Case Else
+                            Return SimpleGlobalState.Other
                     End Select
                 Case Payments.PaymentMethods.KlarnaPayments
                     Select Case StateIxlezaAgregator
@@ -286,7 +286,7 @@ Public Class PaymentInfo
 				CASE WHEN DOKLADY.Datum IS NULL THEN 0 ELSE 1 END				IsDateCreated, 
 				DOKLADY.Datum													DateCreated 
 	FROM		DOKLADY			with (nolock) 
-	LEFT JOIN	std_Uhrady		with (nolock)	ON	std_Uhrady.ID_Doklad = DOKLADY.ID 
+	LEFT JOIN	(SELECT ID_Doklad, SUM(Castka_Cizi) Castka_Cizi FROM std_Uhrady with (nolock) GROUP BY ID_Doklad)	std_Uhrady	ON	std_Uhrady.ID_Doklad = DOKLADY.ID 
 	WHERE		DOKLADY.ID = {ProformaInvoiceID}"
                 If SQLCmd.Read Then
                     PaymentSubType = Payments.PaymentMethods.Before
