@@ -104,8 +104,9 @@ Namespace Documents.Orders.Customer.SubcustomerInfo
           End Select
 
           ' The new ID is kept on this object, so a later Store updates the same row. If the
-          ' UPDATE then fails, the empty row remains.
-          If ID <= 0 Then ID = CInt(Database.Table.AddRow(Tbl))
+          ' UPDATE then fails, the empty row is removed and the ID is cleared.
+          Dim IsNewRow As Boolean = ID <= 0
+          If IsNewRow Then ID = CInt(Database.Table.AddRow(Tbl))
 
           ' All values are passed as parameters. The table name and key column come from the fixed
           ' cases above, and ID is an Integer.
@@ -133,10 +134,20 @@ Namespace Documents.Orders.Customer.SubcustomerInfo
 				IDAddYc1 =				" & c.AddParameter("@IDAddYc1", SqlDbType.NVarChar, IDAddYc1) & " 
 	WHERE		ID = " & ID
 
-          c.ExecuteNonQuery()
+          Try
+            c.ExecuteNonQuery()
+          Catch updateEx As Exception When IsNewRow
+            Using d = New SQLCommand
+              d.CommandText = "DELETE FROM " & Tbl & " WHERE ID = " & d.AddParameter("@ID", SqlDbType.Int, ID)
+              d.ExecuteNonQuery()
+            End Using
+            ID = -1
+            Throw
+          End Try
 
         Catch ex As Exception
           Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+          Throw
         End Try
       End Using
     End Sub
