@@ -4,8 +4,8 @@ Imports Ixleza.ERP.Database
 
 Namespace Documents.Orders.Customer.SubcustomerInfo
   ''' <summary>
-  ''' Delivery details of an end customer on a customer order. RecordID -1 means no detail row has
-  ''' been stored yet, and Store then adds one.
+  ''' Delivery details of an end customer on a customer order. RecordID -1 means no detail row is
+  ''' known yet, and Store then uses the order's detail row or adds one.
   ''' </summary>
   Public Class SubcustomerInfoSubcustomer
     Inherits SubcustomerInfoBase
@@ -24,7 +24,8 @@ Namespace Documents.Orders.Customer.SubcustomerInfo
 #Region "Methods - Overridable"
 
     ''' <summary>
-    ''' Starts with no stored row (RecordID -1), so the first Store adds a new detail row.
+    ''' Starts with no stored row (RecordID -1), so the first Store uses the order's detail row or
+    ''' adds a new one.
     ''' </summary>
     Public Sub New()
       MyBase.New(SubcustomerTypes.Subcustomer)
@@ -141,8 +142,8 @@ Namespace Documents.Orders.Customer.SubcustomerInfo
           sqlCommand.CommandText = sqlQuery.Text
 
           If (sqlCommand.Read) Then
-            ' Reset so that the next Store adds a new detail row instead of updating the row
-            ' loaded before.
+            ' Reset so that the next Store looks up the detail row of the order it stores to,
+            ' and adds one only when that order has none.
             RecordID = -1
             Info.ID = sqlCommand.ReadInt32("SubcustomerID", -1)
             Info.Name = sqlCommand.ReadString("Name")
@@ -174,6 +175,7 @@ Namespace Documents.Orders.Customer.SubcustomerInfo
     ''' </summary>
     Public Overrides Sub Store(ByVal DocumentID As Integer, ByVal DocumentType As TableEnum)
       Using sqlCommand As New SQLCommand
+        Dim AddedRecordID As Integer = -1
         Try
           Dim SC_Table As String = "", SC_DocumentIDField As String = "", SC_Script2 As String = ""
 
@@ -194,9 +196,19 @@ Namespace Documents.Orders.Customer.SubcustomerInfo
               Exit Sub
           End Select
 
-          ' A new row is added first and then filled by the UPDATE below. RecordID keeps the new
-          ' ID, so storing again updates the same row.
-          If (RecordID <= 0) Then RecordID = CInt(Table.AddRow(SC_Table))
+          ' The order's existing row is used when there is one; otherwise a new row is added first
+          ' and then filled by the UPDATE below. RecordID keeps the ID, so storing again updates
+          ' the same row.
+          If (RecordID <= 0) Then
+            Using lookupCommand As New SQLCommand
+              lookupCommand.CommandText = "SELECT TOP 1 ID FROM " & SC_Table & " WHERE " & SC_DocumentIDField & " = " & lookupCommand.AddParameter("@DocumentID", SqlDbType.Int, DocumentID) & " ORDER BY ID"
+              If (lookupCommand.Read) Then RecordID = lookupCommand.ReadInt32("ID", -1)
+            End Using
+          End If
+          If (RecordID <= 0) Then
+            RecordID = CInt(Table.AddRow(SC_Table))
+            AddedRecordID = RecordID
+          End If
 
           sqlCommand.CommandText = " 
 	UPDATE		" & SC_Table & " 
@@ -212,11 +224,19 @@ Namespace Documents.Orders.Customer.SubcustomerInfo
 	WHERE		ID = " & RecordID & "
 	 
 	 " & SC_Script2
-          ' Any error is only logged, so a failed Store leaves no trace for the caller.
+          ' Any error is logged and passed on to the caller; a row added by this call is removed.
           sqlCommand.ExecuteNonQuery()
 
         Catch ex As Exception
           Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
+          If (AddedRecordID > 0) Then
+            Using cleanupCommand As New SQLCommand
+              cleanupCommand.CommandText = "DELETE FROM OBJEDNAVKY_CustomInfo_Subcustomer WHERE ID = " & cleanupCommand.AddParameter("@ID", SqlDbType.Int, AddedRecordID)
+              cleanupCommand.ExecuteNonQuery()
+            End Using
+            RecordID = -1
+          End If
+          Throw
         End Try
       End Using
     End Sub
