@@ -72,7 +72,7 @@ Public Class TransportPrepareItemList
 							.QuantityInProgress = C.ReadDouble("QuantityInProgress")
 							.HoldByTerminalSN = C.ReadString("HoldByTerminalSN")
 							.ZoneID = C.ReadInt32("ZoneID")
-							.SkipLevel = C.ReadBoolean("SkipLevel")
+							.SkipLevel = C.ReadInt32("SkipLevel")
 							.PreviousZoneID = C.ReadInt32("PreviousZoneID")
 							.CommittedDate = C.ReadDateTime("CommittedDate")
 							.CommittedUserID = C.ReadInt32("CommittedUserID")
