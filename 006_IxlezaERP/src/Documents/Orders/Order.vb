@@ -196,6 +196,7 @@ Public MustInherit Class Order(Of TOrder As IOrder(Of TOrder, TOrderAmount, TOrd
 					End If
 				Catch ex As Exception
 					Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+					Return -1
 				End Try
 			End Using
 		End Get
