@@ -820,7 +820,7 @@ Partial Public Class Reclamation
     ' _IsNew is cleared only at the end of a successful store. A store that fails and is repeated
     ' therefore requests another final number. Like AddRow, this call is outside the Try.
     If IsNew Then _ComplaintNumber = Series.GetFinal(CSI, SeriesDocuments.Reklamace_Odberatel).Number
-    ' Exceptions from here on are logged and not rethrown. The caller sees no failure, and IsNew
+    ' Exceptions from here on are logged and rethrown to the caller, and IsNew
     ' stays True.
     Try
       Using cmd As New Ixleza.ElvaLia.SQLClient.SQLCommand
@@ -905,8 +905,9 @@ Partial Public Class Reclamation
       End Using
       _IsNew = False
     Catch ex As Exception
-      ' Logging is the only failure handling; nothing is reported back to the caller.
+      ' The failure is logged and then reported back to the caller.
       Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+      Throw
     End Try
   End Sub
 
