@@ -91,12 +91,13 @@ RETRY_SEARCH:
                 Using SqlCommand As New SQLCommand
                     Dim Reader As Microsoft.Data.SqlClient.SqlDataReader = Nothing
                     SqlCommand.Parameters.AddWithValue("@Date", RequestedDate)
+                    SqlCommand.Parameters.AddWithValue("@DateStart", DateStart)
 
                     SqlCommand.CommandText = "SELECT Count(ID) from GLOBAL_CiselneRady WHERE " &
                           "		ID_Typ=" & CInt(DocType) & " AND " &
                           " 				isnull(SpecModeNumber,0) = " & SpecModeNumber & " AND " &
                           " 				Datum_Od<=@Date AND " &
-                          " 				Datum_Do>=@Date  AND  " &
+                          " 				Datum_Do>=@DateStart  AND  " &
                           " 				ID_Stredisko=" & CSI.IDStredisko
 
                     rows = SqlCommand.ScalarInt32
@@ -106,7 +107,7 @@ RETRY_SEARCH:
                               "		ID_Typ=" & CInt(DocType) & " AND " &
                               " 			isnull(SpecModeNumber,0) = " & SpecModeNumber & " AND " &
                               " 			Datum_Od<=@Date AND " &
-                              " 			Datum_Do>=@Date AND " &
+                              " 			Datum_Do>=@DateStart AND " &
                               " 			ID_Stredisko=" & CSI.IDStredisko
 
                         IDSerie = SqlCommand.ScalarInt32
@@ -120,7 +121,7 @@ RETRY_SEARCH:
                                   " 						ID_Typ=" & CInt(DocType) & " AND " &
                                   " 		 				isnull(SpecModeNumber,0) = " & SpecModeNumber & " AND " &
                                   " 						Datum_Od<=@Date AND " &
-                                  " 						Datum_Do>=@Date AND " &
+                                  " 						Datum_Do>=@DateStart AND " &
                                   " 						ID_Stredisko=" & CSI.IDStredisko &
                                   " ORDER BY isnull(AutomatPreferred,0) Desc , ID Desc "
 
@@ -139,7 +140,7 @@ RETRY_SEARCH:
                              "  ID_Typ=" & CInt(DocType) & " AND " &
                              " 		isnull(SpecModeNumber,0) = " & SpecModeNumber & " AND " &
                              "        Datum_Od<=@Date AND " &
-                             "        Datum_Do>=@Date AND " &
+                             "        Datum_Do>=@DateStart AND " &
                              "        ID_Stredisko=-1"
 
                         rows = SqlCommand.ScalarInt32
@@ -149,7 +150,7 @@ RETRY_SEARCH:
                                   "  ID_Typ=" & CInt(DocType) & " AND " &
                                   " 		isnull(SpecModeNumber,0) = " & SpecModeNumber & " AND " &
                                   "        Datum_Od<=@Date AND " &
-                                  "        Datum_Do>=@Date AND " &
+                                  "        Datum_Do>=@DateStart AND " &
                                   "        ID_Stredisko=-1 "
                             IDSerie = SqlCommand.ScalarInt32
 
@@ -159,7 +160,7 @@ RETRY_SEARCH:
                                                                          "  ID_Typ=" & CInt(DocType) & " AND " &
                                                                          " 		 isnull(SpecModeNumber,0) = " & SpecModeNumber & " AND " &
                                                                          "        Datum_Od<=@Date AND " &
-                                                                         "        Datum_Do>=@Date AND " &
+                                                                         "        Datum_Do>=@DateStart AND " &
                                                                          "        ID_Stredisko=-1 " &
                                                                          "ORDER BY	isnull(AutomatPreferred,0) Desc , ID Desc "
                                 IDSerie = SqlCommand.ScalarInt32
