@@ -7,11 +7,13 @@ Namespace Entities
 	<DataContract>
 	Public Class CatalogLoadPerformanceItem
 
+		<DataMember>
 		Public Property Name As String
 
 		''' <summary>
 		''' Integer milliseconds cap at 2,147,483,647, about 24.8 days.
 		''' </summary>
+		<DataMember>
 		Public Property ElapsedMilliseconds As Integer
 
 
