@@ -322,10 +322,10 @@ Namespace Entities
 
 
                     If preferProductsWithCodeStartingWithSearchedPhrase Then
-                        foundFvs = Items.FindAll(Function(x) x.TecDocItem.CodePair.ToLower().StartsWith(ToCodePair(searchedBy.ToLower())))
+                        foundFvs = Items.FindAll(Function(x) x.TecDocItem.CodePair IsNot Nothing AndAlso x.TecDocItem.CodePair.ToLower().StartsWith(ToCodePair(searchedBy.ToLower())))
                         foundFvs = foundFvs.OrderByDescending(Function(x) x.TecDocItem.CodePair.ToLower() = searchedBy.ToLower()).ToList
                     Else
-                        foundFvs = Items.FindAll(Function(x) x.TecDocItem.CodePair.ToLower() = ToCodePair(searchedBy.ToLower()))
+                        foundFvs = Items.FindAll(Function(x) x.TecDocItem.CodePair IsNot Nothing AndAlso x.TecDocItem.CodePair.ToLower() = ToCodePair(searchedBy.ToLower()))
                     End If
 
 
@@ -347,7 +347,7 @@ Namespace Entities
         End Sub
 
         Public Sub Filter(onStockOnly As Boolean, showProductsWithoutSuppliers As Boolean)
-            If onStockOnly Then Items = Items.FindAll(Function(x) x.Stocks.IsOnStock)
+            If onStockOnly Then Items = Items.FindAll(Function(x) If(x.Stocks?.IsOnStock, False))
             ' Items without any product IDs are dropped.
             If Not showProductsWithoutSuppliers Then Items = Items.FindAll(Function(x) x.SortedProductIDs.Count > 0)
 
@@ -483,7 +483,7 @@ Namespace Entities
             For Each item In Items
                 ' Code pairs are compared case-insensitively and BrandID must also match. Items
                 ' without a match keep their current IDs.
-                Dim article = articles.Items.Find(Function(x) x.CodePair.ToLower = item.TecDocItem.CodePair.ToLower AndAlso x.BrandID = item.TecDocItem.BrandID)
+                Dim article = articles.Items.Find(Function(x) item.TecDocItem.CodePair IsNot Nothing AndAlso x.CodePair.ToLower = item.TecDocItem.CodePair.ToLower AndAlso x.BrandID = item.TecDocItem.BrandID)
                 If article IsNot Nothing Then
                     item.TecDocItem.GenericArticleID = article.GenericID
                     item.TecDocItem.ArticleID = article.ID
