@@ -140,6 +140,7 @@ Public Class Categories
         Next
 
         Items = rootItems
+        Return rootItems
     End Function
 
     Public Function FlatCategoriesToTree(ByVal flatCategories As SortedList(Of Integer, Ixleza.ElvaLia.Catalogs.TecDOC.CustomTreeNode)) As List(Of CategoryItem)
@@ -183,11 +184,14 @@ Public Class Categories
             parent.ChildrenCount += 1
             node.Parent = parent
             'cross category full path ids
-            node.FullCategoryIDsPath = parent.FullCategoryIDsPath.ToString + "~" + node.FullCategoryIDsPath
+            If (parent.FullCategoryIDsPath <> Nothing)
+                node.FullCategoryIDsPath = parent.FullCategoryIDsPath.ToString + "~" + node.FullCategoryIDsPath
+            End If
         Next
 
 
         Items = rootItems
+        Return rootItems
     End Function
 
     ''' <summary>
@@ -214,6 +218,8 @@ Public Class Categories
             ' prepend the ancestors twice.
             If (item.FullPathNames Is Nothing OrElse item.FullPathNames.Count = 0) Then
                 Dim parent = item.Parent
+                If item.FullPathNames Is Nothing Then item.FullPathNames = New List(Of String)
+                If parent IsNot Nothing Then item.FullCategoryIDsPath = item.ID.ToString
                 While parent IsNot Nothing
                     item.FullPathNames.Insert(0, parent.Name)
                     item.FullCategoryIDsPath = parent.ID.ToString + "~" + item.FullCategoryIDsPath
@@ -246,6 +252,8 @@ Public Class Categories
         For Each item As CategoryItem In matchingItems
             If (item.FullPathNames Is Nothing OrElse item.FullPathNames.Count = 0) Then
                 Dim parent = item.Parent
+                If item.FullPathNames Is Nothing Then item.FullPathNames = New List(Of String)
+                If parent IsNot Nothing Then item.FullCategoryIDsPath = item.ID.ToString
                 While parent IsNot Nothing
                     item.FullPathNames.Insert(0, parent.Name)
                     item.FullCategoryIDsPath = parent.ID.ToString + "~" + item.FullCategoryIDsPath
