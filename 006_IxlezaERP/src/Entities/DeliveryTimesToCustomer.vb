@@ -22,7 +22,7 @@ Namespace Entities
                     If earliestCustomerDeliveryToday Is Nothing Then
                         earliestCustomerDeliveryToday = x
                     Else
-                        If [Date].AddHours(x.OnHour).AddMinutes(x.OnMinute) < earliestCustomerDeliveryToday.GetFirstValidStartStopTime(time).StartTime Then
+                        If [Date] < earliestCustomerDeliveryToday.GetFirstValidStartStopTime(time).StartTime Then
                             earliestCustomerDeliveryToday = x
                         End If
                     End If
