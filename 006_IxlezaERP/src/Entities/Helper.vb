@@ -61,6 +61,7 @@ Namespace Entities
             Me.Street = street
             Me.City = city
             Me.State = state
+            Me.Url = url
         End Sub
         Sub New(id As Int32, name As String, street As String, city As String, zipCode As String, latitude As Double, longitude As Double)
             Me.ID = id
