@@ -36,13 +36,13 @@ Namespace Entities
         Public Property CurrencyFormatMask As String
 
         ''' <summary>
-        ''' Type 8 needs the balance to be exactly zero, so an overpaid type-8 invoice stays open
+        ''' Type 8 needs the balance to be zero within 0.009 either way, so an overpaid type-8 invoice stays open
         ''' while other types close.
         ''' </summary>
         Public ReadOnly Property IsClosed As Boolean
             Get
                 ' Hack 
-                If TypeID = 8 Then Return PriceWithVATToPay = 0
+                If TypeID = 8 Then Return Math.Abs(PriceWithVATToPay) < 0.009
                 ' Anything under 0.009 still owed counts as settled, so a 0.005 rounding remainder
                 ' or any overpayment closes the invoice.
                 Return PriceWithVATToPay < 0.009
@@ -249,12 +249,18 @@ Namespace Entities
             sb.AppendLine("Code;Mark;Quantity;UnitPriceWithoutVAT;Name;IssueDate;DueDate;InvoiceNumber;Notes;")
 
             For Each item In Products
-                ' Nothing is quoted or escaped, so a semicolon or line break inside Name or Notes
-                ' shifts the columns. Null strings join as empty, and Amount and PerPiecePrice
+                ' Text fields containing a semicolon, quote or line break are enclosed in quotes.
+                ' Null strings join as empty, and Amount and PerPiecePrice
                 ' follow the current culture.
-                sb.AppendLine(item.GroupCode + ";" + item.Manufacturer + ";" + CStr(item.Amount) + ";" + CStr(item.PerPiecePrice) + ";" + item.Name + ";" + IssueDate.ToShortDateString() + ";" + DueDate.ToShortDateString() + ";" + Number + ";" + Notes)
+                sb.AppendLine(CsvField(item.GroupCode) + ";" + CsvField(item.Manufacturer) + ";" + CStr(item.Amount) + ";" + CStr(item.PerPiecePrice) + ";" + CsvField(item.Name) + ";" + IssueDate.ToShortDateString() + ";" + DueDate.ToShortDateString() + ";" + CsvField(Number) + ";" + CsvField(Notes))
             Next
             Return sb.ToString
+        End Function
+
+        Friend Shared Function CsvField(value As String) As String
+            If value Is Nothing Then Return ""
+            If value.IndexOfAny(New Char() {";"c, """"c, ControlChars.Cr, ControlChars.Lf}) < 0 Then Return value
+            Return """" + value.Replace("""", """""") + """"
         End Function
 
         ''' <summary>
@@ -267,7 +273,7 @@ Namespace Entities
             For Each item In Products
                 ' Only the unit price is forced to a period decimal separator, e.g. 12,5 becomes
                 ' 12.5. Quantity still uses the current culture.
-                sb.AppendLine(item.GroupCode + ";" + item.Manufacturer + ";" + CStr(item.Amount) + ";" + item.PerPiecePrice.ToString().Replace(",", "."))
+                sb.AppendLine(CsvField(item.GroupCode) + ";" + CsvField(item.Manufacturer) + ";" + CStr(item.Amount) + ";" + item.PerPiecePrice.ToString().Replace(",", "."))
             Next
             Return sb.ToString
         End Function
