@@ -30,20 +30,20 @@ Namespace Entities.Laximo
     End Class
     <DataContract()>
     Public Class VehicleItem
-        Public Property ID As Int32
-        Public Property Manufacturer As String
-        Public Property Model As String
-        Public Property Martket As String
-        Public Property DestinationRegion As String
-        Public Property Engine As String
-        Public Property EngineCode As String
-        Public Property EngineNumber As String
-        Public Property ManufacturedYear As String
-        Public Property InteriorColor As String
-        Public Property Gearbox As String
-        Public Property Color As String
-        Public Property Catalog As String
-        Public Property SSD As String
+        <DataMember()> Public Property ID As Int32
+        <DataMember()> Public Property Manufacturer As String
+        <DataMember()> Public Property Model As String
+        <DataMember()> Public Property Martket As String
+        <DataMember()> Public Property DestinationRegion As String
+        <DataMember()> Public Property Engine As String
+        <DataMember()> Public Property EngineCode As String
+        <DataMember()> Public Property EngineNumber As String
+        <DataMember()> Public Property ManufacturedYear As String
+        <DataMember()> Public Property InteriorColor As String
+        <DataMember()> Public Property Gearbox As String
+        <DataMember()> Public Property Color As String
+        <DataMember()> Public Property Catalog As String
+        <DataMember()> Public Property SSD As String
 
         ''' <summary>
         ''' Leaves ID at 0 and every string Nothing.
