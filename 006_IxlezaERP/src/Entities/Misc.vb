@@ -281,15 +281,24 @@ Namespace Entities
             Me.GroupedProductIDs = New List(Of Integer)
         End Sub
 
+        <DataMember>
         Public Property ProductID As Integer
+        <DataMember>
         Public Property GroupedProductIDs As List(Of Integer)
         Public Property State As States
+        <DataMember>
         Public Property DeliveryToTimeText As String
+        <DataMember>
         Public Property DeliveryToTimeHours As Integer
+        <DataMember>
         Public Property OrderToTimeText As String
+        <DataMember>
         Public Property IsAlternative As Boolean
+        <DataMember>
         Public Property IsDuplicate As Boolean
+        <DataMember>
         Public Property IsCheckedForDuplicates As Boolean
+        <DataMember>
         Public Property PersonalPickups As PersonalPickups
 
         ''' <summary>
