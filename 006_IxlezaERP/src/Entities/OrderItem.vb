@@ -163,7 +163,7 @@ Namespace Entities
                 ' Fields are joined with semicolons, and the date, quantity and price follow the
                 ' current culture. There is one row per product, and the order Number and
                 ' IssueDate are repeated on each row.
-                s.AppendLine(Number & ";" & IssueDate.ToShortDateString & ";" & product.GroupCode & ";" & product.Manufacturer & ";" & product.Name & ";" & product.Amount & ";" & product.Price.ToString)
+                s.AppendLine(Number & ";" & IssueDate.ToShortDateString & ";" & product.GroupCode & ";" & product.Manufacturer & ";" & product.Name & ";" & product.Amount & ";" & product.PricePerPiece.ToString)
             Next
             Return s.ToString()
         End Function
@@ -210,7 +210,7 @@ Namespace Entities
         <DataMember()>
         Public Property PriceWithVAT As Double
         <DataMember()>
-        Public ReadOnly Property PriceWithVATRounded As Integer
+        Public Property PriceWithVATRounded As Integer
             Get
                 ' The unit price with VAT is rounded to 2 decimals away from zero before it is
                 ' multiplied by Amount. CLng then rounds the product to a whole number, with
@@ -220,6 +220,8 @@ Namespace Entities
                 ' Integer range.
                 Return CInt(CLng(Math.Round(PricePerPiece * (((VATRate / 100) + 1)), 2, MidpointRounding.AwayFromZero) * Amount))
             End Get
+            Private Set(value As Integer)
+            End Set
         End Property
         <DataMember()>
         Public Property VATRate As Double
