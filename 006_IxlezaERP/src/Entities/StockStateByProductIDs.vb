@@ -216,13 +216,11 @@ Namespace Entities
         Public Sub AddDistributiveStockAmount(amount As Double, productID As Integer, supplierID As Integer, supplierBranchID As Integer)
             For Each otherStock As StockDispositionByProductIDs In Me.OtherStocks
                 If otherStock.IsDistributive Then
-                    ' The test matches supplier and branch, but the update below matches only the
-                    ' product ID across all items of that stock. If the supplier and branch exist
-                    ' but the product does not, nothing changes.
-                    If otherStock.Items.Exists(Function(x) x.SupplierID = supplierID AndAlso x.SupplierBranchID = supplierBranchID) Then
+                    ' The test and the update below both match product, supplier and branch.
+                    If otherStock.Items.Exists(Function(x) x.ProductID = productID AndAlso x.SupplierID = supplierID AndAlso x.SupplierBranchID = supplierBranchID) Then
 
                         For Each item As StockDispositionByProductIDItem In otherStock.Items
-                            If item.ProductID = productID Then
+                            If item.ProductID = productID AndAlso item.SupplierID = supplierID AndAlso item.SupplierBranchID = supplierBranchID Then
                                 item.Amount += amount
                             End If
                         Next
