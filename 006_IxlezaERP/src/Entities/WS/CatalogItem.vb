@@ -55,7 +55,7 @@ Namespace Entities.WS
             Me.GroupCode = catalogItem.GroupCode
             Me.ProductCode = catalogItem.ProductCode
             Me.Name = catalogItem.Name
-            Me.AdditionalName = CStr(catalogItem.GroupID)
+            Me.AdditionalName = catalogItem.AdditionalName
             Me.Manufacturer = catalogItem.Manufacturer
             Me.ShortDescription = catalogItem.ShortDescription
             Me.IsAction = catalogItem.IsAction
