@@ -271,7 +271,7 @@ Public Class Tyre24
             If IO.File.Exists(fileName) Then
                 ' The whole file is read into memory. Any failure, including a file too large for
                 ' ReadBytes' Integer count, makes the function return an empty string.
-                Using stream As New IO.FileStream(fileName, IO.FileMode.Open)
+                Using stream As New IO.FileStream(fileName, IO.FileMode.Open, IO.FileAccess.Read)
                     Dim reader As New IO.BinaryReader(stream)
                     Dim bytes As Byte() = reader.ReadBytes(stream.Length)
                     base64 = Convert.ToBase64String(bytes)
@@ -280,6 +280,7 @@ Public Class Tyre24
             End If
             Return base64
         Catch ex As Exception
+            Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
             Return ""
         End Try
     End Function
