@@ -232,9 +232,15 @@ Namespace External.Scheduller
                 xmlDoc.AppendChild(root)
 
                 ' The name is built from the sales org, supplier country code and invoice date
-                ' down to seconds. The final cleanup in RunTask matches it by the "XP0093_"
+                ' down to seconds; the time part moves on a second at a time while a file of that
+                ' name already exists in the folder. The final cleanup in RunTask matches it by the "XP0093_"
                 ' prefix, so the two must change together.
-                Dim LocalFileName As String = "XP0093_" & SaleOrgCode & "_" & CountryCode & "_" & DocDate.ToString("yyyyMMddHHmmss") & ".xml"
+                Dim FileStamp As Date = DocDate
+                Dim LocalFileName As String = "XP0093_" & SaleOrgCode & "_" & CountryCode & "_" & FileStamp.ToString("yyyyMMddHHmmss") & ".xml"
+                Do While System.IO.File.Exists(System.IO.Path.Combine(LocalFolder, LocalFileName))
+                    FileStamp = FileStamp.AddSeconds(1)
+                    LocalFileName = "XP0093_" & SaleOrgCode & "_" & CountryCode & "_" & FileStamp.ToString("yyyyMMddHHmmss") & ".xml"
+                Loop
                 Dim Xp0093Header As Xml.XmlElement = xmlDoc.CreateElement("Xp0093Header")
                 Dim InvoiceNr As Xml.XmlNode = xmlDoc.CreateElement("InvoiceNr")
                 InvoiceNr.InnerText = DocNo
