@@ -173,7 +173,7 @@ Namespace General.Confirmation
         ''' <summary>
         ''' Updates the confirmation linked to ConnectedID, or creates and links a new one. Only an
         ''' update keeps the stored UserID: just State and DateTime change. Returns the confirmation
-        ''' ID, or -1 on an exception.
+        ''' ID, 0 when the save fails, or -1 on an exception.
         ''' </summary>
         Public Shared Function ChangeConfirmationStatus(ByVal ConnectedID As Integer, ByVal Type As ConfirmationType, ByVal Status As ConfirmationState, ByVal UserID As Integer) As Integer
             Try
@@ -182,8 +182,7 @@ Namespace General.Confirmation
                     confirmation = GetConfirmationByID(GetConfirmationIDByConnectedID(ConnectedID, Type)).ResponseValue
                     confirmation.State = Status
                     confirmation.DateTime = Date.Now
-                    confirmation.Save(ConnectedID)
-                    Return confirmation.ID
+                    Return confirmation.Save(ConnectedID).ResponseValue
                 Else
                     confirmation = New Confirmation(Type, Status, Date.Now, UserID)
                     Dim AddResult As Integer = AddConfirmation(confirmation, ConnectedID).ResponseValue
@@ -237,10 +236,11 @@ Namespace General.Confirmation
                             result.ResponseValue = Me.ID
                         Else
                             result.ResponseStatus = New ResponseStatus(MethodResponseStatus.SaveFailure)
+                            Return result
                         End If
                         ' Writes this confirmation's ID into the linked row's column chosen by
                         ' Type. The status set here replaces the one from the first UPDATE.
-                        ' ResponseValue is filled only when that first UPDATE changed a row.
+                        ' This runs only when that first UPDATE changed a row.
                         SQL.CommandText = "
  UPDATE " & TableAndColumn.TableName & " 
  SET " & TableAndColumn.ColumnName & " = " & Me.ID & " 
