@@ -66,7 +66,7 @@ Namespace General
         ''' </summary>
         Public Shared Function ListOfCiselnik(ByVal cCiselnik As ListType, Optional ByVal cSloupec As Integer = 1, Optional ByVal cAddNullValue As Boolean = False, Optional ByVal cNullText As String = " ", Optional ByVal SortType As ListSortType = ListSortType.OrderBy_SortIndex, Optional SortOrder As ListSortOrder = ListSortOrder.Order_Asc) As Dictionary(Of Integer, String)
             Dim result As New Dictionary(Of Integer, String)
-            If (cAddNullValue) Then result.Add(-1, Translator.TranslateObject("(nenastaveno)"))
+            If (cAddNullValue) Then result.Add(-1, cNullText)
             Dim orderb As String
             Dim sortb As String
             If (SortOrder = ListSortOrder.Order_Asc) Then
