@@ -85,6 +85,9 @@ Public MustInherit Class PanelBase
     ''' </summary>
     Public Sub AsyncEventEnded()
 
+        'Verify if the control is not being disposed
+        If Me.disposedValue Then Return
+
         IsRunningDelegate = False
         InternalDelegate()
 
