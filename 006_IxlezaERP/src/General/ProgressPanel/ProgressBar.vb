@@ -85,7 +85,7 @@ Namespace General.ProgressPanel
 			If Not ProgressBarParts.ContainsKey(Status) Then
 				Return 0.0
 			Else
-				Dim I As Integer = TotalQuantity
+				Dim I As Double = TotalQuantity
 				If I > 0 Then
 					Return ProgressBarParts(Status).Quantity / I
 				Else
