@@ -99,9 +99,9 @@ Namespace General.ProgressPanel
             For Idx As Integer = 0 To Scl.Count - 1
                 For Each KVP As KeyValuePair(Of String, CellBase) In Scl(Idx)
                     ' The filter-index prefix keeps the groups in filter order ahead of the cell's
-                    ' own key. For example, filter 2 with sort key "abc" becomes "200000_abc". The
+                    ' own key. For example, filter 2 with sort key "abc" becomes "000002_abc". The
                     ' stored value is the cell key.
-                    SortedCellKeys.Add(Idx.ToString.PadRight(6, "0"c) & "_" & KVP.Key, KVP.Value.Key)
+                    SortedCellKeys.Add(Idx.ToString.PadLeft(6, "0"c) & "_" & KVP.Key, KVP.Value.Key)
                 Next
             Next
 		End Sub
