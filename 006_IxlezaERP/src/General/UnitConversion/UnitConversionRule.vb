@@ -74,6 +74,7 @@ Namespace General.UnitConversion
                     SQL.ExecuteNonQuery()
                 Catch ex As Exception
                     ERP.Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
+                    Throw
                 End Try
             End Using
         End Sub
@@ -91,6 +92,7 @@ Namespace General.UnitConversion
                 Catch ex As Exception
                     ERP.Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
                     RuleIDs = New List(Of Int32)
+                    Throw
                 End Try
             End Using
             Return RuleIDs
@@ -110,6 +112,7 @@ Namespace General.UnitConversion
                     SQL.ExecuteNonQuery()
                 Catch ex As Exception
                     ERP.Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
+                    Throw
                 End Try
             End Using
         End Sub
