@@ -149,9 +149,9 @@ Public Class Locking
 
                     DR = Com.ExecuteReader
                     If DR.Read = True Then
-                        ' A document with a null year, month or cost center is reported as
-                        ' unlocked, and the company-wide lock is not checked for it.
-                        If Not DR("UCT_Rok") Is DBNull.Value And Not DR("UCT_Mesic") Is DBNull.Value And Not DR("ID_Stredisko") Is DBNull.Value Then
+                        ' A document with a null year or month is reported as unlocked. A null
+                        ' cost center checks only the company-wide lock.
+                        If Not DR("UCT_Rok") Is DBNull.Value And Not DR("UCT_Mesic") Is DBNull.Value Then
                             If Uzamceno(CInt(DR("UCT_Rok")), CInt(DR("UCT_Mesic")), DR("ID_Stredisko").ToString.ToInt32(-1)) = True Then
                                 Return True
                             Else
