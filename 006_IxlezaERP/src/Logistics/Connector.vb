@@ -703,8 +703,8 @@ Public Class Connector
                             Point.Latitude = reader("RoutePlanLatitude").ToString().ToDouble()
                             Point.Longitude = reader("RoutePlanLongitude").ToString().ToDouble()
 
-                            Point.ArrivalDateTime = CType(reader("RoutePlanArrivalDateTime"), DateTime)
-                            Point.DepartureDateTime = CType(reader("RoutePlanDepartureDateTime"), DateTime)
+                            Point.ArrivalDateTime = If(IsDBNull(reader("RoutePlanArrivalDateTime")), DateTime.MinValue, CType(reader("RoutePlanArrivalDateTime"), DateTime))
+                            Point.DepartureDateTime = If(IsDBNull(reader("RoutePlanDepartureDateTime")), DateTime.MinValue, CType(reader("RoutePlanDepartureDateTime"), DateTime))
 
                             Point.DelayOnPoint = reader("RoutePlanDelayOnPoint").ToString().ToInt32(-1)
                             Point.SortGroupID = reader("RoutePlanSortGroupID").ToString().ToInt32(-1)
@@ -1420,7 +1420,7 @@ Public Class Connector
 
                 If (reader.HasRows()) Then
                     While reader.Read()
-                        PointArrival = reader.Item("ArrivalDT")
+                        If Not IsDBNull(reader.Item("ArrivalDT")) Then PointArrival = reader.Item("ArrivalDT")
                     End While
                     GetPointArrivalExists.ResponseStatus = New ResponseStatus(MethodResponseStatus.OK)
                     ' An arrival counts as present when ArrivalDT differs from DateTime.MinValue.
@@ -1613,7 +1613,7 @@ Public Class Connector
                     driveOrderTracking.VehicleID = cmd.Reader("VehicleID", -1)
                     driveOrderTracking.DateCreated = CType(cmd.Reader("DateCreated").ToString(), DateTime)
 
-                    Dim dlength As Double = cmd.Reader("DistanceLength", 0).ToString.ToInt32WithoutRounding
+                    Dim dlength As Double = Convert.ToDouble(cmd.Reader("DistanceLength", 0))
                     driveOrderTracking.DistanceLength += dlength
                     Dim dtime As Integer = cmd.Reader("DistanceTime", 0)
                     driveOrderTracking.DistanceTime += dtime
