@@ -81,6 +81,8 @@ Namespace Logistics
                     .ExecuteNonQuery()
                 Catch ex As Exception
                     Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+                Finally
+                    .Dispose()
                 End Try
             End With
         End Sub
