@@ -38,6 +38,7 @@ Namespace Logistics.Logging
 				Result &= Environment.NewLine & "----------------------------------------------------------------"
 			End If
 			If _LogWarnings.Count > 0 Then
+				If Result <> "" Then Result &= Environment.NewLine
 				Result &= "--------------------------- " & _LogWarnings.Count & " WARNINGS -------------------------"
 				For Each Item In _LogWarnings
 					Result &= Environment.NewLine & Item
@@ -62,6 +63,7 @@ Namespace Logistics.Logging
 				Result &= Environment.NewLine & "----------------------------------------------------------------"
 			End If
 			If _LogWarnings.Count > 0 Then
+				If Result <> "" Then Result &= Environment.NewLine
 				Result &= "--------------------------- " & _LogWarnings.Count & " WARNINGS -------------------------"
 				For Each Item In _LogWarnings
 					Result &= Environment.NewLine & Item
