@@ -156,15 +156,19 @@ Public Class OptimalizationModel
 	LEFT JOIN	DOPRAVA_OptimalizationModels_RouteDefs				PriorityA		with (nolock) on	PriorityA.RouteType>=0 
 																										AND PriorityA.GroupID = 1 
 																										AND PriorityA.PairKeyID = Waypoints.IDSelectedType
+																										AND	Waypoints.Type = " & ElvaLia.Logistics.PlanPointType.Group & " 
 	LEFT JOIN	DOPRAVA_OptimalizationModels_RouteDefs				PriorityB		with (nolock) on	PriorityB.RouteType>=0 
 																										AND PriorityB.GroupID = 2 
 																										AND PriorityB.PairKeyID = Waypoints.IDSelectedType
+																										AND	Waypoints.Type = " & ElvaLia.Logistics.PlanPointType.Group & " 
 	LEFT JOIN	DOPRAVA_OptimalizationModels_RouteDefs				PriorityC		with (nolock) on	PriorityC.RouteType>=0 
 																										AND PriorityC.GroupID = 3 
 																										AND PriorityC.PairKeyID = Waypoints.IDSelectedType
+																										AND	Waypoints.Type = " & ElvaLia.Logistics.PlanPointType.Group & " 
 	LEFT JOIN	DOPRAVA_OptimalizationModels_RouteDefs				Priorityless	with (nolock) on	Priorityless.RouteType>=0 
 																										AND Priorityless.GroupID = -1 
 																										AND Priorityless.PairKeyID = Waypoints.IDSelectedType
+																										AND	Waypoints.Type = " & ElvaLia.Logistics.PlanPointType.Group & " 
 	WHERE		Waypoints.IDModel = " & Me.ID & " 
 	ORDER BY	SortID 
 	 "
