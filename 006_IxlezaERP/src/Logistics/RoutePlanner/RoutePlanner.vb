@@ -32,6 +32,7 @@ Namespace Logistics.RoutePlanner
         Private WithEvents BGRequiredItemListLoader As New System.ComponentModel.BackgroundWorker
         Public Event RequiredItemListStarted()
         Public Event RequiredItemListLoaded()
+        Private RequiredItemListReloadPending As Boolean = False
 #End Region
 
         '--------------------------------------------------------
@@ -379,7 +380,10 @@ Namespace Logistics.RoutePlanner
         '-------------------------------------------------------------------------------------------
 #Region "LoadMapKeyAsync"
         Private Sub LoadRequiredItemListAsync()
-            If BGRequiredItemListLoader.IsBusy Then Exit Sub
+            If BGRequiredItemListLoader.IsBusy Then
+                RequiredItemListReloadPending = True
+                Exit Sub
+            End If
             RaiseEvent RequiredItemListStarted()
 
             ProgressLogAndEvents("Načtení seznamu požadovaných položek", 1, 0, "Asynchronní", 5, 0, "Zahájeno", Beacon.EventsPrivate._textinfo)
@@ -393,6 +397,10 @@ Namespace Logistics.RoutePlanner
             RaiseEvent RequiredItemListLoaded()
 
             ProgressLogAndEvents("Načtení seznamu požadovaných položek", 1, 0, "Asynchronní", 5, 5, "Načteno " & If(SelectedDevice Is Nothing, 0, SelectedDevice.CountSelectedRequiredItemList(False)) & " zařízení", Beacon.EventsPrivate._textinfo)
+            If RequiredItemListReloadPending Then
+                RequiredItemListReloadPending = False
+                LoadRequiredItemList()
+            End If
 
         End Sub
         '-------------------------------------------------------------------------------------------
@@ -515,7 +523,7 @@ Namespace Logistics.RoutePlanner
                     Case Ixleza.ElvaLia.Logistics.DocType.Receipt
                         SQLText = "
 	select		'" & Ixleza.ElvaLia.Logistics.DocType.Receipt & "'					DocType,
-				'" & Translation.Translator.TranslateObject("Výdejka") & "'			DocTypeText, 
+				'" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(Translation.Translator.TranslateObject("Výdejka")) & "'			DocTypeText, 
 				DOKLADY_Prijemky.ID														ID, 
 				DOKLADY_Prijemky.Cislo													Name, 
 				DOKLADY_Prijemky.Datum													[Date], 
@@ -573,7 +581,7 @@ Namespace Logistics.RoutePlanner
                     Case Ixleza.ElvaLia.Logistics.DocType.BackReceipt
                         SQLText = "
 	select		'" & Ixleza.ElvaLia.Logistics.DocType.BackReceipt & "'					DocType,
-				'" & Translation.Translator.TranslateObject("Zpětný list") & "'		DocTypeText, 
+				'" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(Translation.Translator.TranslateObject("Zpětný list")) & "'		DocTypeText, 
 				VRACENKY.ID																ID,
 				VRACENKY.Cislo														Name, 
 				Format(VRACENKY.Datum,'dd.MM.yyyy')										[Date],
@@ -628,7 +636,7 @@ Namespace Logistics.RoutePlanner
                     Case Ixleza.ElvaLia.Logistics.DocType.Document
                         SQLText = "
 	Select		'" & Ixleza.ElvaLia.Logistics.DocType.Receipt & "'					DocType,
-				'" & Translation.Translator.TranslateObject("Záporná výdejka") & "'	DocTypeText, 
+				'" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(Translation.Translator.TranslateObject("Záporná výdejka")) & "'	DocTypeText, 
 				DOKLADY_Prijemky.ID														ID, 
 				DOKLADY_Prijemky.Cislo													Name, 
 				DOKLADY_Prijemky.Datum													[Date],
@@ -753,7 +761,7 @@ Namespace Logistics.RoutePlanner
                     Case Ixleza.ElvaLia.Logistics.DocType.SpecialPoint
                         SQLText = "
 	select		'" & Ixleza.ElvaLia.Logistics.DocType.SpecialPoint & "'				DocType,
-				'" & Translation.Translator.TranslateObject("Přednastavený bod") & "'	DocTypeText, 
+				'" & ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(Translation.Translator.TranslateObject("Přednastavený bod")) & "'	DocTypeText, 
 				DOPRAVA_RoutePlan_SpecialPoint.ID										ID, 
 				' - '																	Name, 
 				GETDATE()																[Date],
