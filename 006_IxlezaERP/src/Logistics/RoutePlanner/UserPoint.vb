@@ -48,9 +48,9 @@ Public Class SpecialPoint
 
   End Sub
   ''' <summary>
-  ''' If no row matches, the fields keep their defaults and ID stays -1. Errors are only logged, so
-  ''' the caller always gets an object. Null dates come back as the server's current time, so a
-  ''' loaded point never has ValidFrom or ValidTo as Nothing.
+  ''' If no row matches, the fields keep their defaults and ID stays -1. Errors are logged and then
+  ''' passed on to the caller. A null ValidFrom comes back as the server's current time, and a null
+  ''' ValidTo comes back as Nothing.
   ''' </summary>
   Public Sub New(ID As Integer)
     Try
@@ -60,7 +60,7 @@ Public Class SpecialPoint
 				ID_TransportGroup, 
 				TaskDesc, 
 				isnull(ValidFrom, GETDATE()) ValidFrom, 
-				isnull(ValidTo, GETDATE()) ValidTo, 
+				ValidTo, 
 				isnull(Deleted, 0) Deleted 
 	FROM		DOPRAVA_RoutePlan_SpecialPoint	with (nolock) 
 	WHERE		ID = " & ID
@@ -70,7 +70,7 @@ Public Class SpecialPoint
           PartnerBranchID = (rd("ID_Kontakt").ToString).ToInt32(-1)
           TransportServiceID = (rd("ID_TransportGroup").ToString).ToInt32(-1)
           ValidFrom = rd("ValidFrom")
-          ValidTo = rd("ValidTo")
+          ValidTo = If(IsDBNull(rd("ValidTo")), Nothing, CType(rd("ValidTo"), DateTime?))
           TaskDesc = (rd("TaskDesc").ToString).Trim
           Deleted = (rd("Deleted").ToString).ToBoolean
         End If
@@ -78,12 +78,13 @@ Public Class SpecialPoint
       End Using
     Catch ex As Exception
       Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
+      Throw
     End Try
   End Sub
   ''' <summary>
   ''' A new point takes two statements: AddRow creates the row, then the UPDATE fills it. If the
-  ''' UPDATE fails, the row stays with its columns unset. Failures are only logged, and the caller
-  ''' is not told.
+  ''' UPDATE fails, the row stays with its columns unset. Failures are logged and then passed on to
+  ''' the caller.
   ''' </summary>
   Public Sub Save()
     Try
@@ -104,6 +105,7 @@ Public Class SpecialPoint
       End Using
     Catch ex As Exception
       Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
+      Throw
     End Try
   End Sub
 
