@@ -270,19 +270,19 @@ Namespace Marketing.Promotions
                     Select Case ConditionOption
                         Case ConditionOptions.RequiredAmount
                             If RequiredAmount > 0 Then
-                                ' The \ operator rounds both Double operands to whole numbers
-                                ' (banker's rounding) before dividing. For example, 199.6 \ 100
-                                ' becomes 200 \ 100 = 2, not 1.
-                                Qty = ItemsPrice \ RequiredAmount
+                                ' Only whole multiples of the required amount count. For example,
+                                ' 199.6 / 100 gives 1. Decimal keeps a sum 0.15 + 0.15 + 0.15
+                                ' against 0.45 at 1, and 99999.96 against 100000 at 0.
+                                Qty = CInt(Decimal.Floor(CDec(ItemsPrice) / CDec(RequiredAmount)))
                             Else
                                 Qty = 0
                             End If
 
                         Case ConditionOptions.RequiredQuantity
                             If RequiredQty > 0 Then
-                                ' The same rounding applies to quantities: 2.5 \ 1 becomes 2 \ 1 =
-                                ' 2, and 3.5 \ 1 becomes 4 \ 1 = 4.
-                                Qty = ItemsQty \ RequiredQty
+                                ' The same applies to quantities: 2.5 / 1 gives 2, and 3.5 / 1
+                                ' gives 3.
+                                Qty = CInt(Decimal.Floor(CDec(ItemsQty) / CDec(RequiredQty)))
                             Else
                                 Qty = 0
                             End If
