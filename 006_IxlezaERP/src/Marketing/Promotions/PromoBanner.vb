@@ -53,6 +53,8 @@ Namespace Marketing.Promotions
             Catch ex As Exception
                 Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod())
                 Return False
+            Finally
+                Command.Dispose()
             End Try
         End Function
         ''' <summary>
@@ -73,9 +75,10 @@ Namespace Marketing.Promotions
                         ' A null column cannot convert to Byte(). The inner Catch turns that into
                         ' Nothing without logging.
                         Dim imgBytes As Byte() = dr("PromoBannerData")
-                        Using ms As New MemoryStream(imgBytes)
-                            Obrazek = Image.FromStream(ms)
-                        End Using
+                        ' The image reads from its stream for its whole lifetime, so the stream is
+                        ' left open.
+                        Dim ms As New MemoryStream(imgBytes)
+                        Obrazek = Image.FromStream(ms)
                         Success = True
                     Catch ex As Exception
                         Success = False
@@ -93,6 +96,8 @@ Namespace Marketing.Promotions
             Catch ex As Exception
                 Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod())
                 Return Nothing
+            Finally
+                Command.Dispose()
             End Try
         End Function
         ''' <summary>
