@@ -144,11 +144,12 @@ Namespace Marketing.Promotions
         End Function
 
         ''' <summary>
-        ''' Writes lines straight into the order and returns True whenever it finishes; exceptions
-        ''' from line creation reach the caller, and lines created before the failure are not undone
-        ''' here.
+        ''' Writes lines straight into the order and returns False if any reward usage could not be
+        ''' recorded, otherwise True; exceptions from line creation reach the caller, and lines
+        ''' created before the failure are not undone here.
         ''' </summary>
         Public Function ApplyToOrder(IDOrder As Integer, IDWarehouse As Integer) As Boolean
+            Dim allRecorded As Boolean = True
             For Each item In ConditionedItems.Values
                 If (item.Availability = ItemConditioned.AvailabilityStates.AvailableComplete) And (item.ApplyStatus = ItemConditioned.ApplyStatuses.Deliver) Then
                     Dim itemID As Integer = -1
@@ -166,10 +167,10 @@ Namespace Marketing.Promotions
                                     }
                                     itemID = OrderItem.Create(ci).ID
                                     ' Usage is recorded only when the line was created with a
-                                    ' positive ID; ApplyToOrder ignores the result, so a failed
-                                    ' record does not stop later rewards.
+                                    ' positive ID; a failed record does not stop later rewards,
+                                    ' but ApplyToOrder then returns False.
                                     If itemID > 0 Then
-                                        ApplyExhaustion(r, IDOrder, itemID, qty, item.QtyAvailabile, r.Price.CustomerPrice)
+                                        If Not ApplyExhaustion(r, IDOrder, itemID, qty, item.QtyAvailabile, r.Price.CustomerPrice) Then allRecorded = False
                                     End If
                                 End If
                             Case ItemConditioned.Reward.RewardTypes.ServiceItem
@@ -178,7 +179,7 @@ Namespace Marketing.Promotions
                                         Dim cs As New CreateServiceParams(IDOrder, r.IDCatalogItem, qty, r.Price.CustomerPrice, r.Price.CustomerPrice, Currency.Info.ID)
                                         itemID = OrderItem.Create(cs).ID
                                         If itemID > 0 Then
-                                            ApplyExhaustion(r, IDOrder, itemID, qty, item.QtyAvailabile, r.Price.CustomerPrice)
+                                            If Not ApplyExhaustion(r, IDOrder, itemID, qty, item.QtyAvailabile, r.Price.CustomerPrice) Then allRecorded = False
                                         End If
                                     Case ItemConditioned.Reward.ServiceItemApplications.ApplyAmount
                                         Dim cs As New CreateServiceParams(IDOrder, r.IDCatalogItem, qty, r.DiscountAmount * -1, r.DiscountAmount * -1, Currency.Info.ID) With {
@@ -186,7 +187,7 @@ Namespace Marketing.Promotions
                                         }
                                         itemID = OrderItem.Create(cs).ID
                                         If itemID > 0 Then
-                                            ApplyExhaustion(r, IDOrder, itemID, qty, item.QtyAvailabile, r.Price.CustomerPrice)
+                                            If Not ApplyExhaustion(r, IDOrder, itemID, qty, item.QtyAvailabile, r.Price.CustomerPrice) Then allRecorded = False
                                         End If
                                     Case ItemConditioned.Reward.ServiceItemApplications.ApplyPercent
                                         Dim totalAmount As Double = item.RelatedPurchasedItemsValue
@@ -199,7 +200,7 @@ Namespace Marketing.Promotions
                                             ' For percent rewards the recorded total is the
                                             ' negative discount, while other reward types record
                                             ' the customer price.
-                                            ApplyExhaustion(r, IDOrder, itemID, qty, item.QtyAvailabile, disc)
+                                            If Not ApplyExhaustion(r, IDOrder, itemID, qty, item.QtyAvailabile, disc) Then allRecorded = False
                                         End If
                                 End Select
                         End Select
@@ -207,7 +208,7 @@ Namespace Marketing.Promotions
                 End If
             Next
 
-            Return True
+            Return allRecorded
         End Function
 
         ''' <summary>
