@@ -17,11 +17,12 @@ Namespace Notifier
             Using SQL As New ElvaLia.SQLClient.SQLCommand
                 Dim dtSTART As Date = Date.Now
                 ' The total is counted in a separate query before the rows are read, so it is only
-                ' used for progress and the final log line.
+                ' used for progress.
                 SQL.CommandText = "SELECT count(*) FROM NOTIFIER_Buffer "
                 Dim numTotal As Integer = SQL.ScalarInt32()
                 SQL.CommandText = "SELECT IDDocument, IDDocumentType FROM NOTIFIER_Buffer"
                 Dim numProc As Integer = 0
+                Dim numOK As Integer = 0
                 While SQL.Read()
                     ' Progress is reported before the counter is incremented, so the first report
                     ' shows 0 processed.
@@ -43,8 +44,9 @@ Namespace Notifier
                             res = ProcessOrder(IDDocument, False)
                     End Select
                     If res = False Then AppendLogErr("Can't process notification buffer item (" & IDDocument & "," & DocType.ToString & ")")
+                    If res Then numOK = numOK + 1
                 End While
-                AppendLog("Notification buffer has processed " & numTotal & " documents.")
+                AppendLog("Notification buffer has processed " & numOK & " documents.")
             End Using
         End Sub
 
