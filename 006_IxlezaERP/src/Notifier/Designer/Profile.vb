@@ -172,6 +172,7 @@ Namespace Notifier.Designer
                 Return ReturnValues
             Catch ex As Exception
                 Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                Throw
             End Try
             Return New List(Of Languages)
         End Function
@@ -194,6 +195,7 @@ Namespace Notifier.Designer
                 Return ReturnValues
             Catch ex As Exception
                 Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                Throw
             End Try
             Return New List(Of NotificationEvents)
         End Function
@@ -221,6 +223,7 @@ Namespace Notifier.Designer
                 Return ReturnValues
             Catch ex As Exception
                 Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                Throw
             End Try
             Return New List(Of NotificationEvents)
         End Function
@@ -243,6 +246,7 @@ Namespace Notifier.Designer
                 Return ReturnValues
             Catch ex As Exception
                 Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                Throw
             End Try
             Return New List(Of Integer)
         End Function
@@ -265,6 +269,7 @@ Namespace Notifier.Designer
                 Return ReturnValues
             Catch ex As Exception
                 Logger.LogEx(ex, MethodBase.GetCurrentMethod)
+                Throw
             End Try
             Return New List(Of NotificationDocumentSource)
         End Function
