@@ -1,3 +1,4 @@
+Imports System.Text.RegularExpressions
 Imports Ixleza.ERP.Errors
 Imports Ixleza.ElvaLia.SQLClient
 
@@ -128,6 +129,9 @@ Namespace Notifier.Designer
 		Public Sub FillVariablesBySubject(SubjectID As Integer)
 			If SubjectID <= 0 Then Return
 			Try
+				For Each Variable As MarkerVariable In Variables.Values
+					Variable.Text = ""
+				Next
 				Using SQL As New SQLCommand
 					SQL.CommandText = " " & vbCrLf &
 						"	SELECT		VariableID, " & vbCrLf &
@@ -137,8 +141,7 @@ Namespace Notifier.Designer
 						"			AND SubjectID = " & SubjectID & " " & vbCrLf &
 						"	 "
 
-					' Only variables with a stored row are updated. The others keep the text they
-					' already held, including text from a previously loaded subject.
+					' Only variables with a stored row get a text. The others stay empty.
 					While SQL.Read()
 						SetVariableText(SQL.Reader("VariableID", -1), SQL.Reader("Text", ""))
 					End While
@@ -488,15 +491,9 @@ Namespace Notifier.Designer
 
 				Text = CompleteTextConstructElements(Text)
 
-				Do
-					Replaced = False
-					For Each ReplaceTuple As KeyValuePair(Of String, MarkerConstant) In Constants
-						If Text.Contains(ReplaceTuple.Key) Then
-							Text = Text.Replace(ReplaceTuple.Key, ReplaceTuple.Value.Text)
-							Replaced = True
-						End If
-					Next
-				Loop While Replaced
+				If Constants.Count > 0 Then
+					Text = Regex.Replace(Text, String.Join("|", Constants.Keys.Select(Function(K) Regex.Escape(K))), Function(M) Constants(M.Value).Text)
+				End If
 
 				Return Text
 			Catch ex As Exception
