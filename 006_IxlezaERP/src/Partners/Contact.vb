@@ -53,7 +53,7 @@ Namespace Partners
                         .Append($"               ObsahKontaktu_Unicode={SQL.AddParameter("ObsahKontaktu_Unicode", SqlDbType.NVarChar, c.ContentNormalized)}").Comma()
                         .Append($"               Popis={SQL.AddParameter("Popis", SqlDbType.NVarChar, c.Note)}").Comma()
                         .Append($"               Je_Hlavni={If(c.IsMain, "1", "0")}").Comma()
-                        .Append($"               SortIndex={0}").Comma()
+                        .Append($"               SortIndex={c.SortIndex}").Comma()
                         .Append($"               TypA={If(c.IsAdministrative, "1", "0")}").Comma()
                         .Append($"               TypO={If(c.IsBusiness, "1", "0")}").Comma()
                         .Append($"               TypT={If(c.IsTechnical, "1", "0")}")
