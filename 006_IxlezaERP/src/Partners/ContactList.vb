@@ -14,7 +14,7 @@ Public Class ContactList
         Me.IDsToLoad = IDs
     End Sub
     Public Sub New(ID As Integer)
-        MyBase.IDs.Add(ID)
+        Me.IDsToLoad.Add(ID)
     End Sub
 
 
