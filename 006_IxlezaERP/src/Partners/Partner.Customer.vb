@@ -438,7 +438,7 @@ Namespace Partners
                             Dim tID As Integer = m.ReadInt32("ID", -1)
                             Dim tName As String = m.ReadString("NazevDopravy")
                             Dim tSort As Integer = m.ReadInt32("SortNo", 0)
-                            Dim tDay As DayOfWeek = m.ReadEnum(Of DayOfWeek)("TransportDay")
+                            Dim tDay As DayOfWeek = CType(m.ReadInt32("TransportDay", 0) Mod 7, DayOfWeek)
                             If Not l.ContainsKey(tDay) Then
                                 l.Add(tDay, New SortedList(Of Integer, CustomerTransport))
                             End If
