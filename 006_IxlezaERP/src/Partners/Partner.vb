@@ -221,10 +221,8 @@ Namespace Partners
                         .Append("           ID_Vlastnik=" & p.IDUserOwner).Comma
 
                         .Append("           Datum_Zavedeni=" & cmd.AddParameter("Datum_Zavedeni", SqlDbType.DateTime, p.CreatedDate)).Comma
-                        ' Always written as 0, so a row saved through Update stops counting as a
-                        ' delivery branch for Subsidiary.IsSubsidiary and DeliveryAddresses, even
-                        ' if it had been one.
-                        .Append("           Je_Provozovna=0").Comma
+                        ' Keeps the stored branch flag; an unset flag is written as 0.
+                        .Append("           Je_Provozovna=isnull(Je_Provozovna,0)").Comma
 
                         .Append("           ID_Mena=" & p.IDCurrency).Comma
                         .Append("			JeOdberatel=" & If(p.IsCustomer, 1, 0)).Comma
@@ -369,13 +367,11 @@ Namespace Partners
 
                             .Country = C.ReadEnum(Of Countries)("Stat")
 
-                            ' Contact details are read for the head-office ID, not for the branch
-                            ' row, so every branch in the list shows the same email, phones and
-                            ' web.
-                            .Email = Partner.KontaktEmail(ID)
-                            .Mobil = Partner.KontaktMobil(ID)
-                            .Phone = Partner.KontaktTelefon(ID)
-                            .Web = Partner.KontaktWebAddress(ID)
+                            ' Contact details are read for the branch row itself.
+                            .Email = Partner.KontaktEmail(C.ReadInt32("ID"))
+                            .Mobil = Partner.KontaktMobil(C.ReadInt32("ID"))
+                            .Phone = Partner.KontaktTelefon(C.ReadInt32("ID"))
+                            .Web = Partner.KontaktWebAddress(C.ReadInt32("ID"))
 
                             .Note = C.ReadString("Poznamka_1")
                             .Coordinates = C.ReadString("GPSLat") & "|" & C.ReadString("GPSLon")
