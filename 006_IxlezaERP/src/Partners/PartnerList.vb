@@ -234,6 +234,8 @@ Namespace Partners
 					.Append("And         Je_Provozovna=0 ")
 
 					With Params
+						If Not .IncludeCustomers Then q.Append(If(.IncludeSuppliers, "And (ISNULL(JeOdberatel, 0)=0 Or JeDodavatel=1) ", "And ISNULL(JeOdberatel, 0)=0 "))
+						If Not .IncludeSuppliers Then q.Append(If(.IncludeCustomers, "And (ISNULL(JeDodavatel, 0)=0 Or JeOdberatel=1) ", "And ISNULL(JeDodavatel, 0)=0 "))
 						If Not .IncludeArchived Then q.Append("And Archivace=0")
 						' An empty phrase adds no name filter.
 						If .SearchPhrase.Length > 0 Then
