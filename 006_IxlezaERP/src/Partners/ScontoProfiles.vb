@@ -75,7 +75,7 @@ Namespace Partners
 
 			Catch ex As Exception
 				ERP.Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
-				Return DirectCast(ScontoProfileID, ScontoProfiles)
+				Return New Partners.ScontoProfiles()
 			End Try
 		End Function
 
@@ -129,12 +129,12 @@ Namespace Partners
 
 		''' <summary>
 		''' Excluding the given ID lets a profile keep its own name when it is edited. The name is
-		''' trimmed and compared with LIKE.
+		''' trimmed and compared for equality.
 		''' </summary>
 		Public Shared Function ExistsWithSameName(Name As String, ExcludedScontoProfileID As Int32) As Object
 			Try
 				Using SqlCmd As New SQLCommand
-					SqlCmd.CommandText = "SELECT count(*) FROM SYSTEM_Kontakty_CIS_SCONTO_Profiles with (nolock) WHERE ProfileName LIKE " & SqlCmd.AddParameter("Name", SqlDbType.NVarChar, Name.Trim) & " AND ID<>" & ExcludedScontoProfileID
+					SqlCmd.CommandText = "SELECT count(*) FROM SYSTEM_Kontakty_CIS_SCONTO_Profiles with (nolock) WHERE ProfileName = " & SqlCmd.AddParameter("Name", SqlDbType.NVarChar, Name.Trim) & " AND ID<>" & ExcludedScontoProfileID
 
 					If SqlCmd.ScalarInt32(0) > 0 Then
 						Return True
@@ -143,6 +143,8 @@ Namespace Partners
 					End If
 				End Using
 			Catch ex As Exception
+				ERP.Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+				Return True
 			End Try
 		End Function
 
