@@ -47,7 +47,7 @@ Public Class Utils
             ' ID must be a named member, otherwise GetField finds no field.
             Dim fieldInfo As FieldInfo = GetType(E_EDIInterface).GetField(ID.ToString())
             Dim EDIAttribute As EDIInfoAttribute =
-                DirectCast(fieldInfo.GetCustomAttribute(GetType(EDIInfoAttribute)), EDIInfoAttribute)
+                If(fieldInfo Is Nothing, Nothing, DirectCast(fieldInfo.GetCustomAttribute(GetType(EDIInfoAttribute)), EDIInfoAttribute))
             If EDIAttribute IsNot Nothing Then
                 Return EDIAttribute
             Else
