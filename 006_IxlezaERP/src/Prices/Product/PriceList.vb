@@ -179,7 +179,7 @@ Namespace Prices.Product
                         ' match the partner's country.
                         cmd += vbCrLf & "WHERE       ID_StatPrijemce in (-1, @IDDestinationCountry) "
                         ' Group-level links come from the product's parent (IsGroupItem 1). One is
-                        ' skipped when its linked item is already anywhere in @Surcharges, so a
+                        ' skipped when the same product already links that item in @Surcharges, so a
                         ' product's own link to an item wins over the group's link.
                         cmd += vbCrLf & "INSERT INTO @Surcharges (ID, IDProduct,  IDDepositCatalogItem, DepositType, Price ,Qty, IsGroupItem) "
                         cmd += vbCrLf & "SELECT      Priplatky.ID                    as ID, "
@@ -199,7 +199,7 @@ Namespace Prices.Product
                         cmd += vbCrLf & "			JOIN  "
                         cmd += vbCrLf & "			SKLAD_Produkty_VazaneProdukty Priplatky with (nolock) on Priplatky.ID_Produkt = Skupiny.ID_Parent  "
                         cmd += vbCrLf & "WHERE       ID_StatPrijemce in (-1, @IDDestinationCountry) "
-                        cmd += vbCrLf & "            and ID_Produkt_Vazany not in (SELECT IDDepositCatalogItem from @Surcharges) "
+                        cmd += vbCrLf & "            and ID_Produkt_Vazany not in (SELECT S.IDDepositCatalogItem from @Surcharges S where S.IDProduct = IDs.ID) "
                         cmd += vbCrLf
                         cmd += vbCrLf & "SELECT      ID, "
                         cmd += vbCrLf & "            IDProduct, "
@@ -223,7 +223,7 @@ Namespace Prices.Product
                                 Dim DepositType As CatalogItemDepositType = CType(SC.ReadInt32("DepositType", -1), CatalogItemDepositType)
                                 Dim Deposit As New CatalogItemDeposit(.ReadInt32("ID"), .ReadInt32("IDDepositCatalogItem"), .ReadString("Code"), .ReadString("Brand"), DepositType, .ReadDouble("Qty"), .ReadString("Name"))
                                 Dim DepositPrice As Double = .ReadDouble("Price")
-                                Dim VATRate As Double = 21
+                                Dim VATRate As Double = Me(IDProduct).VATRate
 
                                 ' Deposit prices take the currency of the product they belong to,
                                 ' so that product must already be in this list.
