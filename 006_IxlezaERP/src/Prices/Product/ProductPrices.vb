@@ -345,7 +345,8 @@ Namespace Prices.Product
                         ' The percentage applies to the level-0 price of the same area and
                         ' currency. If that price reads as 0, the amount and final price are both
                         ' written as 0.
-                        Dim ilandPrice As Double = RetailPriceStatic(IDProdukt, IDArea, IDMena)
+                        Dim ilandPrice As Double = 0.00
+                        If Not TryReadBasePrice(IDProdukt, IDArea, IDMena, ilandPrice) Then Exit Property
                         oCmd.CommandText &= vbNewLine & "EXEC   PRICES_UpdateProductPriceInLevel "
                         oCmd.CommandText &= vbNewLine & "       " & IDMena & ", "
                         oCmd.CommandText &= vbNewLine & "       " & IDProdukt & ", "
@@ -416,10 +417,11 @@ Namespace Prices.Product
             Set(value As Double)
 
                 ' Zero or negative amounts are ignored and nothing is written. This check and the
-                ' base-price read run outside the Try, so exceptions raised here are not logged by
-                ' this setter.
+                ' base-price read run outside the Try; a failed read is logged and nothing is
+                ' written.
                 If value <= 0 Then Exit Property
-                Dim ilandPrice = RetailPriceStatic(IDProdukt, IDArea, IDMena)
+                Dim ilandPrice As Double = 0.00
+                If Not TryReadBasePrice(IDProdukt, IDArea, IDMena, ilandPrice) Then Exit Property
                 ' A zero base price is replaced by the amount to avoid dividing by zero. The
                 ' result is a 100 % discount and a final price of 0.
                 If ilandPrice = 0 Then ilandPrice = value
@@ -448,6 +450,25 @@ Namespace Prices.Product
                 End Using
             End Set
         End Property
+
+        ' Reads the level 0 price like RetailPriceStatic, but returns False when the read fails.
+        Private Shared Function TryReadBasePrice(IDProdukt As Integer, IDArea As Integer, IDMena As Integer, ByRef price As Double) As Boolean
+            Using oCmd As New Ixleza.ElvaLia.SQLClient.SQLCommand
+                Try
+                    If IDMena = -1 Then
+                        oCmd.CommandText = "SELECT Cena_Prodejni FROM SKLAD_Produkty_Ceny with (nolock) WHERE ID_Hladina=0"
+                    Else
+                        oCmd.CommandText = "SELECT Cena_Prodejni FROM SKLAD_Produkty_Ceny_Cizi with (nolock) WHERE ID_Mena=" & oCmd.AddParameter("@IDMena", SqlDbType.Int, IDMena) & " AND ID_Hladina=0"
+                    End If
+                    oCmd.CommandText &= " AND ID_Produkt=" & oCmd.AddParameter("@IDProdukt", SqlDbType.Int, IDProdukt) & " AND isnull(ID_Area,-1)=" & oCmd.AddParameter("@IDArea", SqlDbType.Int, IDArea)
+                    price = oCmd.ScalarDouble
+                    Return True
+                Catch ex As Exception
+                    Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
+                    Return False
+                End Try
+            End Using
+        End Function
 
     End Class
 End Namespace
