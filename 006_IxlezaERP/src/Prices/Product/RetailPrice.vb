@@ -74,6 +74,8 @@ Namespace Prices.Product
                 ClearItems()
                 For Each it As RetailPriceRuleItem In value
                     ' Every item is re-pointed to this rule, whatever IDRule it had.
+                    ' Items whose rows were just cleared get a new row on Save.
+                    If it.IDRule = ID Then it.ID = -1
                     it.IDRule = ID
                     it.Save()
                 Next
