@@ -75,6 +75,7 @@ Public MustInherit Class ProcessAsyncEx : Inherits ProcessBase
             ' Mode must be set before any progress is raised, so that this run's reports go
             ' straight to OnProgress and not through BG.
             Mode = WorkerModes.Sync
+            LastProgress = Nothing
             Register()
             RaiseEvent OnStart(Mode)
             RaiseEvent OnProgress(New ProgressInfoExtended(0, 0, "", 0, 0, ""))
@@ -106,6 +107,7 @@ Public MustInherit Class ProcessAsyncEx : Inherits ProcessBase
         ' raised.
         If BG.IsBusy = False Then
             Mode = WorkerModes.Async
+            LastProgress = Nothing
             Register(TaskCount, TaskCurrent)
             RaiseEvent OnStart(Mode)
             RaiseEvent OnProgress(New ProgressInfoExtended(0, 0, "", 0, 0, ""))
@@ -168,14 +170,13 @@ Public MustInherit Class ProcessAsyncEx : Inherits ProcessBase
         ReportProgress(New ProgressInfoExtended(100, BasePercent, BaseText, 1, 0, ""))
     End Sub
     Public Sub ReportProgress(ByVal info As ProgressInfoExtended)
-        ' LastProgress is stored only once, so only reports equal to the first one are dropped.
-        If LastProgress Is Nothing Then
-            LastProgress = info
-        Else
+        ' LastProgress holds the previous report of this run, so only repeated reports are dropped.
+        If LastProgress Is Nothing = False Then
             If LastProgress.Equals(info) = True Then
                 Exit Sub
             End If
         End If
+        LastProgress = info
         Select Case Mode
             Case WorkerModes.Async
                 If BG Is Nothing = False Then
@@ -201,7 +202,10 @@ Public MustInherit Class ProcessAsyncEx : Inherits ProcessBase
     End Sub
     Private Sub BG_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BG.RunWorkerCompleted
         ' Same order as the Finally block of RunSync: OnFinish first, then Unregister.
-        RaiseEvent OnFinish(Me.CancelPending)
+        If e.Error Is Nothing = False Then
+            AppendLog("Process failed: " & e.Error.ToString())
+        End If
+        RaiseEvent OnFinish(Me.CancelPending OrElse e.Error Is Nothing = False)
         Unregister()
     End Sub
     Private Sub AsyncWorker_OnDispose() Handles Me.OnDispose
