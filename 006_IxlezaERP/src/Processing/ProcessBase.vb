@@ -242,8 +242,11 @@ Namespace Processing
                     End Using
                     ' Started only after the insert succeeded, so the heartbeat always has a row
                     ' to refresh.
-                    THRRegistration = New System.Threading.Thread(AddressOf ReinitRegistration)
-                    THRRegistration.Start()
+                    If THRRegistration Is Nothing OrElse Not THRRegistration.IsAlive Then
+                        THRRegistration = New System.Threading.Thread(AddressOf ReinitRegistration)
+                        THRRegistration.IsBackground = True
+                        THRRegistration.Start()
+                    End If
                     UIPublic.AddEvent(Events.RemoteProcessStateChanged)
                 End If
             Catch ex As System.Exception
