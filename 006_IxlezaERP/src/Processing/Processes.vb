@@ -90,7 +90,8 @@ Namespace Processing
                 ' When the server is offline the previous Remote contents are kept unchanged.
                 If Not ElvaLia.SQLClient.SQLServer.OnLine Then Exit Sub
                 ' The list is cleared before the query. If the read fails, including on a
-                ' duplicate GUID in Add, Remote is left partial and OnRemoteChanged is not raised.
+                ' duplicate GUID in Add, Remote is left partial; the error is logged and
+                ' OnRemoteChanged is still raised.
                 Remote.Clear()
 
                 Using SQLC_RunnigProcess As New ElvaLia.SQLClient.SQLCommand
@@ -112,14 +113,16 @@ Namespace Processing
                 End Using
 
                 RaiseEvent OnRemoteChanged()
-            Catch
+            Catch ex As Exception
+                Errors.Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
+                RaiseEvent OnRemoteChanged()
             End Try
 
         End Sub
 
         Public Shared ReadOnly Property CountRunnigByTask(ByVal TaskID As Integer, ByVal TaskType As Scheduller.TaskTypes) As Integer
             Get
-                Dim SQLC_RunnigProcess As New ElvaLia.SQLClient.SQLCommand
+                Using SQLC_RunnigProcess As New ElvaLia.SQLClient.SQLCommand
                 Try
                     SQLC_RunnigProcess.CommandText = "SELECT" & vbTab &
                     "Count(ID) as Pocet " &
@@ -135,6 +138,7 @@ Namespace Processing
                     Errors.Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
                     Return 0
                 End Try
+                End Using
 
 
             End Get
@@ -142,7 +146,7 @@ Namespace Processing
 
         Public Shared ReadOnly Property CountRunnigByUserID(ByVal UserID As Integer) As Integer
             Get
-                Dim SQLC_RunnigProcess As New ElvaLia.SQLClient.SQLCommand
+                Using SQLC_RunnigProcess As New ElvaLia.SQLClient.SQLCommand
                 Try
                     SQLC_RunnigProcess.CommandText = "SELECT" & vbTab &
                     "Count(ID) as Pocet " &
@@ -155,6 +159,7 @@ Namespace Processing
                     Errors.Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
                     Return 0
                 End Try
+                End Using
 
 
             End Get
@@ -167,7 +172,7 @@ Namespace Processing
         ''' </summary>
         Public Shared ReadOnly Property CountRunnigByProcess(ByVal Proc As ProcessBase) As Integer
             Get
-                Dim SQLC_RunnigProcess As New ElvaLia.SQLClient.SQLCommand
+                Using SQLC_RunnigProcess As New ElvaLia.SQLClient.SQLCommand
                 Try
                     SQLC_RunnigProcess.CommandText = "SELECT" & vbTab &
                     "Count(ID) as Pocet " &
@@ -182,6 +187,7 @@ Namespace Processing
                     Errors.Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
                     Return 0
                 End Try
+                End Using
             End Get
         End Property
 
