@@ -213,6 +213,7 @@ Namespace Projects.Calendar
                         .Append("               EventName					as EventName").Comma()
                         .Append("               EventDesc					as EventDesc").Comma()
                         .Append("               IDPartner					as IDPartner").Comma()
+                        .Append("               Priority                    as Priority").Comma()
                         .Append("				Partners.Nazev				as PartnerName").Comma()
                         .Append("				Users.Uzivatel				as UserName").Comma()
 
@@ -241,6 +242,7 @@ Namespace Projects.Calendar
                                     .IDUser = SC.ReadInt32("IDUserAssigned")
                                     .IDPartner = SC.ReadInt32("IDPartner")
                                     .IDProject = SC.ReadInt32("IDProject")
+                                    .Priority = SC.ReadInt32("Priority", 0)
 
                                     .DateStart = SC.ReadDateTime("DateStart")
                                     .DateFinish = SC.ReadDateTime("DateFinish")
