@@ -82,7 +82,7 @@ Namespace Projects.Scheduller
                                           "            Duration_Hours=" & CInt(0) & ", " &
                                           "            PlanedDate_Start=NULL, " &
                                           "            PlanedDate_Finish=NULL, " &
-                                          "            PlanedHours=" & PlanedHours & ", " &
+                                          "            PlanedHours=" & PlanedHours.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " &
                                           "			 IDSupervisor=" & IDSupervisor & ", " &
                                           "            IDPredecessor=" & IDPredecessor & ", " &
                                           "            IDTemplateItem=" & -1 & ", " &
