@@ -54,6 +54,7 @@ Namespace Projects.Scheduller
             ' project is skipped and reaches the "Item not found." exception.
             Dim l As New TaskList(New TaskListParams)
             With l.Options
+                If p IsNot Nothing Then .Lang = p.Lang
                 .IDs.Add(ID)
             End With
             l.Process()
