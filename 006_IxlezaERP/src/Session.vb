@@ -96,7 +96,7 @@ Public Class Session
 
 	''' <summary>
 	''' The new branch is stored first, then checked against the current warehouse. If that pairing
-	''' has no access, the shared Info's warehouse moves to the branch's main warehouse. Its event
+	''' has no access, this instance's warehouse moves to the branch's main warehouse. Its event
 	''' is queued before the branch event.
 	''' </summary>
 	Public Property IDStredisko(ByVal GenerateEvent As Boolean) As Integer
@@ -107,7 +107,7 @@ Public Class Session
 			Me.iIDStredisko = value
 
 			If Company.Warehouse.MaPristupStredisko(value, IDSklad) = False Then
-				Info.IDSklad(GenerateEvent) = Company.Warehouse.IDHlavniSkladStrediska(value)
+				Me.IDSklad(GenerateEvent) = Company.Warehouse.IDHlavniSkladStrediska(value)
 			End If
 
 			' Both paths queue an event; False only selects the _woEvent variant.
