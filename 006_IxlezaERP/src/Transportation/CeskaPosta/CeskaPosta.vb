@@ -82,7 +82,7 @@ Namespace Transportation.CeskaPosta
       Try
         Using Io As New SQLCommand
           ' Every row not stamped with this run's ticks gets archived. That includes postcodes
-          ' whose download failed, that returned nothing, or that are no longer in the enum.
+          ' that returned nothing, or that are no longer in the enum.
           Io.CommandText = "UPDATE DOPRAVA_CIS_CeskaPosta_Branches SET Archived=1 WHERE SessionID<>" & SessionID
           Io.ExecuteNonQuery(3)
         End Using
@@ -135,8 +135,13 @@ Namespace Transportation.CeskaPosta
             Try
               d = io.DownloadData("https://b2c.cpost.cz/services/PostOfficeInformation/getDataAsXml?postCode=" & z)
             Catch ex As Exception
-              ' A failed download skips the postcode silently. Its existing row is then archived
-              ' by CheckDeleted at the end of the run.
+              ' A failed download is logged and the postcode skipped. Its existing row keeps its
+              ' data and is stamped with this run's ticks, so CheckDeleted does not archive it.
+              Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
+              Using s As New SQLCommand
+                s.CommandText = "UPDATE DOPRAVA_CIS_CeskaPosta_Branches SET SessionID=" & s.AddParameter("@SessionID", SqlDbType.BigInt, ImportStart) & " WHERE ZIPCode=" & s.AddParameter("@ZIPCode", SqlDbType.Int, z)
+                s.ExecuteNonQuery(3)
+              End Using
               d = Nothing
             End Try
             If d IsNot Nothing Then
@@ -186,9 +191,9 @@ Namespace Transportation.CeskaPosta
 
               Dim dind As Integer = 0
 
-              ' Days are collected from every postOfficeInformation element. A second entry for
-              ' the same day makes dow.Add throw, which ends the run.
-              For Each n As Xml.XmlNode In xml.SelectNodes("/postOfficeInformations/postOfficeInformation/openingHours/day")
+              ' Days are collected from the first postOfficeInformation element, the same one read
+              ' above. A second entry for the same day makes dow.Add throw, which ends the run.
+              For Each n As Xml.XmlNode In xml.SelectNodes("/postOfficeInformations/postOfficeInformation[1]/openingHours/day")
                 Dim hoo As String = ""
                 dind = 0
                 Try
@@ -207,6 +212,8 @@ Namespace Transportation.CeskaPosta
                   Dim d22 = ReadXMLNode(n, "to2")
                   If hoo.Length > 0 And Trim(d21).Length > 0 Then
                     hoo &= ", " & d21 & " - " & d22
+                  ElseIf Trim(d21).Length > 0 Then
+                    hoo &= d21 & " - " & d22
                   Else
                     hoo &= d21 & " " & d22
                   End If
