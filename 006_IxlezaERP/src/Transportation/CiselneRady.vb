@@ -132,7 +132,7 @@ Public Class CiselneRady
 
     ''' <summary>
     ''' Builds Prefix, then UsedNumber left-padded with zeros to PocetMist digits, then Sufix, and
-    ''' afterwards advances UsedNumber. Example: Prefix "A", PocetMist 6, UsedNumber 42 and an empty
+    ''' advances UsedNumber in the same batch. Example: Prefix "A", PocetMist 6, UsedNumber 42 and an empty
     ''' Sufix give "A000042". A number longer than PocetMist is kept whole and is not cut.
     ''' </summary>
     Public Shared Function GetEANDynamic(ByVal IDRada As Integer) As String
@@ -145,10 +145,15 @@ Public Class CiselneRady
         Using SQL As New SQLCommand()
             Try
                 SQL.CommandText = "
+	SET NOCOUNT ON
+	DECLARE		@Vyuzito bigint
+	UPDATE		DOPRAVA_CiselneRady
+	SET			@Vyuzito = UsedNumber = ISNULL(UsedNumber,0) + 1
+	WHERE		ID = " & SQL.AddParameter("@IDRada", SqlDbType.Int, IDRada) & "
 	SELECT		ISNULL(Prefix,'')		Prefix, 
 				ISNULL(Sufix,'')		Sufix, 
 				ISNULL(PocetMist,0)		PocetMist, 
-				ISNULL(UsedNumber,0)	Vyuzito 
+				@Vyuzito - 1	Vyuzito 
 	FROM		DOPRAVA_CiselneRady		WITH (NOLOCK) 
 	WHERE		ID = " & IDRada
 
@@ -165,9 +170,8 @@ Public Class CiselneRady
                     Vystup = Vystup & Vyuzito.ToString.Trim
                     Vystup = Vystup & Sufix
 
-                    ' The code uses the value read before the increment. UpdateEANDynamic logs its
-                    ' own failures, so the code is returned even if the counter did not move.
-                    UpdateEANDynamic(IDRada)
+                    ' The code uses the value before the increment, which the batch above
+                    ' performs and reads in one UPDATE statement.
                     Return Vystup
                 Else
                     Return ""
