@@ -76,7 +76,7 @@ Public Class CustomerTransport
         ' On failure the error is only logged and TransportsAvailable can stay Nothing, so callers
         ' must check it before use.
         Try
-            Dim CustomerTransports As List(Of Integer) = Customer.TransportServices(Now.DayOfWeek, Me.IDBranch, Me.IDCustomer, Me.IDCustomerBranch, IDCountryDestination)
+            Dim CustomerTransports As List(Of Integer) = Customer.TransportServices(Now.DayOfWeek, Me.IDBranch, Me.IDCustomer, Me.IDCustomerBranch, Me.IDCountryDestination)
             ' Wire-transfer configurations are requested only when the customer pays by wire
             ' transfer.
             Me.TransportsAvailable = TransportService.TransportConfigurations(CustomerTransports, (If(Me.CustomerPaymentType = PaymentTypes.Wiretransfer, True, False)), Customer.PreferredPaymentMethod(Me.IDCustomer))
