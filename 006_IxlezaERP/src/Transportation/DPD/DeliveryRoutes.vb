@@ -57,21 +57,25 @@ Namespace Transportation.DPD
                 ' Delete all rows first
                 Me.DeleteActualDeliveryRouters()
 
-                Dim reader As New System.IO.StreamReader(FilePath, System.Text.Encoding.Default)
                 Dim row As DPDDeliveryRoute
 
-                Dim allText As String = reader.ReadToEnd()
+                Dim allText As String
+                Using reader As New System.IO.StreamReader(FilePath, System.Text.Encoding.Default)
+                    allText = reader.ReadToEnd()
+                End Using
                 Dim rows() As String = allText.NxSplit(vbLf)
                 Dim i As Integer = 0
 
                 RaiseEvent Completed(i, rows.Length - 2)
 
-                ' The last element of rows is never processed, and Total uses the same upper
-                ' bound.
-                For i = 0 To rows.Length - 2
+                ' Every element of rows is processed. Total stays one below the element
+                ' count.
+                For i = 0 To rows.Length - 1
 
-                    ' Lines starting with "#" are skipped. An empty line makes Substring throw,
-                    ' which ends the whole import in the outer Catch.
+                    ' Lines starting with "#" and empty lines are skipped.
+                    If String.IsNullOrEmpty(rows(i)) Then
+                        Continue For
+                    End If
                     Dim KodZkratky As String = rows(i).Substring(0, 1)
 
                     If KodZkratky = "#" Then
