@@ -50,16 +50,18 @@ Namespace Transportation.GEIS
                     ' read leaves no export routes at all.
                     DeleteActualDeliveryRouter()
 
-                    Dim x As New IO.StreamReader(FilePath, System.Text.Encoding.Default)
-                    Dim data As String = x.ReadToEnd
+                    Dim data As String
+                    Using x As New IO.StreamReader(FilePath, System.Text.Encoding.Default)
+                        data = x.ReadToEnd
+                    End Using
                     ' Lines are split on LF. A trailing CR is removed by the Trim in
                     ' GetDataFromString.
                     Dim Radky() As String = TypeExtensions.NxSplit(data, ControlChars.Lf)
                     Dim Polozka As GEISDeliveryRoute
                     RaiseEvent Completed(0, Radky.Length - 2)
 
-                    ' The last split element is never processed.
-                    For i As Integer = 0 To Radky.Length - 2
+                    ' An empty last split element is marked invalid and skipped.
+                    For i As Integer = 0 To Radky.Length - 1
                         Polozka = GetDataFromString(Radky(i))
 
                         If Polozka.IsValid Then
