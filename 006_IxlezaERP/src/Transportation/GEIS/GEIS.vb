@@ -71,6 +71,7 @@ Namespace Transportation.GEIS
                 If TrackingNumber.Trim.Length <> 11 Then
                     Return (-1)
                 End If
+                TrackingNumber = TrackingNumber.Trim
 
                 Dim SC0 As Integer = TypeExtensions.ToInt32(TrackingNumber.Substring(0, 1))
                 Dim SC1 As Integer = TypeExtensions.ToInt32(TrackingNumber.Substring(1, 1))
