@@ -53,8 +53,8 @@ Public Class GLS
             ' Only 11-character numbers get a check digit. Any other length returns
             ' InvalidParcelNumberLenght with ControlDigit 0 and an empty Barcode.
             If ParcelNumber.Trim.Length = 11 Then
-                GetGLSBarcode.ParcelNumber = ParcelNumber
-                GetGLSBarcode.ControlDigit = GetGLSBarcodeControlChar(ParcelNumber)
+                GetGLSBarcode.ParcelNumber = ParcelNumber.Trim
+                GetGLSBarcode.ControlDigit = GetGLSBarcodeControlChar(GetGLSBarcode.ParcelNumber)
                 GetGLSBarcode.Barcode = GetGLSBarcode.ParcelNumber & GetGLSBarcode.ControlDigit.ToString()
                 GetGLSBarcode.Status = GLSBarcodeParseStatus.OK
             Else
