@@ -528,7 +528,7 @@ Namespace Transportation.LabelServices
                         ' a different head contact. When the head contact was created just above,
                         ' result.IDFound is still -1, so this lookup finds nothing and a new
                         ' branch is created.
-                        SQL.CommandText = "SELECT TOP 1 ID FROM SYSTEM_Kontakty with (nolock) WHERE ID<>ID_Centraly AND ID_Centraly=" & result.IDFound & " AND Je_Provozovna=1 AND Ulice LIKE " & SQL.AddParameter("Ulice", SqlDbType.NVarChar, TargetStreet) & " AND PSC LIKE " & SQL.AddParameter("PSC", SqlDbType.NVarChar, TargetZIP) & " "
+                        SQL.CommandText = "SELECT TOP 1 ID FROM SYSTEM_Kontakty with (nolock) WHERE ID<>ID_Centraly AND ID_Centraly=" & result.IDFound & " AND Je_Provozovna=1 AND Ulice LIKE " & SQL.AddParameter("Ulice", SqlDbType.NVarChar, TargetStreet) & " AND REPLACE(PSC,' ','') LIKE " & SQL.AddParameter("PSC", SqlDbType.NVarChar, TargetZIP) & " "
                         IDBranchContact = SQL.ScalarInt32(-1)
                         If IDBranchContact <= 0 Then
                             Dim aID As Integer = Database.Table.AddRow("SYSTEM_Kontakty")
@@ -722,7 +722,8 @@ Namespace Transportation.LabelServices
                             ' while the other values are strings.
                             partnerResposeObject.Add("standard", 4)
                             InitStatus = E_InitStatus.OK
-
+                        Case Else
+                            InitStatus = E_InitStatus.NOACTION
                     End Select
                 Catch ex As Exception
                     DebugLog("ERR", ex.ToString)
@@ -1025,8 +1026,8 @@ Namespace Transportation.LabelServices
                     End If
 
                     ' Requested limits above 30000 are capped at 30000. Zero or negative values
-                    ' become -1 and are placed in the TOP clause as they are.
-                    If filter_limit <= 0 Then filter_limit = -1
+                    ' fall back to the default of 30000.
+                    If filter_limit <= 0 Then filter_limit = 30000
                     If filter_limit > 30000 Then filter_limit = 30000
 
                     'Export produktů:
@@ -1108,16 +1109,15 @@ Namespace Transportation.LabelServices
                         Case 1
                             'MUSÍ BÝT SKLADEM>1, proto je &Zásoby=1
                             If ExportTypeConfiguration.MergeStocks Then
-                                ' Both stock figures come from LEFT JOINs. If either side has no
-                                ' row, the SQL sum is NULL and the product matches neither the ">
-                                ' 0" nor the "= 0" condition.
-                                SQLMainFilter &= " Where SklademDodavatele.MJ_Skladem + SKLADEM.MJ_Skladem > 0 "
+                                ' Both stock figures come from LEFT JOINs. A side with no row
+                                ' counts as 0 in the sum.
+                                SQLMainFilter &= " Where isnull(SklademDodavatele.MJ_Skladem,0) + isnull(SKLADEM.MJ_Skladem,0) > 0 "
                             Else
                                 SQLMainFilter &= " WHERE SKLADEM.MJ_Skladem>0 "
                             End If
                         Case 0
                             If ExportTypeConfiguration.MergeStocks Then
-                                SQLMainFilter &= " WHERE SklademDodavatele.MJ_Skladem+SKLADEM.MJ_Skladem= 0 "
+                                SQLMainFilter &= " WHERE isnull(SklademDodavatele.MJ_Skladem,0)+isnull(SKLADEM.MJ_Skladem,0)= 0 "
                             Else
                                 SQLMainFilter &= " WHERE SKLADEM.MJ_Skladem=0 "
                             End If
@@ -1498,6 +1498,7 @@ Namespace Transportation.LabelServices
                         rtn = TagDecode(TemplateName, tag, "", "", Nazev, NazevDodatecny, "", BrandName, "", "", "", "", "", "", If(PouzitVNazvuTDKod = False, KodZbozi, TecDocCode), "", "", "")
                     Else
                         Dim PartsName As String = (Nazev & " " & NazevDodatecny & "").Trim
+                        rtn = PartsName
                         ' NÁZEV 
                         If PartsName.Contains(BrandName) = False Then
                             rtn = PartsName & " " & BrandName
