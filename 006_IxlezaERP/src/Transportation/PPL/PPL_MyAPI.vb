@@ -77,7 +77,8 @@ Namespace Transportation.PPL
                     Return "PPL Parcel Connect + Dobírka"
                 Case PPLMyAPIServices.PPLProductCodes.PPLParcelInternational
                     Return "PPL Parcel International"
-                Case ""
+                Case Else
+                    Return Nothing
             End Select
         End Function
         ''' <summary>
