@@ -141,6 +141,11 @@ Namespace Transportation.PackingLabels
                         ' when the insert returned a positive ID.
                         If ManifestID > 0 Then
                             SetManifestIDToPackingLabels(ManifestID, PackingLabelIDs)
+                            ' A manifest left with no linked labels is removed and nothing is created.
+                            If GetPackingLabelIDs(ManifestID).Count = 0 Then
+                                Delete(ManifestID)
+                                ManifestID = -1
+                            End If
                         End If
                     End If
 
@@ -309,8 +314,8 @@ LEFT JOIN	DOPRAVA_CIS_ParentGroups						with (nolock)	ON DOPRAVA_CIS_ParentGroup
         End Function
 
         ''' <summary>
-        ''' Only rows whose ManifestID is exactly -1 are linked, so labels already on another
-        ''' manifest keep theirs. Rows with a NULL ManifestID are not matched by this update. Errors
+        ''' Only rows whose ManifestID is -1 or NULL are linked, so labels already on another
+        ''' manifest keep theirs. Errors
         ''' are logged and not rethrown, so the caller cannot tell whether linking happened.
         ''' </summary>
         Public Shared Sub SetManifestIDToPackingLabels(ManifestID As Integer, PackingLabelIDs As List(Of Integer))
@@ -321,13 +326,13 @@ LEFT JOIN	DOPRAVA_CIS_ParentGroups						with (nolock)	ON DOPRAVA_CIS_ParentGroup
                     SQL.CommandText = "
 	UPDATE		DOPRAVA_NakladoveListy 
 	SET			ManifestID = @ManifestID 
-	WHERE		ID IN (SELECT ID FROM DOPRAVA_NakladoveListy with (nolock) WHERE ID IN (SELECT ID FROM " & TmpTable & ") AND ManifestID = -1) 
+	WHERE		ID IN (SELECT ID FROM DOPRAVA_NakladoveListy with (nolock) WHERE ID IN (SELECT ID FROM " & TmpTable & ") AND ISNULL(ManifestID, -1) = -1) 
 	 
 	 
 	UPDATE		DOPRAVA_NakladoveListy_Items 
 	SET			ManifestID = @ManifestID 
 	WHERE		PackingLabelID IN (SELECT ID FROM " & TmpTable & ") 
-			AND ManifestID = -1 
+			AND ISNULL(ManifestID, -1) = -1 
 	 "
                     SQL.Parameters.AddWithValue("@ManifestID", ManifestID)
                     SQL.ExecuteNonQuery()
