@@ -74,6 +74,10 @@ Partial Public Class PackingLabel
                         IDCiselnaRada = CiselneRady.GetCiselnaRadaID(Options.TransportID, PrijemceInfo.StatID)
                         If IDCiselnaRada = -1 Then
                             UI.MsgBoxInformation("Nepodařilo se najít číselnou řadu dopravy. Zkontrolujte prosím nastavení!")
+                            If IsNew Then
+                                c.CommandText = "DELETE FROM DOPRAVA_NakladoveListy WHERE ID=" & c.AddParameter("@ExistingID", System.Data.SqlDbType.Int, ExistingID)
+                                c.ExecuteNonQuery()
+                            End If
                             Return -1
                         End If
 
@@ -89,6 +93,10 @@ Partial Public Class PackingLabel
                             SPS = CiselneRady.GetEANDynamic(IDCiselnaRada)
                         ElseIf CiselneRady.TestCiselnaRada(IDCiselnaRada) = 0 Then
                             UI.MsgBoxExclamation("Upozornění...!!!" & vbNewLine & "Číselná řada : " & CiselneRady.CiselnaRadaNazev(IDCiselnaRada) & " vypršela. ")
+                            If IsNew Then
+                                c.CommandText = "DELETE FROM DOPRAVA_NakladoveListy WHERE ID=" & c.AddParameter("@ExistingID", System.Data.SqlDbType.Int, ExistingID)
+                                c.ExecuteNonQuery()
+                            End If
                             Return -1
                         End If
                     Else
@@ -246,7 +254,7 @@ Partial Public Class PackingLabel
                 End If
 
                 Try
-                    str.Append("Dobirka_Castka_Hal='" & Strings.CorrectSQLString(StringPrice.Substring(StringPrice.Length - 3, 2)) & "', ")
+                    str.Append("Dobirka_Castka_Hal='" & Strings.CorrectSQLString(StringPrice.Substring(StringPrice.Length - 2, 2)) & "', ")
                 Catch
                     str.Append("Dobirka_Castka_Hal='0', ")
                 End Try
@@ -307,7 +315,7 @@ Partial Public Class PackingLabel
                 str.Append("Balik_Pocet=" & Options.NumberOfPackages.ToString.ToInt32 & ", ")
 
 
-                str.Append("Dobirka_Slovy='" & Strings.CorrectSQLString(Options.PriceSlozenka.ToString.NumberToWord, 100) & "', ")
+                str.Append("Dobirka_Slovy='" & Strings.CorrectSQLString(If(Options.PriceSlozenka.ToString.ToInt32 <> 0, Options.PriceSlozenka.ToString, Numeric.ToDouble(zl_Get_Udaj_Dynamicky(Options.TransportID, "Dobirka_Castka")).ToString).NumberToWord, 100) & "', ")
 
                 str.Append("Slozenka_Ucet='" & Strings.CorrectSQLString(zl_Get_Udaj_Dynamicky(Options.TransportID, "Slozenka_Ucet"), 100) & "', ")
                 str.Append("Slozenka_KodBanky='" & Strings.CorrectSQLString(zl_Get_Udaj_Dynamicky(Options.TransportID, "Slozenka_KodBanky"), 20) & "', ")
