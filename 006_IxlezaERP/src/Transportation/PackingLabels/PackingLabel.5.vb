@@ -128,7 +128,7 @@ Namespace Transportation.PackingLabels
 						Return oCMD.ScalarString("")
 					Catch ex As Exception
 						ERP.Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
-						Return -1
+						Return ""
 					End Try
 				End Using
 			End Get
@@ -291,7 +291,7 @@ Namespace Transportation.PackingLabels
 						Return oCMD.ScalarString("")
 					Catch ex As Exception
 						ERP.Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
-						Return -1
+						Return ""
 					End Try
 				End Using
 			End Get
@@ -318,7 +318,7 @@ Namespace Transportation.PackingLabels
 						Return oCMD.ScalarString("")
 					Catch ex As Exception
 						ERP.Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
-						Return -1
+						Return ""
 					End Try
 				End Using
 			End Get
