@@ -209,6 +209,20 @@ Namespace Transportation.PackingLabels
 
                 End If
 
+                '-------------------------- nejprve ale potřebuji informace z konfigurace BaseLinker - třeba ID pošty atd.
+
+                Dim BaseLinkerInfo As Transport.BaseLinkerInfoClass = Nothing
+
+                BaseLinkerInfo = Transport.BaseLinkerInfo(DopravaID)
+
+                ' This check runs before the BaseLinker order is created, so an inactive or
+                ' incomplete configuration returns without creating any order.
+                If Not BaseLinkerInfo.BaseLinkerActive Or BaseLinkerInfo.ServiceCode.Length <= 0 Or BaseLinkerInfo.AccountID.Length <= 0 Then
+
+                    Return New BaseLinkerSendResponse(False, Translation.Translator.TranslateObject("Chyba v konfiguraci BaseLinker pro vybranou dopravu"))
+
+                End If
+
                 '-------------------------- nejprve k balíku vytvořím příslušný záznam objednávky
 
                 If OrderID <= 0 Then OrderID = LabelService.CreateOrder(Info)
@@ -220,21 +234,6 @@ Namespace Transportation.PackingLabels
                 End If
 
                 '-------------------------- k dále vytvořím balík
-
-                '-------------------------- nejprve ale potřebuji informace z konfigurace BaseLinker - třeba ID pošty atd.
-
-                Dim BaseLinkerInfo As Transport.BaseLinkerInfoClass = Nothing
-
-                BaseLinkerInfo = Transport.BaseLinkerInfo(DopravaID)
-
-                ' This check runs after the BaseLinker order already exists, and returning here
-                ' stores nothing. A later call therefore creates the order again unless the
-                ' customer order number carries the "BL" ID.
-                If Not BaseLinkerInfo.BaseLinkerActive Or BaseLinkerInfo.ServiceCode.Length <= 0 Or BaseLinkerInfo.AccountID.Length <= 0 Then
-
-                    Return New BaseLinkerSendResponse(False, Translation.Translator.TranslateObject("Chyba v konfiguraci BaseLinker pro vybranou dopravu"))
-
-                End If
 
                 ' A missing or non-positive weight is sent as 10, so the parcel request always
                 ' carries a positive weight.
@@ -258,6 +257,7 @@ Namespace Transportation.PackingLabels
 
                     Catch ex As Exception
 
+                        Logger.LogEx(ex, MethodBase.GetCurrentMethod)
                         BaseLinkerPackageNumber = ""
 
                     End Try
