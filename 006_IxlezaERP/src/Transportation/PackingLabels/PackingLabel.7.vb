@@ -168,8 +168,7 @@ Partial Public Class PackingLabel
 	LEFT JOIN	DOPRAVA_CIS_SeznamDoprav				with (nolock)	ON	DOPRAVA_CIS_SeznamDoprav.ID = DOPRAVA_NakladoveListy.ID_Doprava 
 	WHERE		DOPRAVA_NakladoveListy.ID = " & PackingLabelID & " 
 	 "
-				' Only the first row is read. If the label is not found, the settings stay as
-				' newly constructed.
+				' Only the first row is read. If the label is not found, an exception is raised.
 				If SQL.Read Then
 					output.WarehouseID = SQL.Reader("WarehouseID").ToString.ToInt32
 					output.TransportServiceID = SQL.Reader("TransportServiceID").ToString.ToInt32
@@ -177,13 +176,15 @@ Partial Public Class PackingLabel
 					output.PartnerID = SQL.Reader("PartnerID").ToString.ToInt32
 					output.RecipientID = SQL.Reader("RecipientID").ToString.ToInt32
 					output.SeparatedOrderID = SQL.Reader("SeparatedOrderID").ToString.ToInt32
+				Else
+					Throw New InvalidOperationException("Packing label " & PackingLabelID & " was not found.")
 				End If
 			End Using
 
 			Return output
 		Catch ex As Exception
 			Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
-			Return New PackingLabelComparedSettings
+			Throw
 		End Try
 	End Function
 
@@ -192,9 +193,10 @@ Partial Public Class PackingLabel
 	''' </summary>
 	Public Shared Function CanItAllBePacked(ByVal FromTransportPrepareIDs As List(Of Integer), ByVal ToPackingLabelID As Integer) As Boolean
 		' The first group that conflicts with the target returns False. An empty or failed load
-		' has no groups to check, so the result is True.
+		' has no groups to check, so the result is False.
 		Try
 			Dim Items As PackingItemsGroupedBySettings(Of Integer) = LoadTransportPrepareItems(FromTransportPrepareIDs)
+			If Items.Warehouses.Count = 0 Then Return False
 			Dim PackingLabelSettings As PackingLabelComparedSettings = LoadPackingLabelComparedSettings(ToPackingLabelID)
 
 			For Each Warehouse As WarehouseWithPackingItems(Of Integer) In Items.Warehouses.Values
@@ -255,6 +257,7 @@ Partial Public Class PackingLabel
 							If PackingLabelSettings.SeparatedOrderID > 0 AndAlso PackingLabelSettings.SeparatedOrderID <> _Order.SeparatedOrderID Then Continue For
 
 							For Each Item In _Order.Items
+								If Item.ItemID = -1 Then Continue For
 								' Creates the catalog entry on first sight, so quantities can be
 								' summed across groups.
 								If Not output.ContainsKey(Item.CatalogItemID) Then output.Add(Item.CatalogItemID, New PackingLabelGroupedItem(Item.CatalogItemID))
