@@ -144,9 +144,11 @@ WHERE (ID_Prijemce IN (SELECT " & CustomerID & " UNION SELECT ID FROM std_Adresn
                     cmd.CommandText &= "Rozmer_Z='" & Height.ToString & "' "
                     cmd.CommandText &= "WHERE ID=" & ID
                     cmd.ExecuteNonQuery()
+                    Return True
                 End Using
             Catch ex As Exception
                 Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
+                Return False
             End Try
         End Function
 
