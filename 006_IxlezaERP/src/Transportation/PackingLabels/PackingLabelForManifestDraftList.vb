@@ -100,7 +100,8 @@ Namespace Transportation.PackingLabels
 							.Number = cmd.ReadString("Number"),
 							.IsClosed = (cmd.ReadInt32("IsClosed") = 1)
 							}
-						Me(IDDoprava).Add(tmp.ID, tmp)
+						' A label repeats once per joined outbound position, so a repeat reuses the first one.
+						If Me(IDDoprava).ContainsKey(tmp.ID) Then tmp = Me(IDDoprava)(tmp.ID) Else Me(IDDoprava).Add(tmp.ID, tmp)
 
 
 						Dim tmpOutPosID As Integer = cmd.ReadInt32("OutboundPositionID")
