@@ -98,6 +98,7 @@ Namespace Transportation.PackingLabels
                 End Using
             Catch ex As Exception
                 Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
+                Throw
             End Try
         End Sub
 
