@@ -48,7 +48,7 @@ Namespace Transportation
                     SQLQuery.Append("				DOPRAVA_CIS_ParentGroups.ManifestEmail,	")
                     SQLQuery.Append("				DOPRAVA_CIS_ParentGroups.CommitPackingLabels	")
                     SQLQuery.Append("	FROM		" & TableIDs)
-                    SQLQuery.Append("	LEFT JOIN	DOPRAVA_CIS_ParentGroups	with (nolock)	ON	DOPRAVA_CIS_ParentGroups.ID = " & TableIDs & ".ID ")
+                    SQLQuery.Append("	INNER JOIN	DOPRAVA_CIS_ParentGroups	with (nolock)	ON	DOPRAVA_CIS_ParentGroups.ID = " & TableIDs & ".ID ")
                     SQLQuery.Append(" ")
                     SQL.CommandText = SQLQuery.Text
 
