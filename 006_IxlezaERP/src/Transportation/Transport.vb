@@ -905,7 +905,7 @@ Namespace Transportation
                             ' the barcode type never enters the checksum. Because the check digit
                             ' reads only the last nine characters, it comes from the tail of the
                             ' parcel number, not from the prefix codes.
-                            CisloBaliku_USERFORMAT = CisloBaliku_USERFORMAT + GetCzechPostControlCharModulo11(CisloBaliku_USERFORMAT) + DruhCarovehoKodu
+                            CisloBaliku_USERFORMAT = CisloBaliku_USERFORMAT & GetCzechPostControlCharModulo11(CisloBaliku_USERFORMAT) & DruhCarovehoKodu
                             Return CisloBaliku_USERFORMAT
                         Catch
                             Return ""
@@ -1211,7 +1211,7 @@ Namespace Transportation
                             CisloBaliku_USERFORMAT = DruhZasikly.ToUpper + CisloBaliku
                             ' The check digit is taken before the barcode type is added, as in the
                             ' other variant, and any failure returns an empty string.
-                            CisloBaliku_USERFORMAT = CisloBaliku_USERFORMAT + GetCzechPostControlCharModulo11(CisloBaliku_USERFORMAT) + DruhCarovehoKodu
+                            CisloBaliku_USERFORMAT = CisloBaliku_USERFORMAT & GetCzechPostControlCharModulo11(CisloBaliku_USERFORMAT) & DruhCarovehoKodu
                             Return CisloBaliku_USERFORMAT
                         Catch
                             Return ""
