@@ -61,9 +61,8 @@ Public Class TransportService
             Try
                 Using DBAction As New SQLClient.SQLCommand
                     ' The UNION adds the default cash and wire-transfer payments to the explicit
-                    ' list. An unset default comes back as -1, so the result can contain -1. For
-                    ' example, supported {2,5}, cash default 2 and no wire default give 2, 5 and
-                    ' -1.
+                    ' list. An unset default comes back as -1 and is left out below. For example,
+                    ' supported {2,5}, cash default 2 and no wire default give 2 and 5.
                     DBAction.CommandText = "SELECT     IDPayment FROM DOPRAVA_CIS_SkupinyDoprav_PaymentsSupported with (nolock) WHERE IDTransport=" & IDTransport &
                                            " UNION      SELECT     isnull(IDDefaultPaymentCash,-1) FROM DOPRAVA_CIS_SkupinyDoprav with (nolock) WHERE ID = " & IDTransport &
                                            " UNION      SELECT     isnull(IDDefaultPaymentWireTransfer,-1) FROM DOPRAVA_CIS_SkupinyDoprav with (nolock) WHERE ID = " & IDTransport
@@ -72,7 +71,7 @@ Public Class TransportService
                     For Each platba As Integer In platby
                         ' UNION already removes duplicate IDs, and this check keeps the list
                         ' distinct anyway.
-                        If Not retVal.Contains(CType(platba, Payments.PaymentMethods)) Then
+                        If platba <> -1 AndAlso Not retVal.Contains(CType(platba, Payments.PaymentMethods)) Then
                             retVal.Add(CType(platba, Payments.PaymentMethods))
                         End If
                     Next
@@ -814,7 +813,7 @@ Public Class TransportService
                     Dim IDsTemp = command.Bulk.Add1ColumnTable("IDs", "ID", MyBase.Keys.ToList())
 
                     Dim q As New Database.Query
-                    q.Append("	SELECT		DOPRAVA_CIS_SeznamDoprav.ID, ")
+                    q.Append("	SELECT		" & IDsTemp & ".ID, ")
                     q.Append("				DOPRAVA_CIS_SeznamDoprav.NazevDopravy, ")
                     q.Append("				DOPRAVA_CIS_SeznamDoprav.ManifestEmail,	")
                     q.Append("				DOPRAVA_CIS_SeznamDoprav.CommitPackingLabels ")
