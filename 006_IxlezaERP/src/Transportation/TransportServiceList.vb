@@ -90,8 +90,8 @@ Namespace Transportation
 					Sql.Append("				DOPRAVA_CIS_SkupinyDoprav.NazevDopravy	")
 
 					Sql.Append("	FROM		" & BulkTableName)
-					' The join starts from the requested IDs, so each requested ID drives one row.
-					Sql.Append("	LEFT JOIN	DOPRAVA_CIS_SkupinyDoprav	with (nolock)	ON	DOPRAVA_CIS_SkupinyDoprav.ID = " & BulkTableName & ".ID ")
+					' The join starts from the requested IDs, so each requested ID that has a group row drives one row.
+					Sql.Append("	INNER JOIN	DOPRAVA_CIS_SkupinyDoprav	with (nolock)	ON	DOPRAVA_CIS_SkupinyDoprav.ID = " & BulkTableName & ".ID ")
 					Sql.Append(" ")
 
 					Cmd.CommandText = Sql.Text
