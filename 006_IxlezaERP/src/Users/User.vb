@@ -155,7 +155,7 @@ Namespace Users
         Public Shared ReadOnly Property IsSystem(ID As Integer) As Boolean
             Get
                 Select Case ID
-                    Case -10, -11, -55, -65, -155, -201, -56, -61 : Return True
+                    Case -10, -11, -55, -65, -155, -200, -201, -56, -61 : Return True
                 End Select
                 Return False
             End Get
