@@ -300,7 +300,7 @@ Namespace Warehouse.Inventory
                     Return False
                 Catch ex As Exception
                     Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
-                    Return True
+                    Return False
                 End Try
             End Using
         End Function
