@@ -114,7 +114,7 @@ Namespace Warehouse.Inventory
 							NewToAdd.InventoryOrderID = PositionOrder.CreateOrder(Inventory.ID, NewToAdd.PositionID, Session.Info.User.ID)
 							PositionOrder.SetOrderStatus(New List(Of Integer)(New Integer() {NewToAdd.InventoryOrderID}), OrderStatus.Checked, False)
 						End If
-						Result.Add(NewToAdd.InventoryOrderID, NewToAdd)
+						Result.Add(NewToAdd.LocationID, NewToAdd)
 					End While
 
 					Return Result
