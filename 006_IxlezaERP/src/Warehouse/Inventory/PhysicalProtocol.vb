@@ -211,7 +211,7 @@ Namespace Warehouse.Inventory
 								Avg(SKLAD_Produkty.Cena_Nakupni)	avgNC, 
 								Max(SKLAD_Produkty.Cena_Nakupni)	maxNC 
 					FROM		SKLAD_Produkty		with (nolock) 
-					WHERE		SKLAD_Produkty.Cena_Nakupni > 0 and ID_level = 1 
+					WHERE		SKLAD_Produkty.Cena_Nakupni > 0 and ID_level = 2 
 					GROUP BY	ID_Parent 
 				) NC ON NC.ProductGroupID = SKLAD_Produkty.ID 
 	LEFT JOIN	SKLAD_CIS_Nazvy						WITH (NOLOCK) ON SKLAD_CIS_Nazvy.ID = SKLAD_Produkty.ID_Nazev 
@@ -372,6 +372,8 @@ Namespace Warehouse.Inventory
                         newProtocolItem.ID = DBCommand.Reader("ID").ToString.ToInt32(-1)
                         newProtocolItem.ProductGroupID = DBCommand.Reader("ProductGroupID").ToString.ToInt32(-1)
                         newProtocolItem.ProductGroupCode = DBCommand.Reader("ProductGroupCode").ToString.Trim
+                        newProtocolItem.ProductGroupTecDocCode = DBCommand.Reader("ProductGroupTecDocCode").ToString.Trim
+                        newProtocolItem.ProductGroupBrandID = CStr(DBCommand.Reader("ProductGroupBrandID").ToString.ToInt32(-1))
                         newProtocolItem.ProductGroupBrandName = DBCommand.Reader("ProductGroupBrandName").ToString.Trim
                         newProtocolItem.ProductGroupName = DBCommand.Reader("ProductGroupName").ToString.Trim
                         newProtocolItem.SupplierID = DBCommand.Reader("SupplierID").ToString.ToInt32(-1)
