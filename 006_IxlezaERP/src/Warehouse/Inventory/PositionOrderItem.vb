@@ -79,7 +79,13 @@ Public Class PositionOrderItem
 					cmd.Parameters.AddWithValue("@Quantity", Quantity)
 					cmd.Parameters.AddWithValue("@ID", ID)
 
-					cmd.ExecuteNonQuery()
+					Try
+						cmd.ExecuteNonQuery()
+					Catch
+						' Remove the added row so that no empty item is left behind.
+						DeletePositionOrderItem(ID)
+						Throw
+					End Try
 
 					Return ID
 
