@@ -172,13 +172,11 @@ Namespace Warehouse.Inventory
 			AND	ProductGroupID = " & ProductGroupID & "	"
                     If oCMD.Read = True Then
 
-                        ' When a row exists, a NULL supplier or NULL price comes back as 0, not
-                        ' Nothing, because the If expression is typed as the non-nullable value. A
-                        ' NULL flag comes back as False. Only a missing row or an error gives
-                        ' Nothing.
-                        Dim PresetSupplierID As Integer? = If(oCMD.Reader("PresetSupplierID") Is DBNull.Value, 0, oCMD.Reader("PresetSupplierID").ToString.ToInt32(-1))
-                        Dim PresetUnitPrice As Decimal? = If(oCMD.Reader("PresetUnitPrice") Is DBNull.Value, 0, CDec(oCMD.Reader("PresetUnitPrice").ToString.ToDouble))
-                        Dim PresetIsIgnored As Boolean? = If(oCMD.Reader("PresetIsIgnored") IsNot DBNull.Value AndAlso oCMD.Reader("PresetIsIgnored").ToString.ToBoolean = True, True, False)
+                        ' When a row exists, a NULL supplier, NULL price or NULL flag comes back
+                        ' as Nothing. A missing row or an error gives Nothing for every value.
+                        Dim PresetSupplierID As Integer? = If(oCMD.Reader("PresetSupplierID") Is DBNull.Value, CType(Nothing, Integer?), oCMD.Reader("PresetSupplierID").ToString.ToInt32(-1))
+                        Dim PresetUnitPrice As Decimal? = If(oCMD.Reader("PresetUnitPrice") Is DBNull.Value, CType(Nothing, Decimal?), CDec(oCMD.Reader("PresetUnitPrice").ToString.ToDouble))
+                        Dim PresetIsIgnored As Boolean? = If(oCMD.Reader("PresetIsIgnored") Is DBNull.Value, CType(Nothing, Boolean?), oCMD.Reader("PresetIsIgnored").ToString.ToBoolean = True)
                         ' Notes are trimmed, and a NULL note stays Nothing.
                         Dim PresetNote As String = If(oCMD.Reader("PresetNote") Is DBNull.Value, Nothing, oCMD.Reader("PresetNote").ToString.Trim)
 
@@ -198,22 +196,15 @@ Namespace Warehouse.Inventory
         End Function
 
         ''' <summary>
-        ''' An ignored change deletes the whole row instead of storing the flag. Otherwise the
-        ''' existing row is overwritten. No row is inserted, so a group with no row stores nothing.
+        ''' The existing row is overwritten, the ignore flag with the other values. No row is
+        ''' inserted, so a group with no row stores nothing.
         ''' </summary>
         Public Shared Sub SavePresetItem(ByVal Change As PresetChange)
             Using oCMD = New SQLCommand
                 Try
-                    If Change.IsIgnored = True Then
-                        oCMD.CommandText = " 
- 	DELETE		
-	FROM		INVENTURA_Dynamic_Inventory_PresetItem		
-	WHERE		InventoryID = " & Change.InventoryID & " 
-			AND	ProductGroupID = " & Change.ProductGroupID & "	"
-                    Else
-                        ' Nothing values are written as NULL. The price is formatted to 2
-                        ' decimals, and the note is the only value passed as a parameter.
-                        oCMD.CommandText = " 
+                    ' Nothing values are written as NULL. The price is formatted to 2
+                    ' decimals, and the note is the only value passed as a parameter.
+                    oCMD.CommandText = " 
  	UPDATE		INVENTURA_Dynamic_Inventory_PresetItem		
 	SET			PresetSupplierID = " & If(Change.SupplierID Is Nothing, "NULL", Change.SupplierID.ToString) & ",	
 				PresetUnitPrice = " & If(Change.UnitPrice Is Nothing, "NULL", Utils.Numeric.ToSQLFormat(Change.UnitPrice, 2)) & ",	
@@ -221,7 +212,6 @@ Namespace Warehouse.Inventory
 				PresetNote = " & If(Change.Note Is Nothing, "NULL", oCMD.AddParameter("@PresetNote", SqlDbType.NVarChar, Change.Note)) & "	
 	WHERE		InventoryID = " & Change.InventoryID & " 
 			AND	ProductGroupID = " & Change.ProductGroupID & "	"
-                    End If
                     oCMD.ExecuteNonQuery()
                 Catch ex As Exception
                     Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
@@ -268,7 +258,7 @@ Namespace Warehouse.Inventory
         Public Shared Function CountInformationsToChange(ByVal InventoryID As Integer, ByVal ProductGroupIDsWithItemID As SortedList(Of Integer, Integer), ByVal ChangeType As PresetChangeType, ByVal PresetNote As String, ByVal PresetSupplierID As Integer?) As SortedList(Of Integer, PresetChange)
             Using oCMD = New SQLCommand
                 Try
-                    If InventoryID <= 0 And ProductGroupIDsWithItemID.Count > 0 Then
+                    If InventoryID <= 0 OrElse ProductGroupIDsWithItemID.Count = 0 Then
                         Return New SortedList(Of Integer, PresetChange)
                     End If
 
@@ -450,7 +440,7 @@ Namespace Warehouse.Inventory
                             Next
 
                         ' Proposes only the ignore flag. Saving such a change through
-                        ' SavePresetItem removes the row.
+                        ' SavePresetItem stores the flag in the existing row.
                         Case PresetChangeType.SetIsIgnored
 
                             For Each ProductGroupID As Integer In ProductGroupIDsWithItemID.Keys
