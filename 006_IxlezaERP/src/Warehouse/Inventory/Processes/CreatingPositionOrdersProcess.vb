@@ -34,6 +34,7 @@ Namespace Warehouse.Inventory.Processes
                     cmd.CommandText = " "
                     Dim Counter As Integer = 0
                     Dim tmpPositionIDs As New List(Of Integer)
+                    Dim tmpOrderIDs As New List(Of Integer)
 
                     ReportProgress(1, 0, "Zápis příkazů do inventury", PositionIDs.Count, Counter, $"Položky {Counter} z {PositionIDs.Count}")
                     For Each PositionID In PositionIDs
@@ -43,7 +44,7 @@ Namespace Warehouse.Inventory.Processes
                         ' position is not blocked, but it still counts toward the batch of 20.
                         If CreateCMD.Key > 0 Then
                             cmd.CommandText &= " " & CreateCMD.Value
-                            OrderIDs.Add(CreateCMD.Key)
+                            tmpOrderIDs.Add(CreateCMD.Key)
                             tmpPositionIDs.Add(PositionID)
                         End If
 
@@ -53,10 +54,12 @@ Namespace Warehouse.Inventory.Processes
                         ' are flagged.
                         If Counter Mod 20 = 0 Then
                             cmd.ExecuteNonQuery(300)
+                            OrderIDs.AddRange(tmpOrderIDs)
                             Position.AreBlocked(tmpPositionIDs) = True
 
                             cmd.CommandText = " "
                             tmpPositionIDs.Clear()
+                            tmpOrderIDs.Clear()
 
                             ReportProgress(1, 0, "Zápis příkazů do inventury", PositionIDs.Count, Counter, $"Položky {Counter} z {PositionIDs.Count}")
                         End If
@@ -64,6 +67,7 @@ Namespace Warehouse.Inventory.Processes
 
                     If cmd.CommandText <> "" Then
                         cmd.ExecuteNonQuery(300)
+                        OrderIDs.AddRange(tmpOrderIDs)
                         Position.AreBlocked(tmpPositionIDs) = True
                     End If
                     ReportProgress(1, 0, "Zápis příkazů do inventury", PositionIDs.Count, Counter, $"Položky {Counter} z {PositionIDs.Count}")
