@@ -95,6 +95,7 @@ Namespace Warehouse.Inventory
 
 				Catch ex As Exception
 					Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
+					Throw
 				End Try
 			End Using
 		End Sub
@@ -223,6 +224,7 @@ Namespace Warehouse.Inventory
 
 				Catch ex As Exception
 					Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
+					Throw
 				End Try
 			End Using
 		End Sub
