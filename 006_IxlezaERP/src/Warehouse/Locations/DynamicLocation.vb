@@ -68,6 +68,9 @@ Public Class DynamicLocation
     End Function
     ''' <summary> Add quantity (possible negative value to delete). </summary>
     Public Shared Function AddQuantity(LocationID As Integer, QuantityAdd As Integer, IDType As DynamicLocationMovementType, BasketItemID As Integer, DocumentID As Integer, DocumentItemID As Integer, TransferID As Integer, TransferItemID As Integer) As Boolean
+        Return AddQuantity(LocationID, CDbl(QuantityAdd), IDType, BasketItemID, DocumentID, DocumentItemID, TransferID, TransferItemID)
+    End Function
+    Public Shared Function AddQuantity(LocationID As Integer, QuantityAdd As Double, IDType As DynamicLocationMovementType, BasketItemID As Integer, DocumentID As Integer, DocumentItemID As Integer, TransferID As Integer, TransferItemID As Integer) As Boolean
         Using sqlcmd = New SQLCommand
             Try
                 'If value negative, check after if exists value > 0, or else not delete nothig'
@@ -99,8 +102,8 @@ Public Class DynamicLocation
 	WHERE		ID = " & movesID & "
 	
 	UPDATE		SKLAD_Karty_Umisteni_Dynamicke 
-	SET			Qty= Qty + (" & QuantityAdd & "), 
-				IsDeleted = CASE WHEN Qty + (" & QuantityAdd & ") > 0 THEN 0 ELSE IsDeleted END, 
+	SET			Qty= Qty + (" & ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(QuantityAdd) & "), 
+				IsDeleted = CASE WHEN Qty + (" & ElvaLia.SQLClient.Utils.Numeric.ToSQLFormat(QuantityAdd) & ") > 0 THEN 0 ELSE IsDeleted END, 
 				DateUpdated=GetDate(), 
 				IDUserUpdated=" & Session.Info.User.ID & "
 	WHERE		ID=" & LocationID & "
