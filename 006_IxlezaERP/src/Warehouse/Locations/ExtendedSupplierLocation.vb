@@ -19,10 +19,11 @@ Public Class ExtendedSupplierLocation
 
         ' Nothing checks for an existing assignment or for valid IDs, so each call adds a row.
         Using CMD As New SQLCommand
+            Dim ID As Integer = 0
             Try
                 ' AddRow creates the row first, and a separate UPDATE then fills it. If the UPDATE
-                ' fails, the added row is not removed here.
-                Dim ID As Integer =
+                ' fails, the added row is removed again.
+                ID =
                     Database.Table.AddRow("SKLAD_Karty_Pozice")
                 CMD.CommandText = "
 	UPDATE		SKLAD_Karty_Pozice 
@@ -35,6 +36,13 @@ Public Class ExtendedSupplierLocation
 
             Catch ex As Exception
                 Call Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
+                If ID > 0 Then
+                    Try
+                        Database.Table.DeleteRow("SKLAD_Karty_Pozice", ID)
+                    Catch exDel As Exception
+                        Call Logger.LogEx(exDel, Reflection.MethodBase.GetCurrentMethod)
+                    End Try
+                End If
             End Try
 
         End Using
@@ -97,7 +105,7 @@ Public Class ExtendedSupplierLocation
             Try
                 ' Existing locations of the new card are not checked, so copying twice gives
                 ' duplicate rows.
-                CMD.CommandText = "SELECT ID_Pozice FROM SKLAD_Karty_Pozice with (nolock) WHERE ID_SkladKarta=" & IDSkladKarta
+                CMD.CommandText = "SELECT ID_Pozice FROM SKLAD_Karty_Pozice with (nolock) WHERE ID_SkladKarta=" & IDSkladKarta & " AND Deleted=0"
 
                 While CMD.Read()
                     ' CreateLocationID logs its own errors, so a failed row does not stop the
