@@ -106,7 +106,8 @@ Public Class Location
   		AND SKLAD_Karty_Umisteni_Dynamicke.IsDeleted = 0 
   		AND SKLAD_Karty_Umisteni_Dynamicke.IsBlocked = 0 
   		AND Positions.IsBlocked = 0 
-			" & If(IgnoreSectorName.Length > 0, "AND	SKLAD_CIS_Pozice.Sektor <> " & SQLCommand.AddParameter("Sector", SqlDbType.NVarChar, IgnoreSectorName), "") & " "
+			" & If(IgnoreSectorName.Length > 0, "AND	SKLAD_CIS_Pozice.Sektor <> " & SQLCommand.AddParameter("Sector", SqlDbType.NVarChar, IgnoreSectorName), "") & " 
+	ORDER BY	SKLAD_Karty_Umisteni_Dynamicke_Pohyby.DateUpdated "
             SQLCommand.CommandText = SQL
             Dim LocationGroupBase As Dictionary(Of Integer, SortedList(Of String, LocationInfoGroup)) = New Dictionary(Of Integer, SortedList(Of String, LocationInfoGroup))
             While SQLCommand.Read
@@ -307,7 +308,7 @@ Public Class Location
             End While
 
 
-            For Each CatalogItemID In CatalogItemIDs
+            For Each CatalogItemID In CatalogItemIDs.Distinct()
 
               ' When the always-used positions alone cover the quantity, only they are kept for
               ' this item; the loop still goes on for the other items.
@@ -531,7 +532,8 @@ Public Class Location
 			AND SKLAD_Karty_Umisteni_Dynamicke.IsDeleted = 0 
   		AND SKLAD_Karty_Umisteni_Dynamicke.IsBlocked = 0 
   		AND Positions.IsBlocked = 0 
-			" & If(IgnoreSectorName.Length > 0, "AND	SKLAD_CIS_Pozice.Sektor <> " & SQLCommand.AddParameter("Sector", SqlDbType.NVarChar, IgnoreSectorName), "") & " "
+			" & If(IgnoreSectorName.Length > 0, "AND	SKLAD_CIS_Pozice.Sektor <> " & SQLCommand.AddParameter("Sector", SqlDbType.NVarChar, IgnoreSectorName), "") & " 
+	ORDER BY	SKLAD_Karty_Umisteni_Dynamicke_Pohyby.DateUpdated "
                   SQLCommand.CommandText = SQL
                   Dim LocationGroupBase As SortedList(Of String, LocationInfoGroup) = New SortedList(Of String, LocationInfoGroup)
                   While SQLCommand.Read
