@@ -247,8 +247,7 @@ Namespace Warehouse.Locations.MinimumsAtSectors
 		Private Shared Sub FillInternal(ByRef Moves As List(Of Move))
 			Try
 				' Keyed by move ID so each result row finds its object. A duplicate ID in Moves
-				' makes Add throw, and the exception is only logged, so no move in the batch gets
-				' filled.
+				' makes Add throw, and the exception is logged and passed on to the caller.
 				Dim MovesList As New SortedList(Of Integer, Move)
 				For Each Move As Move In Moves : MovesList.Add(Move.ID, Move) : Next
 
@@ -342,6 +341,7 @@ Namespace Warehouse.Locations.MinimumsAtSectors
 
 			Catch ex As Exception
 				Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
+				Throw
 			End Try
 
 		End Sub
@@ -429,6 +429,7 @@ Namespace Warehouse.Locations.MinimumsAtSectors
 				End Using
 			Catch ex As Exception
 				Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
+				Throw
 			End Try
 		End Sub
 
@@ -453,6 +454,7 @@ Namespace Warehouse.Locations.MinimumsAtSectors
 
 			Catch ex As Exception
 				Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
+				Throw
 			End Try
 		End Sub
 	End Class
