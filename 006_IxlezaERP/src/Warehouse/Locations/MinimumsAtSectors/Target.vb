@@ -66,7 +66,9 @@ Namespace Warehouse.Locations.MinimumsAtSectors
 							Case MinimumsAtSectorsTargetTypes.SectorGroup
 								' A group target takes its member sectors from the groups loaded
 								' above for this warehouse.
-								AddTarget.Sectors = SectorGroups(AddTarget.ID).Sectors
+								If SectorGroups.ContainsKey(AddTarget.ID) Then
+									AddTarget.Sectors = SectorGroups(AddTarget.ID).Sectors
+								End If
 							' Other types keep an empty sector list.
 							Case Else
 						End Select
