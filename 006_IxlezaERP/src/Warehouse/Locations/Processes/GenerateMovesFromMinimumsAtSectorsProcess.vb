@@ -92,6 +92,7 @@ Namespace Warehouse.Locations.Processes
                     If QuantityToMove <= 0 Then Continue For
 
                     For Each SourceLocation In Minimum.SourceLocations.Values
+                        If QuantityToMove <= 0 Then Exit For
                         If SourceLocation.Qty <= 0 Then Continue For
 
                         ' Each source gives at most what is still missing. With 10 to move and
@@ -103,12 +104,13 @@ Namespace Warehouse.Locations.Processes
                             ' quantity still to move unchanged.
                             If MoveID > 0 Then
 
+                                '' Zapsání odkud jdou do skladu
+                                ' The pick is recorded before the stock moves, so a failed record leaves the stock in place.
+                                Move.UpdatePicked(MoveID, SourceLocation.PositionID, Session.Info.User.ID, Session.Info.Machine.MachineName, qty, Session.Info.User.ID)
                                 '' ----------------------------------------------------------------------------------------------
                                 '' Přebrání položek z lokace
                                 '' ----------------------------------------------------------------------------------------------
                                 DynamicLocation.SubtractQuantity(SourceLocation.ID, qty, DynamicLocationMovementType.FillingPositions, -1, -1, -1, -1, -1)
-                                '' Zapsání odkud jdou do skladu
-                                Move.UpdatePicked(MoveID, SourceLocation.PositionID, Session.Info.User.ID, Session.Info.Machine.MachineName, qty, Session.Info.User.ID)
 
                                 ' -----------------------------------------------------------------------------------------------
                                 ' položky vyskladní na pozici v sektoru
