@@ -206,6 +206,14 @@ Public Class Sectors
 		''' </summary>
 		''' <param name="SectorID">ID of sector to delete</param>
 		Public Shared Sub Delete(ByVal SectorID)
+			Using sqlCmd As New SQLCommand
+				sqlCmd.CommandText = "
+	DELETE FROM	SKLAD_CIS_SectorsInGroups 
+	WHERE		SectorID = @SectorID 
+	 "
+				sqlCmd.AddParameter("@SectorID", SqlDbType.Int, SectorID)
+				sqlCmd.ExecuteNonQuery()
+			End Using
 			Database.Table.DeleteRow("SKLAD_CIS_Sektory", SectorID)
 		End Sub
 
@@ -233,7 +241,7 @@ Public Class Sectors
 					Do While sqlCmd.Read = True
 						Dim SectorID As Integer = sqlCmd.Reader("SectorID").ToString.ToInt32
 						Dim CatalogItemID As Integer = sqlCmd.Reader("CatalogItemID").ToString.ToInt32
-						Dim Qty As Integer = sqlCmd.Reader("Qty").ToString.ToDouble
+						Dim Qty As Double = sqlCmd.Reader("Qty").ToString.ToDouble
 						' The result maps sector ID to catalogue item ID to quantity. The GROUP BY
 						' makes each pair unique, so the check below only guards against repeats.
 						If Result.ContainsKey(SectorID) = False Then Result.Add(SectorID, New SortedList(Of Integer, Double))
