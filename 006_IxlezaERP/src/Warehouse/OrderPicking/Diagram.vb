@@ -13,7 +13,7 @@ Namespace Warehouse.OrderPicking
 		''' On the first call, while Routes is empty, each zone that picks from locations or
 		''' suppliers starts its own single-zone route. Later calls add zones that pick from other
 		''' zones. A zone counts only if its Transports has TransportID as a key and its SectorNames
-		''' contains TransportID. Zones are looked up by the keys of ZonesWithAfterZones, and a
+		''' contains Sector. Zones are looked up by the keys of ZonesWithAfterZones, and a
 		''' missing key throws an exception that is logged.
 		''' </summary>
 		Private Shared Function AddZonesIntoRoute(Routes As DiagramRoutes, Zones As SortedList(Of Integer, Zone), ZonesWithAfterZones As SortedList(Of Integer, List(Of Integer)))
@@ -23,7 +23,7 @@ Namespace Warehouse.OrderPicking
 					For Each zoneItem In ZonesWithAfterZones
 						Dim zone1 As Zone = Zones(zoneItem.Key)
 						If zone1.OrderPicking.WhereFrom = ZoneWhereFrom.FromLocations Or zone1.OrderPicking.WhereFrom = ZoneWhereFrom.FromSuppliers Then
-							If zone1.OrderPicking.Transports.ContainsKey(Routes.TransportID) And zone1.OrderPicking.SectorNames.Contains(Routes.TransportID) Then
+							If zone1.OrderPicking.Transports.ContainsKey(Routes.TransportID) And zone1.OrderPicking.SectorNames.Contains(Routes.Sector) Then
 								Routes.Routes.Add(New List(Of Zone)({zone1}))
 							End If
 						End If
@@ -33,7 +33,7 @@ Namespace Warehouse.OrderPicking
 					For Each zoneItem In ZonesWithAfterZones
 						Dim zone1 As Zone = Zones(zoneItem.Key)
 						If zone1.OrderPicking.WhereFrom = ZoneWhereFrom.FromZones Then
-							If zone1.OrderPicking.Transports.ContainsKey(Routes.TransportID) And zone1.OrderPicking.SectorNames.Contains(Routes.TransportID) Then
+							If zone1.OrderPicking.Transports.ContainsKey(Routes.TransportID) And zone1.OrderPicking.SectorNames.Contains(Routes.Sector) Then
 								Routes.Routes.Add(New List(Of Zone)({zone1}))
 							End If
 						End If
