@@ -56,29 +56,31 @@ Namespace Warehouse.OrderPicking
         End Function
 
         ''' <summary>
-        ''' Replaces the zone's sectors by deleting first, then inserting. If the delete fails,
-        ''' nothing is inserted and the old rows stay. An empty list just clears the zone. Errors
+        ''' Replaces the zone's sectors by deleting first, then inserting, both in one transaction.
+        ''' If either step fails, nothing is changed and the old rows stay. An empty list just clears the zone. Errors
         ''' are only logged, never raised to the caller.
         ''' </summary>
         Public Shared Sub DBStore(WarehouseID As Integer, ZoneID As Integer, Sectors As List(Of String))
             Using Cmd As New ElvaLia.SQLClient.SQLCommand
                 Try
-                    If DBDelete(ZoneID) Then
-                        If Sectors.Count > 0 Then
-                            Cmd.CommandText = " INSERT INTO	SKLAD_WMS_SectorsInZones (WarehouseID, ZoneID, Sector) "
-                            ' Builds a single multi-row INSERT. The first row opens VALUES and
-                            ' later rows append ", (...)". Each sector gets its own parameter: for
-                            ' 3 sectors the rows use @Sector0, @Sector1 and @Sector2. Duplicates
-                            ' in the list are inserted as given.
-                            For i = 0 To Sectors.Count - 1
-                                If i = 0 Then
-                                    Cmd.CommandText &= vbNewLine & " VALUES (" & WarehouseID & ", " & ZoneID & ", " & Cmd.AddParameter("@Sector" & i, SqlDbType.NVarChar, Sectors(i)) & ")"
-                                Else
-                                    Cmd.CommandText &= vbNewLine & " , (" & WarehouseID & ", " & ZoneID & ", " & Cmd.AddParameter("@Sector" & i, SqlDbType.NVarChar, Sectors(i)) & ")"
-                                End If
-                            Next
-                            Cmd.ExecuteNonQuery()
-                        End If
+                    If Sectors.Count = 0 Then
+                        DBDelete(ZoneID)
+                    Else
+                        Cmd.CommandText = " SET XACT_ABORT ON; BEGIN TRANSACTION; DELETE FROM SKLAD_WMS_SectorsInZones WHERE ZoneID = " & Cmd.AddParameter("@ZoneID", SqlDbType.Int, ZoneID) & "; "
+                        Cmd.CommandText &= vbNewLine & " INSERT INTO	SKLAD_WMS_SectorsInZones (WarehouseID, ZoneID, Sector) "
+                        ' Builds a single multi-row INSERT. The first row opens VALUES and
+                        ' later rows append ", (...)". Each sector gets its own parameter: for
+                        ' 3 sectors the rows use @Sector0, @Sector1 and @Sector2. Duplicates
+                        ' in the list are inserted as given.
+                        For i = 0 To Sectors.Count - 1
+                            If i = 0 Then
+                                Cmd.CommandText &= vbNewLine & " VALUES (" & WarehouseID & ", " & ZoneID & ", " & Cmd.AddParameter("@Sector" & i, SqlDbType.NVarChar, Sectors(i)) & ")"
+                            Else
+                                Cmd.CommandText &= vbNewLine & " , (" & WarehouseID & ", " & ZoneID & ", " & Cmd.AddParameter("@Sector" & i, SqlDbType.NVarChar, Sectors(i)) & ")"
+                            End If
+                        Next
+                        Cmd.CommandText &= vbNewLine & " ; COMMIT TRANSACTION; "
+                        Cmd.ExecuteNonQuery()
                     End If
                 Catch ex As Exception
                     Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
@@ -137,24 +139,27 @@ Namespace Warehouse.OrderPicking
         End Function
 
         ''' <summary>
-        ''' Deletes the zone's rows, then inserts one row per ID in a single INSERT. The IDs are
-        ''' integers written straight into the SQL text. If the delete fails, the old rows stay.
+        ''' Deletes the zone's rows, then inserts one row per ID in a single INSERT, both in one
+        ''' transaction. The IDs are integers written straight into the SQL text. If either step
+        ''' fails, the old rows stay.
         ''' </summary>
         Public Shared Sub DBStore(WarehouseID As Integer, ZoneID As Integer, TransportIDs As List(Of Integer))
             Using Cmd As New ElvaLia.SQLClient.SQLCommand
                 Try
-                    If DBDelete(ZoneID) Then
-                        If TransportIDs.Count > 0 Then
-                            Cmd.CommandText = " INSERT INTO	SKLAD_WMS_TransportsInZones (WarehouseID, ZoneID, TransportID) "
-                            For i = 0 To TransportIDs.Count - 1
-                                If i = 0 Then
-                                    Cmd.CommandText &= vbNewLine & " VALUES (" & WarehouseID & ", " & ZoneID & ", " & TransportIDs(i) & ")"
-                                Else
-                                    Cmd.CommandText &= vbNewLine & " , (" & WarehouseID & ", " & ZoneID & ", " & TransportIDs(i) & ")"
-                                End If
-                            Next
-                            Cmd.ExecuteNonQuery()
-                        End If
+                    If TransportIDs.Count = 0 Then
+                        DBDelete(ZoneID)
+                    Else
+                        Cmd.CommandText = " SET XACT_ABORT ON; BEGIN TRANSACTION; DELETE FROM SKLAD_WMS_TransportsInZones WHERE ZoneID = " & Cmd.AddParameter("@ZoneID", SqlDbType.Int, ZoneID) & "; "
+                        Cmd.CommandText &= vbNewLine & " INSERT INTO	SKLAD_WMS_TransportsInZones (WarehouseID, ZoneID, TransportID) "
+                        For i = 0 To TransportIDs.Count - 1
+                            If i = 0 Then
+                                Cmd.CommandText &= vbNewLine & " VALUES (" & WarehouseID & ", " & ZoneID & ", " & TransportIDs(i) & ")"
+                            Else
+                                Cmd.CommandText &= vbNewLine & " , (" & WarehouseID & ", " & ZoneID & ", " & TransportIDs(i) & ")"
+                            End If
+                        Next
+                        Cmd.CommandText &= vbNewLine & " ; COMMIT TRANSACTION; "
+                        Cmd.ExecuteNonQuery()
                     End If
                 Catch ex As Exception
                     Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
