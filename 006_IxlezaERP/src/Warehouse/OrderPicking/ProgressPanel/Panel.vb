@@ -195,6 +195,7 @@ Namespace Warehouse.OrderPicking.ProgressPanel
                             ReleaseItemObject = New ReleaseItem
                             ReleaseItemObject.ID = ReleaseItemID
                             ReleaseItemObject.Sector = Command.Reader("Sector").ToString
+                            ReleaseItemObject.TransportID = Command.Reader("TransportID").ToString.ToInt32
 
                             Dim IsCommited As Boolean = Command.Reader("IsCommitted").ToString.ToBoolean
                             ' DateCommitted is parsed only for committed rows, so a null date
@@ -254,7 +255,7 @@ Namespace Warehouse.OrderPicking.ProgressPanel
                                 ' The zones matching a sector and transport pair are cached for
                                 ' this call only. A zone qualifies only if it lists both the
                                 ' sector and the transport.
-                                Dim Key As String = ReleaseItem.Sector & "_" & OrderItem.TransportID
+                                Dim Key As String = ReleaseItem.Sector & "_" & ReleaseItem.TransportID
                                 If TmpDict.ContainsKey(Key) Then
                                     ZoneIDs = TmpDict.Item(Key)
                                 Else
@@ -262,7 +263,7 @@ Namespace Warehouse.OrderPicking.ProgressPanel
 
                                     For Each TmpZone As Zone In Zones
                                         If Not TmpZone.OrderPicking.SectorNames.Contains(ReleaseItem.Sector) Then Continue For
-                                        If Not TmpZone.OrderPicking.Transports.ContainsKey(OrderItem.TransportID) Then Continue For
+                                        If Not TmpZone.OrderPicking.Transports.ContainsKey(ReleaseItem.TransportID) Then Continue For
 
                                         ZoneIDs.Add(TmpZone.ID)
                                     Next
@@ -312,7 +313,7 @@ Namespace Warehouse.OrderPicking.ProgressPanel
                                 Dim CellSubItemOrderItem As CellSubItemOrderItem = New CellSubItemOrderItem
                                 CellSubItemOrderItem.OrderItemID = OrderItem.ID
                                 CellSubItemOrderItem.ReleaseItemID = ReleaseItem.ID
-                                CellSubItemOrderItem.TransportID = OrderItem.TransportID
+                                CellSubItemOrderItem.TransportID = ReleaseItem.TransportID
                                 CellSubItemOrderItem.ZoneID = TransportPrepareItem.ZoneID
 
                                 CellSubItemOrderItem.ProgressBarPart = New General.ProgressPanel.ProgressBarPart
@@ -407,6 +408,7 @@ Namespace Warehouse.OrderPicking.ProgressPanel
         Private Class ReleaseItem
             Property ID As Integer = -1
             Property Sector As String = ""
+            Property TransportID As Integer = -1
             Property DateCommitted As Date? = Nothing
             Property QuantityReleased As Double = 0
             Property TransportPrepareItems As New SortedList(Of Integer, TransportPrepareItem)
