@@ -395,6 +395,7 @@ Namespace Warehouse.OrderPicking
                             Zone.ID = SQL.Reader("ID").ToString.ToInt32
                             If SQL.Reader("Name").ToString IsNot Nothing Then Zone.Name = SQL.Reader("Name").ToString
                             Zone.WarehouseID = SQL.Reader("WarehouseID").ToString.ToInt32
+                            If SQL.Reader("WarehouseName").ToString IsNot Nothing Then Zone.WarehouseName = SQL.Reader("WarehouseName").ToString
                             If SQL.Reader("Description").ToString IsNot Nothing Then Zone.Description = SQL.Reader("Description").ToString
 
                             Zone.OrderPicking.Enabled = SQL.Reader("EnableOrderPicking").ToString.ToBoolean
@@ -574,7 +575,7 @@ Namespace Warehouse.OrderPicking
 				CatalogItemGeneralDesignID =			" & SQL.AddParameter("@CatalogItemGeneralDesignID", SqlDbType.Int, If(Zone.CustomDesign.CatalogItemDesignGeneral Is Nothing, -1, Zone.CustomDesign.CatalogItemDesignGeneral.ID)) & ", 
 				CatalogItemStockCardDesignID =			" & SQL.AddParameter("@CatalogItemStockCardDesignID", SqlDbType.Int, If(Zone.CustomDesign.CatalogItemDesignStockCard Is Nothing, -1, Zone.CustomDesign.CatalogItemDesignStockCard.ID)) & ", 
 				IsArchived =							" & SQL.AddParameter("@IsArchived", SqlDbType.Int, If(Zone.Archivation.IsArchived, 1, 0)) & ", 
-				ArchivedDate =							" & SQL.AddParameter("@ArchivedDate", SqlDbType.Date, If(Zone.Archivation.ArchivedDate Is Nothing, DBNull.Value, Zone.Archivation.ArchivedDate.Value)) & ", 
+				ArchivedDate =							" & SQL.AddParameter("@ArchivedDate", SqlDbType.DateTime, If(Zone.Archivation.ArchivedDate Is Nothing, DBNull.Value, Zone.Archivation.ArchivedDate.Value)) & ", 
 				ArchivedUserID =						" & SQL.AddParameter("@ArchivedUserID", SqlDbType.Int, Zone.Archivation.ArchivedUserID) & " 
 	WHERE		ID = " & SQL.AddParameter("@ZoneID", SqlDbType.Int, Zone.ID) & " "
 
