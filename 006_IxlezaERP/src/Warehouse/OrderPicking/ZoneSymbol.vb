@@ -34,7 +34,8 @@ Public Class ZoneSymbol
 
     Public Shared Function DBLoad(Zone As Zone) As ZoneSymbol
         ' Gives default values when the zone has no stored row.
-        Return DBLoad(New List(Of Zone)({Zone})).First.Value
+        Dim lsSymbols As SortedList(Of Integer, ZoneSymbol) = DBLoad(New List(Of Zone)({Zone}))
+        Return If(lsSymbols.Count > 0, lsSymbols.First.Value, New ZoneSymbol(Zone, Zone.ID, DiagramSymbolType.Zone))
     End Function
 
     Public Shared Function DBLoad(Zones As List(Of Zone)) As SortedList(Of Integer, ZoneSymbol)
@@ -93,12 +94,13 @@ Public Class ZoneSymbol
 		SELECT	1 
 	ELSE 
 		SELECT	0 "
-                ' The query always returns exactly one value, 1 or 0.
+                ' The query always returns exactly one value, 1 or 0. Errors are logged and
+                ' passed on, so DBStore does not take a failed check for a missing row.
                 Return Command.ScalarBoolean
 
             Catch ex As Exception
                 Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
-                Return False
+                Throw
             End Try
         End Using
     End Function
