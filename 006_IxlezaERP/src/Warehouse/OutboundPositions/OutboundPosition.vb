@@ -298,7 +298,7 @@ Namespace Warehouse.OutboundPositions
                 Using DataProvider As New SQLClient.SQLCommand()
                     Dim Query As New Database.Query
 
-                    Query.Append("	UPDATE		SKLAD_CIS_OutboundPositions		with (nolock) ")
+                    Query.Append("	UPDATE		SKLAD_CIS_OutboundPositions ")
                     Query.Append("	SET			IsArchived = " + DataProvider.AddParameter("IsArchived", SqlDbType.Int, If(IsArchived, 1, 0)) + ", ")
                     Query.Append("				ArchivedDate = " + DataProvider.AddParameter("ArchivedDate", SqlDbType.DateTime, If(IsArchived, DateTime.Now(), DBNull.Value)) + ", ")
                     Query.Append("				ArchivedUserID = " + DataProvider.AddParameter("ArchivedUserID", SqlDbType.Int, If(IsArchived, Session.Info.User.ID, -1)) + " ")
@@ -449,6 +449,7 @@ Namespace Warehouse.OutboundPositions
                     Query.Append("						AND SKLAD_CIS_OutboundPositions.FillRuleType = " & CInt(FillRuleTypes.NoRule) & " ")
                     Query.Append("						AND Joins.OutboundPositionID Is null ")
                     Query.Append("			) DTBL ")
+                    Query.Append("WHERE		DTBL.OutboundPositionID NOT IN (SELECT ID FROM SKLAD_CIS_OutboundPositions with (nolock) WHERE IsArchived = 1) ")
                     Query.Append("ORDER BY	Priority, SortIndex ")
                     ' The query text names @WarehouseID and @PackingLabelID directly, so these
                     ' parameter names must stay in step with the text.
@@ -471,7 +472,8 @@ Namespace Warehouse.OutboundPositions
         Public Shared Function AssignOutboundPosition(ByVal WarehouseID As Integer, ByVal PackingLabelID As Integer, ByVal OutboundPositionID As Integer) As OutboundPosition
             Try
                 ' The label leaves its current position before validation. If the chosen position
-                ' is then rejected, the label ends up with no position at all.
+                ' is then rejected, the label goes back to the position it left.
+                Dim PreviousOutboundPositionID As Integer = PackingLabel.OutboundPositionID(PackingLabelID)
                 If PackingLabel.HasOutboundPosition(PackingLabelID) Then RemoveFromOutboundPosition(PackingLabelID)
 
                 ' Assign OutboundPosition to PackingLabel - check, if is OutboundPosition corrently assigned
@@ -483,6 +485,7 @@ Namespace Warehouse.OutboundPositions
                     If IDs.Count > 0 AndAlso IDs.Contains(OutboundPositionID) Then
                         Return AssignOutboundPosition(PackingLabelID, OutboundPositionID)
                     Else
+                        If PreviousOutboundPositionID > 0 Then AssignOutboundPosition(PackingLabelID, PreviousOutboundPositionID)
                         Return New OutboundPosition(-1)
                     End If
                 End If
