@@ -43,7 +43,7 @@ Public Class GTUCodes
      END 
  ELSE 
      BEGIN 
-         INSERT INTO DOKLADY_CustomInfo(ID, ID_Doklad, GTUCodes) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_CustomInfo)+1, " & IDDoklad & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
+         INSERT INTO DOKLADY_CustomInfo(ID, ID_Doklad, GTUCodes) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_CustomInfo with(updlock, holdlock))+1, " & IDDoklad & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
      END "
 					SQLCommand.ExecuteNonQuery(5)
 				End Using
