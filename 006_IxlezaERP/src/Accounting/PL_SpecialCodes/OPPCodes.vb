@@ -240,7 +240,7 @@ Public Class OPPCodes
      END 
  ELSE 
      BEGIN 
-         INSERT INTO DOKLADY_CustomInfo(ID, ID_Doklad, OPPCodes) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_CustomInfo)+1, " & ID & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
+         INSERT INTO DOKLADY_CustomInfo(ID, ID_Doklad, OPPCodes) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM DOKLADY_CustomInfo with(updlock, holdlock))+1, " & ID & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
      END "
                             SQLCommand.ExecuteNonQuery(5)
                         ' Supplier and customer codes are two columns of one partner row, so
@@ -253,7 +253,7 @@ Public Class OPPCodes
      END 
  ELSE 
      BEGIN 
-         INSERT INTO SYSTEM_Kontakty_CustomInfo(ID, ID_Kontakt, OPPCodes_Supplier) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SYSTEM_Kontakty_CustomInfo)+1, " & ID & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
+         INSERT INTO SYSTEM_Kontakty_CustomInfo(ID, ID_Kontakt, OPPCodes_Supplier) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SYSTEM_Kontakty_CustomInfo with(updlock, holdlock))+1, " & ID & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
      END "
                             SQLCommand.ExecuteNonQuery(5)
                         Case TableType.PARTNERS_CUSTOMER
@@ -264,7 +264,7 @@ Public Class OPPCodes
      END 
  ELSE 
      BEGIN 
-         INSERT INTO SYSTEM_Kontakty_CustomInfo(ID, ID_Kontakt, OPPCodes_Customer) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SYSTEM_Kontakty_CustomInfo)+1, " & ID & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
+         INSERT INTO SYSTEM_Kontakty_CustomInfo(ID, ID_Kontakt, OPPCodes_Customer) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SYSTEM_Kontakty_CustomInfo with(updlock, holdlock))+1, " & ID & ", '" & Ixleza.ElvaLia.SQLClient.Utils.Strings.CorrectSQLString(value, 400) & "') 
      END "
                             SQLCommand.ExecuteNonQuery(5)
                     End Select
