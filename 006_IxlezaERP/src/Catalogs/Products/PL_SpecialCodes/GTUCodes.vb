@@ -48,7 +48,7 @@ Public Class GTUCodes
      END 
  ELSE 
      BEGIN 
-         INSERT INTO SKLAD_Produkty_CustomInfo(ID, ID_SkladProdukty, GTUCode) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SKLAD_Produkty_CustomInfo)+1, " & ID & ", " & value & ") 
+         INSERT INTO SKLAD_Produkty_CustomInfo(ID, ID_SkladProdukty, GTUCode) VALUES ((SELECT ISNULL(MAX(ID), 0) FROM SKLAD_Produkty_CustomInfo with(updlock, holdlock))+1, " & ID & ", " & value & ") 
      END "
                     command.ExecuteNonQuery(5)
                 End Using
