@@ -42,4 +42,13 @@ Public Class PaymentTests
         Assert.Equal(State.NotActive, p.SimpleState)
     End Sub
 
+    <Fact>
+    Public Sub BaselinkerOpenStatesAreNotPaidAndClosedOnesOther()
+        Dim p As New PaymentInfo
+        p.InitForBaselinker(Nothing, BaselinkerPaymentState.Created)
+        Assert.Equal(State.NotPaid, p.SimpleState)
+        p.InitForBaselinker(Nothing, BaselinkerPaymentState.Canceled)
+        Assert.Equal(State.Other, p.SimpleState)
+    End Sub
+
 End Class
