@@ -163,7 +163,7 @@ Namespace Entities
                 ' Fields are joined with semicolons, and the date, quantity and price follow the
                 ' current culture. There is one row per product, and the order Number and
                 ' IssueDate are repeated on each row.
-                s.AppendLine(Number & ";" & IssueDate.ToShortDateString & ";" & product.GroupCode & ";" & product.Manufacturer & ";" & product.Name & ";" & product.Amount & ";" & product.PricePerPiece.ToString)
+                s.AppendLine(InvoiceItem.CsvField(Number) & ";" & IssueDate.ToShortDateString & ";" & InvoiceItem.CsvField(product.GroupCode) & ";" & InvoiceItem.CsvField(product.Manufacturer) & ";" & InvoiceItem.CsvField(product.Name) & ";" & product.Amount & ";" & product.PricePerPiece.ToString)
             Next
             Return s.ToString()
         End Function
