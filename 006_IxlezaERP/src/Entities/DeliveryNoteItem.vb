@@ -215,8 +215,8 @@ Namespace Entities
         End Function
 
         ''' <summary>
-        ''' Writes a header line and then one line per product. Values are joined exactly as they
-        ''' are, with no quoting or escaping. With no products only the header is returned.
+        ''' Writes a header line and then one line per product. Text fields containing a semicolon,
+        ''' quote or line break are enclosed in quotes. With no products only the header is returned.
         ''' </summary>
         Public Function GetCSVFormat() As String
             Dim csvDoc As StringBuilder = New StringBuilder
@@ -227,7 +227,7 @@ Namespace Entities
             For Each prod In Me.Products
                 ' The & operator turns the numbers into text using the current culture. For
                 ' example, 2.5 becomes "2,5" under a comma-decimal culture.
-                csvDoc.AppendLine(prod.GroupCode & ";" & prod.Manufacturer & ";" & prod.Name & ";" & prod.Amount & ";" & prod.PerPiecePrice)
+                csvDoc.AppendLine(InvoiceItem.CsvField(prod.GroupCode) & ";" & InvoiceItem.CsvField(prod.Manufacturer) & ";" & InvoiceItem.CsvField(prod.Name) & ";" & prod.Amount & ";" & prod.PerPiecePrice)
             Next
 
             Return csvDoc.ToString
