@@ -4,12 +4,19 @@ Namespace Entities.Levam
     <DataContract()>
     Public Class VehicleItem
 
+        <DataMember()>
         Public Property ID As Integer
+        <DataMember()>
         Public Property Catalog As String
+        <DataMember()>
         Public Property Manufacturer As String
+        <DataMember()>
         Public Property Model As String
+        <DataMember()>
         Public Property VIN As String
+        <DataMember()>
         Public Property SSD As String
+        <DataMember()>
         Public Property Variants As List(Of VehicleVariantItem)
 
         ''' <summary>

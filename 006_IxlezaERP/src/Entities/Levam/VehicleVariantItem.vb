@@ -4,6 +4,7 @@ Namespace Entities.Levam
     <DataContract()> _
     Public Class VehicleVariantItem
 
+        <DataMember()>
         Public Property Attributes As Dictionary(Of String, String)
 
         Public Sub New(ByVal attributes As Dictionary(Of String, String))
