@@ -11,15 +11,22 @@ Namespace Entities
 
 #Region "Properties"
 
+        <DataMember>
         Public Property ID As Integer
+        <DataMember>
         Public Property Name As String
+        <DataMember>
         Public Property ShortName As String
+        <DataMember>
         Public Property Amount As Double ' How is the amount of the item on this branch
+        <DataMember>
         Public Property OpeningHours As OpeningHours ' Opening hours of the branch (or that branch, where you want to pick up an item)
         ''' <summary>
         ''' Both flags default to True, and the shorter constructors leave them that way.
         ''' </summary>
+        <DataMember>
         Public Property IsUsableForSum As Boolean = True
+        <DataMember>
         Public Property IsVisible As Boolean = True
 
 #End Region
