@@ -32,4 +32,12 @@ Public Class NotifierTemplateTests
         Assert.Equal("{SystemBranch.Constant.SystemBranchID}", ID)
     End Sub
 
+    <Fact>
+    Public Sub ConstantTextIsNotExpandedAgain()
+        Dim s As New SubjectSystemBranch()
+        s.FillConstantsByConstants(New SortedList(Of MarkerIDs, String) From {
+            {MarkerIDs.SystemBranchID, "7"}, {MarkerIDs.SystemBranchCompanyName, "Firma " & ID}})
+        Assert.Equal("Firma " & ID, s.CompleteText(Name))
+    End Sub
+
 End Class
