@@ -351,7 +351,7 @@ Namespace Documents.Invoices.Issued
                         .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Sluzba)).Append("THEN")
                         .Append("                   isnull(CatalogServices.Nazev_2,'') ")
                         .Append("               WHEN Items.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Rounding)).Append("THEN")
-                        .Append("                   '" & Texts.Rounding.Translate(Options.Lang) & "' ")
+                        .Append("                   '" & Texts.Rounding.Translate(Options.Lang).Replace("'", "''") & "' ")
                         ' Other line types take their text from the item's own Nazev_2.
                         .Append("           ELSE isnull(Items.Nazev_2,'') END ")
                         .Append("           as ItemText")
