@@ -83,7 +83,7 @@ Namespace Logistics.Map
                                         "				SYSTEM_Kontakty.GPSLat																			RecipientLatitude, " & vbNewLine &
                                         "				SYSTEM_Kontakty.GPSLon																			RecipientLongitude, " & vbNewLine &
                                         "				SYSTEM_Kontakty_Settings.PartnerPriority														RecipientPriorityID, " & vbNewLine &
-                                        "				CASE SYSTEM_Kontakty_Settings.PartnerPriority WHEN 1 THEN '" & Culture.Translation.Translator.TranslateObject("A") & "' WHEN 2 THEN '" & Culture.Translation.Translator.TranslateObject("B") & "' WHEN 3 THEN '" & Culture.Translation.Translator.TranslateObject("C") & "' ELSE '" & Culture.Translation.Translator.TranslateObject("-") & "' END		RecipientPriorityName, " & vbNewLine &
+                                        "				CASE SYSTEM_Kontakty_Settings.PartnerPriority WHEN 1 THEN '" & Culture.Translation.Translator.TranslateObject("A").Replace("'", "''") & "' WHEN 2 THEN '" & Culture.Translation.Translator.TranslateObject("B").Replace("'", "''") & "' WHEN 3 THEN '" & Culture.Translation.Translator.TranslateObject("C").Replace("'", "''") & "' ELSE '" & Culture.Translation.Translator.TranslateObject("-").Replace("'", "''") & "' END		RecipientPriorityName, " & vbNewLine &
                                         "				DOPRAVA_CIS_SkupinyDoprav.ID																	TransportID, " & vbNewLine &
                                         "				DOPRAVA_CIS_SkupinyDoprav.NazevDopravy															TransportName " & vbNewLine &
                                         "	FROM		OBJEDNAVKY						with (nolock)			 " & vbNewLine &
