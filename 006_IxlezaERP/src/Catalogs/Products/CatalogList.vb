@@ -1503,15 +1503,6 @@ Namespace Catalogs.Products
                 SQLBuilder += vbNewLine & "			SKLAD_Produkty_VazaneProdukty Priplatky  with (nolock) ON Priplatky.ID_Produkt = IDs.ID  "
                 SQLBuilder += vbNewLine & "WHERE       ID_StatPrijemce in (-1, @IDDestinationCountry) "
 
-                ' In this mode the parent-level surcharges are inserted only when @Surcharges is
-                ' still empty after the product-level insert. The EXISTS test covers the whole
-                ' batch, not one product, so a single product with its own surcharge suppresses
-                ' the inherited ones for every product loaded here.
-                If WayOfAddingChainedItems = WaysOfAddingChainedItems.CatalogItemIfNotCatalogSubItem Then
-                    SQLBuilder += vbNewLine & " IF NOT EXISTS(SELECT * from @Surcharges) "
-                    SQLBuilder += vbNewLine & "    BEGIN "
-                End If
-
                 SQLBuilder += vbNewLine & "INSERT INTO @Surcharges (ID, IDProduct, IDCatalogItem, IDDepositCatalogItem, DepositType, Price ,Qty, IsGroupItem) "
 
                 SQLBuilder += vbNewLine & "SELECT      Priplatky.ID                    as ID, "
@@ -1532,13 +1523,10 @@ Namespace Catalogs.Products
                 SQLBuilder += vbNewLine & "			JOIN  "
                 SQLBuilder += vbNewLine & "			SKLAD_Produkty_VazaneProdukty Priplatky with (nolock) on Priplatky.ID_Produkt = Skupiny.ID_Parent  "
                 SQLBuilder += vbNewLine & "WHERE       ID_StatPrijemce in (-1, @IDDestinationCountry) "
-                ' This test is also batch-wide: a parent-level surcharge is skipped when its
-                ' linked item already appears in @Surcharges for any product, not only for the
-                ' product being filled.
-                SQLBuilder += vbNewLine & "            and ID_Produkt_Vazany not in (SELECT IDDepositCatalogItem from @Surcharges) "
-
-
-                If WayOfAddingChainedItems = WaysOfAddingChainedItems.CatalogItemIfNotCatalogSubItem Then SQLBuilder += vbNewLine & "    END "
+                ' A parent-level surcharge is skipped when the same product already links that item.
+                SQLBuilder += vbNewLine & "            and ID_Produkt_Vazany not in (SELECT S.IDDepositCatalogItem from @Surcharges S where S.IDProduct = IDs.ID) "
+                ' In this mode the parent-level surcharges are added only to products without their own.
+                If WayOfAddingChainedItems = WaysOfAddingChainedItems.CatalogItemIfNotCatalogSubItem Then SQLBuilder += vbNewLine & "            and not exists(SELECT * from @Surcharges S where S.IDProduct = IDs.ID) "
 
 
                 SQLBuilder += vbNewLine
