@@ -20,4 +20,20 @@ Public Class SessionTests
         Assert.Null(Culture.Language.LanguageFlag(Languages.fi))
     End Sub
 
+    <Fact>
+    Public Sub ABranchChangeMovesThisSessionsOwnWarehouse()
+        ' Without a database no branch/warehouse pairing has access, so the warehouse moves to the
+        ' branch's main warehouse, read as -1.
+        Dim saved As Integer = Session.Info.IDSklad
+        Try
+            Session.Info.IDSklad(False) = 7
+            Dim s As New Session(1, 5)
+            s.IDStredisko = 2
+            Assert.Equal(-1, s.IDSklad)
+            Assert.Equal(7, Session.Info.IDSklad)
+        Finally
+            Session.Info.IDSklad(False) = saved
+        End Try
+    End Sub
+
 End Class
