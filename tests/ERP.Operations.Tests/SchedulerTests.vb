@@ -46,4 +46,34 @@ Public Class SchedulerTests
         Assert.False(finished)
     End Sub
 
+    Private Class FailingProcess : Inherits ProcessAsyncEx
+        Public Sub New()
+            MyBase.New(False, "fail", False, PerformanceImpact.low)
+        End Sub
+        Protected Overrides Sub Process()
+            Throw New InvalidOperationException("fail")
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub AFailedBackgroundRunDoesNotFinishAsNormal()
+        Dim p As New FailingProcess
+        Dim done As New Threading.ManualResetEventSlim(False)
+        Dim finished As Boolean? = Nothing
+        AddHandler p.OnFinish, Sub(c)
+                                   finished = c
+                                   done.Set()
+                               End Sub
+        ' The worker's completion then runs on the thread pool, not on the test runner's context.
+        Dim saved = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+        Try
+            p.RunAsync()
+            Assert.True(done.Wait(10000))
+        Finally
+            Threading.SynchronizationContext.SetSynchronizationContext(saved)
+        End Try
+        Assert.True(finished)
+    End Sub
+
 End Class
