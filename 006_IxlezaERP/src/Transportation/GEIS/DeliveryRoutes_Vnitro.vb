@@ -59,8 +59,8 @@ Namespace Transportation.GEIS
                     Dim Polozka As GEISDeliveryRoute
                     RaiseEvent Completed(0, Radky.Length - 2)
 
-                    ' The last split element is never processed.
-                    For i As Integer = 0 To Radky.Length - 2
+                    ' An empty last split element is marked invalid and skipped.
+                    For i As Integer = 0 To Radky.Length - 1
                         Polozka = GetDataFromString(Radky(i))
 
                         If Polozka.IsValid Then
