@@ -46,14 +46,13 @@ Namespace Transportation.GEIS
         Public Sub ImportRoutes(ByVal FilePath As String)
             Try
                 Try
-                    ' The table is emptied before the file is opened, so a file that cannot be
-                    ' read leaves no export routes at all.
-                    DeleteActualDeliveryRouter()
-
+                    ' The table is emptied only after the file has been read.
                     Dim data As String
                     Using x As New IO.StreamReader(FilePath, System.Text.Encoding.Default)
                         data = x.ReadToEnd
                     End Using
+
+                    DeleteActualDeliveryRouter()
                     ' Lines are split on LF. A trailing CR is removed by the Trim in
                     ' GetDataFromString.
                     Dim Radky() As String = TypeExtensions.NxSplit(data, ControlChars.Lf)
@@ -66,11 +65,11 @@ Namespace Transportation.GEIS
 
                         If Polozka.IsValid Then
                             AddRow_ImportRoute(Polozka)
-                            ' Rows are sent in groups of 100. A failed save keeps the batch, so
-                            ' the next valid row retries it together with the new rows.
+                            ' Rows are sent in groups of 100. A failed save is logged and the
+                            ' batch is discarded, so the following rows start a new batch.
                             If Me.BatchSize >= 100 Then
                                 RaiseEvent Completed(i, Radky.Length - 2)
-                                SaveBatch(True)
+                                If Not SaveBatch(True) Then ClearBatch()
                             End If
 
                         End If
