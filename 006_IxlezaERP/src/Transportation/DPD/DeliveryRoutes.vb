@@ -48,14 +48,11 @@ Namespace Transportation.DPD
 
         End Sub
         ''' <summary>
-        ''' Empties the route table before reading the file, so the old routes are gone even if the
-        ''' import then fails.
+        ''' Empties the route table once the file has been read, so a file that cannot be read
+        ''' keeps the old routes.
         ''' </summary>
         Public Sub ImportRoutes(FilePath As String)
             Try
-
-                ' Delete all rows first
-                Me.DeleteActualDeliveryRouters()
 
                 Dim row As DPDDeliveryRoute
 
@@ -63,6 +60,9 @@ Namespace Transportation.DPD
                 Using reader As New System.IO.StreamReader(FilePath, System.Text.Encoding.Default)
                     allText = reader.ReadToEnd()
                 End Using
+
+                ' Delete all rows first
+                Me.DeleteActualDeliveryRouters()
                 Dim rows() As String = allText.NxSplit(vbLf)
                 Dim i As Integer = 0
 
@@ -86,10 +86,10 @@ Namespace Transportation.DPD
                     If row.IsValid Then
                         Me.AddRow_ImportRoute(row.ID_Doprava, row.Kod_Zeme, row.PSC_OD, row.PSC_DO, row.Servisni_Kod, row.Depo, row.Trasa)
                         ' Flushes every 100 statements so that no single command grows with the
-                        ' file size.
+                        ' file size. A failed flush is logged and its batch discarded.
                         If BatchSize >= 100 Then
                             RaiseEvent Completed(i, rows.Length - 2)
-                            SaveBatch(True)
+                            If Not SaveBatch(True) Then ClearBatch()
                         End If
                     End If
 
