@@ -14,6 +14,18 @@ Public Class CarrierCodesTests
     End Sub
 
     <Fact>
+    Public Sub GLSBarcodeOfAPaddedParcelNumberIsBuiltFromItsDigits()
+        Dim b = GLS.GLS.GetGLSBarcode(" 12345678901 ")
+        Assert.Equal(GLS.GLS.GLSBarcodeParseStatus.OK, b.Status)
+        Assert.Equal("123456789011", b.Barcode)
+    End Sub
+
+    <Fact>
+    Public Sub GEISCheckDigitOfAPaddedTrackingNumber()
+        Assert.Equal(1, GEIS.GEIS.GetTrackingNumberControlChar(" 12345678901 "))
+    End Sub
+
+    <Fact>
     Public Sub GEISTrackingNumberCheckDigitAndFields()
         Assert.Equal(1, GEIS.GEIS.GetTrackingNumberControlChar("12345678901"))
         Assert.Equal(-1, GEIS.GEIS.GetTrackingNumberControlChar("123"))
