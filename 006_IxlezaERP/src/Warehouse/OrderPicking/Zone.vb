@@ -497,14 +497,14 @@ Namespace Warehouse.OrderPicking
             Using SQL As New SQLClient.SQLCommand
                 Try
 
-                    ' The result is read as a scalar 1 or 0. Errors count as not existing, which
-                    ' sends DBStore down the new-row path.
+                    ' The result is read as a scalar 1 or 0. Errors are logged and passed on, so
+                    ' DBStore does not take a failed check for a missing row.
                     SQL.CommandText = " IF EXISTS( SELECT * FROM SKLAD_WMS_Zones WHERE ID = " & SQL.AddParameter("@ZoneID", SqlDbType.Int, ZoneID) & " ) SELECT 1 ELSE SELECT 0 "
                     Return SQL.ScalarBoolean
 
                 Catch ex As Exception
                     ERP.Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
-                    Return False
+                    Throw
                 End Try
             End Using
 
