@@ -1599,12 +1599,12 @@ Public Class Order
 		Get
 			Using oSQL As New SQLCommand
 				Try
-					' A missing row reads as "" and a failed query as "-1".
+					' A missing row or a failed query reads as "".
 					oSQL.CommandText = "Select TransportTrackingURL from OBJEDNAVKY With (NOLOCK) WHERE ID=" & IDOrder
 					Return oSQL.ScalarString("")
 				Catch ex As Exception
 					Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
-					Return -1
+					Return ""
 				End Try
 			End Using
 		End Get
