@@ -85,9 +85,9 @@ Public Class Service
                         Dim UID = Documents.Orders.Customer.Order.IDUserCreated(IDDocument)
                         Dim Source As NotificationDocumentSource = NotificationDocumentSource._NA
                         ' Non-system users map to SystemUser. System users map by their
-                        ' SystemUserName value, and unlisted values become Other.
+                        ' ID, and unlisted IDs become Other.
                         If User.IsSystem(UID) Then
-                            Select Case User.SystemUserName(UID)
+                            Select Case UID
                                 Case -55, -155
                                     Source = NotificationDocumentSource.Eshop
                                 Case -61, -65
