@@ -7,6 +7,7 @@ Public Class ItemConditionedTests
     <Theory>
     <InlineData(199.6, 1, 100.0, 1)>
     <InlineData(0.15, 3, 0.45, 1)>
+    <InlineData(99999.96, 1, 100000.0, 0)>
     Public Sub RequiredAmountCountsWholeMultiplesOnly(LinePrice As Double, Lines As Integer, Required As Double, Expected As Integer)
         Dim order As New PromoEvaluation(-1, Ixleza.ElvaLia.Culture.Currencies.CZK)
         For i = 1 To Lines
