@@ -87,8 +87,7 @@ Public Class AssigningWithoutPositionProcess
 				Index = 0
 				For Each id In WPData.Keys
 					Index += 1
-					' CInt rounds the summed quantity, so 3.6 becomes 4 and 2.5 becomes 2.
-					DynamicLocation.AddQuantity(id, CInt(WPData(id)), DynamicLocationMovementType.DynamicInventory, -1, -1, -1, -1, -1)
+					DynamicLocation.AddQuantity(id, WPData(id), DynamicLocationMovementType.DynamicInventory, -1, -1, -1, -1, -1)
 					ReportProgress(2, 1, "Zápis zboží na pozici", WPData.Count, Index, "Položky " & Index & " z " & WPData.Count)
 				Next
 
