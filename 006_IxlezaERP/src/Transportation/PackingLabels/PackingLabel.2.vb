@@ -74,10 +74,7 @@ Partial Public Class PackingLabel
                         IDCiselnaRada = CiselneRady.GetCiselnaRadaID(Options.TransportID, PrijemceInfo.StatID)
                         If IDCiselnaRada = -1 Then
                             UI.MsgBoxInformation("Nepodařilo se najít číselnou řadu dopravy. Zkontrolujte prosím nastavení!")
-                            If IsNew Then
-                                c.CommandText = "DELETE FROM DOPRAVA_NakladoveListy WHERE ID=" & c.AddParameter("@ExistingID", System.Data.SqlDbType.Int, ExistingID)
-                                c.ExecuteNonQuery()
-                            End If
+                            If IsNew Then Database.Table.DeleteRow("DOPRAVA_NakladoveListy", ExistingID)
                             Return -1
                         End If
 
@@ -93,10 +90,7 @@ Partial Public Class PackingLabel
                             SPS = CiselneRady.GetEANDynamic(IDCiselnaRada)
                         ElseIf CiselneRady.TestCiselnaRada(IDCiselnaRada) = 0 Then
                             UI.MsgBoxExclamation("Upozornění...!!!" & vbNewLine & "Číselná řada : " & CiselneRady.CiselnaRadaNazev(IDCiselnaRada) & " vypršela. ")
-                            If IsNew Then
-                                c.CommandText = "DELETE FROM DOPRAVA_NakladoveListy WHERE ID=" & c.AddParameter("@ExistingID", System.Data.SqlDbType.Int, ExistingID)
-                                c.ExecuteNonQuery()
-                            End If
+                            If IsNew Then Database.Table.DeleteRow("DOPRAVA_NakladoveListy", ExistingID)
                             Return -1
                         End If
                     Else

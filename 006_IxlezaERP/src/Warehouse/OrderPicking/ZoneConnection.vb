@@ -380,9 +380,8 @@ Public Class ZoneConnection
 			Catch ex As Exception
 
 				LogEx(ex, MethodBase.GetCurrentMethod)
-				' A failed check reads the same as a missing row, so a caller cannot tell the two
-				' apart.
-				Return False
+				' Errors are passed on, so DBStore does not take a failed check for a missing row.
+				Throw
 			End Try
 		End Using
 	End Function
@@ -407,12 +406,7 @@ Public Class ZoneConnection
 			Try
 
 				' create new record in the database or update existing record
-				Dim exists As Boolean
-				Using existsCmd As New SQLCommand
-					existsCmd.CommandText = " IF EXISTS( SELECT * FROM SKLAD_WMS_ZoneConnections WHERE ID = " & existsCmd.AddParameter("@ZoneConnectionID", SqlDbType.Int, ZoneConnection.ID) & " ) SELECT 1 ELSE SELECT 0 "
-					exists = existsCmd.ScalarBoolean
-				End Using
-				If Not exists Then
+				If Not DBExists(ZoneConnection.ID) Then
 					' add new record to the database
 					ZoneConnection.ID = Table.AddRow("SKLAD_WMS_ZoneConnections")
 				End If

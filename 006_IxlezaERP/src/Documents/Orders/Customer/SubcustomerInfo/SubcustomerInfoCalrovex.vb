@@ -137,10 +137,7 @@ Namespace Documents.Orders.Customer.SubcustomerInfo
           Try
             c.ExecuteNonQuery()
           Catch updateEx As Exception When IsNewRow
-            Using d = New SQLCommand
-              d.CommandText = "DELETE FROM " & Tbl & " WHERE ID = " & d.AddParameter("@ID", SqlDbType.Int, ID)
-              d.ExecuteNonQuery()
-            End Using
+            Database.Table.DeleteRow(Tbl, ID)
             ID = -1
             Throw
           End Try

@@ -230,10 +230,7 @@ Namespace Documents.Orders.Customer.SubcustomerInfo
         Catch ex As Exception
           Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
           If (AddedRecordID > 0) Then
-            Using cleanupCommand As New SQLCommand
-              cleanupCommand.CommandText = "DELETE FROM OBJEDNAVKY_CustomInfo_Subcustomer WHERE ID = " & cleanupCommand.AddParameter("@ID", SqlDbType.Int, AddedRecordID)
-              cleanupCommand.ExecuteNonQuery()
-            End Using
+            Table.DeleteRow("OBJEDNAVKY_CustomInfo_Subcustomer", AddedRecordID)
             RecordID = -1
           End If
           Throw
