@@ -11,7 +11,7 @@ Public MustInherit Class Document
 
     Public Property Type As DocumentTypes = DocumentTypes.unknown
 
-    Public Property DateIssued As DateTime = CDate(Nothing)
+    Public Property DateIssued As DateTime = Nothing
 
     Public Property No As String
 

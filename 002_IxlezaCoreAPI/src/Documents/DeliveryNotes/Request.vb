@@ -10,11 +10,11 @@ Public Class Request
     ''' </summary>
     <ComponentModel.DataAnnotations.Required,
      ComponentModel.Description("Start date for the request")>
-    Public Property DateFrom As Date = CDate(Nothing)
+    Public Property DateFrom As Date = Nothing
 
     <ComponentModel.DataAnnotations.Required,
      ComponentModel.Description("End date for the request")>
-    Public Property DateTo As Date = CDate(Nothing)
+    Public Property DateTo As Date = Nothing
 
     ''' <summary>
     ''' Defaults to true, so headquarters sign-ins get every subsidiary's notes unless this is

@@ -7,9 +7,9 @@ Public Class Invoice
     ''' <summary>
     ''' Maturity and taxation dates start at the default Date value.
     ''' </summary>
-    Public Property DateOfMaturity As DateTime = CDate(Nothing)
+    Public Property DateOfMaturity As DateTime = Nothing
 
-    Public Property DateOfTaxation As DateTime = CDate(Nothing)
+    Public Property DateOfTaxation As DateTime = Nothing
 
     Public Property Note As String
 
