@@ -69,13 +69,13 @@ Partial Public Class frmTerminalMulti
         ' Runs outside the Try so the width is stored even if ending a helper process throws.
         CtlConnections1.SavePanelWidth()
         Try
-            For Each piece As Process In GlobalSettings.ExternalProcesses
+            For Each proc As Process In GlobalSettings.ExternalProcesses
                 Try
-                    piece.Kill()
+                    proc.Kill()
                 Catch ex As Exception
 
                 End Try
-                piece.Close()
+                proc.Close()
             Next
         Catch ex As Exception
 
