@@ -18,8 +18,7 @@ Public Class frmWelcome
         If e.Item IsNot Nothing Then
             For Each F As Form In MDIController.MdiChildren
                 If TypeOf F Is frmSubterminal Then
-                    Dim Obje As Object = F
-                    Dim SubF As frmSubterminal = CType(Obje, frmSubterminal)
+                    Dim SubF As frmSubterminal = CType(F, frmSubterminal)
                     If SubF.Setting.ID = CType(e.Item.Tag, TerminalConnectionSetting).ID Then
                         SubF.Activate()
                         SubF.BringToFront()
@@ -42,8 +41,7 @@ Public Class frmWelcome
         'if connection Exist then close terminal
         For Each F As Form In MDIController.MdiChildren
             If TypeOf F Is frmSubterminal Then
-                Dim Obje As Object = F
-                Dim SubF As frmSubterminal = CType(Obje, frmSubterminal)
+                Dim SubF As frmSubterminal = CType(F, frmSubterminal)
                 If SubF.Setting.ID = s.ID Then
                     SubF.Close()
                     Return
@@ -54,8 +52,7 @@ Public Class frmWelcome
     Private Sub DisconnectAll()
         For Each F As Form In MDIController.MdiChildren
             If TypeOf F Is frmSubterminal Then
-                Dim Obje As Object = F
-                Dim SubF As frmSubterminal = CType(Obje, frmSubterminal)
+                Dim SubF As frmSubterminal = CType(F, frmSubterminal)
                 SubF.Close()
                 SubF.Dispose()
             End If
@@ -313,8 +310,7 @@ Public Class frmWelcome
         If e.SelectedItems.Count > 0 AndAlso MDIController IsNot Nothing Then
             For Each F As Form In MDIController.MdiChildren
                 If TypeOf F Is frmSubterminal Then
-                    Dim Obje As Object = F
-                    Dim SubF As frmSubterminal = CType(Obje, frmSubterminal)
+                    Dim SubF As frmSubterminal = CType(F, frmSubterminal)
                     If SubF.Setting.ID = CType(e.SelectedItems(0).Tag, TerminalConnectionSetting).ID Then
                         SubF.Activate() : SubF.BringToFront()
                     End If
