@@ -279,8 +279,6 @@ Public Class ctlConnections
                 frm_con.Dispose()
 
             Case "Copy"
-                Dim guid_ As System.Guid = System.Guid.NewGuid()
-                Dim guid_string As String = guid_.ToString()
                 Dim c As New TerminalConnectionSetting
 
                 c.Group = CType(lstConnections.SelectedItems(0).Tag, TerminalConnectionSetting).Group
