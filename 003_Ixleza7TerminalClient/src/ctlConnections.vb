@@ -344,11 +344,11 @@ Public Class ctlConnections
                 End
 
             Case "Export"
-                Dim x As New SaveFileDialog
+                Dim dlg As New SaveFileDialog
                 ' Appending to the empty default filter leaves the XML entry as the only filter.
-                x.Filter += "XML file (*.xml)|*.xml"
-                If x.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    SaveConnectionList(x.FileName)
+                dlg.Filter += "XML file (*.xml)|*.xml"
+                If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                    SaveConnectionList(dlg.FileName)
                 End If
 
             Case "Import"
@@ -362,11 +362,11 @@ Public Class ctlConnections
                 ' default file. If the file dialog is cancelled, the current list is saved back
                 ' unchanged.
                 If MsgBox(s, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    Dim x As New OpenFileDialog
-                    x.Multiselect = False
-                    x.Filter += "XML file (*.xml)|*.xml"
-                    If x.ShowDialog = Windows.Forms.DialogResult.OK Then
-                        LoadConnectionList(x.FileName)
+                    Dim dlg As New OpenFileDialog
+                    dlg.Multiselect = False
+                    dlg.Filter += "XML file (*.xml)|*.xml"
+                    If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                        LoadConnectionList(dlg.FileName)
                         If Not LoadSucceeded Then
                             LoadConnectionList()
                             Exit Sub
