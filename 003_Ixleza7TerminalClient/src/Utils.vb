@@ -7,11 +7,11 @@ Public Class Utils
         Dim CryptData As String = "", CryptData2 As String
 
         For i = 1 To Len(Data)
-            Dim xStr As Long = Asc(Mid(Data, i, 1))
+            Dim encodedChar As Long = Asc(Mid(Data, i, 1))
             For j = 1 To Len(Key)
-                xStr = xStr * Asc(Mid(Key, j, 1))
+                encodedChar = encodedChar * Asc(Mid(Key, j, 1))
             Next
-            CryptData = CryptData & xStr & "."
+            CryptData = CryptData & encodedChar & "."
         Next
 
         CryptData2 = ""
