@@ -101,7 +101,7 @@ Namespace Articles
     ''' <summary>
     ''' The -1 default stays for articles built by the vehicle constructor.
     ''' </summary>
-    Private _SearchedByCodeType As Catalogs.TecDOC.CodeSearchType = CType(-1, Catalogs.TecDOC.CodeSearchType)
+    Private _SearchedByCodeType As Catalogs.TecDOC.CodeSearchType = Catalogs.TecDOC.CodeSearchType.unknown
 
     Public ReadOnly Property SearchedByCodeType As Catalogs.TecDOC.CodeSearchType
       Get

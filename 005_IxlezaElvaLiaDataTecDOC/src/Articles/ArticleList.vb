@@ -123,7 +123,7 @@ Namespace Articles
                                             End With
                                         Else
                                             Dim Part As New Article(Me, Article.directArticle.articleId, Article.directArticle.articleState, Article.directArticle.brandNo, Article.directArticle.articleNo,
-                                                                Article.directArticle.articleName, Article.directArticle.brandName, Article.directArticle.genericArticleId, "", -1)
+                                                                Article.directArticle.articleName, Article.directArticle.brandName, Article.directArticle.genericArticleId, "", CodeSearchType.unknown)
                                             With Part
                                                 TryAdd(.ID, Part)
                                             End With
@@ -145,10 +145,10 @@ Namespace Articles
                                             If Item.oenNumbers IsNot Nothing AndAlso Item.oenNumbers.Count > 0 Then
                                                 AddAction(Sub() LoadArticlesByCode(New ParamsByCode(.Context, .Language, Item.oenNumbers(0).oeNumber, -1, -1, "", CodeSearchType.OE, ArticleListParams.Presets.basic)), "LoadArticlesByCode")
                                             Else
-                                                AddAction(Sub() LoadArticlesByCode(New ParamsByCode(.Context, .Language, Item.directArticle.articleNo, Item.directArticle.genericArticleId, -1, "", CType(10, CodeSearchType), ArticleListParams.Presets.basic)), "LoadArticlesByCode")
+                                                AddAction(Sub() LoadArticlesByCode(New ParamsByCode(.Context, .Language, Item.directArticle.articleNo, Item.directArticle.genericArticleId, -1, "", CodeSearchType.Any, ArticleListParams.Presets.basic)), "LoadArticlesByCode")
                                             End If
                                         Else
-                                            AddAction(Sub() LoadArticlesByCode(New ParamsByCode(.Context, .Language, Item.directArticle.articleNo, Item.directArticle.genericArticleId, -1, "", CType(10, CodeSearchType), ArticleListParams.Presets.basic)), "LoadArticlesByCode")
+                                            AddAction(Sub() LoadArticlesByCode(New ParamsByCode(.Context, .Language, Item.directArticle.articleNo, Item.directArticle.genericArticleId, -1, "", CodeSearchType.Any, ArticleListParams.Presets.basic)), "LoadArticlesByCode")
                                         End If
                                     End If
                                 Next
@@ -203,7 +203,7 @@ Namespace Articles
                                     nazev = Cmd.ReadString("nazev")
                                     GenArtNr = Cmd.ReadInt32("GenArtNr", -1)
                                     Dim ID_Pomocne As Integer = Cmd.ReadInt32("ID_Pomocne", -1)
-                                    Dim Item As New Article(Me, ID_Pomocne, ArticleStates.Active, DLNr, ArtNr, nazev, Marke, GenArtNr, "", -1)
+                                    Dim Item As New Article(Me, ID_Pomocne, ArticleStates.Active, DLNr, ArtNr, nazev, Marke, GenArtNr, "", CodeSearchType.unknown)
                                     TryAdd(Item.ID, Item)
                                     C += 1
                                 End While
@@ -398,7 +398,7 @@ Namespace Articles
                                 Marke = Cmd.ReadString("Marke")
                                 nazev = Cmd.ReadString("nazev")
                                 GenArtNr = Cmd.ReadInt32("GenArtNr", -1)
-                                Dim Item As New Article(Me, ID_Pomocne, ArticleStates.Active, DLNr, ArtNr, nazev, Marke, GenArtNr, Pair.Code, -1)
+                                Dim Item As New Article(Me, ID_Pomocne, ArticleStates.Active, DLNr, ArtNr, nazev, Marke, GenArtNr, Pair.Code, CodeSearchType.unknown)
                                 TryAdd(Item.ID, Item)
                             End While
                         End Using
@@ -509,7 +509,7 @@ Namespace Articles
                                 Marke = Cmd.ReadString("Marke")
                                 nazev = Cmd.ReadString("nazev")
                                 GenArtNr = Cmd.ReadInt32("GenArtNr", -1)
-                                Dim Item As New Article(Me, ID_Pomocne, ArticleStates.Active, DLNr, ArtNr, nazev, Marke, GenArtNr, Options.SearchCode, -1)
+                                Dim Item As New Article(Me, ID_Pomocne, ArticleStates.Active, DLNr, ArtNr, nazev, Marke, GenArtNr, Options.SearchCode, CodeSearchType.unknown)
                                 TryAdd(Item.ID, Item)
                             End While
                         End Using
