@@ -1,7 +1,7 @@
 Imports Ixleza.ElvaLia.Culture
 
 Public MustInherit Class ParamsBase
-    Private iLanguage As Languages = CType(-1, Languages)
+    Private iLanguage As Languages = Languages._NA
 
     ''' <summary>
     ''' The requested language is kept only if that context's client supports it, otherwise the

@@ -34,7 +34,7 @@ Namespace Articles.Applications
         ''' <summary>
         ''' Which target list this entry came from. The offline query sets it from the pkw column.
         ''' </summary>
-        Public Property TargetType As TecDocTargetType = -1
+        Public Property TargetType As TecDocTargetType = TecDocTargetType.NA
 
 #End Region
 
