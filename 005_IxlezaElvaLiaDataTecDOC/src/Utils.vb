@@ -17,7 +17,7 @@ Friend Class Utils
 	''' "160" gives "1.6".
 	''' </summary>
 	Public Shared Function ReformatCapacityLiter(d As String) As String
-		If d IsNot Nothing AndAlso d.ToString().ToDouble() > 0 Then
+		If d IsNot Nothing AndAlso d.ToDouble() > 0 Then
 			Return (d / 100).ToString("#0.0")
 		Else
 			Return ""

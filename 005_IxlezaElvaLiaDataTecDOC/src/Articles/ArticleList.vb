@@ -1098,7 +1098,7 @@ Namespace Articles
                 For Each Row In Values
                     For Each Att As ArticleAttribute In Row.Attributes
                         With Att
-                            If CType(.Value, String).ToUpperInvariant.Equals(Item.Text.ToUpperInvariant) Then
+                            If .Value.ToUpperInvariant.Equals(Item.Text.ToUpperInvariant) Then
                                 .ValueKey = Item.Key
                             End If
                         End With
