@@ -22,8 +22,8 @@ Namespace Vehicles
                 Select Case Client.Source
 
                     Case TecDocDataSource.OnLineCloud 'SOAP WebService
-                        Dim MfrlsRequest As New Proxy.modelSeriesRequest
-                        With MfrlsRequest
+                        Dim ModelSeriesRequest As New Proxy.modelSeriesRequest
+                        With ModelSeriesRequest
                             .provider = Client.SOAPProvider
                             .lang = Options.Language.ToString()
                             .country = Client.SOAPCountry.ToString()
@@ -33,9 +33,9 @@ Namespace Vehicles
                             .linkingTargetType = Options.Manufacturer.TargetType.ToString()
                         End With
                         'Make request and process response
-                        Dim MfrlsResponse As Proxy.modelSeriesResponse = Client.SOAP.getModelSeries(MfrlsRequest)
-                        If MfrlsResponse.data IsNot Nothing Then
-                            For Each Record As Proxy.modelSeriesRecord In MfrlsResponse.data
+                        Dim ModelSeriesResponse As Proxy.modelSeriesResponse = Client.SOAP.getModelSeries(ModelSeriesRequest)
+                        If ModelSeriesResponse.data IsNot Nothing Then
+                            For Each Record As Proxy.modelSeriesRecord In ModelSeriesResponse.data
                                 ' A year the service leaves unspecified stays 0 here. The offline
                                 ' query yields -1 for a missing year, so callers must treat both 0
                                 ' and -1 as unknown.
@@ -47,8 +47,8 @@ Namespace Vehicles
                                 If Record.yearOfConstrToSpecified Then
                                     ModelyearDO = Record.yearOfConstrTo
                                 End If
-                                Dim Mfr As New Catalogs.Vehicles.Model(Options.Manufacturer, Record.modelId, Record.modelname, ModelyearOD, ModelyearDO)
-                                TryAdd(Mfr.ID, Mfr)
+                                Dim Model As New Catalogs.Vehicles.Model(Options.Manufacturer, Record.modelId, Record.modelname, ModelyearOD, ModelyearDO)
+                                TryAdd(Model.ID, Model)
                             Next
                         End If
                     Case TecDocDataSource.OffLine
