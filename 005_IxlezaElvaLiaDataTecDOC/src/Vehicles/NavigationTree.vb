@@ -59,9 +59,9 @@ Namespace Vehicles
         ''' </summary>
         Public ReadOnly Property Search(Phrase As String) As List(Of NavigationTreeNode)
             Get
-                Dim RootItems As New List(Of Integer)
+                Dim ParentIDs As New List(Of Integer)
                 For Each Node In Values
-                    If Not RootItems.Contains(Node.IDParent) Then RootItems.Add(Node.IDParent)
+                    If Not ParentIDs.Contains(Node.IDParent) Then ParentIDs.Add(Node.IDParent)
                 Next
                 ' Repeated spaces give empty words, which every name contains, so they do not
                 ' narrow the result. An empty phrase returns all leaves, and Nothing throws.
@@ -69,7 +69,7 @@ Namespace Vehicles
                 Dim ResultItems As New List(Of NavigationTreeNode)
 
                 For Each Node In Values
-                    If Not RootItems.Contains(Node.ID) Then
+                    If Not ParentIDs.Contains(Node.ID) Then
 
                         Dim ComparingText As String = Node.Name.Normalize(System.Text.NormalizationForm.FormD).ToUpperInvariant()
                         Dim Match As Boolean = True
