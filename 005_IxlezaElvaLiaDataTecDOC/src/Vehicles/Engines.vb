@@ -143,7 +143,7 @@ Namespace Vehicles
 			Try
 				Select Case Client.Source
 					Case ElvaLia.Data.TecDOC.TecDocDataSource.OnLineCloud
-						Dim tmp As New List(Of Integer?)
+						Dim CarIDs As New List(Of Integer?)
 						' French plates use a separate call that needs end-customer credentials, a
 						' fixed FR country and a lowercase language. All other systems use the
 						' client's country.
@@ -164,8 +164,8 @@ Namespace Vehicles
 								r = Client.SOAP.getVehiclesByKeyNumberPlates(p)
 								If r.data IsNot Nothing Then
 									For Each i In r.data
-										If Not tmp.Contains(i.carId) Then
-											tmp.Add(i.carId)
+										If Not CarIDs.Contains(i.carId) Then
+											CarIDs.Add(i.carId)
 										End If
 									Next
 								End If
@@ -183,15 +183,15 @@ Namespace Vehicles
 								r = Client.SOAP.getVehicleIdsByKeyNumberPlates3(p)
 								If r.data IsNot Nothing Then
 									For Each i In r.data
-										If Not tmp.Contains(i.carId) Then
-											tmp.Add(i.carId)
+										If Not CarIDs.Contains(i.carId) Then
+											CarIDs.Add(i.carId)
 										End If
 									Next
 								End If
 						End Select
 						' Same batching as the model lookup. Plates that match no vehicle queue no
 						' actions.
-						For Each i As List(Of Integer?) In tmp.NxDivide(25)
+						For Each i As List(Of Integer?) In CarIDs.NxDivide(25)
 							AddAction(Sub() LoadEnginesInternal(i), "LoadEnginesInternal")
 						Next
 						RunActions()
