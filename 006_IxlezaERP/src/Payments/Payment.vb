@@ -130,17 +130,17 @@ Namespace Payments
 
                     IDUhrada = Table.AddRow("DOKLADY_Uhrady")
 
-                    Dim misc2 As Double
+                    Dim Rate As Double
                     If p.IDMenaCizi = CType(Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency, ElvaLia.Culture.Currencies) Then
-                        misc2 = 1
+                        Rate = 1
                     Else
-                        misc2 = CType(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(p.IDMenaCizi, Integer), p.Datum, -1), Culture.ExRates.ExchangeRate).exRate
+                        Rate = CType(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(p.IDMenaCizi, Integer), p.Datum, -1), Culture.ExRates.ExchangeRate).exRate
                     End If
 
                     ' Any iKurz other than the -1 sentinel overrides the looked-up rate. That
                     ' includes 1, which callers pass to store an amount already in home currency
                     ' unchanged.
-                    If p.iKurz <> -1 Then misc2 = p.iKurz
+                    If p.iKurz <> -1 Then Rate = p.iKurz
 
                     Dim query As New Database.Query
 
@@ -157,11 +157,11 @@ Namespace Payments
                             ' Multiply mode gives home amount = foreign amount × rate, e.g. 100 ×
                             ' 25.0 = 2500. Castka_Cizi is stored as 0 for conversion differences,
                             ' so they move only the home balance.
-                            .Append("           Castka=" & cmd.AddParameter("Castka", SqlDbType.Decimal, (p.Castka * misc2)) & ", ")
+                            .Append("           Castka=" & cmd.AddParameter("Castka", SqlDbType.Decimal, (p.Castka * Rate)) & ", ")
                             .Append("           Castka_Cizi=" & cmd.AddParameter("Castka_Cizi", SqlDbType.Decimal, (If(bIsConversionDifference, 0, p.Castka))) & ", ")
                             ' In this mode the stored rate is 0 only for KurzovyRozdil; Preceneni
                             ' keeps the rate used.
-                            .Append("           Kurz=" & cmd.AddParameter("Kurz", SqlDbType.Decimal, If(p.IDTyp = PaymentDocTypes.KurzovyRozdil, 0, misc2)) & ", ")
+                            .Append("           Kurz=" & cmd.AddParameter("Kurz", SqlDbType.Decimal, If(p.IDTyp = PaymentDocTypes.KurzovyRozdil, 0, Rate)) & ", ")
                             ' Notes are cut to 80 characters. System-user payments are stamped
                             ' with user ID -3 instead of the session user.
                             .Append("           Poznamka=" & cmd.AddParameter("Poznamka", SqlDbType.NVarChar, Left(p.Poznamka, 80)) & ", ")
@@ -182,10 +182,10 @@ Namespace Payments
                             .Append("           ID_Mena_Cizi=" & CType(p.IDMenaCizi, Integer) & ", ")
                             ' Divide mode treats the rate as foreign units per home unit, e.g. 100
                             ' / 0.04 = 2500.
-                            .Append("           Castka=" & cmd.AddParameter("Castka", SqlDbType.Decimal, p.Castka / misc2) & ", ")
+                            .Append("           Castka=" & cmd.AddParameter("Castka", SqlDbType.Decimal, p.Castka / Rate) & ", ")
                             .Append("           Castka_Cizi=" & cmd.AddParameter("Castka_Cizi", SqlDbType.Decimal, (If(bIsConversionDifference, 0, p.Castka))) & ", ")
                             ' In this mode both conversion-difference types store a rate of 0.
-                            .Append("           Kurz=" & cmd.AddParameter("Kurz", SqlDbType.Decimal, If(bIsConversionDifference, 0, misc2)) & ", ")
+                            .Append("           Kurz=" & cmd.AddParameter("Kurz", SqlDbType.Decimal, If(bIsConversionDifference, 0, Rate)) & ", ")
                             .Append("           Poznamka=" & cmd.AddParameter("Poznamka", SqlDbType.NVarChar, Left(p.Poznamka, 80)) & ", ")
                             .Append("           ID_Uzivatel=" & If(p.SystemUser, -3, Session.Info.User.ID) & ", ")
                             .Append("           IsTemporary=" & If(p.IsTemporary, 1, 0) & " ")
@@ -253,14 +253,14 @@ Namespace Payments
 
                     IDRecord = Table.AddRow("DOKLADY_Uhrady")
 
-                    Dim misc2 As Double
+                    Dim Rate As Double
                     If IDMenaCizi = Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency Then
-                        misc2 = 1
+                        Rate = 1
                     Else
-                        misc2 = CType(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, IDMenaCizi, Datum, -1), Culture.ExRates.ExchangeRate).exRate
+                        Rate = CType(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, IDMenaCizi, Datum, -1), Culture.ExRates.ExchangeRate).exRate
                     End If
 
-                    If iKurz <> -1 Then misc2 = iKurz
+                    If iKurz <> -1 Then Rate = iKurz
 
                     Dim query As New Database.Query
 
@@ -274,9 +274,9 @@ Namespace Payments
                             .Append("           Datum=" & cmd.AddParameter("Datum", SqlDbType.DateTime, Datum) & " , ")
                             .Append("           ID_Mena=" & CType(Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency, Integer) & ", ")
                             .Append("           ID_Mena_Cizi=" & IDMenaCizi & ", ")
-                            .Append("           Castka=" & cmd.AddParameter("Castka", SqlDbType.Decimal, (Castka * misc2)) & ", ")
+                            .Append("           Castka=" & cmd.AddParameter("Castka", SqlDbType.Decimal, (Castka * Rate)) & ", ")
                             .Append("           Castka_Cizi=" & cmd.AddParameter("Castka_Cizi", SqlDbType.Decimal, (If(bIsConversionDifference, 0, Castka))) & ", ")
-                            .Append("           Kurz=" & cmd.AddParameter("Kurz", SqlDbType.Decimal, If(IDTyp = PaymentDocTypes.KurzovyRozdil, 0, misc2)) & ", ")
+                            .Append("           Kurz=" & cmd.AddParameter("Kurz", SqlDbType.Decimal, If(IDTyp = PaymentDocTypes.KurzovyRozdil, 0, Rate)) & ", ")
                             .Append("           Poznamka=" & cmd.AddParameter("Poznamka", SqlDbType.NVarChar, Left(Poznamka, 80)) & ", ")
                             .Append("           ID_Uzivatel=" & If(SystemUser, -3, Session.Info.User.ID) & ", ")
                             .Append("           IsTemporary=" & If(IsTemporary, 1, 0) & " ")
@@ -293,9 +293,9 @@ Namespace Payments
                             .Append("           Datum=" & cmd.AddParameter("Datum", SqlDbType.DateTime, Datum) & " , ")
                             .Append("           ID_Mena=" & CType(Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency, Integer) & ", ")
                             .Append("           ID_Mena_Cizi=" & IDMenaCizi & ", ")
-                            .Append("           Castka=" & cmd.AddParameter("Castka", SqlDbType.Decimal, Castka / misc2) & ", ")
+                            .Append("           Castka=" & cmd.AddParameter("Castka", SqlDbType.Decimal, Castka / Rate) & ", ")
                             .Append("           Castka_Cizi=" & cmd.AddParameter("Castka_Cizi", SqlDbType.Decimal, (If(bIsConversionDifference, 0, Castka))) & ", ")
-                            .Append("           Kurz=" & cmd.AddParameter("Kurz", SqlDbType.Decimal, If(bIsConversionDifference, 0, misc2)) & ", ")
+                            .Append("           Kurz=" & cmd.AddParameter("Kurz", SqlDbType.Decimal, If(bIsConversionDifference, 0, Rate)) & ", ")
                             .Append("           Poznamka=" & cmd.AddParameter("Poznamka", SqlDbType.NVarChar, Left(Poznamka, 80)) & ", ")
                             .Append("           ID_Uzivatel=" & If(SystemUser, -3, Session.Info.User.ID) & ", ")
                             .Append("           IsTemporary=" & If(IsTemporary, 1, 0) & " ")
@@ -583,17 +583,17 @@ Namespace Payments
                 'Pokud je doklad zaplacen ve foreign mene
                 If AmountDocument.PaidRemainingForeign > 0 Then
                     'Muzu udelat Kurzovy rozdil
-                    Dim misc As Double
+                    Dim Rate As Double
                     If ExRate <> 0 Then
-                        misc = ExRate
+                        Rate = ExRate
                     ElseIf ExRate = 0 Then
-                        misc = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(AmountDocument.CurrencyForeignID, Integer), Datum, -1).exRate
+                        Rate = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(AmountDocument.CurrencyForeignID, Integer), Datum, -1).exRate
                     End If
                     Dim KurzovlastKorekce As Double = 0
                     If Configuration(Of Config.Global.Currencies.Currency).O.RateDivide Then
-                        KurzovlastKorekce = AmountDocument.PaidRemainingForeign / misc
+                        KurzovlastKorekce = AmountDocument.PaidRemainingForeign / Rate
                     Else
-                        KurzovlastKorekce = AmountDocument.PaidRemainingForeign * misc
+                        KurzovlastKorekce = AmountDocument.PaidRemainingForeign * Rate
                     End If
                     ' In multiply mode, a foreign remainder of 100 at rate 25 is worth 2500. With
                     ' 2600 still open in home currency, 100 is booked. A negative result books a
@@ -606,7 +606,7 @@ Namespace Payments
                         ' adds a row. The amount is already in home currency, and iKurz 1 keeps it
                         ' unchanged in either rate mode. The rate used survives only in the note,
                         ' to four decimals.
-                        Dim ID As Integer = Create(New Payment.CreateParams(IDDoklad, -1, PaymentDocTypes.Preceneni, -1, AmountDocument.CurrencyID, KurzovyRozdil, Datum, "Exchange rate: " & misc.ToString("#0.0000"), False, 1, False)).ID
+                        Dim ID As Integer = Create(New Payment.CreateParams(IDDoklad, -1, PaymentDocTypes.Preceneni, -1, AmountDocument.CurrencyID, KurzovyRozdil, Datum, "Exchange rate: " & Rate.ToString("#0.0000"), False, 1, False)).ID
                         Return True
                     End If
 
