@@ -131,10 +131,10 @@ Namespace Payments
                     IDUhrada = Table.AddRow("DOKLADY_Uhrady")
 
                     Dim Rate As Double
-                    If p.IDMenaCizi = CType(Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency, ElvaLia.Culture.Currencies) Then
+                    If p.IDMenaCizi = Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency Then
                         Rate = 1
                     Else
-                        Rate = CType(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(p.IDMenaCizi, Integer), p.Datum, -1), Culture.ExRates.ExchangeRate).exRate
+                        Rate = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, CType(p.IDMenaCizi, Integer), p.Datum, -1).exRate
                     End If
 
                     ' Any iKurz other than the -1 sentinel overrides the looked-up rate. That
@@ -257,7 +257,7 @@ Namespace Payments
                     If IDMenaCizi = Configuration(Of Config.Global.Currencies.Currency).O.SystemCurrrency Then
                         Rate = 1
                     Else
-                        Rate = CType(Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, IDMenaCizi, Datum, -1), Culture.ExRates.ExchangeRate).exRate
+                        Rate = Culture.ExRates.ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.Payment, IDMenaCizi, Datum, -1).exRate
                     End If
 
                     If iKurz <> -1 Then Rate = iKurz

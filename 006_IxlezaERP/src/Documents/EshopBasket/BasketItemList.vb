@@ -223,7 +223,7 @@ Namespace Documents.EshopBasket
                     item.CustomerCatalogItemCode = basketItem.CustomerCode
                     item.CustomerCatalogItemBrandName = basketItem.CustomerCodeBrand
                     ' Keeps the link back to the basket row the order item came from.
-                    item.EshopBasketItemID = CInt(basketItem.ID)
+                    item.EshopBasketItemID = basketItem.ID
                     ' Sets the same type already passed to the constructor.
                     item.TypeID = basketItem.TypeID
                     item.IDCurrency = basketItem.CurrencyID

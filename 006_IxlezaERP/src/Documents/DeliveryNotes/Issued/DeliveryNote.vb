@@ -77,7 +77,7 @@ Namespace Documents.DeliveryNotes.Issued
 			End Get
 
 			Set(ByVal value As Integer)
-				Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Prijemky, "ID_Dodavatel", CInt(0), False) = value
+				Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Prijemky, "ID_Dodavatel", 0, False) = value
 			End Set
 		End Property
 
@@ -90,7 +90,7 @@ Namespace Documents.DeliveryNotes.Issued
 			End Get
 
 			Set(ByVal value As Integer)
-				Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Prijemky, "ID_Objednatel", CInt(0), False) = value
+				Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Prijemky, "ID_Objednatel", 0, False) = value
 			End Set
 		End Property
 
@@ -103,7 +103,7 @@ Namespace Documents.DeliveryNotes.Issued
 			End Get
 
 			Set(ByVal value As Integer)
-				Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Prijemky, "ID_Prijemce", CInt(0), False) = value
+				Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Prijemky, "ID_Prijemce", 0, False) = value
 			End Set
 		End Property
 

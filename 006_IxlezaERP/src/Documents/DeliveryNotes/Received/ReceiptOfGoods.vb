@@ -34,7 +34,7 @@ Namespace Documents.DeliveryNotes.Received
                 Return Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Prijemky, "ID_Dodavatel", -1, False)
             End Get
             Set(ByVal value As Integer)
-                Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Prijemky, "ID_Dodavatel", CInt(0), False) = value
+                Database.Values.DBValue_Integer(ID, Database.TablesForValues.DOKLADY_Prijemky, "ID_Dodavatel", 0, False) = value
             End Set
         End Property
 
