@@ -204,16 +204,16 @@ Namespace Documents
                             ' RegionPartnerBranch is other than 1 and the partner has PlatceDPH =
                             ' 1. Otherwise it is 0. A missing a_Ciselnik_Staty_Skupiny row gives
                             ' NULL, the comparison is then not true, and the result falls to 0.
-                            .Append("				CASE	WHEN RegionPartner.ID_Skupina <> " & CType(1, Integer) & " ")
+                            .Append("				CASE	WHEN RegionPartner.ID_Skupina <> " & CType(ElvaLia.Culture.Regions.Tuzemsko, Integer) & " ")
                             .Append("							AND isnull(Partner.PlatceDPH, 0) = 1  ")
-                            .Append("							AND RegionPartnerBranch.ID_Skupina <> " & CType(1, Integer) & "  ")
-                            .Append("						THEN " & CType(1, Integer) & "  ")
-                            .Append("						ELSE " & CType(0, Integer) & "  ")
+                            .Append("							AND RegionPartnerBranch.ID_Skupina <> " & CType(ElvaLia.Culture.Regions.Tuzemsko, Integer) & "  ")
+                            .Append("						THEN " & CType(TypCeny.BezDPH, Integer) & "  ")
+                            .Append("						ELSE " & CType(TypCeny.VcetneDPH, Integer) & "  ")
                             .Append("				END																																							PriceType, ")
                             .Append("				OBJEDNAVKY.Kurz																																				ExRate, ")
                             ' Falls back to 1 when there is no partner row or it has no
                             ' ID_TypFakturace_DruhDokladu.
-                            .Append("				isnull(Partner.ID_TypFakturace_DruhDokladu, " & CType(1, Integer) & ")																						DocumentType, ")
+                            .Append("				isnull(Partner.ID_TypFakturace_DruhDokladu, " & CType(DocumentType.Invoice, Integer) & ")																						DocumentType, ")
                             ' Every branch must return the same column aliases, because the read
                             ' loop below reads all of them by name. Orders and delivery notes
                             ' carry no stored totals here. Their amounts stay zero unless a
@@ -248,14 +248,14 @@ Namespace Documents
                             .Append("				DOKLADY_Prijemky.ID_Mena_Cizi																																CurrencyForeignID, ")
                             .Append("				isnull(GLOBAL_Meny_Zaokrouhleni.ID_Hodnota, " & CType(Ixleza.ERP.Config.Configuration(Of Ixleza.ERP.Config.Global.Documents.Output).O.RoundStyle, Integer) & ")	RoundingStyle, ")
                             .Append("				isnull(GLOBAL_Meny_Zaokrouhleni.ID_Zpusob, " & CType(ERP.Culture.CurrencyRounding.GetRoundType, Integer) & ")		RoundingType, ")
-                            .Append("				CASE	WHEN RegionPartner.ID_Skupina <> " & CType(1, Integer) & " ")
+                            .Append("				CASE	WHEN RegionPartner.ID_Skupina <> " & CType(ElvaLia.Culture.Regions.Tuzemsko, Integer) & " ")
                             .Append("							AND isnull(Partner.PlatceDPH, 0) = 1  ")
-                            .Append("							AND RegionPartnerBranch.ID_Skupina <> " & CType(1, Integer) & "  ")
-                            .Append("						THEN " & CType(1, Integer) & "  ")
-                            .Append("						ELSE " & CType(0, Integer) & "  ")
+                            .Append("							AND RegionPartnerBranch.ID_Skupina <> " & CType(ElvaLia.Culture.Regions.Tuzemsko, Integer) & "  ")
+                            .Append("						THEN " & CType(TypCeny.BezDPH, Integer) & "  ")
+                            .Append("						ELSE " & CType(TypCeny.VcetneDPH, Integer) & "  ")
                             .Append("				END																																							PriceType, ")
                             .Append("				DOKLADY_Prijemky.Kurz																																		ExRate, ")
-                            .Append("				isnull(Partner.ID_TypFakturace_DruhDokladu, " & CType(1, Integer) & ")																						DocumentType, ")
+                            .Append("				isnull(Partner.ID_TypFakturace_DruhDokladu, " & CType(DocumentType.Invoice, Integer) & ")																						DocumentType, ")
                             .Append("				" & 0 & "																																	TotalWithoutVAT, ")
                             .Append("				" & 0 & "																																	TotalWithoutVATForeign, ")
                             .Append("				" & 0 & "																																	TotalVAT, ")

@@ -35,7 +35,7 @@ Namespace Documents.Invoices
                         ' returned instead. Payment types 9998 and 999 never count.
                         cmd.CommandText = "SELECT isnull(MAX(Datum),getdate()) as Datum from DOKLADY_Uhrady with (nolock)" _
                                         & " WHERE ID_Doklad=" & IDDocument _
-                                        & " AND ID_Uhrada_Typ not in (" & 9998 & ", " & 999 & ") "
+                                        & " AND ID_Uhrada_Typ not in (" & CInt(Payments.PaymentDocTypes.KurzovyRozdil) & ", " & CInt(Payments.PaymentDocTypes.HaleroveDorovnani) & ") "
                         Return cmd.ScalarDate
                     End Using
                 Catch ex As Exception

@@ -661,7 +661,7 @@ Public Class Order
 			' A rate of exactly 1 counts as unset. Whenever the foreign currency differs from the
 			' main one, it is replaced by the partner's sell rate, so an explicit rate of 1 cannot
 			' be kept in that case.
-			If p.CurrencyMainID <> p.CurrencyForeignID And p.ExRate = 1 Then p.ExRate = Culture.ExRates.ExchangeRate.GetExRate(CType(10, ExRatePurposes), CInt(p.CurrencyForeignID), p.PartnerID).exRateSell
+			If p.CurrencyMainID <> p.CurrencyForeignID And p.ExRate = 1 Then p.ExRate = Culture.ExRates.ExchangeRate.GetExRate(ExRatePurposes.SellInvoice, CInt(p.CurrencyForeignID), p.PartnerID).exRateSell
 			If p.BillingInformation Is Nothing Then p.BillingInformation = Partners.Partner.GetBillingInformation(p.PartnerID, p.CurrencyForeignID)
 			If p.DeliveryInformation Is Nothing Then p.DeliveryInformation = Partners.Partner.GetDeliveryInformation(p.PartnerBranchID)
 
@@ -1091,7 +1091,7 @@ Public Class Order
 				'Update
 				cmd.CommandText = "
 	UPDATE	OBJEDNAVKY 
-	SET		ID_Typ						=	" & 1 & ", 
+	SET		ID_Typ						=	" & CInt(TypObjednavky.Odberatele) & ", 
 			ID_OdeslaniZpusob			=	" & CInt(p.OrderType) & ", 
 			ID_Kontakt					=	" & p.PartnerID & ", 
 			ID_Objednatel				=	" & p.PartnerID & ", 

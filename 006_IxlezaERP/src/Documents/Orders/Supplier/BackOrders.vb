@@ -160,7 +160,7 @@ Namespace Documents.Orders.Supplier
                             SQL &= vbNewLine & "   And Orders.ID_StrediskoZdroj=" & Config.InternalOrderSourceBranch
                     End Select
 
-                    SQL &= vbNewLine & "           And Orders.ID_Typ=" & 2 & " "
+                    SQL &= vbNewLine & "           And Orders.ID_Typ=" & CInt(TypObjednavky.uDodavatele) & " "
                     ' The limit is inclusive: orders dated exactly at limitDate are processed.
                     SQL &= vbNewLine & "           And Orders.Datum <= " & cmd.AddParameter("Datum", SqlDbType.DateTime, limitDate) & " "
                     cmd.CommandText = SQL
