@@ -818,7 +818,7 @@ Namespace Payments
                     If Issued.Invoice.TisknutoFM(IDinvoice) Then Return New ElvaLia.General.DeleteRecordResult(False, "Printed on fiscal.")
                     'Vytvoreni listu idcek ktere ma iddoklad uhrady
                     Dim IDList As New List(Of Integer)
-                    cmd.CommandText = "SELECT ID_Uhrada FROM DOKLADY_Uhrady with (nolock) WHERE ID=" & ID & " AND ID_Uhrada_Typ in (" & 20 & "," & 2 & ") and ID_Uhrada is not null "
+                    cmd.CommandText = "SELECT ID_Uhrada FROM DOKLADY_Uhrady with (nolock) WHERE ID=" & ID & " AND ID_Uhrada_Typ in (" & CType(PaymentDocTypes.VydajovyDoklad, Integer) & "," & CType(PaymentDocTypes.PrijmovyDoklad, Integer) & ") and ID_Uhrada is not null "
                     cmdreader = cmd.ExecuteReader
 
                     'Napln list
@@ -839,7 +839,7 @@ Namespace Payments
                             End If
                         End If
                         If CashDesk.CashDocument.TisknutoFM(Item) Then Return New ElvaLia.General.DeleteRecordResult(False, "Pokladní doklad je tisknut přes fiskální modul a nelze ho tedy odstranit.")
-                        cmd.CommandText = "SELECT Count(ID) FROM DOKLADY_Uhrady with (nolock) WHERE ID_Uhrada=" & Item & " AND ID !=" & ID & " AND ID_Uhrada_Typ in (" & 20 & "," & 2 & ")"
+                        cmd.CommandText = "SELECT Count(ID) FROM DOKLADY_Uhrady with (nolock) WHERE ID_Uhrada=" & Item & " AND ID !=" & ID & " AND ID_Uhrada_Typ in (" & CType(PaymentDocTypes.VydajovyDoklad, Integer) & "," & CType(PaymentDocTypes.PrijmovyDoklad, Integer) & ")"
                         Dim res As Integer = cmd.ScalarInt32()
                         If res > 0 Then Return New ElvaLia.General.DeleteRecordResult(False, "Pokladní doklad má vazbu na více daňových dokladů a nelze ho tedy odstranit.")
                     Next
@@ -872,7 +872,7 @@ Namespace Payments
             '---------------- Metoda pro smazání navazaného pokladního dokladu v pripade smazani prijmoveho dokladu ----------
             Try
                 Using cmd As New SQLCommand
-                    cmd.CommandText = "DELETE DOKLADY_Uhrady  WHERE ID_Uhrada=" & IDPayment & " AND ID_Uhrada_Typ in (" & 20 & "," & 2 & ")"
+                    cmd.CommandText = "DELETE DOKLADY_Uhrady  WHERE ID_Uhrada=" & IDPayment & " AND ID_Uhrada_Typ in (" & CType(PaymentDocTypes.VydajovyDoklad, Integer) & "," & CType(PaymentDocTypes.PrijmovyDoklad, Integer) & ")"
                     cmd.ExecuteNonQuery()
                 End Using
             Catch ex As Exception
