@@ -394,7 +394,7 @@ WHERE   ID_DocumentItem = " & DocumentItemID
  LEFT JOIN    SKLAD_Produkty_Akce_PolozkyZaBody Level0 with (nolock) ON Level0.ID = Level0_MaxID.ID  
  LEFT JOIN    (select max(Body) Body, ID_Skupina from SKLAD_Produkty_Akce_PolozkyZaBody with (nolock) JOIN SKLAD_PRODUKTY_Akce on SKLAD_PRODUKTY_Akce.ID = SKLAD_Produkty_Akce_PolozkyZaBody.ID_Akce where ID_Skupina > 0 AND SKLAD_PRODUKTY_Akce.Datum_Do >= Convert(date, getdate()) group by ID_Skupina) Skupina ON Skupina.ID_Skupina = Skupiny.ID 
  WHERE        DOKLADY_Polozky.ID_Doklad = " & IDDocument & " 
-          AND DOKLADY_Polozky.ID_Typ=" & 1 & " "
+          AND DOKLADY_Polozky.ID_Typ=" & CInt(ElvaLia.Documents.DocumentItemType.Zbozi) & " "
 
 
               ' Each invoice line (ID_Typ 1 only) takes its promotion coefficient from the most

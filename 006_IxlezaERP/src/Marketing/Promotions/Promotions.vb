@@ -174,10 +174,10 @@ Public Class Promotions
                 ' only when Potvrdit_Odberatele is 0. Stav 1 always allows and Stav 2 always
                 ' blocks. Any other Stav, or a null Potvrdit_Odberatele with no row, falls to ELSE
                 ' 0.
-                strQuery &= vbCrLf & "               WHEN SKLAD_Produkty_Akce.Potvrdit_Odberatele=1 AND isnull(StavAkceOdberatel.Stav,-1) = " & -1 & " THEN 0  "
-                strQuery &= vbCrLf & "               WHEN SKLAD_Produkty_Akce.Potvrdit_Odberatele=0 AND isnull(StavAkceOdberatel.Stav,-1) = " & -1 & " THEN 1  "
-                strQuery &= vbCrLf & "               WHEN isnull(StavAkceOdberatel.Stav,-1) = " & 1 & " THEN 1  "
-                strQuery &= vbCrLf & "               WHEN isnull(StavAkceOdberatel.Stav,-1) = " & 2 & " THEN 0  "
+                strQuery &= vbCrLf & "               WHEN SKLAD_Produkty_Akce.Potvrdit_Odberatele=1 AND isnull(StavAkceOdberatel.Stav,-1) = " & CInt(StavAkce._NA) & " THEN 0  "
+                strQuery &= vbCrLf & "               WHEN SKLAD_Produkty_Akce.Potvrdit_Odberatele=0 AND isnull(StavAkceOdberatel.Stav,-1) = " & CInt(StavAkce._NA) & " THEN 1  "
+                strQuery &= vbCrLf & "               WHEN isnull(StavAkceOdberatel.Stav,-1) = " & CInt(StavAkce.Povoleno) & " THEN 1  "
+                strQuery &= vbCrLf & "               WHEN isnull(StavAkceOdberatel.Stav,-1) = " & CInt(StavAkce.Zakazano) & " THEN 0  "
                 strQuery &= vbCrLf & vbTab & vbTab & vbTab & "ELSE 0 END as Povoleno "
                 strQuery &= vbCrLf & "FROM" & vbTab & vbTab & "SKLAD_Produkty_Akce with (nolock) "
                 strQuery &= vbCrLf & "           LEFT JOIN "
@@ -277,7 +277,7 @@ Public Class Promotions
                     ' doubled so the text stays a valid SQL literal.
                     strQuery &= vbCrLf & vbTab & vbTab & vbTab & vbTab & "WHEN Rewards.ID_Typ = 3 THEN '" & Culture.Translation.Translator.TranslateObject("Sleva").Replace("'", "''") & "' "
                     strQuery &= vbCrLf & vbTab & vbTab & vbTab & "END as RewardProductName, "
-                    strQuery &= vbCrLf & vbTab & vbTab & vbTab & "isnull(Rewards.ServiceItemApplication," & 0 & ")" & vbTab & "as ServiceItemApplication, "
+                    strQuery &= vbCrLf & vbTab & vbTab & vbTab & "isnull(Rewards.ServiceItemApplication," & CInt(ItemConditioned.Reward.ServiceItemApplications.ApplyItem) & ")" & vbTab & "as ServiceItemApplication, "
                     strQuery &= vbCrLf & vbTab & vbTab & vbTab & "isnull(Rewards.DiscountPercent,0.0)" & vbTab & vbTab & "as RewardDiscountPercent, "
                     strQuery &= vbCrLf & vbTab & vbTab & vbTab & "isnull(Rewards.DiscountAmount,0.0)" & vbTab & vbTab & "as RewardDiscountAmount, "
 
