@@ -115,8 +115,7 @@ Namespace Documents.DeliveryNotes
         Public Shared ReadOnly Property Cislo(ID As Integer) As String
             Get
                 ' A missing row or value gives an empty string.
-                Dim out As String = Database.Values.DBValue_String(ID, Ixleza.ERP.Database.TablesForValues.DOKLADY_Prijemky, "Cislo", "")
-                Return out
+                Return Database.Values.DBValue_String(ID, Ixleza.ERP.Database.TablesForValues.DOKLADY_Prijemky, "Cislo", "")
             End Get
         End Property
 
@@ -124,16 +123,14 @@ Namespace Documents.DeliveryNotes
             Get
                 ' A missing row or value gives -1, the same no-ID marker used by the ID
                 ' properties.
-                Dim out As Integer = Database.Values.DBValue_Integer(ID, Ixleza.ERP.Database.TablesForValues.DOKLADY_Prijemky, "ID_Sklad", -1, True)
-                Return out
+                Return Database.Values.DBValue_Integer(ID, Ixleza.ERP.Database.TablesForValues.DOKLADY_Prijemky, "ID_Sklad", -1, True)
             End Get
         End Property
 
         Public Shared ReadOnly Property IDStredisko(ID As Integer) As Integer
             Get
                 ' A missing row or value gives -1, as for IDSklad.
-                Dim out As Integer = Database.Values.DBValue_Integer(ID, Ixleza.ERP.Database.TablesForValues.DOKLADY_Prijemky, "ID_Stredisko", -1, True)
-                Return out
+                Return Database.Values.DBValue_Integer(ID, Ixleza.ERP.Database.TablesForValues.DOKLADY_Prijemky, "ID_Stredisko", -1, True)
             End Get
         End Property
 
@@ -141,8 +138,7 @@ Namespace Documents.DeliveryNotes
             Get
                 ' If the row is missing, -1 is cast to DocumentPosition, and that need not be a
                 ' defined member.
-                Dim out As Integer = Database.Values.DBValue_Integer(ID, Ixleza.ERP.Database.TablesForValues.DOKLADY_Prijemky, "ID_Typ", -1, True)
-                Return CType(out, DocumentPosition)
+                Return CType(Database.Values.DBValue_Integer(ID, Ixleza.ERP.Database.TablesForValues.DOKLADY_Prijemky, "ID_Typ", -1, True), DocumentPosition)
             End Get
             Set(value As DocumentPosition)
                 Database.Values.DBValue_Integer(ID, Ixleza.ERP.Database.TablesForValues.DOKLADY_Prijemky, "ID_Typ", 0, False) = CInt(value)
