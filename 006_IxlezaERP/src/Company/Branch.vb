@@ -606,8 +606,7 @@ Namespace Company
 		Public Shared ReadOnly Property WarehousesExternal(ID As Integer) As Partners.Supplier.SupplierWhsConfigAll
 			Get
 				' Queried again on every access; nothing is cached on the Branch.
-				Dim tmpExternalWarehouses As Partners.Supplier.SupplierWhsConfigAll = Partners.Supplier.WarehouseConfigurationByAssignement(ID, Partners.Supplier.SupplierWarehouseConfigurationAssignement.ToBranch)
-				Return tmpExternalWarehouses
+				Return Partners.Supplier.WarehouseConfigurationByAssignement(ID, Partners.Supplier.SupplierWarehouseConfigurationAssignement.ToBranch)
 			End Get
 		End Property
 	End Class

@@ -75,8 +75,7 @@ Namespace Company
 				' With no WHERE clause, this reads whichever row comes back first; the fallback is
 				' -1.
 				Using shc As New SQLCommand("SELECT ADR_IDStat  FROM GLOBAL_SidloFirmy with (nolock) ")
-					Dim id As Integer = shc.ScalarInt32(-1)
-					Return id
+					Return shc.ScalarInt32(-1)
 				End Using
 			End Get
 			Set(value As Integer)

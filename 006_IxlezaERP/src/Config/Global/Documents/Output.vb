@@ -105,9 +105,7 @@ Namespace Config.Global.Documents
         <[ReadOnly](False)>
         Public Property AddCreditCardFee As Boolean
             Get
-                Dim v = GetValueBoolean(60090900051, False)
-
-                Return v
+                Return GetValueBoolean(60090900051, False)
             End Get
             Set(value As Boolean)
                 SetValueBoolean(60090900051, value)
@@ -167,9 +165,7 @@ Namespace Config.Global.Documents
         <[ReadOnly](False)>
         Public Property AccountingReportCardPayment As Boolean
             Get
-                Dim v = GetValueBoolean(60090900055, False)
-
-                Return v
+                Return GetValueBoolean(60090900055, False)
             End Get
             Set(value As Boolean)
                 SetValueBoolean(60090900055, value)
@@ -182,9 +178,7 @@ Namespace Config.Global.Documents
         <[ReadOnly](False)>
         Public Property CardPaymentForInvoices As Boolean
             Get
-                Dim v = GetValueBoolean(60090900056, False)
-
-                Return v
+                Return GetValueBoolean(60090900056, False)
             End Get
             Set(value As Boolean)
                 SetValueBoolean(60090900056, value)

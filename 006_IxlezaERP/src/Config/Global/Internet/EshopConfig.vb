@@ -102,8 +102,7 @@ Namespace Config.Global.Internet
                         sqlReader = sqlCmd.ExecuteReader()
                         If sqlReader.Read() Then
                             ' Only the first row is used, and surrounding spaces are removed.
-                            Dim email As String = sqlReader("Email").ToString.Trim
-                            Return email
+                            Return sqlReader("Email").ToString.Trim
                         Else
                             Return ""
                         End If
