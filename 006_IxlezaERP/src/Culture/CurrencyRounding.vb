@@ -54,7 +54,7 @@ Public Class CurrencyRounding
             Using SQL As New SQLCommand
                 SQL.CommandText = vbTab & "SELECT" & vbTab & vbTab & "GLOBAL_Meny_Zaokrouhleni.ID_Zpusob " &
                                   vbTab & "FROM" & vbTab & vbTab & "GLOBAL_Meny_Zaokrouhleni" & vbTab & "with (nolock)  " &
-                                  vbTab & "WHERE" & vbTab & vbTab & "ID_Mena=" & CType(CurrencyID, ElvaLia.Culture.Currencies) & " "
+                                  vbTab & "WHERE" & vbTab & vbTab & "ID_Mena=" & CurrencyID & " "
                 ' The global RoundType is passed to ScalarInt32 along with the per-currency query.
                 Return SQL.ScalarInt32(Config.Configuration(Of Config.Global.Documents.Output).O.RoundType)
 
@@ -75,7 +75,7 @@ Public Class CurrencyRounding
             Using SQL As New SQLCommand
                 SQL.CommandText = vbTab & "SELECT" & vbTab & vbTab & "GLOBAL_Meny_Zaokrouhleni.ID_Hodnota " &
                                   vbTab & "FROM" & vbTab & vbTab & "GLOBAL_Meny_Zaokrouhleni" & vbTab & "with (nolock)  " &
-                                  vbTab & "WHERE" & vbTab & vbTab & "ID_Mena=" & CType(CurrencyID, ElvaLia.Culture.Currencies) & " "
+                                  vbTab & "WHERE" & vbTab & vbTab & "ID_Mena=" & CurrencyID & " "
                 Return SQL.ScalarInt32(Config.Configuration(Of Config.Global.Documents.Output).O.RoundStyle)
 
 
@@ -94,16 +94,16 @@ Public Class CurrencyRounding
     ''' </summary>
     Public Shared Sub SetRoundTypeAndStyle(ByVal CurrencyID As ElvaLia.Culture.Currencies, ByVal RoundType As Ixleza.ElvaLia.Documents.RoundType, ByVal RoundStyle As Ixleza.ElvaLia.Documents.RoundStyle)
         If CurrencyID = Currency.Info.ID Then
-            Config.Configuration(Of Config.Global.Documents.Output).O.RoundType = CType(RoundType, ElvaLia.Documents.RoundType)
-            Config.Configuration(Of Config.Global.Documents.Output).O.RoundStyle = CType(RoundStyle, ElvaLia.Documents.RoundStyle)
+            Config.Configuration(Of Config.Global.Documents.Output).O.RoundType = RoundType
+            Config.Configuration(Of Config.Global.Documents.Output).O.RoundStyle = RoundStyle
         Else
 
-            If CType(RoundType, ElvaLia.Documents.RoundType) <> -1 Or CType(RoundStyle, ElvaLia.Documents.RoundStyle) <> -1 Then
+            If RoundType <> -1 Or RoundStyle <> -1 Then
                 ' Deleting before adding keeps at most one row per currency through this path.
-                Delete(CType(CurrencyID, ElvaLia.Culture.Currencies))
-                Add(CType(CurrencyID, ElvaLia.Culture.Currencies), RoundType, RoundStyle)
+                Delete(CurrencyID)
+                Add(CurrencyID, RoundType, RoundStyle)
             Else
-                Delete(CType(CurrencyID, ElvaLia.Culture.Currencies))
+                Delete(CurrencyID)
             End If
 
 
@@ -114,7 +114,7 @@ Public Class CurrencyRounding
         Try
             Using SQL As New SQLCommand
                 SQL.CommandText = "INSERT INTO GLOBAL_Meny_Zaokrouhleni (ID_Mena, ID_Zpusob, ID_Hodnota) " &
-                                  " SELECT " & CurrencyID & ", " & CType(RoundType, ElvaLia.Documents.RoundType) & ", " & CType(RoundStyle, ElvaLia.Documents.RoundStyle)
+                                  " SELECT " & CurrencyID & ", " & RoundType & ", " & RoundStyle
                 SQL.ExecuteNonQuery()
             End Using
         Catch ex As Exception
