@@ -14,7 +14,7 @@ Public Class CurrencyRounding
         Dim List As New Generic.Dictionary(Of ElvaLia.Documents.RoundType, String)
         If WithNullValue Then
             ' Key -1 means "use the global setting", and its label shows the current global value.
-            List.Add(CType(-1, ElvaLia.Documents.RoundType), Translation.EnumExtenstion.Translate(Config.Configuration(Of Config.Global.Documents.Output).O.RoundType) & " (global)")
+            List.Add(ElvaLia.Documents.RoundType._NA, Translation.EnumExtenstion.Translate(Config.Configuration(Of Config.Global.Documents.Output).O.RoundType) & " (global)")
         End If
         List.Add(ElvaLia.Documents.RoundType.Math, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundType.Math))
         List.Add(ElvaLia.Documents.RoundType.Up, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundType.Up))
@@ -26,14 +26,12 @@ Public Class CurrencyRounding
 
         Dim List As New Generic.Dictionary(Of ElvaLia.Documents.RoundStyle, String)
         If WithNullValue Then
-            List.Add(CType(-1, ElvaLia.Documents.RoundStyle), Translation.EnumExtenstion.Translate(Config.Configuration(Of Config.Global.Documents.Output).O.RoundStyle) & " (global)")
+            List.Add(ElvaLia.Documents.RoundStyle._NA, Translation.EnumExtenstion.Translate(Config.Configuration(Of Config.Global.Documents.Output).O.RoundStyle) & " (global)")
         End If
         List.Add(ElvaLia.Documents.RoundStyle.Nezaokrouhlovat, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Nezaokrouhlovat))
-        ' -1000 and -100 have no named member here, so the label is translated from the cast
-        ' value.
-        List.Add(-1000, Translation.EnumExtenstion.Translate(CType(-1000, ElvaLia.Documents.RoundStyle)))
+        List.Add(ElvaLia.Documents.RoundStyle.Na_0001, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_0001))
         List.Add(ElvaLia.Documents.RoundStyle.Na_01, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_01))
-        List.Add(-100, Translation.EnumExtenstion.Translate(CType(-100, ElvaLia.Documents.RoundStyle)))
+        List.Add(ElvaLia.Documents.RoundStyle.Na_001, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_001))
         List.Add(ElvaLia.Documents.RoundStyle.Na_1, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_1))
         List.Add(ElvaLia.Documents.RoundStyle.Na_10, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_10))
         List.Add(ElvaLia.Documents.RoundStyle.Na_100, Translation.EnumExtenstion.Translate(ElvaLia.Documents.RoundStyle.Na_100))
@@ -43,7 +41,7 @@ Public Class CurrencyRounding
     End Function
     Public Shared Function GetRoundType() As ElvaLia.Documents.RoundType
         ' -1 always selects the global setting, because only positive IDs are looked up.
-        Return GetRoundType(CType(-1, ElvaLia.Culture.Currencies))
+        Return GetRoundType(ElvaLia.Culture.Currencies._notset)
     End Function
     Public Shared Function GetRoundType(ByVal CurrencyID As ElvaLia.Culture.Currencies) As ElvaLia.Documents.RoundType
 
@@ -65,7 +63,7 @@ Public Class CurrencyRounding
     End Function
 
     Public Shared Function GetRoundStyle() As ElvaLia.Documents.RoundStyle
-        Return GetRoundStyle(CType(-1, ElvaLia.Culture.Currencies))
+        Return GetRoundStyle(ElvaLia.Culture.Currencies._notset)
     End Function
     Public Shared Function GetRoundStyle(ByVal CurrencyID As ElvaLia.Culture.Currencies) As ElvaLia.Documents.RoundStyle
 

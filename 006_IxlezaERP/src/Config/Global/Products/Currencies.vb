@@ -73,7 +73,7 @@ Public Class Currencies : Inherits Configuration(Of Currencies)
             ' value the getter returns when nothing is stored. This check runs even when the save
             ' above failed and was only logged.
             If Not value.Contains(AlternativeCurrency) Then
-                AlternativeCurrency = CType(-1, Ixleza.ElvaLia.Culture.Currencies)
+                AlternativeCurrency = Ixleza.ElvaLia.Culture.Currencies._notset
             End If
         End Set
     End Property
