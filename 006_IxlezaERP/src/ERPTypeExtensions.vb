@@ -72,7 +72,7 @@ Public Module ERPTypeExtensions
 
         ' Without a table, unmatched values and NULL show the translated "(není)".
         If SQLTable.Length = 0 Then
-            SQL &= "ELSE '" & CStr(Culture.Translation.Translator.TranslateObject("(není)", Lang)).Replace("'", "") & "' " & vbCrLf
+            SQL &= "ELSE '" & Culture.Translation.Translator.TranslateObject("(není)", Lang).Replace("'", "") & "' " & vbCrLf
         Else
             SQL &= "ELSE (SELECT " & SQLColumn & " FROM [" & SQLTable & "] with (nolock) WHERE ID=" & Field & ") " & vbCrLf
         End If

@@ -84,7 +84,7 @@ Public Class CountryList
                 ' prefix P, "601234567" becomes "P601234567".
                 If Number.Length = 8 Or Number.Length = 9 Then
                     If Company.Headquarters.IDCountry = CountryForPhoneNumber Then
-                        Number = CStr(CType(Company.Headquarters.CountryInfo, ElvaLia.Culture.CountryInfoAttribute).PhonePrefix & Number)
+                        Number = CType(Company.Headquarters.CountryInfo, ElvaLia.Culture.CountryInfoAttribute).PhonePrefix & Number
                     End If
                 End If
 
@@ -92,7 +92,7 @@ Public Class CountryList
                 ' The 0 is dropped and the prefix prepended, so "0601234567" becomes "P601234567".
                 If Number.Length = 10 And Number.StartsWith("0") Then
                     If Company.Headquarters.IDCountry = CountryForPhoneNumber Then
-                        Number = CStr(CType(Company.Headquarters.CountryInfo, ElvaLia.Culture.CountryInfoAttribute).PhonePrefix & Number.Substring(1, Number.Length - 1))
+                        Number = CType(Company.Headquarters.CountryInfo, ElvaLia.Culture.CountryInfoAttribute).PhonePrefix & Number.Substring(1, Number.Length - 1)
                     End If
                 End If
 

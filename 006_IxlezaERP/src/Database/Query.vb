@@ -63,8 +63,8 @@ Namespace Database
 
             Dim SQL As String
             SQL = "CASE "
-            SQL &= "WHEN isnull(" & Field & ",0)  = " & CInt(1) & " THEN '" & Texts.Yes.Translate(Lang).Replace("'", "''") & "' "
-            SQL &= "WHEN isnull(" & Field & ",0) <> " & CInt(1) & " THEN '" & Texts.No.Translate(Lang).Replace("'", "''") & "' "
+            SQL &= "WHEN isnull(" & Field & ",0)  = 1 THEN '" & Texts.Yes.Translate(Lang).Replace("'", "''") & "' "
+            SQL &= "WHEN isnull(" & Field & ",0) <> 1 THEN '" & Texts.No.Translate(Lang).Replace("'", "''") & "' "
             SQL &= "ELSE '' "
             ' An empty FieldAlias adds no alias.
             SQL &= "END" & If(FieldAlias = "", "", " as " & FieldAlias)
@@ -82,7 +82,7 @@ Namespace Database
             Dim SQL As String
             SQL = "CASE "
             SQL &= "WHEN " & Field & " IS NULL THEN '' "
-            SQL &= "WHEN " & Field & " = " & CInt(1) & " THEN '" & Texts.Yes.Translate(Lang).Replace("'", "''") & "' "
+            SQL &= "WHEN " & Field & " = 1 THEN '" & Texts.Yes.Translate(Lang).Replace("'", "''") & "' "
             SQL &= "ELSE '" & Texts.No.Translate(Lang).Replace("'", "''") & "' "
             SQL &= "END" & If(FieldAlias = "", "", " as " & FieldAlias)
             iText &= SQL & vbNewLine

@@ -15,7 +15,7 @@ Public Class Partner
     Get
       ' The enum is stored as its integer value, so renumbering InvoicingPeriod changes the
       ' meaning of saved settings.
-      Return CInt(GetValueInteger(5594458001L, 0))
+      Return GetValueInteger(5594458001L, 0)
     End Get
     Set(value As InvoicingPeriod)
       SetValueInteger(5594458001L, CInt(value))

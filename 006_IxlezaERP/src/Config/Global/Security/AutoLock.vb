@@ -39,7 +39,7 @@ Public Class AutoLock
   <CustomConverter(CustomConverters.EnumDescConverter), DisplayName("Způsob uzamykání dobropisů"), Category("Vydané dobropisy"), Description("")>
   Public Property CreditNoteLock As CreditNoteLockOptions
     Get
-      Return CInt(GetValueInteger(302L, 0))
+      Return GetValueInteger(302L, 0)
     End Get
     Set(value As CreditNoteLockOptions)
       SetValueInteger(302L, value)
