@@ -1208,12 +1208,12 @@ Namespace Database.Maintenance
                     Next
 
                     ' Elapsed time is taken from tick counts.
-                    Dim ClutterTime = New TimeSpan(DateTime.Now.Ticks - Begin)
+                    Dim ElapsedTime = New TimeSpan(DateTime.Now.Ticks - Begin)
                     ' TimeSpan.Hours is 0 to 23, so days are dropped from the text. Milliseconds
                     ' get at least two digits: 7 shows as "07" and 345 as "345".
-                    Dim ClutterResult = ClutterTime.Hours.ToString("#00") & ":" & ClutterTime.Minutes.ToString("#00") & ":" & ClutterTime.Seconds.ToString("#00") & ":" & ClutterTime.Milliseconds.ToString("#00")
+                    Dim ElapsedText = ElapsedTime.Hours.ToString("#00") & ":" & ElapsedTime.Minutes.ToString("#00") & ":" & ElapsedTime.Seconds.ToString("#00") & ":" & ElapsedTime.Milliseconds.ToString("#00")
 
-                    AppendLog("Reindexing table [" & Table & "] - Result OK, time: " & ClutterResult)
+                    AppendLog("Reindexing table [" & Table & "] - Result OK, time: " & ElapsedText)
 
                 End Using
             Catch ex As Exception
@@ -1341,8 +1341,8 @@ Namespace Database.Maintenance
                     AppendLog("'-- OK----- STATISTIC UPDATED ON [" & Table & "][" & Statistic & "] ")
 
 
-                    Dim Ticksed = New TimeSpan(DateTime.Now.Ticks - Begin)
-                    Dim Time = Ticksed.Hours.ToString("#00") & ":" & Ticksed.Minutes.ToString("#00") & ":" & Ticksed.Seconds.ToString("#00") & ":" & Ticksed.Milliseconds.ToString("#00")
+                    Dim ElapsedTime = New TimeSpan(DateTime.Now.Ticks - Begin)
+                    Dim Time = ElapsedTime.Hours.ToString("#00") & ":" & ElapsedTime.Minutes.ToString("#00") & ":" & ElapsedTime.Seconds.ToString("#00") & ":" & ElapsedTime.Milliseconds.ToString("#00")
 
                     AppendLog("Time spent: " & Time)
 
