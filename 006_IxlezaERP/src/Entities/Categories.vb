@@ -66,16 +66,16 @@ Public Class Categories
             ' carry such a value for it to end. Example: with an empty path, an item under 5,
             ' whose ParentID is -1, gets ID path "5" and one name.
             While id > -1
-                Dim itemTwo As CategoryItem = Nothing
-                For Each item3 As CategoryItem In Items
-                    If item3.ID = id Then
-                        itemTwo = item3
+                Dim ancestor As CategoryItem = Nothing
+                For Each candidate As CategoryItem In Items
+                    If candidate.ID = id Then
+                        ancestor = candidate
                         Exit For
                     End If
                 Next
-                item.FullPathNames.Insert(0, itemTwo.Name)
-                item.FullCategoryIDsPath = itemTwo.ID.ToString + If(item.FullCategoryIDsPath <> "", "~" + item.FullCategoryIDsPath, item.FullCategoryIDsPath)
-                id = itemTwo.ParentID
+                item.FullPathNames.Insert(0, ancestor.Name)
+                item.FullCategoryIDsPath = ancestor.ID.ToString + If(item.FullCategoryIDsPath <> "", "~" + item.FullCategoryIDsPath, item.FullCategoryIDsPath)
+                id = ancestor.ParentID
             End While
             parentItem.Items.Add(item)
             parentItem.ChildrenCount += 1

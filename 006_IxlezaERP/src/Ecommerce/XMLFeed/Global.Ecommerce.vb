@@ -293,13 +293,13 @@ Public Class ExportTypeConfigurations
         Get
             Dim sll As New SortedList(Of Integer, ExportTypeConfiguration)
 
-            Dim ctlCoreAppProperites = Config.Configuration(Of Config.Global.Ecommerce.XMLFeed).O.ExportType
+            Dim exportTypeXml = Config.Configuration(Of Config.Global.Ecommerce.XMLFeed).O.ExportType
 
             ' An empty configuration value gives an empty list.
-            If (ctlCoreAppProperites.Length > 0) Then
+            If (exportTypeXml.Length > 0) Then
 
                 ' With no resolver, no external DTD or entity is fetched while parsing.
-                Dim configDoc As New Xml.XmlDocument With {.XmlResolver = Nothing, .InnerXml = ctlCoreAppProperites}
+                Dim configDoc As New Xml.XmlDocument With {.XmlResolver = Nothing, .InnerXml = exportTypeXml}
 
                 ' Matches elements with this name at any depth, not only direct children of the
                 ' root.
