@@ -1017,8 +1017,7 @@ Jump:
     ''' in any of the SQL patterns.
     ''' </summary>
     Protected Function GetValueDate(ID As Long, Optional DefaultVal As [Object] = Nothing) As [Object]
-        Dim ObId As Object = GetValue(ID, DefaultVal)
-        Return DateTime.ToDate(ObId, DefaultVal, SQLClient.Utils.DateTime.SQLPatterns)
+        Return DateTime.ToDate(GetValue(ID, DefaultVal), DefaultVal, SQLClient.Utils.DateTime.SQLPatterns)
     End Function
 
 

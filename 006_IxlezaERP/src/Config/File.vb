@@ -168,8 +168,7 @@ Namespace Config
                 ' FileMode.Create overwrites an existing file. On success the path is returned; on
                 ' any failure the error is logged and "" is returned, including after Dispose has
                 ' cleared File.
-                Dim Ft As String = FileName
-                Dim F As New FileStream(Ft, FileMode.Create)
+                Dim F As New FileStream(FileName, FileMode.Create)
                 Try
                     F.Write(Me.File, 0, Me.File.Length)
                 Finally
