@@ -361,7 +361,7 @@ Namespace Transportation.PackingLabels
                         Command.CommandText += "Deleted=0,"
                         Command.CommandText += "Zalohy=0,"
                         Command.CommandText += "Zalohy_Pocet=0,"
-                        Command.CommandText += "AttachDocType=" & 35460 & ","
+                        Command.CommandText += "AttachDocType=" & DMS.AttachmentDocuments.TRANSPORTATION_LABEL & ","
                         ' AttachDocID links the file to the packing label that
                         ' BaseLinkerPrintLabel looks up.
                         Command.CommandText += "AttachDocID=" & PackingLabelID & " "

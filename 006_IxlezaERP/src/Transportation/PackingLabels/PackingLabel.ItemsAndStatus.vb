@@ -324,7 +324,7 @@ Partial Public Class PackingLabel
 				SQL.CommandText = " 
   Select      DOPRAVA_CIS_SeznamDoprav.s_CarovyKod_Static, 
               ISNULL(DOPRAVA_CIS_SeznamDoprav.FormatType,-1) As Format, 
-				isnull(DOPRAVA_CIS_SkupinyDoprav.PickupTypeID, " & 1 & ") PickupTypeID 
+				isnull(DOPRAVA_CIS_SkupinyDoprav.PickupTypeID, " & CInt(TransportMethodItem.Types.Standard) & ") PickupTypeID 
   FROM        DOPRAVA_CIS_SeznamDoprav        With (NOLOCK) 
   LEFT JOIN   DOPRAVA_CIS_SkupinyDoprav       with (nolock)	on	DOPRAVA_CIS_SkupinyDoprav.ID = DOPRAVA_CIS_SeznamDoprav.SkupinaID 
   where       DOPRAVA_CIS_SeznamDoprav.ID = " & IDDoprava

@@ -44,7 +44,7 @@ Namespace Transportation.PackingLabels
 					FROM		(	SELECT		ID, 
 												AttachDocID 
 									FROM		FILES	with (nolock) 
-									WHERE		AttachDocType = " & 9 & " 
+									WHERE		AttachDocType = " & DMS.AttachmentDocuments.NAKLADOVYLIST & " 
 											AND isnull(deleted,0)=0 
 								) FILES 
 					GROUP BY	AttachDocID 
@@ -75,9 +75,9 @@ Namespace Transportation.PackingLabels
                         If DateTimeConditions.Length > 0 Or TextConditions.Length > 0 Then
                             If DateTimeConditions.Length > 0 Then
                                 If ShowCrates Then
-                                    StrWhere = "SELECT * FROM (" & StrSQL & ") DTBL WHERE " & DateTimeConditions & " OR ID IN (SELECT ID FROM DOPRAVA_NakladoveListy with (nolock) WHERE PackingLabelType = " & 1 & ")"
+                                    StrWhere = "SELECT * FROM (" & StrSQL & ") DTBL WHERE " & DateTimeConditions & " OR ID IN (SELECT ID FROM DOPRAVA_NakladoveListy with (nolock) WHERE PackingLabelType = " & PackingLabelType.Crate & ")"
                                 Else
-                                    StrWhere = "SELECT * FROM (" & StrSQL & ") DTBL WHERE " & DateTimeConditions & " AND ID NOT IN (SELECT ID FROM DOPRAVA_NakladoveListy with (nolock) WHERE PackingLabelType = " & 1 & ")"
+                                    StrWhere = "SELECT * FROM (" & StrSQL & ") DTBL WHERE " & DateTimeConditions & " AND ID NOT IN (SELECT ID FROM DOPRAVA_NakladoveListy with (nolock) WHERE PackingLabelType = " & PackingLabelType.Crate & ")"
                                 End If
                             End If
                             If TextConditions.Length > 0 Then
