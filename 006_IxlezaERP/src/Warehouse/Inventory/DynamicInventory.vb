@@ -411,7 +411,7 @@ Namespace Warehouse.Inventory
         ''' Status 4 is the same status that AreAllOrdersFinished treats as finished.
         ''' </summary>
         Public Shared Function GetSQLSelectPositionIDsBeforePhaseOne(InventoryID As Integer) As String
-            Return "SELECT PositionID FROM INVENTURA_Dynamic_Order with (nolock) WHERE InventoryID = " & InventoryID & " AND Status = " & 4 & " "
+            Return "SELECT PositionID FROM INVENTURA_Dynamic_Order with (nolock) WHERE InventoryID = " & InventoryID & " AND Status = " & OrderStatus.Verified & " "
         End Function
 
 #End Region

@@ -202,7 +202,7 @@ Namespace Warehouse.Inventory
 				StartedTerminalSN = CASE WHEN StartedDate is null THEN '" & Replace(Session.Info.Machine.MachineName, "'", "''") & "' ELSE StartedTerminalSN END, 
 				FinnishedDate = CASE WHEN FinnishedDate is null THEN GetDate() ELSE FinnishedDate END, 
 				FinnishedUserID = CASE WHEN FinnishedDate is null THEN " & Session.Info.User.ID & " ELSE FinnishedUserID END, 
-				FinnishedResult = CASE WHEN FinnishedDate is null THEN " & 4 & " ELSE FinnishedResult END, 
+				FinnishedResult = CASE WHEN FinnishedDate is null THEN " & ERP.Warehouse.Inventory.FinnishedResult.ManuallyFinnished & " ELSE FinnishedResult END, 
 				Status = " & CInt(OrderStatus) & " 
 	WHERE		ID IN (" & String.Join(",", OrderIDs) & ") 
 	 "
@@ -214,7 +214,7 @@ Namespace Warehouse.Inventory
 				StartedTerminalSN = CASE WHEN StartedDate is null THEN '" & Replace(Session.Info.Machine.MachineName, "'", "''") & "' ELSE StartedTerminalSN END, 
 				FinnishedDate = CASE WHEN FinnishedDate is null THEN GetDate() ELSE FinnishedDate END, 
 				FinnishedUserID = CASE WHEN FinnishedDate is null THEN " & Session.Info.User.ID & " ELSE FinnishedUserID END, 
-				FinnishedResult = CASE WHEN FinnishedDate is null THEN " & 4 & " ELSE FinnishedResult END, 
+				FinnishedResult = CASE WHEN FinnishedDate is null THEN " & ERP.Warehouse.Inventory.FinnishedResult.ManuallyFinnished & " ELSE FinnishedResult END, 
 				Status = " & CInt(OrderStatus) & " 
 	WHERE		ID IN (" & String.Join(",", OrderIDs) & ") 
 	 "
@@ -226,7 +226,7 @@ Namespace Warehouse.Inventory
 				StartedTerminalSN = CASE WHEN StartedDate is null THEN '" & Replace(Session.Info.Machine.MachineName, "'", "''") & "' ELSE StartedTerminalSN END, 
 				FinnishedDate = CASE WHEN FinnishedDate is null THEN GetDate() ELSE FinnishedDate END, 
 				FinnishedUserID = CASE WHEN FinnishedDate is null THEN " & Session.Info.User.ID & " ELSE FinnishedUserID END, 
-				FinnishedResult = CASE WHEN FinnishedDate is null THEN " & 4 & " ELSE FinnishedResult END, 
+				FinnishedResult = CASE WHEN FinnishedDate is null THEN " & ERP.Warehouse.Inventory.FinnishedResult.ManuallyFinnished & " ELSE FinnishedResult END, 
 				Status = " & CInt(OrderStatus) & " 
 	WHERE		ID IN (" & String.Join(",", OrderIDs) & ") 
 	 "

@@ -111,7 +111,7 @@ Public Class DynamicLocation
 	IF EXISTS(SELECT * FROM SKLAD_Karty_Umisteni_Dynamicke with (nolock) WHERE ID = " & LocationID & " AND Qty = 0 AND IsDeleted = 0) 
 	BEGIN 
 		IF EXISTS(SELECT * FROM SKLAD_CIS_Pozice with (nolock) WHERE ID = (SELECT ID_Pozice FROM SKLAD_Karty_Umisteni_Dynamicke with (nolock) WHERE ID = " & LocationID & ") 
-										AND  (AutoArchivate = 1 OR Expedition = " & 2 & ") ) 
+										AND  (AutoArchivate = 1 OR Expedition = " & PositionType.Receiving & ") ) 
 		BEGIN 
 			UPDATE		SKLAD_Karty_Umisteni_Dynamicke 
 			SET			IsDeleted = 1, 

@@ -54,7 +54,7 @@ Public Class Location
             Dim SQL As String = "
   SELECT      SKLAD_Karty_Umisteni_Dynamicke.ID																	ID, 
   			SKLAD_Karty_Umisteni_Dynamicke.ID_Skupina															CatalogItemID, 
-				isnull(SKLAD_CIS_Pozice.Expedition, " & 0 & ")	PositionType,  
+				isnull(SKLAD_CIS_Pozice.Expedition, " & PositionType.Regular & ")	PositionType,  
   			Positions.PositionTypeOrderable																		PositionTypeOrderable, 
   			Positions.ID																						PositionID,  
   			Positions.Position																					Position,  
@@ -88,7 +88,7 @@ Public Class Location
             Dim SQL As String = "
 	SELECT 		SKLAD_Karty_Umisteni_Dynamicke.ID																	ID, 
 				SKLAD_Karty_Umisteni_Dynamicke.ID_Skupina															CatalogItemID, 
-				isnull(SKLAD_CIS_Pozice.Expedition, " & 0 & ")	PositionType,  
+				isnull(SKLAD_CIS_Pozice.Expedition, " & PositionType.Regular & ")	PositionType,  
   			Positions.PositionTypeOrderable																		PositionTypeOrderable, 
 				Positions.ID																						PositionID,  
   			Positions.Position																					Position,  
@@ -257,7 +257,7 @@ Public Class Location
             Dim SQL As String = "
   SELECT      SKLAD_Karty_Umisteni_Dynamicke.ID																	ID, 
   			SKLAD_Karty_Umisteni_Dynamicke.ID_Skupina															CatalogItemID, 
-				isnull(SKLAD_CIS_Pozice.Expedition, " & 0 & ")	PositionType,  
+				isnull(SKLAD_CIS_Pozice.Expedition, " & PositionType.Regular & ")	PositionType,  
   			Positions.PositionTypeOrderable																		PositionTypeOrderable, 
   			Positions.ID																						PositionID,  
   			Positions.Position																					Position,  
@@ -425,7 +425,7 @@ Public Class Location
                   ' Fixed positions carry no stock figure, so Qty is always 0 here.
                   Dim SQL As String = "
 	SELECT		SKLAD_Karty_Pozice.ID																				ID, 
-				isnull(SKLAD_CIS_Pozice.Expedition, " & 0 & ")	PositionType,  
+				isnull(SKLAD_CIS_Pozice.Expedition, " & PositionType.Regular & ")	PositionType,  
   			Positions.PositionTypeOrderable																		PositionTypeOrderable, 
 				Positions.ID																						PositionID,  
   			Positions.Position																					Position,  
@@ -451,7 +451,7 @@ Public Class Location
                 Case Config.Global.Products.General.WhsLocationLevel.OnGroup
                   Dim SQL As String = "
   SELECT      SKLAD_Karty_Skupiny_Pozice.ID																		ID, 
-  			isnull(SKLAD_CIS_Pozice.Expedition, " & 0 & ")	PositionType,  
+  			isnull(SKLAD_CIS_Pozice.Expedition, " & PositionType.Regular & ")	PositionType,  
   			Positions.PositionTypeOrderable																		PositionTypeOrderable, 
   			Positions.ID																						PositionID,  
   			Positions.Position																					Position,  
@@ -483,7 +483,7 @@ Public Class Location
                   ' Same filters as in LocationListDynamic, for a single catalog item.
                   Dim SQL As String = "
   SELECT      SKLAD_Karty_Umisteni_Dynamicke.ID																	ID, 
-  			isnull(SKLAD_CIS_Pozice.Expedition, " & 0 & ")	PositionType,  
+  			isnull(SKLAD_CIS_Pozice.Expedition, " & PositionType.Regular & ")	PositionType,  
   			Positions.PositionTypeOrderable																		PositionTypeOrderable, 
   			Positions.ID																						PositionID,  
   			Positions.Position																					Position,  
@@ -514,7 +514,7 @@ Public Class Location
                 Case SelectingLocationsType.OldestLocationFirst
                   Dim SQL As String = "
 	SELECT 		SKLAD_Karty_Umisteni_Dynamicke.ID																	ID, 
-				isnull(SKLAD_CIS_Pozice.Expedition, " & 0 & ")	PositionType,  
+				isnull(SKLAD_CIS_Pozice.Expedition, " & PositionType.Regular & ")	PositionType,  
   			Positions.PositionTypeOrderable																		PositionTypeOrderable, 
 				Positions.ID																						PositionID,  
   			Positions.Position																					Position,  
@@ -629,7 +629,7 @@ Public Class Location
 
                   Dim SQL As String = "
   SELECT      SKLAD_Karty_Umisteni_Dynamicke.ID																	ID, 
-  			isnull(SKLAD_CIS_Pozice.Expedition, " & 0 & ")	PositionType,  
+  			isnull(SKLAD_CIS_Pozice.Expedition, " & PositionType.Regular & ")	PositionType,  
   			Positions.PositionTypeOrderable																		PositionTypeOrderable, 
   			Positions.ID																						PositionID,  
   			Positions.Position																					Position,  

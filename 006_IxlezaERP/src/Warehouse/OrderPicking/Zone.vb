@@ -292,7 +292,7 @@ Namespace Warehouse.OrderPicking
 	WHERE		IsArchived  = 0 
 			" & "	AND	EnableOrderPicking = 1 
 			" & "	AND	OrderType = " & CInt(OrderKind) & " 
-			" & "	AND	WhereFrom IN (" & 0 & ", " & 1 & ") 
+			" & "	AND	WhereFrom IN (" & CInt(ZoneWhereFrom.FromLocations) & ", " & CInt(ZoneWhereFrom.FromSuppliers) & ") 
 			" & "	AND	SKLAD_WMS_SectorsInZones.Sector = " & SQL.AddParameter("SectorName", SqlDbType.NVarChar, SectorName) & " 
 			" & "	AND	SKLAD_WMS_TransportsInZones.TransportID = " & SQL.AddParameter("TransportID", SqlDbType.Int, TransportID) & " "
                         Return SQL.ExecuteList

@@ -258,9 +258,9 @@ Namespace Warehouse.Locations.MinimumsAtSectors
 				' delivered move reads 3 whatever PickedDate holds. A picked, undelivered move
 				' reads 2, and anything else reads 0.
 				Dim MoveStatusSQL As String = " 
-	CASE	WHEN SKLAD_Produkty_MinMaxOnPositions_Moves.CommittedDate IS NOT NULL	THEN " & 3 & "  
-			WHEN SKLAD_Produkty_MinMaxOnPositions_Moves.PickedDate IS NOT NULL		THEN " & 2 & "  
-			ELSE " & 0 & "  
+	CASE	WHEN SKLAD_Produkty_MinMaxOnPositions_Moves.CommittedDate IS NOT NULL	THEN " & MinimumsAtSectorsMoveStates.Committed & "  
+			WHEN SKLAD_Produkty_MinMaxOnPositions_Moves.PickedDate IS NOT NULL		THEN " & MinimumsAtSectorsMoveStates.Picked & "  
+			ELSE " & MinimumsAtSectorsMoveStates.Holt & "  
 	END  "
 
 				Using SQLCommand As New SQLCommand
