@@ -238,7 +238,7 @@ Namespace Catalogs.Products
                         vbTab & vbTab & "SET" &
                         vbTab & vbTab & vbTab & "ID_Level=2 ,  " &
                         vbTab & vbTab & vbTab & vbTab & vbTab & "ID_Parent=" & IDSkupina & ", " &
-                        vbTab & vbTab & vbTab & vbTab & vbTab & "ID_Typ=" & 1 & ", " &
+                        vbTab & vbTab & vbTab & vbTab & vbTab & "ID_Typ=" & CatalogItemTypes.Goods & ", " &
                         vbTab & vbTab & vbTab & vbTab & vbTab & "ID_Dodavatel=" & IDDodavatel & ", " &
                         vbTab & vbTab & vbTab & vbTab & vbTab & "ID_Vytvoril=" & Session.Info.User.ID & ", " &
                         vbTab & vbTab & vbTab & vbTab & vbTab & "Kod_Zbozi='" & prefix & "' + right(replicate('" & "".PadLeft(cc, "0"c) & "', " & cc & ") + convert(nvarchar(12), ID), " & cc & ") " &
