@@ -608,8 +608,8 @@ Public Class Connector
 				" & Ixleza.ElvaLia.Logistics.DocumentOfDelivery.SpecialTask & "	AS DocItemLogisticMovementType, 
 " & SQLAppendEnum(Of LogisticMovementType)("				", Ixleza.ElvaLia.Logistics.DocumentOfDelivery.SpecialTask) & "	AS DocItemLogisticMovementTypeText, 
 				0																	AS DocItemUseVATDoc, 
-				" & -1 & "				AS DocItemDocGroupType, 
-" & SQLAppendEnum(Of Ixleza.ElvaLia.Logistics.DocumentOfDelivery)("				", CStr(-1)) & "	AS DocItemDocGroupTypeText, 
+				" & Ixleza.ElvaLia.Logistics.DocumentOfDelivery.Unknown & "				AS DocItemDocGroupType, 
+" & SQLAppendEnum(Of Ixleza.ElvaLia.Logistics.DocumentOfDelivery)("				", CStr(Ixleza.ElvaLia.Logistics.DocumentOfDelivery.Unknown)) & "	AS DocItemDocGroupTypeText, 
 				-1																	AS DocItemDocGroupPaymentID, 
 				'<?>'																AS DocItemDocGroupPaymentText, 
 				''																	AS DocItemDocGroupNumber 
