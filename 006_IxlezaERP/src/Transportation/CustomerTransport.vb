@@ -21,7 +21,7 @@ Public Class CustomerTransport
     Public ReadOnly Property IDCustomerBranch As Integer = -1
     Public ReadOnly Property IDBranch As Integer = -1
 
-    Public ReadOnly Property IDCountryDestination As Countries = -1
+    Public ReadOnly Property IDCountryDestination As Countries = Countries._notset
 
     Public ReadOnly Property TransportDefault As Integer = -1
 

@@ -11,7 +11,7 @@ Namespace Transportation
 
         Public Class Params
             Public Sub New()
-                Lang = -1
+                Lang = Ixleza.ElvaLia.Culture.Languages._NA
                 Lang = Session.Info.Language
             End Sub
 

@@ -30,7 +30,7 @@ Namespace Transportation
 
         Property AllowWireTransfer As Boolean = False
 
-        Property Country As Countries = -1
+        Property Country As Countries = Countries._notset
 
         Property DefaultPaymentCash As Payments.PaymentMethods = Payments.PaymentMethods._NA
         Property DefaultPaymentWireTransfer As Payments.PaymentMethods = Payments.PaymentMethods._NA
@@ -390,7 +390,7 @@ Namespace Transportation
                     Return CType(mSQL.ScalarInt32(0), ElvaLia.Transportation.TypPouzitiCiselneRady)
                 Catch ex As Exception
                     Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod)
-                    Return CType(0, ElvaLia.Transportation.TypPouzitiCiselneRady)
+                    Return ElvaLia.Transportation.TypPouzitiCiselneRady.ZakladniRada
                 End Try
             End Using
         End Function

@@ -842,7 +842,7 @@ Public Class TransportService
         End Sub
 
         Public Class Params
-            Public Property Lang As Ixleza.ElvaLia.Culture.Languages = -1
+            Public Property Lang As Ixleza.ElvaLia.Culture.Languages = Ixleza.ElvaLia.Culture.Languages._NA
             Public Sub New()
                 ' The session language is taken when Params is constructed, not when the list is
                 ' processed.

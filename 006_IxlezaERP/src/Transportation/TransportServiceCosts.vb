@@ -69,7 +69,7 @@ Namespace Transportation
 		''' <summary>
 		''' Idnetifier transprot costs price currency
 		''' </summary>
-		Public Property IDCurrency As ElvaLia.Culture.Currencies = -1
+		Public Property IDCurrency As ElvaLia.Culture.Currencies = ElvaLia.Culture.Currencies._notset
 		#End Region
 	End Class
 End Namespace

@@ -226,7 +226,7 @@ Namespace Transportation
             Public Property IncludeTransports As Boolean = False
             Public Property IncludeParentGroups As Boolean = False
 
-            Public Property Lang As Languages = -1
+            Public Property Lang As Languages = Languages._NA
         End Class
         #End Region
     End Class

@@ -13,7 +13,7 @@ Namespace Notifier.Designer
 
         Public ReadOnly Property Profile As Integer = -1
 
-        Public ReadOnly Property Language As ElvaLia.Culture.Languages = CType(-1, ElvaLia.Culture.Languages)
+        Public ReadOnly Property Language As ElvaLia.Culture.Languages = ElvaLia.Culture.Languages._NA
 
         Public ReadOnly Property Subjects As SortedList(Of SubjectTypes, SubjectBase) = New SortedList(Of SubjectTypes, SubjectBase)
 

@@ -1531,8 +1531,8 @@ Namespace Transportation.LabelServices
                         rtn = text.First(Function(x) x.Key = language).Value
                     End If
                     If String.IsNullOrWhiteSpace(rtn) = True Then
-                        If text.ContainsKey(CType(-1, Languages)) Then
-                            rtn = text.First(Function(x) x.Key = -1).Value
+                        If text.ContainsKey(Languages._NA) Then
+                            rtn = text.First(Function(x) x.Key = Languages._NA).Value
                         End If
                     End If
                 End If

@@ -418,7 +418,7 @@ Namespace Transportation.PackingLabels
 		''' Lang starts at -1 and the constructor replaces it with the session language.
 		''' </summary>
 		Public Class Params
-			Public Property Lang As ElvaLia.Culture.Languages = -1
+			Public Property Lang As ElvaLia.Culture.Languages = ElvaLia.Culture.Languages._NA
 			Public Property IncludePickingInfo As Boolean = False
 			Public Property IncludePackingLabelItems As Boolean = False
 
