@@ -436,7 +436,7 @@ Namespace Catalogs.Products
             Me._Type = Type
         End Sub
 
-        Private ReadOnly _Country As Countries = -1
+        Private ReadOnly _Country As Countries = Countries._notset
         Private ReadOnly _Type As CatalogItemConditionsType = CatalogItemConditionsType.Unknown
 
         Public ReadOnly Property Country As Countries

@@ -235,7 +235,7 @@ Public Class CatalogItemDeliveryOption
                 Return Me.Owner.Owner.Owner.Options.IDCustomerCountry
             End If
             ' -1 marks an unknown country when there is no owner chain.
-            Return CType(-1, Countries)
+            Return Countries._notset
         End Get
     End Property
 

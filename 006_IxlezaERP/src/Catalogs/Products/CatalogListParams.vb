@@ -22,9 +22,9 @@ Namespace Catalogs.Products
         ''' </summary>
         Public Property IDCustomer As Integer = -1
         Public Property IDCustomerBranch As Integer = -1
-        Public Property IDCustomerCountry As Countries = -1
-        Public Property IDCurrencyBase As Currencies = -1
-        Public Property IDCurrencyCustomer As Currencies = -1
+        Public Property IDCustomerCountry As Countries = Countries._notset
+        Public Property IDCurrencyBase As Currencies = Currencies._notset
+        Public Property IDCurrencyCustomer As Currencies = Currencies._notset
         Public Property Language As Languages = 0
         Public Property AvailableTransports As List(Of Integer) = New List(Of Integer)
         Public Property ExRate As ExRates.ExchangeRate

@@ -19,7 +19,7 @@ Namespace Logistics.RoutePlanner
         ''' within one group.
         ''' </summary>
         Public Property RequiredItemList As New SortedList(Of DocType, SortedList(Of Integer, RequiredItem))
-        Private Property iPriority As Priorita = -1
+        Private Property iPriority As Priorita = Priorita._None
 
         Public Property Priority As Integer
             Get

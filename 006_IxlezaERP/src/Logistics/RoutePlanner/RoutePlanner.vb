@@ -57,7 +57,7 @@ Namespace Logistics.RoutePlanner
         'Waypoint type
         '--------------------------------------------------------
 #Region "Waypoint type"
-        Public Property WaypointMode As WaypointDefaultParameterType = -1
+        Public Property WaypointMode As WaypointDefaultParameterType = WaypointDefaultParameterType._NA
 #End Region
 
         '--------------------------------------------------------

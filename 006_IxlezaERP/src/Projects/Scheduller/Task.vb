@@ -36,7 +36,7 @@ Namespace Projects.Scheduller
         ''' <summary>
         ''' -1 stands for no currency chosen.
         ''' </summary>
-        Public Property PaymentCurrency As ElvaLia.Culture.Currencies = -1
+        Public Property PaymentCurrency As ElvaLia.Culture.Currencies = ElvaLia.Culture.Currencies._notset
         Public Property PaymentAccepted As Boolean = False
         Public Property PaymentAcceptedDate As Date = Nothing
         Public Property PaymentAcceptanceDate As Date = Nothing
