@@ -259,11 +259,11 @@ Namespace Logistics.RoutePlanner
                 Else
                     For Each _Recipient As Recipient In RecipientList.Values
                         Dim _Priority As Integer = _Recipient.Priority
-                        Dim _A As Integer? = Priority
+                        Dim _RequestedPriority As Integer? = Priority
                         ' Recipient.Priority and the Priorita argument are compared as integers.
                         ' Only recipients whose priority equals the requested value contribute
                         ' their selected items.
-                        If _Priority = _A Then
+                        If _Priority = _RequestedPriority Then
                             For Each _SortedList As SortedList(Of Integer, RequiredItem) In _Recipient.RequiredItemList.Values
                                 For Each RequiredItem As RequiredItem In _SortedList.Values
                                     If RequiredItem.IsSelected Then Yield RequiredItem
@@ -296,10 +296,10 @@ Namespace Logistics.RoutePlanner
                         For Each _SortedList As SortedList(Of Integer, RequiredItem) In _Recipient.RequiredItemList.Values
                             For Each RequiredItem As RequiredItem In _SortedList.Values
                                 Dim _DocTypeID As Integer = RequiredItem.DocType
-                                Dim _A As Integer? = DocType
+                                Dim _RequestedDocType As Integer? = DocType
                                 ' The filter uses each item's own DocType, not the key of the
                                 ' inner list it is stored under.
-                                If _DocTypeID = _A Then
+                                If _DocTypeID = _RequestedDocType Then
                                     If RequiredItem.IsSelected Then Yield RequiredItem.ID
                                 End If
                             Next

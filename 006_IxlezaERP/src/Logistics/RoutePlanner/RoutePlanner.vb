@@ -390,7 +390,7 @@ Namespace Logistics.RoutePlanner
 
             BGRequiredItemListLoader.RunWorkerAsync()
         End Sub
-        Private Sub BGLoader1_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGRequiredItemListLoader.DoWork
+        Private Sub BGRequiredItemListLoader_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BGRequiredItemListLoader.DoWork
             LoadRequiredItemListInternal()
         End Sub
         Private Sub BGRequiredItemListLoader_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BGRequiredItemListLoader.RunWorkerCompleted
