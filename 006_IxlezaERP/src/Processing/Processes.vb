@@ -133,7 +133,7 @@ Namespace Processing
 
                     ' Any failure is logged and returned as 0, so callers cannot tell "none
                     ' running" from an error.
-                    Return CInt(SQLC_RunnigProcess.ScalarInt32)
+                    Return SQLC_RunnigProcess.ScalarInt32
                 Catch ex As Exception
                     Errors.Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
                     Return 0
@@ -154,7 +154,7 @@ Namespace Processing
                     "WHERE" & vbTab & vbTab & "UserID=" & UserID & " "
 
 
-                    Return CInt(SQLC_RunnigProcess.ScalarInt32)
+                    Return SQLC_RunnigProcess.ScalarInt32
                 Catch ex As Exception
                     Errors.Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
                     Return 0
@@ -182,7 +182,7 @@ Namespace Processing
                     vbTab & vbTab & vbTab & "Date < (SELECT Date FROM _Sysevents_Processes with (nolock) WHERE GUID = '" & Replace(Proc.ProcessGUID, "'", "''") & "') "
 
 
-                    Return CInt(SQLC_RunnigProcess.ScalarInt32)
+                    Return SQLC_RunnigProcess.ScalarInt32
                 Catch ex As Exception
                     Errors.Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
                     Return 0

@@ -79,7 +79,7 @@ Namespace Projects.Scheduller
                     oCMD.CommandText = "UPDATE      PROJECT_Items " &
                                           "SET         IsProject=0, " &
                                           "            Duration_Days= " & 1 & ", " &
-                                          "            Duration_Hours=" & CInt(0) & ", " &
+                                          "            Duration_Hours=" & 0 & ", " &
                                           "            PlanedDate_Start=NULL, " &
                                           "            PlanedDate_Finish=NULL, " &
                                           "            PlanedHours=" & PlanedHours.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " &
