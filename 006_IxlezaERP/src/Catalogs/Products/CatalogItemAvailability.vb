@@ -56,8 +56,7 @@ Namespace Catalogs.Products
         Public ReadOnly Property NearestDeliveryDuration(DecissiveTime As Date) As TimeSpan
             Get
                 If Me.FastestDeliveryTime IsNot Nothing And Me.NearestOrderTreshold.Ticks > 0 Then
-                    Dim lS = New TimeSpan(Me.FastestDeliveryTime.ETA.Ticks - DecissiveTime.Ticks)
-                    Return lS
+                    Return New TimeSpan(Me.FastestDeliveryTime.ETA.Ticks - DecissiveTime.Ticks)
                 End If
 
                 Return New TimeSpan()

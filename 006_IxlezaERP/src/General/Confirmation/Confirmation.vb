@@ -159,9 +159,7 @@ Namespace General.Confirmation
 							WHERE		ID = " & ConnectedID & " 
 						) "
 
-                    Dim ConfirmationID As Integer = SQL.ScalarInt32.ToString.ToInt32(-1)
-
-                    Return ConfirmationID
+                    Return SQL.ScalarInt32.ToString.ToInt32(-1)
                 End Using
             Catch ex As Exception
                 Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
@@ -185,8 +183,7 @@ Namespace General.Confirmation
                     Return confirmation.Save(ConnectedID).ResponseValue
                 Else
                     confirmation = New Confirmation(Type, Status, Date.Now, UserID)
-                    Dim AddResult As Integer = AddConfirmation(confirmation, ConnectedID).ResponseValue
-                    Return AddResult
+                    Return AddConfirmation(confirmation, ConnectedID).ResponseValue
                 End If
             Catch ex As Exception
                 Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod())
