@@ -37,7 +37,7 @@ Namespace Logistics.RoutePlanner
                     Case 3
                         iPriority = Priorita.Low
                     Case Else
-                        iPriority = -1
+                        iPriority = Priorita._None
                 End Select
             End Set
         End Property
