@@ -228,9 +228,9 @@ Namespace SQLClient.Utils
             ' Before escaping, this also strips spaces, dots, commas, hyphens, underscores and
             ' slashes: "AB-12/3" becomes "AB123".
             If ExtractUnsupportedChars Then s = s.Replace(" ", "").Replace(".", "").Replace(",", "").Replace("-", "").Replace("_", "").Replace("/", "")
-            Dim neco As String = s.Replace("'", "''").Replace("[", "").Replace("]", "")
-            If neco.Length > MaxLen And MaxLen > 0 Then neco = TrimUnpairedQuote(neco.Left(MaxLen))
-            Return neco
+            Dim escaped As String = s.Replace("'", "''").Replace("[", "").Replace("]", "")
+            If escaped.Length > MaxLen And MaxLen > 0 Then escaped = TrimUnpairedQuote(escaped.Left(MaxLen))
+            Return escaped
         End Function
 
         ''' <summary>
@@ -239,9 +239,9 @@ Namespace SQLClient.Utils
         Public Shared Function CorrectSQLStringRaw(s As String, MaxLen As Integer) As String
             If s Is Nothing Then Return ""
             If s.Length = 0 Then Return s
-            Dim neco As String = s.Replace("'", "''")
-            If neco.Length > MaxLen And MaxLen > 0 Then neco = TrimUnpairedQuote(neco.Left(MaxLen))
-            Return neco
+            Dim escaped As String = s.Replace("'", "''")
+            If escaped.Length > MaxLen And MaxLen > 0 Then escaped = TrimUnpairedQuote(escaped.Left(MaxLen))
+            Return escaped
         End Function
         Private Shared Function TrimUnpairedQuote(t As String) As String
             Dim n As Integer = t.Length - t.TrimEnd("'"c).Length
@@ -254,9 +254,9 @@ Namespace SQLClient.Utils
         Public Shared Function CorrectSQLStringRawReverse(s As String, MaxLen As Integer) As String
             If s Is Nothing Then Return ""
             If s.Length = 0 Then Return s
-            Dim neco As String = s.Replace("''", "'")
-            If neco.Length > MaxLen And MaxLen > 0 Then neco = neco.Left(MaxLen)
-            Return neco
+            Dim unescaped As String = s.Replace("''", "'")
+            If unescaped.Length > MaxLen And MaxLen > 0 Then unescaped = unescaped.Left(MaxLen)
+            Return unescaped
         End Function
     End Class
     Public Class Types
