@@ -64,9 +64,9 @@ Public NotInheritable Class CountryInfo
     Private Shared ReadOnly Property Info(ID As Countries) As CountryInfoAttribute
         Get
             Dim fi = GetType(Countries).GetField(ID.ToString())
-            Dim dda = CType(fi.GetCustomAttribute(GetType(CountryInfoAttribute)), CountryInfoAttribute)
-            If dda IsNot Nothing Then
-                Return dda
+            Dim infoAttribute = CType(fi.GetCustomAttribute(GetType(CountryInfoAttribute)), CountryInfoAttribute)
+            If infoAttribute IsNot Nothing Then
+                Return infoAttribute
             Else
                 Return New CountryInfoAttribute("", CountryGroups.NotSet, Currencies._unknown, Languages._NA, "")
             End If
