@@ -594,7 +594,7 @@ Namespace Documents
               ' The coefficient extracts VAT from a price with VAT. At rate 21 it is 21 / 121 ≈
               ' 0.1736, so a gross of 121.00 gives VAT 21.00 and a base of 100.00. The base is
               ' always the remainder, so base plus VAT equals gross.
-              Dim VatRateForMazadr As Decimal = VATRateValue / (VATRateValue + 100)
+              Dim VATShareOfGross As Decimal = VATRateValue / (VATRateValue + 100)
 
               Select Case Me.ForeignVATCalculationType
                 Case ForeignVATCalculationTypes.BaseFromForeign
@@ -602,16 +602,16 @@ Namespace Documents
                   'Hodnoty v základní měně se přepočítají z ceny s DPH v cizí měně.
                   If Me.ExRateDivide Then
                     Tmp.PriceWithVAT = Math.Round(PriceWITHVATForeign / Me.ExRate, Me.RoundingDigitsVAT)
-                    Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VatRateForMazadr, Me.RoundingDigitsVAT)
+                    Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VATShareOfGross, Me.RoundingDigitsVAT)
                     Tmp.PriceWithoutVAT = Math.Round(Tmp.PriceWithVAT - Tmp.PriceVAT, Me.RoundingDigitsVAT)
                   Else
                     Tmp.PriceWithVAT = Math.Round(PriceWITHVATForeign * Me.ExRate, Me.RoundingDigitsVAT)
-                    Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VatRateForMazadr, Me.RoundingDigitsVAT)
+                    Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VATShareOfGross, Me.RoundingDigitsVAT)
                     Tmp.PriceWithoutVAT = Math.Round(Tmp.PriceWithVAT - Tmp.PriceVAT, Me.RoundingDigitsVAT)
                   End If
 
                   Tmp.PriceWithVATForeign = Math.Round(PriceWITHVATForeign, Me.RoundingDigitsVAT)
-                  Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VatRateForMazadr, Me.RoundingDigitsVAT)
+                  Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VATShareOfGross, Me.RoundingDigitsVAT)
                   Tmp.PriceWithoutVATForeign = Math.Round(Tmp.PriceWithVATForeign - Tmp.PriceVATForeign, Me.RoundingDigitsVAT)
 
 
@@ -619,19 +619,19 @@ Namespace Documents
 
                   'Prepočíta si cenu s DPH v základnej mene a následne si dopočíta sumu DPH.
                   Tmp.PriceWithVAT = Math.Round(PriceWITHVAT, Me.RoundingDigitsVAT)
-                  Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VatRateForMazadr, Me.RoundingDigitsVAT)
+                  Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VATShareOfGross, Me.RoundingDigitsVAT)
                   Tmp.PriceWithoutVAT = Math.Round(Tmp.PriceWithVAT - Tmp.PriceVAT, Me.RoundingDigitsVAT)
 
                   If Me.ExRateDivide Then
                     Tmp.PriceWithVATForeign = Math.Round(PriceWITHVAT * Me.ExRate, Me.RoundingDigitsVAT)
-                    Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VatRateForMazadr, Me.RoundingDigitsVAT)
+                    Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VATShareOfGross, Me.RoundingDigitsVAT)
                     Tmp.PriceWithoutVATForeign = Math.Round(Tmp.PriceWithVATForeign - Tmp.PriceVATForeign, Me.RoundingDigitsVAT)
                   Else
                     ' Without ExRateDivide a foreign amount is home / ExRate, and with it home ×
                     ' ExRate. This is the reverse of the home conversion. ExRate must not be 0 on
                     ' the dividing side.
                     Tmp.PriceWithVATForeign = Math.Round(PriceWITHVAT / Me.ExRate, Me.RoundingDigitsVAT)
-                    Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VatRateForMazadr, Me.RoundingDigitsVAT)
+                    Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VATShareOfGross, Me.RoundingDigitsVAT)
                     Tmp.PriceWithoutVATForeign = Math.Round(Tmp.PriceWithVATForeign - Tmp.PriceVATForeign, Me.RoundingDigitsVAT)
                   End If
 
@@ -639,13 +639,13 @@ Namespace Documents
                 Case ForeignVATCalculationTypes.AllFromItems
 
                   Tmp.PriceWithVAT = PriceWITHVAT
-                  Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VatRateForMazadr, Me.RoundingDigitsVAT)
+                  Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VATShareOfGross, Me.RoundingDigitsVAT)
                   Tmp.PriceWithoutVAT = Math.Round(Tmp.PriceWithVAT - Tmp.PriceVAT, Me.RoundingDigitsVAT)
 
 
 
                   Tmp.PriceWithVATForeign = Math.Round(PriceWITHVATForeign, Me.RoundingDigitsVAT)
-                  Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VatRateForMazadr, Me.RoundingDigitsVAT)
+                  Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VATShareOfGross, Me.RoundingDigitsVAT)
                   Tmp.PriceWithoutVATForeign = Math.Round(Tmp.PriceWithVATForeign - Tmp.PriceVATForeign, Me.RoundingDigitsVAT)
 
 
@@ -653,11 +653,11 @@ Namespace Documents
 
                   'Výchozí výpočet z ceny s DPH v obou měnách.
                   Tmp.PriceWithVAT = Math.Round(PriceWITHVAT, Me.RoundingDigitsVAT)
-                  Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VatRateForMazadr, Me.RoundingDigitsVAT)
+                  Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VATShareOfGross, Me.RoundingDigitsVAT)
                   Tmp.PriceWithoutVAT = Math.Round(Tmp.PriceWithVAT - Tmp.PriceVAT, Me.RoundingDigitsVAT)
 
                   Tmp.PriceWithVATForeign = Math.Round(PriceWITHVATForeign, Me.RoundingDigitsVAT)
-                  Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VatRateForMazadr, Me.RoundingDigitsVAT)
+                  Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VATShareOfGross, Me.RoundingDigitsVAT)
                   Tmp.PriceWithoutVATForeign = Math.Round(Tmp.PriceWithVATForeign - Tmp.PriceVATForeign, Me.RoundingDigitsVAT)
 
 
@@ -900,7 +900,7 @@ Namespace Documents
           Dim PriceWITHVATForeign As Double = Math.Round(PriceBaseForeign + PriceVATForeign, Me.RoundingDigitsVAT)
 
           'Základ přepočítá z totalu
-          Dim VatRateForMazadr As Decimal = Math.Round(VATRateValue / (VATRateValue + 100), 8)
+          Dim VATShareOfGross As Decimal = Math.Round(VATRateValue / (VATRateValue + 100), 8)
 
           Select Case Me.ForeignVATCalculationType
 
@@ -910,13 +910,13 @@ Namespace Documents
                 Tmp.PriceWithVAT = Math.Round(PriceWITHVATForeign / Me.ExRate, Me.RoundingDigitsVAT)
 
                 'Dopočítá DPH a základ z ceny s DPH
-                Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VatRateForMazadr, Me.RoundingDigitsVAT)
+                Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VATShareOfGross, Me.RoundingDigitsVAT)
                 Tmp.PriceWithoutVAT = Math.Round(Tmp.PriceWithVAT - Tmp.PriceVAT, Me.RoundingDigitsVAT)
               Else
                 Tmp.PriceWithVAT = Math.Round(PriceWITHVATForeign * Me.ExRate, Me.RoundingDigitsVAT)
 
                 'Dopočítá DPH a základ z ceny s DPH
-                Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VatRateForMazadr, Me.RoundingDigitsVAT)
+                Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VATShareOfGross, Me.RoundingDigitsVAT)
                 Tmp.PriceWithoutVAT = Math.Round(Tmp.PriceWithVAT - Tmp.PriceVAT, Me.RoundingDigitsVAT)
               End If
 
@@ -925,7 +925,7 @@ Namespace Documents
               Tmp.PriceWithVATForeign = Math.Round(PriceWITHVATForeign, Me.RoundingDigitsVAT)
 
               'Dopočítá DPH a základ z ceny s DPH
-              Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VatRateForMazadr, Me.RoundingDigitsVAT)
+              Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VATShareOfGross, Me.RoundingDigitsVAT)
               Tmp.PriceWithoutVATForeign = Math.Round(Tmp.PriceWithVATForeign - Tmp.PriceVATForeign, Me.RoundingDigitsVAT)
 
             Case ForeignVATCalculationTypes.ForeignFromBase
@@ -934,20 +934,20 @@ Namespace Documents
               Tmp.PriceWithVAT = Math.Round(PriceWITHVAT, Me.RoundingDigitsVAT)
 
               'Dopočítá DPH a základ z ceny s DPH
-              Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VatRateForMazadr, Me.RoundingDigitsVAT)
+              Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VATShareOfGross, Me.RoundingDigitsVAT)
               Tmp.PriceWithoutVAT = Math.Round(Tmp.PriceWithVAT - Tmp.PriceVAT, Me.RoundingDigitsVAT)
 
               If Me.ExRateDivide Then
                 Tmp.PriceWithVATForeign = Math.Round(PriceWITHVAT * Me.ExRate, Me.RoundingDigitsVAT)
 
                 'Dopočítá DPH a základ z ceny s DPH
-                Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VatRateForMazadr, Me.RoundingDigitsVAT)
+                Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VATShareOfGross, Me.RoundingDigitsVAT)
                 Tmp.PriceWithoutVATForeign = Math.Round(Tmp.PriceWithVATForeign - Tmp.PriceVATForeign, Me.RoundingDigitsVAT)
               Else
                 Tmp.PriceWithVATForeign = Math.Round(PriceWITHVAT / Me.ExRate, Me.RoundingDigitsVAT)
 
                 'Dopočítá DPH a základ z ceny s DPH
-                Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VatRateForMazadr, Me.RoundingDigitsVAT)
+                Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VATShareOfGross, Me.RoundingDigitsVAT)
                 Tmp.PriceWithoutVATForeign = Math.Round(Tmp.PriceWithVATForeign - Tmp.PriceVATForeign, Me.RoundingDigitsVAT)
               End If
 
@@ -956,7 +956,7 @@ Namespace Documents
               Tmp.PriceWithVAT = Math.Round(PriceWITHVAT, Me.RoundingDigitsVAT)
 
               'Dopočítá DPH a základ z ceny s DPH
-              Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VatRateForMazadr, Me.RoundingDigitsVAT)
+              Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VATShareOfGross, Me.RoundingDigitsVAT)
               Tmp.PriceWithoutVAT = Math.Round(Tmp.PriceWithVAT - Tmp.PriceVAT, Me.RoundingDigitsVAT)
 
               'V cizí měně.
@@ -964,19 +964,19 @@ Namespace Documents
               Tmp.PriceWithVATForeign = Math.Round(PriceWITHVATForeign, Me.RoundingDigitsVAT)
 
               'Dopočítá DPH a základ z ceny s DPH
-              Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VatRateForMazadr, Me.RoundingDigitsVAT)
+              Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VATShareOfGross, Me.RoundingDigitsVAT)
               Tmp.PriceWithoutVATForeign = Math.Round(Tmp.PriceWithVATForeign - Tmp.PriceVATForeign, Me.RoundingDigitsVAT)
 
             Case Else
               Tmp.PriceWithVAT = Math.Round(PriceWITHVAT, Me.RoundingDigitsVAT)
 
               'Dopočítá DPH a základ z ceny s DPH
-              Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VatRateForMazadr, Me.RoundingDigitsVAT)
+              Tmp.PriceVAT = Math.Round(Tmp.PriceWithVAT * VATShareOfGross, Me.RoundingDigitsVAT)
               Tmp.PriceWithoutVAT = Math.Round(Tmp.PriceWithVAT - Tmp.PriceVAT, Me.RoundingDigitsVAT)
               Tmp.PriceWithVATForeign = Math.Round(PriceWITHVATForeign, Me.RoundingDigitsVAT)
 
               'Dopočítá DPH a základ z ceny s DPH
-              Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VatRateForMazadr, Me.RoundingDigitsVAT)
+              Tmp.PriceVATForeign = Math.Round(Tmp.PriceWithVATForeign * VATShareOfGross, Me.RoundingDigitsVAT)
               Tmp.PriceWithoutVATForeign = Math.Round(Tmp.PriceWithVATForeign - Tmp.PriceVATForeign, Me.RoundingDigitsVAT)
 
           End Select
