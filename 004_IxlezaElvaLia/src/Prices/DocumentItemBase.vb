@@ -368,17 +368,17 @@ Public MustInherit Class DocumentItemBase
     ''' </summary>
     Private Sub CalculateGENERAL(Value As Double, Type As ValueType)
 
-        Dim logVATRate As Double = 1 + (iVATRate / 100)
+        Dim VATFactor As Double = 1 + (iVATRate / 100)
         ' Totals are always built from the absolute quantity, so a negative quantity still yields
         ' positive amounts. The sign is exposed only through QuantityNegative. Quantity 0 is not
         ' guarded: the total-to-unit branches then divide by zero, which gives Infinity or NaN for
         ' Double rather than an exception.
-        Dim logQuantity As Double = Math.Abs(iQuantity)
+        Dim AbsQuantity As Double = Math.Abs(iQuantity)
 
         Select Case Type
             Case ValueType.UnitPriceRetail
                 iUnitPriceRetail = Math.Round(Value, RoundDigits)
-                iTotalPriceRetail = iUnitPriceRetail * logQuantity
+                iTotalPriceRetail = iUnitPriceRetail * AbsQuantity
 
                 ' HoldCustomerDiscount keeps the percent and moves the customer price. Retail 200
                 ' with 15 % gives customer 200 - 2 * 15 = 170 and discount 30. HoldCustomerPrice
@@ -396,8 +396,8 @@ Public MustInherit Class DocumentItemBase
                         iDiscountPercent = Math.Round((100 / iUnitPriceRetail) * (iUnitPriceRetail - iUnitPriceCustomer), 2)
                 End Select
 
-                iTotalPriceCustomer = iUnitPriceCustomer * logQuantity
-                iTotalDiscountValue = iUnitDiscountValue * logQuantity
+                iTotalPriceCustomer = iUnitPriceCustomer * AbsQuantity
+                iTotalDiscountValue = iUnitDiscountValue * AbsQuantity
 
                 ' IncludeRetailPrice is True only when retail changed. Customer and discount edits
                 ' pass False, so the retail amounts in the other currency keep their stored
@@ -407,7 +407,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.UnitPriceRetailIncVAT
                 iUnitPriceRetailIncVAT = Math.Round(Value, RoundDigits)
-                iTotalPriceRetailIncVAT = iUnitPriceRetailIncVAT * logQuantity
+                iTotalPriceRetailIncVAT = iUnitPriceRetailIncVAT * AbsQuantity
 
                 Select Case RetailPriceBehavior
                     Case RetailPriceBehaviors.HoldCustomerDiscount
@@ -420,8 +420,8 @@ Public MustInherit Class DocumentItemBase
                         iDiscountPercent = Math.Round((100 / iUnitPriceRetailIncVAT) * (iUnitPriceRetailIncVAT - iUnitPriceCustomerIncVAT), 2)
                 End Select
 
-                iTotalPriceCustomerIncVAT = iUnitPriceCustomerIncVAT * logQuantity
-                iTotalDiscountValueIncVAT = iUnitDiscountValueIncVAT * logQuantity
+                iTotalPriceCustomerIncVAT = iUnitPriceCustomerIncVAT * AbsQuantity
+                iTotalDiscountValueIncVAT = iUnitDiscountValueIncVAT * AbsQuantity
 
                 FromBaseToForeign(True, True)
                 VATFromBrutto(True)
@@ -433,7 +433,7 @@ Public MustInherit Class DocumentItemBase
             ' total stays 100.
             Case ValueType.TotalPriceRetail
                 iTotalPriceRetail = Math.Round(Value, RoundDigits)
-                iUnitPriceRetail = Math.Round(iTotalPriceRetail / logQuantity, RoundDigits)
+                iUnitPriceRetail = Math.Round(iTotalPriceRetail / AbsQuantity, RoundDigits)
 
                 Select Case RetailPriceBehavior
                     Case RetailPriceBehaviors.HoldCustomerDiscount
@@ -446,15 +446,15 @@ Public MustInherit Class DocumentItemBase
                         iDiscountPercent = Math.Round((100 / iUnitPriceRetail) * (iUnitPriceRetail - iUnitPriceCustomer), 2)
                 End Select
 
-                iTotalPriceCustomer = iUnitPriceCustomer * logQuantity
-                iTotalDiscountValue = iUnitDiscountValue * logQuantity
+                iTotalPriceCustomer = iUnitPriceCustomer * AbsQuantity
+                iTotalDiscountValue = iUnitDiscountValue * AbsQuantity
 
                 FromBaseToForeign(True, False)
                 VATFromNetto(True)
 
             Case ValueType.TotalPriceRetailIncVAT
                 iTotalPriceRetailIncVAT = Math.Round(Value, RoundDigits)
-                iUnitPriceRetailIncVAT = Math.Round(iTotalPriceRetailIncVAT / logQuantity, RoundDigits)
+                iUnitPriceRetailIncVAT = Math.Round(iTotalPriceRetailIncVAT / AbsQuantity, RoundDigits)
 
                 Select Case RetailPriceBehavior
                     Case RetailPriceBehaviors.HoldCustomerDiscount
@@ -467,8 +467,8 @@ Public MustInherit Class DocumentItemBase
                         iDiscountPercent = Math.Round((100 / iTotalPriceRetailIncVAT) * (iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT), 2)
                 End Select
 
-                iTotalPriceCustomerIncVAT = iUnitPriceCustomerIncVAT * logQuantity
-                iTotalDiscountValueIncVAT = iUnitDiscountValueIncVAT * logQuantity
+                iTotalPriceCustomerIncVAT = iUnitPriceCustomerIncVAT * AbsQuantity
+                iTotalDiscountValueIncVAT = iUnitDiscountValueIncVAT * AbsQuantity
 
                 FromBaseToForeign(True, True)
                 VATFromBrutto(True)
@@ -479,7 +479,7 @@ Public MustInherit Class DocumentItemBase
             ' the unit retail price, so a retail price of 0 gives a division by zero here.
             Case ValueType.UnitPriceCustomer
                 iUnitPriceCustomer = Math.Round(Value, RoundDigits)
-                iTotalPriceCustomer = iUnitPriceCustomer * logQuantity
+                iTotalPriceCustomer = iUnitPriceCustomer * AbsQuantity
                 iUnitDiscountValue = iUnitPriceRetail - iUnitPriceCustomer
                 iTotalDiscountValue = iTotalPriceRetail - iTotalPriceCustomer
                 iDiscountPercent = Math.Round((100 / iUnitPriceRetail) * (iUnitPriceRetail - iUnitPriceCustomer), 2)
@@ -490,7 +490,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.UnitPriceCustomerIncVAT
                 iUnitPriceCustomerIncVAT = Math.Round(Value, RoundDigits)
-                iTotalPriceCustomerIncVAT = iUnitPriceCustomerIncVAT * logQuantity
+                iTotalPriceCustomerIncVAT = iUnitPriceCustomerIncVAT * AbsQuantity
                 iUnitDiscountValueIncVAT = iUnitPriceRetailIncVAT - iUnitPriceCustomerIncVAT
                 iTotalDiscountValueIncVAT = iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT
                 iDiscountPercent = Math.Round((100 / iUnitPriceRetailIncVAT) * (iUnitPriceRetailIncVAT - iUnitPriceCustomerIncVAT), 2)
@@ -504,7 +504,7 @@ Public MustInherit Class DocumentItemBase
             ' comes from totals, not from unit prices.
             Case ValueType.TotalPriceCustomer
                 iTotalPriceCustomer = Math.Round(Value, RoundDigits)
-                iUnitPriceCustomer = Math.Round(iTotalPriceCustomer / logQuantity, RoundDigits)
+                iUnitPriceCustomer = Math.Round(iTotalPriceCustomer / AbsQuantity, RoundDigits)
                 iUnitDiscountValue = iUnitPriceRetail - iUnitPriceCustomer
                 iTotalDiscountValue = iTotalPriceRetail - iTotalPriceCustomer
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetail) * (iTotalPriceRetail - iTotalPriceCustomer), 2)
@@ -514,7 +514,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalPriceCustomerIncVAT
                 iTotalPriceCustomerIncVAT = Math.Round(Value, RoundDigits)
-                iUnitPriceCustomerIncVAT = Math.Round(iTotalPriceCustomerIncVAT / logQuantity, RoundDigits)
+                iUnitPriceCustomerIncVAT = Math.Round(iTotalPriceCustomerIncVAT / AbsQuantity, RoundDigits)
                 iUnitDiscountValueIncVAT = iUnitPriceRetailIncVAT - iUnitPriceCustomerIncVAT
                 iTotalDiscountValueIncVAT = iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailIncVAT) * (iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT), 2)
@@ -528,7 +528,7 @@ Public MustInherit Class DocumentItemBase
             ' discount of 10.00, and retail 20.00 then gives customer 17.50.
             Case ValueType.UnitDiscountValue
                 iUnitDiscountValue = Math.Round(Value, RoundDigits)
-                iTotalDiscountValue = Math.Round(iUnitDiscountValue * logQuantity, RoundDigits)
+                iTotalDiscountValue = Math.Round(iUnitDiscountValue * AbsQuantity, RoundDigits)
                 iTotalPriceCustomer = iTotalPriceRetail - iTotalDiscountValue
                 iUnitPriceCustomer = iUnitPriceRetail - iUnitDiscountValue
                 iDiscountPercent = Math.Round((100 / iUnitPriceRetail) * (iUnitPriceRetail - iUnitPriceCustomer), 2)
@@ -538,7 +538,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.UnitDiscountValueIncVAT
                 iUnitDiscountValueIncVAT = Math.Round(Value, RoundDigits)
-                iTotalDiscountValueIncVAT = Math.Round(iUnitDiscountValueIncVAT * logQuantity, RoundDigits)
+                iTotalDiscountValueIncVAT = Math.Round(iUnitDiscountValueIncVAT * AbsQuantity, RoundDigits)
                 iTotalPriceCustomerIncVAT = iTotalPriceRetailIncVAT - iTotalDiscountValueIncVAT
                 iUnitPriceCustomerIncVAT = iUnitPriceRetailIncVAT - iUnitDiscountValueIncVAT
                 iDiscountPercent = Math.Round((100 / iUnitPriceRetailIncVAT) * (iUnitPriceRetailIncVAT - iUnitPriceCustomerIncVAT), 2)
@@ -548,7 +548,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalDiscountValue
                 iTotalDiscountValue = Math.Round(Value, RoundDigits)
-                iUnitDiscountValue = Math.Round(iTotalDiscountValue / logQuantity, RoundDigits)
+                iUnitDiscountValue = Math.Round(iTotalDiscountValue / AbsQuantity, RoundDigits)
                 iTotalPriceCustomer = iTotalPriceRetail - iTotalDiscountValue
                 iUnitPriceCustomer = iUnitPriceRetail - iUnitDiscountValue
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetail) * (iTotalPriceRetail - iTotalPriceCustomer), 2)
@@ -558,7 +558,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalDiscountValueIncVAT
                 iTotalDiscountValueIncVAT = Math.Round(Value, RoundDigits)
-                iUnitDiscountValueIncVAT = Math.Round(iTotalDiscountValueIncVAT / logQuantity, RoundDigits)
+                iUnitDiscountValueIncVAT = Math.Round(iTotalDiscountValueIncVAT / AbsQuantity, RoundDigits)
                 iTotalPriceCustomerIncVAT = iTotalPriceRetailIncVAT - iTotalDiscountValueIncVAT
                 iUnitPriceCustomerIncVAT = iUnitPriceRetailIncVAT - iUnitDiscountValueIncVAT
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailIncVAT) * (iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT), 2)
@@ -571,7 +571,7 @@ Public MustInherit Class DocumentItemBase
             ' and convert back through FromForeignToBase.
             Case ValueType.UnitPriceRetailForeign
                 iUnitPriceRetailForeign = Math.Round(Value, RoundDigitsForeign)
-                iTotalPriceRetailForeign = iUnitPriceRetailForeign * logQuantity
+                iTotalPriceRetailForeign = iUnitPriceRetailForeign * AbsQuantity
 
                 Select Case RetailPriceBehavior
                     Case RetailPriceBehaviors.HoldCustomerDiscount
@@ -584,15 +584,15 @@ Public MustInherit Class DocumentItemBase
                         iDiscountPercent = Math.Round((100 / iUnitPriceRetailForeign) * (iUnitPriceRetailForeign - iUnitPriceCustomerForeign), 2)
                 End Select
 
-                iTotalPriceCustomerForeign = iUnitPriceCustomerForeign * logQuantity
-                iTotalDiscountValueForeign = iUnitDiscountValueForeign * logQuantity
+                iTotalPriceCustomerForeign = iUnitPriceCustomerForeign * AbsQuantity
+                iTotalDiscountValueForeign = iUnitDiscountValueForeign * AbsQuantity
 
                 FromForeignToBase(True, False)
                 VATFromNetto(True)
 
             Case ValueType.UnitPriceRetailIncVATForeign
                 iUnitPriceRetailIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-                iTotalPriceRetailIncVATForeign = iUnitPriceRetailIncVATForeign * logQuantity
+                iTotalPriceRetailIncVATForeign = iUnitPriceRetailIncVATForeign * AbsQuantity
 
                 Select Case RetailPriceBehavior
                     Case RetailPriceBehaviors.HoldCustomerDiscount
@@ -605,8 +605,8 @@ Public MustInherit Class DocumentItemBase
                         iDiscountPercent = Math.Round((100 / iUnitPriceRetailIncVATForeign) * (iUnitPriceRetailIncVATForeign - iUnitPriceCustomerIncVATForeign), 2)
                 End Select
 
-                iTotalPriceCustomerIncVATForeign = iUnitPriceCustomerIncVATForeign * logQuantity
-                iTotalDiscountValueIncVATForeign = iUnitDiscountValueIncVATForeign * logQuantity
+                iTotalPriceCustomerIncVATForeign = iUnitPriceCustomerIncVATForeign * AbsQuantity
+                iTotalDiscountValueIncVATForeign = iUnitDiscountValueIncVATForeign * AbsQuantity
 
                 FromForeignToBase(True, True)
                 VATFromBrutto(True)
@@ -614,7 +614,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalPriceRetailForeign
                 iTotalPriceRetailForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitPriceRetailForeign = Math.Round(iTotalPriceRetailForeign / logQuantity, RoundDigitsForeign)
+                iUnitPriceRetailForeign = Math.Round(iTotalPriceRetailForeign / AbsQuantity, RoundDigitsForeign)
 
                 Select Case RetailPriceBehavior
                     Case RetailPriceBehaviors.HoldCustomerDiscount
@@ -627,15 +627,15 @@ Public MustInherit Class DocumentItemBase
                         iDiscountPercent = Math.Round((100 / iUnitPriceRetailForeign) * (iUnitPriceRetailForeign - iUnitPriceCustomerForeign), 2)
                 End Select
 
-                iTotalPriceCustomerForeign = iUnitPriceCustomerForeign * logQuantity
-                iTotalDiscountValueForeign = iUnitDiscountValueForeign * logQuantity
+                iTotalPriceCustomerForeign = iUnitPriceCustomerForeign * AbsQuantity
+                iTotalDiscountValueForeign = iUnitDiscountValueForeign * AbsQuantity
 
                 FromForeignToBase(True, False)
                 VATFromNetto(True)
 
             Case ValueType.TotalPriceRetailIncVATForeign
                 iTotalPriceRetailIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitPriceRetailIncVATForeign = Math.Round(iTotalPriceRetailIncVATForeign / logQuantity, RoundDigitsForeign)
+                iUnitPriceRetailIncVATForeign = Math.Round(iTotalPriceRetailIncVATForeign / AbsQuantity, RoundDigitsForeign)
 
                 Select Case RetailPriceBehavior
                     Case RetailPriceBehaviors.HoldCustomerDiscount
@@ -648,8 +648,8 @@ Public MustInherit Class DocumentItemBase
                         iDiscountPercent = Math.Round((100 / iTotalPriceRetailIncVATForeign) * (iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign), 2)
                 End Select
 
-                iTotalPriceCustomerIncVATForeign = iUnitPriceCustomerIncVATForeign * logQuantity
-                iTotalDiscountValueIncVATForeign = iUnitDiscountValueIncVATForeign * logQuantity
+                iTotalPriceCustomerIncVATForeign = iUnitPriceCustomerIncVATForeign * AbsQuantity
+                iTotalDiscountValueIncVATForeign = iUnitDiscountValueIncVATForeign * AbsQuantity
 
                 FromForeignToBase(True, True)
                 VATFromBrutto(True)
@@ -657,7 +657,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.UnitPriceCustomerForeign
                 iUnitPriceCustomerForeign = Math.Round(Value, RoundDigitsForeign)
-                iTotalPriceCustomerForeign = iUnitPriceCustomerForeign * logQuantity
+                iTotalPriceCustomerForeign = iUnitPriceCustomerForeign * AbsQuantity
                 iUnitDiscountValueForeign = iUnitPriceRetailForeign - iUnitPriceCustomerForeign
                 iTotalDiscountValueForeign = iTotalPriceRetailForeign - iTotalPriceCustomerForeign
                 iDiscountPercent = Math.Round((100 / iUnitPriceRetailForeign) * (iUnitPriceRetailForeign - iUnitPriceCustomerForeign), 2)
@@ -667,7 +667,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.UnitPriceCustomerIncVATForeign
                 iUnitPriceCustomerIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-                iTotalPriceCustomerIncVATForeign = iUnitPriceCustomerIncVATForeign * logQuantity
+                iTotalPriceCustomerIncVATForeign = iUnitPriceCustomerIncVATForeign * AbsQuantity
                 iUnitDiscountValueIncVATForeign = iUnitPriceRetailIncVATForeign - iUnitPriceCustomerIncVATForeign
                 iTotalDiscountValueIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign
                 iDiscountPercent = Math.Round((100 / iUnitPriceRetailIncVATForeign) * (iUnitPriceRetailIncVATForeign - iUnitPriceCustomerIncVATForeign), 2)
@@ -678,7 +678,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalPriceCustomerForeign
                 iTotalPriceCustomerForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitPriceCustomerForeign = Math.Round(iTotalPriceCustomerForeign / logQuantity, RoundDigitsForeign)
+                iUnitPriceCustomerForeign = Math.Round(iTotalPriceCustomerForeign / AbsQuantity, RoundDigitsForeign)
                 iUnitDiscountValueForeign = iUnitPriceRetailForeign - iUnitPriceCustomerForeign
                 iTotalDiscountValueForeign = iTotalPriceRetailForeign - iTotalPriceCustomerForeign
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailForeign) * (iTotalPriceRetailForeign - iTotalPriceCustomerForeign), 2)
@@ -688,7 +688,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalPriceCustomerIncVATForeign
                 iTotalPriceCustomerIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitPriceCustomerIncVATForeign = Math.Round(iTotalPriceCustomerIncVATForeign / logQuantity, RoundDigitsForeign)
+                iUnitPriceCustomerIncVATForeign = Math.Round(iTotalPriceCustomerIncVATForeign / AbsQuantity, RoundDigitsForeign)
                 iUnitDiscountValueIncVATForeign = iUnitPriceRetailIncVATForeign - iUnitPriceCustomerIncVATForeign
                 iTotalDiscountValueIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailIncVATForeign) * (iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign), 2)
@@ -699,7 +699,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.UnitDiscountValueForeign
                 iUnitDiscountValueForeign = Math.Round(Value, RoundDigitsForeign)
-                iTotalDiscountValueForeign = Math.Round(iUnitDiscountValueForeign * logQuantity, RoundDigitsForeign)
+                iTotalDiscountValueForeign = Math.Round(iUnitDiscountValueForeign * AbsQuantity, RoundDigitsForeign)
                 iTotalPriceCustomerForeign = iTotalPriceRetailForeign - iTotalDiscountValueForeign
                 iUnitPriceCustomerForeign = iUnitPriceRetailForeign - iUnitDiscountValueForeign
                 iDiscountPercent = Math.Round((100 / iUnitPriceRetailForeign) * (iUnitPriceRetailForeign - iUnitPriceCustomerForeign), 2)
@@ -709,7 +709,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.UnitDiscountValueIncVATForeign
                 iUnitDiscountValueIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-                iTotalDiscountValueIncVATForeign = Math.Round(iUnitDiscountValueIncVATForeign * logQuantity, RoundDigitsForeign)
+                iTotalDiscountValueIncVATForeign = Math.Round(iUnitDiscountValueIncVATForeign * AbsQuantity, RoundDigitsForeign)
                 iTotalPriceCustomerIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalDiscountValueIncVATForeign
                 iUnitPriceCustomerIncVATForeign = iUnitPriceRetailIncVATForeign - iUnitDiscountValueIncVATForeign
                 iDiscountPercent = Math.Round((100 / iUnitPriceRetailIncVATForeign) * (iUnitPriceRetailIncVATForeign - iUnitPriceCustomerIncVATForeign), 2)
@@ -721,7 +721,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalDiscountValueForeign
                 iTotalDiscountValueForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitDiscountValueForeign = Math.Round(iTotalDiscountValueForeign / logQuantity, RoundDigitsForeign)
+                iUnitDiscountValueForeign = Math.Round(iTotalDiscountValueForeign / AbsQuantity, RoundDigitsForeign)
                 iTotalPriceCustomerForeign = iTotalPriceRetailForeign - iTotalDiscountValueForeign
                 iUnitPriceCustomerForeign = iUnitPriceRetailForeign - iUnitDiscountValueForeign
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailForeign) * (iTotalPriceRetailForeign - iTotalPriceCustomerForeign), 2)
@@ -731,7 +731,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalDiscountValueIncVATForeign
                 iTotalDiscountValueIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitDiscountValueIncVATForeign = Math.Round(iTotalDiscountValueIncVATForeign / logQuantity, RoundDigitsForeign)
+                iUnitDiscountValueIncVATForeign = Math.Round(iTotalDiscountValueIncVATForeign / AbsQuantity, RoundDigitsForeign)
                 iTotalPriceCustomerIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalDiscountValueIncVATForeign
                 iUnitPriceCustomerIncVATForeign = iUnitPriceRetailIncVATForeign - iUnitDiscountValueIncVATForeign
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailIncVATForeign) * (iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign), 2)
@@ -748,7 +748,7 @@ Public MustInherit Class DocumentItemBase
                 Select Case LastChangedValueColumn
                     Case ValueColumns.BaseCurrency, ValueColumns._other
                         iUnitPriceCustomer = Math.Round(iUnitPriceRetail - ((iUnitPriceRetail / 100) * iDiscountPercent), RoundDigits)
-                        iTotalPriceCustomer = Math.Round(iUnitPriceCustomer * logQuantity, RoundDigits)
+                        iTotalPriceCustomer = Math.Round(iUnitPriceCustomer * AbsQuantity, RoundDigits)
                         iUnitDiscountValue = iUnitPriceRetail - iUnitPriceCustomer
                         iTotalDiscountValue = iTotalPriceRetail - iTotalPriceCustomer
 
@@ -757,7 +757,7 @@ Public MustInherit Class DocumentItemBase
 
                     Case ValueColumns.BaseCurrencyIncVAT
                         iUnitPriceCustomerIncVAT = Math.Round(iUnitPriceRetailIncVAT - ((iUnitPriceRetailIncVAT / 100) * iDiscountPercent), RoundDigits)
-                        iTotalPriceCustomerIncVAT = Math.Round(iUnitPriceCustomerIncVAT * logQuantity, RoundDigits)
+                        iTotalPriceCustomerIncVAT = Math.Round(iUnitPriceCustomerIncVAT * AbsQuantity, RoundDigits)
                         iUnitDiscountValueIncVAT = iUnitPriceRetailIncVAT - iUnitPriceCustomerIncVAT
                         iTotalDiscountValueIncVAT = iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT
 
@@ -766,7 +766,7 @@ Public MustInherit Class DocumentItemBase
 
                     Case ValueColumns.ForeignCurrency
                         iUnitPriceCustomerForeign = Math.Round(iUnitPriceRetailForeign - ((iUnitPriceRetailForeign / 100) * iDiscountPercent), RoundDigitsForeign)
-                        iTotalPriceCustomerForeign = Math.Round(iUnitPriceCustomerForeign * logQuantity, RoundDigitsForeign)
+                        iTotalPriceCustomerForeign = Math.Round(iUnitPriceCustomerForeign * AbsQuantity, RoundDigitsForeign)
                         iUnitDiscountValueForeign = iUnitPriceRetailForeign - iUnitPriceCustomerForeign
                         iTotalDiscountValueForeign = iTotalPriceRetailForeign - iTotalPriceCustomerForeign
 
@@ -775,7 +775,7 @@ Public MustInherit Class DocumentItemBase
 
                     Case ValueColumns.ForeignCurrencyIncVAT
                         iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceRetailIncVATForeign - ((iUnitPriceRetailIncVATForeign / 100) * iDiscountPercent), RoundDigitsForeign)
-                        iTotalPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerIncVATForeign * logQuantity, RoundDigitsForeign)
+                        iTotalPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerIncVATForeign * AbsQuantity, RoundDigitsForeign)
                         iUnitDiscountValueIncVATForeign = iUnitPriceRetailIncVATForeign - iUnitPriceCustomerIncVATForeign
                         iTotalDiscountValueIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign
 
@@ -790,32 +790,32 @@ Public MustInherit Class DocumentItemBase
             Case ValueType.Quantity
                 Select Case LastChangedValueColumn
                     Case ValueColumns.BaseCurrency, ValueColumns._other
-                        iTotalPriceRetail = Math.Round(iUnitPriceRetail * logQuantity, RoundDigits)
-                        iTotalPriceCustomer = Math.Round(iUnitPriceCustomer * logQuantity, RoundDigits)
+                        iTotalPriceRetail = Math.Round(iUnitPriceRetail * AbsQuantity, RoundDigits)
+                        iTotalPriceCustomer = Math.Round(iUnitPriceCustomer * AbsQuantity, RoundDigits)
                         iTotalDiscountValue = iTotalPriceRetail - iTotalPriceCustomer
 
                         FromBaseToForeign(True, False)
                         VATFromNetto(True)
 
                     Case ValueColumns.BaseCurrencyIncVAT
-                        iTotalPriceRetailIncVAT = Math.Round(iUnitPriceRetailIncVAT * logQuantity, RoundDigits)
-                        iTotalPriceCustomerIncVAT = Math.Round(iUnitPriceCustomerIncVAT * logQuantity, RoundDigits)
+                        iTotalPriceRetailIncVAT = Math.Round(iUnitPriceRetailIncVAT * AbsQuantity, RoundDigits)
+                        iTotalPriceCustomerIncVAT = Math.Round(iUnitPriceCustomerIncVAT * AbsQuantity, RoundDigits)
                         iTotalDiscountValueIncVAT = iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT
 
                         FromBaseToForeign(True, True)
                         VATFromBrutto(True)
 
                     Case ValueColumns.ForeignCurrency
-                        iTotalPriceRetailForeign = Math.Round(iUnitPriceRetailForeign * logQuantity, RoundDigitsForeign)
-                        iTotalPriceCustomerForeign = Math.Round(iUnitPriceCustomerForeign * logQuantity, RoundDigitsForeign)
+                        iTotalPriceRetailForeign = Math.Round(iUnitPriceRetailForeign * AbsQuantity, RoundDigitsForeign)
+                        iTotalPriceCustomerForeign = Math.Round(iUnitPriceCustomerForeign * AbsQuantity, RoundDigitsForeign)
                         iTotalDiscountValueForeign = iTotalPriceRetailForeign - iTotalPriceCustomerForeign
 
                         FromForeignToBase(True, False)
                         VATFromNetto(True)
 
                     Case ValueColumns.ForeignCurrencyIncVAT
-                        iTotalPriceRetailIncVATForeign = Math.Round(iUnitPriceRetailIncVATForeign * logQuantity, RoundDigitsForeign)
-                        iTotalPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerIncVATForeign * logQuantity, RoundDigitsForeign)
+                        iTotalPriceRetailIncVATForeign = Math.Round(iUnitPriceRetailIncVATForeign * AbsQuantity, RoundDigitsForeign)
+                        iTotalPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerIncVATForeign * AbsQuantity, RoundDigitsForeign)
                         iTotalDiscountValueIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign
 
                         FromForeignToBase(True, True)
@@ -994,29 +994,29 @@ Public MustInherit Class DocumentItemBase
     ''' </summary>
     Protected Sub VATFromNetto(IncludeRetailPrice As Boolean)
 
-        Dim logVATRate As Double = 1 + (iVATRate / 100)
+        Dim VATFactor As Double = 1 + (iVATRate / 100)
 
         If IncludeRetailPrice Then
-            iTotalPriceRetailIncVAT = Math.Round(iTotalPriceRetail * logVATRate, RoundDigits)
-            iUnitPriceRetailIncVAT = Math.Round(iUnitPriceRetail * logVATRate, RoundDigits)
+            iTotalPriceRetailIncVAT = Math.Round(iTotalPriceRetail * VATFactor, RoundDigits)
+            iUnitPriceRetailIncVAT = Math.Round(iUnitPriceRetail * VATFactor, RoundDigits)
         End If
 
-        iUnitDiscountValueIncVAT = Math.Round(iUnitDiscountValue * logVATRate, RoundDigits)
-        iTotalDiscountValueIncVAT = Math.Round(iTotalDiscountValue * logVATRate, RoundDigits)
+        iUnitDiscountValueIncVAT = Math.Round(iUnitDiscountValue * VATFactor, RoundDigits)
+        iTotalDiscountValueIncVAT = Math.Round(iTotalDiscountValue * VATFactor, RoundDigits)
 
-        iUnitPriceCustomerIncVAT = Math.Round(iUnitPriceCustomer * logVATRate, RoundDigits)
-        iTotalPriceCustomerIncVAT = Math.Round(iTotalPriceCustomer * logVATRate, RoundDigits)
+        iUnitPriceCustomerIncVAT = Math.Round(iUnitPriceCustomer * VATFactor, RoundDigits)
+        iTotalPriceCustomerIncVAT = Math.Round(iTotalPriceCustomer * VATFactor, RoundDigits)
 
         If IncludeRetailPrice Then
-            iTotalPriceRetailIncVATForeign = Math.Round(iTotalPriceRetailForeign * logVATRate, RoundDigitsForeign)
-            iUnitPriceRetailIncVATForeign = Math.Round(iUnitPriceRetailForeign * logVATRate, RoundDigitsForeign)
+            iTotalPriceRetailIncVATForeign = Math.Round(iTotalPriceRetailForeign * VATFactor, RoundDigitsForeign)
+            iUnitPriceRetailIncVATForeign = Math.Round(iUnitPriceRetailForeign * VATFactor, RoundDigitsForeign)
         End If
 
-        iUnitDiscountValueIncVATForeign = Math.Round(iUnitDiscountValueForeign * logVATRate, RoundDigitsForeign)
-        iTotalDiscountValueIncVATForeign = Math.Round(iTotalDiscountValueForeign * logVATRate, RoundDigitsForeign)
+        iUnitDiscountValueIncVATForeign = Math.Round(iUnitDiscountValueForeign * VATFactor, RoundDigitsForeign)
+        iTotalDiscountValueIncVATForeign = Math.Round(iTotalDiscountValueForeign * VATFactor, RoundDigitsForeign)
 
-        iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerForeign * logVATRate, RoundDigitsForeign)
-        iTotalPriceCustomerIncVATForeign = Math.Round(iTotalPriceCustomerForeign * logVATRate, RoundDigitsForeign)
+        iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceCustomerForeign * VATFactor, RoundDigitsForeign)
+        iTotalPriceCustomerIncVATForeign = Math.Round(iTotalPriceCustomerForeign * VATFactor, RoundDigitsForeign)
 
     End Sub
 
@@ -1025,29 +1025,29 @@ Public MustInherit Class DocumentItemBase
     ''' amounts are rewritten only when IncludeRetailPrice is True.
     ''' </summary>
     Private Sub VATFromBrutto(IncludeRetailPrice As Boolean)
-        Dim logVATRate As Double = 1 + (iVATRate / 100)
+        Dim VATFactor As Double = 1 + (iVATRate / 100)
 
         If IncludeRetailPrice Then
-            iTotalPriceRetail = Math.Round(iTotalPriceRetailIncVAT / logVATRate, RoundDigits)
-            iUnitPriceRetail = Math.Round(iUnitPriceRetailIncVAT / logVATRate, RoundDigits)
+            iTotalPriceRetail = Math.Round(iTotalPriceRetailIncVAT / VATFactor, RoundDigits)
+            iUnitPriceRetail = Math.Round(iUnitPriceRetailIncVAT / VATFactor, RoundDigits)
         End If
 
-        iUnitDiscountValue = Math.Round(iUnitDiscountValueIncVAT / logVATRate, RoundDigits)
-        iTotalDiscountValue = Math.Round(iTotalDiscountValueIncVAT / logVATRate, RoundDigits)
+        iUnitDiscountValue = Math.Round(iUnitDiscountValueIncVAT / VATFactor, RoundDigits)
+        iTotalDiscountValue = Math.Round(iTotalDiscountValueIncVAT / VATFactor, RoundDigits)
 
-        iUnitPriceCustomer = Math.Round(iUnitPriceCustomerIncVAT / logVATRate, RoundDigits)
-        iTotalPriceCustomer = Math.Round(iTotalPriceCustomerIncVAT / logVATRate, RoundDigits)
+        iUnitPriceCustomer = Math.Round(iUnitPriceCustomerIncVAT / VATFactor, RoundDigits)
+        iTotalPriceCustomer = Math.Round(iTotalPriceCustomerIncVAT / VATFactor, RoundDigits)
 
         If IncludeRetailPrice Then
-            iTotalPriceRetailForeign = Math.Round(iTotalPriceRetailIncVATForeign / logVATRate, RoundDigitsForeign)
-            iUnitPriceRetailForeign = Math.Round(iUnitPriceRetailIncVATForeign / logVATRate, RoundDigitsForeign)
+            iTotalPriceRetailForeign = Math.Round(iTotalPriceRetailIncVATForeign / VATFactor, RoundDigitsForeign)
+            iUnitPriceRetailForeign = Math.Round(iUnitPriceRetailIncVATForeign / VATFactor, RoundDigitsForeign)
         End If
 
-        iUnitDiscountValueForeign = Math.Round(iUnitDiscountValueIncVATForeign / logVATRate, RoundDigitsForeign)
-        iTotalDiscountValueForeign = Math.Round(iTotalDiscountValueIncVATForeign / logVATRate, RoundDigitsForeign)
+        iUnitDiscountValueForeign = Math.Round(iUnitDiscountValueIncVATForeign / VATFactor, RoundDigitsForeign)
+        iTotalDiscountValueForeign = Math.Round(iTotalDiscountValueIncVATForeign / VATFactor, RoundDigitsForeign)
 
-        iUnitPriceCustomerForeign = Math.Round(iUnitPriceCustomerIncVATForeign / logVATRate, RoundDigitsForeign)
-        iTotalPriceCustomerForeign = Math.Round(iTotalPriceCustomerIncVATForeign / logVATRate, RoundDigitsForeign)
+        iUnitPriceCustomerForeign = Math.Round(iUnitPriceCustomerIncVATForeign / VATFactor, RoundDigitsForeign)
+        iTotalPriceCustomerForeign = Math.Round(iTotalPriceCustomerIncVATForeign / VATFactor, RoundDigitsForeign)
 
     End Sub
 
