@@ -84,14 +84,14 @@ Public Module TypeExtensions
         Dim ret As Object = 0
         ' Spaces, dots and commas are removed before parsing, so "1 234,50" is tested as
         ' "123450". The result says only whether the text is numeric, not what value it has.
-        Dim url As String = Value.Replace(" ", "").Replace(".", "").Replace(",", "")
+        Dim numberText As String = Value.Replace(" ", "").Replace(".", "").Replace(",", "")
         ' Hex parsing is tried first, so text made only of digits and the letters A–F, such as
         ' "BEEF", also returns True.
-        If Integer.TryParse(url, Globalization.NumberStyles.HexNumber, Nothing, ret) Then Return True
-        If Long.TryParse(url, ret) Then Return True
-        If Integer.TryParse(url, ret) Then Return True
-        If Decimal.TryParse(url, ret) Then Return True
-        If Double.TryParse(url, ret) Then Return True
+        If Integer.TryParse(numberText, Globalization.NumberStyles.HexNumber, Nothing, ret) Then Return True
+        If Long.TryParse(numberText, ret) Then Return True
+        If Integer.TryParse(numberText, ret) Then Return True
+        If Decimal.TryParse(numberText, ret) Then Return True
+        If Double.TryParse(numberText, ret) Then Return True
         Return False
     End Function
 
@@ -325,13 +325,13 @@ Public Module TypeExtensions
         ' Blank or whitespace-only text returns 0 without parsing.
         If If(value, "").Trim.Length = 0 Then Return 0
 
-        Dim braw As Double = 0
+        Dim parsed As Double = 0
         value = FixDoubleString(value)
 
-        If Double.TryParse(value, braw) Then
+        If Double.TryParse(value, parsed) Then
             ' Non-finite results come back as 0, so callers never receive NaN or infinity.
-            If Double.IsNaN(braw) Or braw = Double.PositiveInfinity Or braw = Double.NegativeInfinity Then Return 0
-            Return braw
+            If Double.IsNaN(parsed) Or parsed = Double.PositiveInfinity Or parsed = Double.NegativeInfinity Then Return 0
+            Return parsed
         Else
             Return 0
         End If
@@ -345,11 +345,11 @@ Public Module TypeExtensions
         If value Is DBNull.Value Then Return DefaultValue
         If If(value, "").Trim.Length = 0 Then Return DefaultValue
 
-        Dim braw As Double = 0
+        Dim parsed As Double = 0
         value = FixDoubleString(value)
-        If Double.TryParse(value, braw) Then
-            If Double.IsNaN(braw) Or braw = Double.PositiveInfinity Or braw = Double.NegativeInfinity Then Return 0
-            Return braw
+        If Double.TryParse(value, parsed) Then
+            If Double.IsNaN(parsed) Or parsed = Double.PositiveInfinity Or parsed = Double.NegativeInfinity Then Return 0
+            Return parsed
         Else
             Return DefaultValue
         End If
@@ -385,19 +385,19 @@ Public Module TypeExtensions
         Try
             Dim ret As String = ""
             If SourceString.Trim = "" Then Return ""
-            Dim Total As Integer
-            For Total = 0 To SourceString.Length - 1
-                Dim braw As Double = 0
+            Dim Position As Integer
+            For Position = 0 To SourceString.Length - 1
+                Dim parsed As Double = 0
                 ' Digits, '.' and ',' are kept as they are. With CharToAscii each other
                 ' character is replaced by its ASCII code in decimal, so "A1" → "651", and a
                 ' non-ASCII character becomes 63, the code of '?'.
-                If Double.TryParse(SourceString.Substring(Total, 1), braw) Or SourceString.Substring(Total, 1) = "." Or SourceString.Substring(Total, 1) = "," Then
-                    ret &= SourceString.Substring(Total, 1)
+                If Double.TryParse(SourceString.Substring(Position, 1), parsed) Or SourceString.Substring(Position, 1) = "." Or SourceString.Substring(Position, 1) = "," Then
+                    ret &= SourceString.Substring(Position, 1)
                 Else
                     Try
                         If CharToAscii Then
                             Dim asciiEncoding As Encoding = Encoding.ASCII
-                            Dim asciiBytes() As Byte = asciiEncoding.GetBytes(SourceString.Substring(Total, 1))
+                            Dim asciiBytes() As Byte = asciiEncoding.GetBytes(SourceString.Substring(Position, 1))
                             ret &= asciiBytes(0)
                         End If
                     Catch
@@ -728,7 +728,7 @@ Public Module TypeExtensions
         GetControlChar = ""
         Select Case Type
             Case ControlCharType.Modulo36
-                Dim StringLength As Integer, Modula As Integer
+                Dim Position As Integer, Modula As Integer
                 Dim Sum As Integer
                 Dim RetValue As String
                 ' Sum starts at the modulus. For each character it adds the digit, takes 36
@@ -736,10 +736,10 @@ Public Module TypeExtensions
                 ' ×2 → 2; 2 + 2 → 4, ×2 → 8; 37 − 8 = 29 → "T".
                 Modula = 36
                 Sum = Modula
-                For StringLength = 1 To InputString.Length
+                For Position = 1 To InputString.Length
                     ' Each character is read through ToInt32, so letters and any other
                     ' non-digit count as 0.
-                    Sum = Sum + ToInt32(InputString.Substring(StringLength - 1, 1))
+                    Sum = Sum + ToInt32(InputString.Substring(Position - 1, 1))
                     If Sum > Modula Then Sum = Sum - Modula
                     Sum = Sum * 2
                     If Sum > Modula Then Sum = Sum - Modula - 1
