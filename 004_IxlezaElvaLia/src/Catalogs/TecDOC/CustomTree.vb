@@ -93,14 +93,14 @@ Namespace Catalogs.TecDOC
         ''' </summary>
         ReadOnly Property Hidden As Boolean
             Get
-                Dim nHidden = False
+                Dim nFound = False
                 For Each nID As Integer In iTecDocIDs
                     If Owner.TecDocIDs.Contains(nID) Then
-                        nHidden = True
+                        nFound = True
                         Exit For
                     End If
                 Next
-                If nHidden Then Return False
+                If nFound Then Return False
                 Return True
             End Get
         End Property
@@ -174,14 +174,14 @@ Namespace Catalogs.TecDOC
         ''' </summary>
         ReadOnly Property Hidden As Boolean
             Get
-                Dim nHidden = False
+                Dim nFound = False
                 For Each nID As Integer In iTecDocIDs
                     If Owner.TecDocIDs.Contains(nID) Then
-                        nHidden = True
+                        nFound = True
                         Exit For
                     End If
                 Next
-                If nHidden Then Return False
+                If nFound Then Return False
                 Return True
             End Get
         End Property
