@@ -281,13 +281,13 @@ Namespace General
         Public ReadOnly Property ActionAverage As TimeSpan
             Get
                 If Me.Count > 0 Then
-                    Dim cnt As Long = 0
+                    Dim totalTicks As Long = 0
                     For Each t In Me.Values
-                        cnt += t.Duration.Ticks
+                        totalTicks += t.Duration.Ticks
                     Next
                     ' The mean is taken in ticks, e.g. 2 s and 4 s give 3 s. When empty it returns
                     ' a zero TimeSpan.
-                    Return New TimeSpan(CLng(cnt / Me.Count))
+                    Return New TimeSpan(CLng(totalTicks / Me.Count))
                 Else
                     Return Nothing
                 End If
