@@ -418,16 +418,16 @@ Namespace Catalogs
 
                 Dim Caratteristica As Catalogs.CriteriaFilterArticle = Nothing
 
-                For Each pcount In Articolo.NxSplit("|")
+                For Each part In Articolo.NxSplit("|")
 
                     If Caratteristica Is Nothing Then
                         ' This overload does not hide unlisted criteria first, so it adds to the
                         ' current selection.
-                        Caratteristica = Items.Find(Function(x) x.Key = pcount)
+                        Caratteristica = Items.Find(Function(x) x.Key = part)
                         If Caratteristica Is Nothing Then Exit For
                         Caratteristica.Visible = True
                     Else
-                        Dim attributi As List(Of String) = pcount.NxSplit(";").ToList
+                        Dim attributi As List(Of String) = part.NxSplit(";").ToList
                         Dim Attributo = Caratteristica.CriteriaAttributes.FirstOrDefault(Function(x) x.Key = attributi(0))
                         If Attributo.Value Is Nothing Then Continue For
                         ' An attribute listed with no values is still marked Filtered.
