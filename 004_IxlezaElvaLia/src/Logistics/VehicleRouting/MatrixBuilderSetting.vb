@@ -25,7 +25,7 @@ Public Class MatrixBuilderSetting
     ''' Every member is a value type, so the copy shares no state with this instance.
     ''' </summary>
     Public Function CopySetting() As MatrixBuilderSetting
-        Dim setting = New MatrixBuilderSetting() With {
+        Return New MatrixBuilderSetting() With {
             .SourceService = Me.SourceService,
             .DepartureTime = Me.DepartureTime,
             .CalcType = Me.CalcType,
@@ -34,7 +34,6 @@ Public Class MatrixBuilderSetting
             .AvoidTypeHighways = Me.AvoidTypeHighways,
             .AvoidTypeFerries = Me.AvoidTypeFerries
         }
-        Return setting
     End Function
 End Class
 End Namespace

@@ -16,12 +16,11 @@ Public Class ProblemSetting
     ''' TimeWindows list.
     ''' </summary>
     Public Function CopySetting() As ProblemSetting
-        Dim setting As ProblemSetting = New ProblemSetting() With {
+        Return New ProblemSetting() With {
             .MatrixBuilderSetting = Me.MatrixBuilderSetting.CopySetting(),
             .SolverSetting = Me.SolverSetting.CopySetting(),
             .TargetOffset = Me.TargetOffset
         }
-        Return setting
     End Function
 End Class
 End Namespace

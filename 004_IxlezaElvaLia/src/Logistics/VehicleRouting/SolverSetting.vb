@@ -26,7 +26,7 @@ Public Class SolverSetting
     ''' The TimeWindows list is shared rather than copied, so a change to it shows in both settings.
     ''' </summary>
     Public Function CopySetting() As SolverSetting
-        Dim setting = New SolverSetting() With {
+        Return New SolverSetting() With {
             .NumberOfVehicles = Me.NumberOfVehicles,
             .StartIndex = Me.StartIndex,
             .EndIndex = Me.EndIndex,
@@ -36,7 +36,6 @@ Public Class SolverSetting
             .TimeWindows = Me.TimeWindows,
             .HeuristicMethod = Me.HeuristicMethod
         }
-        Return setting
     End Function
 End Class
 End Namespace
