@@ -6,15 +6,13 @@ Public MustInherit Class ResourceBase(Of T, UI, TCreateParams, TCreateResult, TL
     Inherits UIBase(Of UI)
 
     Public Shared Function Load(ID As Integer, p As TLoadParams) As T
-        Dim x As Object = Activator.CreateInstance(GetType(T))
-        Return CType(x, ResourceBase(Of T, UI, TCreateParams, TCreateResult, TLoadParams)).LoadInternal(ID, p)
+        Return CType(Activator.CreateInstance(GetType(T)), ResourceBase(Of T, UI, TCreateParams, TCreateResult, TLoadParams)).LoadInternal(ID, p)
     End Function
 
     Protected MustOverride Function LoadInternal(ID As Integer, p As TLoadParams) As T
 
     Public Shared Function Create(p As TCreateParams) As TCreateResult
-        Dim x As Object = Activator.CreateInstance(GetType(T))
-        Return CType(x, ResourceBase(Of T, UI, TCreateParams, TCreateResult, TLoadParams)).CreateInternal(p)
+        Return CType(Activator.CreateInstance(GetType(T)), ResourceBase(Of T, UI, TCreateParams, TCreateResult, TLoadParams)).CreateInternal(p)
     End Function
 
     Protected MustOverride Function CreateInternal(p As TCreateParams) As TCreateResult

@@ -265,9 +265,7 @@ Public Class Engine
         keyWords = keyWords.Replace("""", Chr(32))
 
 
-        Dim parts As Array = keyWords.NxSplit(Chr(32))
-
-        Return parts
+        Return keyWords.NxSplit(Chr(32))
 
 
     End Function

@@ -44,8 +44,7 @@ Namespace Catalogs
         ''' Visible set to True.
         ''' </summary>
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Dim CriteriaAttribute As New CriteriaFilterArticle(Name)
-            Return CriteriaAttribute
+            Return New CriteriaFilterArticle(Name)
         End Function
 
 #Region "Criteria Article"

@@ -16,8 +16,7 @@ Public MustInherit Class CountryList
         Public Sub New()
             MyBase.New()
             For Each v As Countries In [Enum].GetValues(GetType(Countries))
-                Dim s As New CountryInfo(v)
-                Add(v, s)
+                Add(v, New CountryInfo(v))
             Next
         End Sub
     End Class

@@ -236,8 +236,7 @@ Namespace SQLClient
 
         Public Function ExecByte() As Byte()
             ' A NULL or empty result comes back as DBNull.Value, which cannot be cast to Byte().
-            Dim b As Byte() = DirectCast(ExecuteScalar(3), Byte())
-            Return b
+            Return DirectCast(ExecuteScalar(3), Byte())
         End Function
         Public Function ScalarDate() As Date
             Return ScalarDate(Nothing)

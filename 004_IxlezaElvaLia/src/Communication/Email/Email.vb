@@ -220,8 +220,7 @@ Public MustInherit Class Email
             ' "." does not match line breaks, so the open and close tags must be on one line.
             ' "<b>x</b>" matches, "<br>" alone does not, and a null argument throws, which lands
             ' in Catch as False.
-            Dim MyRegex = New Regex("<\s*([^ >]+)[^>]*>.*?<\s*/\s*\1\s*>")
-            Return MyRegex.IsMatch(Data)
+            Return New Regex("<\s*([^ >]+)[^>]*>.*?<\s*/\s*\1\s*>").IsMatch(Data)
         Catch
             Return False
         End Try

@@ -110,9 +110,7 @@ Namespace Communication.SMS
         Private Function RemoveDiacritics(ByVal InputText As String) As String
             Try
                 Dim bytes As Byte() = System.Text.Encoding.GetEncoding("ISO-8859-8").GetBytes(InputText)
-                Dim s As String = System.Text.Encoding.UTF8.GetString(bytes)
-
-                Return s
+                Return System.Text.Encoding.UTF8.GetString(bytes)
 
             Catch ex As Exception
                 Throw ex
