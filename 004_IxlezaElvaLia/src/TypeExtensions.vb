@@ -300,17 +300,17 @@ Public Module TypeExtensions
     ''' </summary>
     Private Function FixDoubleString(num As String) As String
         Try
-            num = num.ToString().Replace(" ", "")
-            num = num.ToString().Replace("EUR", "")
-            num = num.ToString().Replace("PLN", "")
-            num = num.ToString().Replace("CZK", "")
-            num = num.ToString().Replace("USD", "")
-            num = num.ToString().Replace("Kč", "")
-            num = num.ToString().Replace("€", "")
+            num = num.Replace(" ", "")
+            num = num.Replace("EUR", "")
+            num = num.Replace("PLN", "")
+            num = num.Replace("CZK", "")
+            num = num.Replace("USD", "")
+            num = num.Replace("Kč", "")
+            num = num.Replace("€", "")
             ' The separator is read from the current culture on every call, so the same text
             ' gives the same number in any culture.
             Dim Delim As String = NumberFormatInfo.CurrentInfo.NumberDecimalSeparator
-            num = num.ToString().Replace(",", Delim).Replace(".", Delim)
+            num = num.Replace(",", Delim).Replace(".", Delim)
             Return num
         Catch ex As Exception
             Return num
@@ -444,7 +444,7 @@ Public Module TypeExtensions
             ' FormD splits accented letters into a base letter and a combining mark. The
             ' pattern then drops those marks along with every character outside A–Z, a–z, 0–9
             ' and space: "Žluťoučký kůň" → "Zlutoucky kun".
-            Dim ret = System.Text.RegularExpressions.Regex.Replace(Value.ToString.Normalize(NormalizationForm.FormD), "[^A-Za-z 0-9]*", String.Empty).Trim
+            Dim ret = System.Text.RegularExpressions.Regex.Replace(Value.Normalize(NormalizationForm.FormD), "[^A-Za-z 0-9]*", String.Empty).Trim
             ' MaxLen cuts the text after stripping; 0 or less means no limit.
             If MaxLen > 0 Then
                 Return Left(ret, MaxLen)
@@ -1232,7 +1232,7 @@ Public Module TypeExtensions
             ' not a copy.
             Dim bmp As Drawing.Image = Value
             ' Blank or Nothing text returns the image untouched.
-            Text = If(Text, "").ToString.Trim : If Text.Length <= 0 Then Return Value
+            Text = If(Text, "").Trim : If Text.Length <= 0 Then Return Value
             If Value Is Nothing = False Then
                 ' Graphics.FromImage throws for images with an indexed pixel format.
                 Using g As Graphics = Graphics.FromImage(bmp)

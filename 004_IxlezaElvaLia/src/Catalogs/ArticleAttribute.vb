@@ -83,10 +83,10 @@ Public NotInheritable Class ArticleAttribute
     Public Sub New(ByVal Name As String, ByVal Value As String, ByVal UnitName As String, ByVal Type As String, ByVal IsInterval As Boolean)
         MyBase.New(If(Not Name Is Nothing, Name, ""))
 
-        Me.Value = If(Not Value Is Nothing, Value, "").ToString.Trim
+        Me.Value = If(Not Value Is Nothing, Value, "").Trim
         Me.IsInterval = IsInterval
-        Me.UnitName = If(Not UnitName Is Nothing, UnitName, "").ToString.Trim
-        If Me.ValueKey.Length = 0 Then Me.ValueKey = If(Not Value Is Nothing, Value, "").ToString().Trim.Trim.ToUpperInvariant()
+        Me.UnitName = If(Not UnitName Is Nothing, UnitName, "").Trim
+        If Me.ValueKey.Length = 0 Then Me.ValueKey = If(Not Value Is Nothing, Value, "").Trim.Trim.ToUpperInvariant()
 
 
         ' Codes match case-sensitively; any other code, including Nothing, leaves Type as _na.

@@ -36,7 +36,7 @@ Public MustInherit Class ArticleDocument
     ''' </summary>
     Public ReadOnly Property Key As String
         Get
-            Return Me.ID.ToString.Trim + "_" + Me.Source.ToString
+            Return Me.ID.Trim + "_" + Me.Source.ToString
         End Get
     End Property
 

@@ -295,7 +295,7 @@ Public Class Engine
         Dim pattern As String = "\D"
         ' \D removes every non-digit, so the length left is the digit count.
         Dim result As String = System.Text.RegularExpressions.Regex.Replace(str, pattern, "")
-        Return result.ToString.Length
+        Return result.Length
     End Function
 
 End Class

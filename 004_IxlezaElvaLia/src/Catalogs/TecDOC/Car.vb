@@ -123,7 +123,7 @@ Namespace Catalogs.TecDOC
         ''' </summary>
         Public ReadOnly Property Key As String
             Get
-                Return ID.ToString.Trim + "_" + Source.ToString
+                Return ID.Trim + "_" + Source.ToString
             End Get
         End Property
 

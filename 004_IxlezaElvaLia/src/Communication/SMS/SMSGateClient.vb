@@ -74,7 +74,7 @@ Namespace Communication.SMS
                 ' "+" is turned into "00" before other characters are stripped, so the
                 ' international form passes the "00" check below. Appending "" turns Nothing into
                 ' an empty string.
-                Phone = (InputPhoneNum & "").ToString.Replace("+", "00").Replace(",", "").Replace(".", "").Replace(" ", "").Trim.ExtractNumbers(False)
+                Phone = (InputPhoneNum & "").Replace("+", "00").Replace(",", "").Replace(".", "").Replace(" ", "").Trim.ExtractNumbers(False)
 
                 If Not Phone.StartsWith("00") Then
                     If PhonePrefix.Length > 0 Then

@@ -655,9 +655,9 @@ Namespace Transportation.LabelServices
 
                 Dim xmlDoc As New Xml.XmlDocument
                 xmlDoc.LoadXml(StrXmlResult)
-                If xmlDoc.InnerXml.ToString.Contains("SUCCESS") Then
+                If xmlDoc.InnerXml.Contains("SUCCESS") Then
                     ' Throws if a successful response has no package_number element.
-                    Return xmlDoc.SelectSingleNode("/Root/package_number").InnerText.ToString.Trim
+                    Return xmlDoc.SelectSingleNode("/Root/package_number").InnerText.Trim
                 Else
                     ' Throws if a failed response has no error_message element. In that case no
                     ' error event is raised.
