@@ -4,7 +4,7 @@ Option Explicit On
 Namespace My.Resources
 
     '''<summary>
-    '''  The images the controls use that the other three parts did not declare.
+    '''  The images at the start (add__1_ to btn_press_r) and the end (price_16 to window_config_16x16_C) of the names.
     '''</summary>
     Partial Public Module Resources
 
