@@ -45,7 +45,7 @@ Public Class ICustomerOverview
             ' Modes 1, 2, 3 and 9 read captions through Translator.LoadObject, passing the
             ' current caption along. Mode 4 hands the current captions to
             ' Translator.SaveObject instead. Any other mode leaves them unchanged.
-            Case 1, 2, 3, 9
+            Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
               Me.Text = Translator.LoadObject(Me.IxlezaLocation(), "Text", Me.Text)
               Me.TextCurrent = Translator.LoadObject(Me.IxlezaLocation(), "TextCurrent", Me.TextCurrent)
               Me.TextMaximum = Translator.LoadObject(Me.IxlezaLocation(), "TextMaximum", Me.TextMaximum)
@@ -54,7 +54,7 @@ Public Class ICustomerOverview
               Me.TextTotal = Translator.LoadObject(Me.IxlezaLocation(), "TextTotal", Me.TextTotal)
               Me.TextBonusPoints = Translator.LoadObject(Me.IxlezaLocation(), "TextBonusPoints", Me.TextBonusPoints)
               Exit Select
-            Case 4
+            Case Translator.TranslatorMode._WriteUntranslated
               Translator.SaveObject(Me.IxlezaLocation(), "Text", Me.Text)
               Translator.SaveObject(Me.IxlezaLocation(), "TextCurrent", Me.TextCurrent)
               Translator.SaveObject(Me.IxlezaLocation(), "TextMaximum", Me.TextMaximum)
@@ -100,7 +100,7 @@ Public Class ICustomerOverview
       ' In mode 9, a Ctrl+left click on a row opens frmTranslator for that caption; on OK the
       ' caption is reloaded for the active language. Each row is tested separately, and the
       ' chart area has no caption of its own.
-      If Translator.EnableTranslationMode = 9 Then
+      If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
         'dynamic translator
         If [AutoTranslate] Then
           If e.Button = MouseButtons.Left And ModifierKeys = Keys.Control Then
@@ -160,7 +160,7 @@ Public Class ICustomerOverview
       End If
     End Sub
     Private Sub Me_Layout(sender As System.Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
-      If Translator.EnableTranslationMode = 9 Then
+      If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
         ' Disabled controls receive no mouse input, so mode 9 keeps the control enabled for
         ' the Ctrl+click above.
         Me.Enabled = True

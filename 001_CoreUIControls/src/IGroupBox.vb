@@ -53,15 +53,15 @@ Public Class IGroupBox
                         Exit Sub
                     End If
                     Select Case Translator.EnableTranslationMode
-                        Case 1, 2, 3, 9
+                        Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
                             Me.Text = Translator.LoadObject(Me.IxlezaLocation, "text", Me.Text)
                         ' Mode 4 stores the current caption instead of loading a translation.
-                        Case 4
+                        Case Translator.TranslatorMode._WriteUntranslated
                             Translator.SaveObject(Me.IxlezaLocation, "text", Me.Text)
                     End Select
                 Case intTranslation
                     ' Mode 3 tags dynamic captions with "[D]" so they stand out.
-                    If Translator.EnableTranslationMode = 3 Then Me.Text = "[D]"
+                    If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then Me.Text = "[D]"
             End Select
         End If
     End Sub
@@ -77,7 +77,7 @@ Public Class IGroupBox
     End Sub
 
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
-        If Translator.EnableTranslationMode <> 9 Then Exit Sub
+        If Translator.EnableTranslationMode <> Translator.TranslatorMode._TranslateOnDemand Then Exit Sub
         If AutoTranslate And DynamicValue = False Then
             ' ModifierKeys must equal Ctrl alone, so Ctrl+Shift+click does not open the
             ' dialog.
@@ -96,7 +96,7 @@ Public Class IGroupBox
     Private Sub Me_Layout(sender As Object, e As LayoutEventArgs) Handles Me.Layout
         ' Disabled controls get no mouse events, so mode 9 enables the box to let Ctrl+click
         ' reach it.
-        If Translator.EnableTranslationMode <> 9 Then Exit Sub
+        If Translator.EnableTranslationMode <> Translator.TranslatorMode._TranslateOnDemand Then Exit Sub
         Me.Enabled = True
     End Sub
 #End Region

@@ -44,14 +44,14 @@ Public Class ILabel : Inherits UltraLabel : Implements ITranslatable, ILicenceDe
                         Exit Sub
                     End If
                     Select Case Translator.EnableTranslationMode
-                        Case 1, 2, 3, 9
+                        Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
                             Me.Text = Translator.LoadObject(Me.IxlezaLocation, "text", Me.Text)
                         ' Mode 4 records the current text as the source entry.
-                        Case 4
+                        Case Translator.TranslatorMode._WriteUntranslated
                             Translator.SaveObject(Me.IxlezaLocation, "text", Me.Text)
                     End Select
                 Case intTranslation
-                    If Translator.EnableTranslationMode = 3 Then Me.Text = "[D]"
+                    If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then Me.Text = "[D]"
             End Select
         End If
     End Sub
@@ -67,7 +67,7 @@ Public Class ILabel : Inherits UltraLabel : Implements ITranslatable, ILicenceDe
 
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
         ' In-place editing needs mode 9 plus Ctrl-only and a left click.
-        If Translator.EnableTranslationMode <> 9 Then Exit Sub
+        If Translator.EnableTranslationMode <> Translator.TranslatorMode._TranslateOnDemand Then Exit Sub
         If AutoTranslate And DynamicValue = False Then
             If e.Button = MouseButtons.Left And Control.ModifierKeys = Keys.Control Then
                 Dim translatorDialog As New frmTranslator(Me, "text", Me.OriginValue)
@@ -84,7 +84,7 @@ Public Class ILabel : Inherits UltraLabel : Implements ITranslatable, ILicenceDe
 
     Private Sub Me_Layout(sender As Object, e As LayoutEventArgs) Handles Me.Layout
         ' Re-enables the label in mode 9 so a disabled label can still receive the Ctrl+click.
-        If Translator.EnableTranslationMode <> 9 Then Exit Sub
+        If Translator.EnableTranslationMode <> Translator.TranslatorMode._TranslateOnDemand Then Exit Sub
         Me.Enabled = True
     End Sub
 #End Region

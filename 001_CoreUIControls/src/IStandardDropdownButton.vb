@@ -74,7 +74,7 @@ Public Class IStandardDropdownButton
                 ' A caption set from code is never loaded from stored translations.
                 Case translatedItem
                     'Prekladáme dynamic hodnoty
-                    If Translator.EnableTranslationMode = 3 Then
+                    If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then
                         Text = "[D]"
                     End If
             End Select

@@ -58,19 +58,19 @@ Public Class ITextEditor
                         Select Case Translator.EnableTranslationMode
                             ' Modes 1, 2, 3 and 9 replace the placeholder with the stored
                             ' translation. The current NullText is passed in as well.
-                            Case 1, 2, 3, 9
+                            Case Translator.TranslatorMode._Translate, Translator.TranslatorMode._ShowUntranslated, Translator.TranslatorMode._ShowTranslated, Translator.TranslatorMode._TranslateOnDemand
                                 '' Load text of Editor
                                 Dim TranslatedValue As String = Translator.LoadObject(Me.IxlezaLocation(), "nulltext", Me.NullText)
                                 Me.NullText = TranslatedValue
                             ' Mode 4 stores the current placeholder under this control's location
                             ' and does not change it.
-                            Case 4
+                            Case Translator.TranslatorMode._WriteUntranslated
                                 '' Save base edited text
                                 Translator.SaveObject(Me.IxlezaLocation(), "nulltext", Me.NullText)
                         End Select
                     End If
                 Case True
-                    If Translator.EnableTranslationMode = 3 Then
+                    If Translator.EnableTranslationMode = Translator.TranslatorMode._ShowTranslated Then
                         Me.NullText = "[D]"
                     End If
                     Exit Sub
@@ -82,7 +82,7 @@ Public Class ITextEditor
 
     Private Sub Me_Layout(sender As Object, e As LayoutEventArgs) Handles Me.Layout
         '' Instant enable Editing because off document loading interrupt
-        If Translator.EnableTranslationMode = 9 Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             Me.Enabled = True
         End If
     End Sub
@@ -103,7 +103,7 @@ Public Class ITextEditor
     End Sub
 
     Private Sub ILabel_MouseDown(sender As Object, e As MouseEventArgs) Handles MyClass.MouseDown
-        If Translator.EnableTranslationMode = 9 Then
+        If Translator.EnableTranslationMode = Translator.TranslatorMode._TranslateOnDemand Then
             If AutoTranslate = True And DynamicValue = False Then
                 ' In mode 9, Ctrl plus a left click opens the translator for OriginValue. The
                 ' placeholder is reloaded only if the dialog returns OK.
