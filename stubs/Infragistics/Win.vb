@@ -206,17 +206,17 @@ Namespace Infragistics.Win
         End Property
         Friend ReadOnly Property IsEmpty As Boolean
             Get
-                Return String.IsNullOrEmpty(iName) AndAlso iSize <= 0 AndAlso iBold = 0 AndAlso iItalic = 0 AndAlso iUnderline = 0 AndAlso iStrikeout = 0
+                Return String.IsNullOrEmpty(iName) AndAlso iSize <= 0 AndAlso iBold = DefaultableBoolean.Default AndAlso iItalic = DefaultableBoolean.Default AndAlso iUnderline = DefaultableBoolean.Default AndAlso iStrikeout = DefaultableBoolean.Default
             End Get
         End Property
         ''' <summary>The base font with the parts this font data sets.</summary>
         Friend Function Apply(baseFont As Font) As Font
             If IsEmpty OrElse baseFont Is Nothing Then Return baseFont
             Dim st = baseFont.Style
-            If iBold <> 0 Then st = If(iBold = DefaultableBoolean.True, st Or FontStyle.Bold, st And Not FontStyle.Bold)
-            If iItalic <> 0 Then st = If(iItalic = DefaultableBoolean.True, st Or FontStyle.Italic, st And Not FontStyle.Italic)
-            If iUnderline <> 0 Then st = If(iUnderline = DefaultableBoolean.True, st Or FontStyle.Underline, st And Not FontStyle.Underline)
-            If iStrikeout <> 0 Then st = If(iStrikeout = DefaultableBoolean.True, st Or FontStyle.Strikeout, st And Not FontStyle.Strikeout)
+            If iBold <> DefaultableBoolean.Default Then st = If(iBold = DefaultableBoolean.True, st Or FontStyle.Bold, st And Not FontStyle.Bold)
+            If iItalic <> DefaultableBoolean.Default Then st = If(iItalic = DefaultableBoolean.True, st Or FontStyle.Italic, st And Not FontStyle.Italic)
+            If iUnderline <> DefaultableBoolean.Default Then st = If(iUnderline = DefaultableBoolean.True, st Or FontStyle.Underline, st And Not FontStyle.Underline)
+            If iStrikeout <> DefaultableBoolean.Default Then st = If(iStrikeout = DefaultableBoolean.True, st Or FontStyle.Strikeout, st And Not FontStyle.Strikeout)
             Try
                 Return New Font(If(String.IsNullOrEmpty(iName), baseFont.FontFamily.Name, iName), If(iSize > 0, iSize, baseFont.SizeInPoints), st, GraphicsUnit.Point)
             Catch ex As ArgumentException
@@ -417,12 +417,12 @@ Namespace Infragistics.Win
             If Not BackColorDisabled2.IsEmpty Then data.BackColorDisabled2 = BackColorDisabled2
             If Not ForeColor.IsEmpty Then data.ForeColor = ForeColor
             If Not BorderColor.IsEmpty Then data.BorderColor = BorderColor
-            If BackGradientStyle <> 0 Then data.BackGradientStyle = BackGradientStyle
+            If BackGradientStyle <> GradientStyle.Default Then data.BackGradientStyle = BackGradientStyle
             If ImageValue IsNot Nothing Then data.Image = ImageValue
-            If TextHAlign <> 0 Then data.TextHAlign = TextHAlign
-            If TextVAlign <> 0 Then data.TextVAlign = TextVAlign
-            If ImageHAlign <> 0 Then data.ImageHAlign = ImageHAlign
-            If ImageVAlign <> 0 Then data.ImageVAlign = ImageVAlign
+            If TextHAlign <> HAlign.Default Then data.TextHAlign = TextHAlign
+            If TextVAlign <> VAlign.Default Then data.TextVAlign = TextVAlign
+            If ImageHAlign <> HAlign.Default Then data.ImageHAlign = ImageHAlign
+            If ImageVAlign <> VAlign.Default Then data.ImageVAlign = ImageVAlign
             If Not FontData.IsEmpty Then data.FontData = FontData
         End Sub
         ''' <summary>Sets the control's colours, font and cursor from this appearance.</summary>
