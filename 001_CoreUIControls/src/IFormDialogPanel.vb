@@ -432,9 +432,9 @@ Public Class IFormDialogPanel
 
     Private Sub me_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         If Parent IsNot Nothing AndAlso TypeOf Parent Is IForm Then
-            ' A FormWindowState value of 0 is Normal; a maximized or minimized form cannot be
-            ' resized from the grip, so the press is ignored.
-            If CType(Parent, IForm).WindowState <> 0 Then
+            ' A maximized or minimized form cannot be resized from the grip, so the press is
+            ' ignored.
+            If CType(Parent, IForm).WindowState <> FormWindowState.Normal Then
                 Return
             End If
         End If

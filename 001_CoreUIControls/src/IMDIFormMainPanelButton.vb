@@ -277,9 +277,9 @@ Public Class IMDIFormMainPanelButton
         e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.ClearTypeGridFit
         e.Graphics.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
 
-        ' Keys.None is 0, so shortcut text is drawn only when a key is set. With
-        ' ShortcutControl the text gets a prefix, for example Keys.F5 becomes "Ctrl+F5".
-        If Not CInt(Me.Shortcut) = 0 Then
+        ' Shortcut text is drawn only when a key is set. With ShortcutControl the text gets
+        ' a prefix, for example Keys.F5 becomes "Ctrl+F5".
+        If Not Me.Shortcut = Keys.None Then
             Using Font As Font = Me.GetMenuFont
                 Dim Shortcut As String = Me.Shortcut.ToString
                 If Me.ShortcutControl Then Shortcut = "Ctrl+" & Me.Shortcut.ToString
