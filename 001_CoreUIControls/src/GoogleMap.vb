@@ -786,9 +786,7 @@ Public Class GoogleMap
             End If
 
 
-            Dim essa As String = serializer.Serialize(coll)
-
-            Return essa
+            Return serializer.Serialize(coll)
 
         Catch ex As Exception
             Return "[[]]"

@@ -481,8 +481,7 @@ Public Class IFormButton
         Else
             aStyle = FontStyle.Regular
         End If
-        Dim aFont As New Font("Tahoma", 9.25F, aStyle, GraphicsUnit.Point)
-        Return aFont
+        Return New Font("Tahoma", 9.25F, aStyle, GraphicsUnit.Point)
     End Function
 
     Private Sub IFormButton_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown

@@ -504,8 +504,7 @@ Public Class IFormButtonSpecial
         ' No scaling is applied, so an image larger than the rectangle extends beyond it. CInt
         ' rounds halves to even: a 16x16 image in the 20x27 image rectangle lands at x 6, y
         ' CInt(5.5) = 6.
-        Dim resultRect As New Rectangle(CInt(rect.Left + (rect.Width - Img.Width) / 2 + Offset), CInt(rect.Top + (rect.Height - Img.Height) / 2 + Offset), Img.Width, Img.Height)
-        Return resultRect
+        Return New Rectangle(CInt(rect.Left + (rect.Width - Img.Width) / 2 + Offset), CInt(rect.Top + (rect.Height - Img.Height) / 2 + Offset), Img.Width, Img.Height)
     End Function
 
 #Region " DrawButton "

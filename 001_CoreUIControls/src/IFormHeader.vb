@@ -1251,8 +1251,7 @@ Public Class IFormHeader
 #Region " Text "
   Private Function GetFlags() As TextFormatFlags
     ' NoPrefix shows & literally instead of as a mnemonic, and long text is cut with an ellipsis.
-    Dim FormatFlags As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.WordEllipsis Or TextFormatFlags.VerticalCenter
-    Return FormatFlags
+    Return TextFormatFlags.NoPrefix Or TextFormatFlags.WordEllipsis Or TextFormatFlags.VerticalCenter
   End Function
 
 
@@ -1262,8 +1261,7 @@ Public Class IFormHeader
   ''' </summary>
   Private Function GetFont() As Font
     Dim fntStyle As System.Drawing.FontStyle = FontStyle.Regular
-    Dim fnt As System.Drawing.Font = New System.Drawing.Font("Calibri", 14.5F, fntStyle, GraphicsUnit.Point)
-    Return fnt
+    Return New System.Drawing.Font("Calibri", 14.5F, fntStyle, GraphicsUnit.Point)
   End Function
 
   Private Sub IFormMainBar_ControlAdded(sender As Object, e As ControlEventArgs) Handles Me.ControlAdded

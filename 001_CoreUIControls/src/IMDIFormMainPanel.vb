@@ -467,8 +467,7 @@ Public Class IMDIFormMainPanel
     End Sub
     Private Function GetMenuFont() As Font
         Dim aFontStyle As FontStyle = FontStyle.Regular
-        Dim vFont As New Font("Calibri", 10, aFontStyle, GraphicsUnit.Point)
-        Return vFont
+        Return New Font("Calibri", 10, aFontStyle, GraphicsUnit.Point)
     End Function
     Private Function MeasureMenuText(ByVal text As String) As Integer
         Using f As Font = GetMenuFont()
@@ -654,27 +653,23 @@ Public Class IMDIFormMainPanel
         End Sub
         Private ReadOnly Property RGShortcut() As Rectangle
             Get
-                Dim rTASKBAR As New System.Drawing.Rectangle(2, 0, 15, 15)
-                Return rTASKBAR
+                Return New System.Drawing.Rectangle(2, 0, 15, 15)
             End Get
         End Property
         Private ReadOnly Property RGSText() As Rectangle
             Get
                 ' Text starts at x 20, right of the RGShortcut area (x 2–17). At the default
                 ' 120×28 size it spans 95×24.
-                Dim rTASKBAR As New System.Drawing.Rectangle(20, 2, Me.Width - 25, Me.Height - 4)
-                Return rTASKBAR
+                Return New System.Drawing.Rectangle(20, 2, Me.Width - 25, Me.Height - 4)
             End Get
         End Property
         Private Function GetMenuFont() As Font
             Dim aFontStyle As FontStyle = FontStyle.Regular
-            Dim vFont As New Font("Calibri", 7, aFontStyle, GraphicsUnit.Point)
-            Return vFont
+            Return New Font("Calibri", 7, aFontStyle, GraphicsUnit.Point)
         End Function
         Private Function GetTextFont() As Font
             Dim aFontStyle As FontStyle = FontStyle.Regular
-            Dim vFont As New Font("Calibri", 9, aFontStyle, GraphicsUnit.Point)
-            Return vFont
+            Return New Font("Calibri", 9, aFontStyle, GraphicsUnit.Point)
         End Function
         Private Function GetMenuFlags() As TextFormatFlags
             Return TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter

@@ -6,8 +6,7 @@ Public Class IMDIFormStatusBarProgress
     Private StatusWidth As Integer = 160
     Public Function AddProgress() As IMDIFormStatusBarProgressItem
         ' The item is not in Items until Show is called, so a new item is not painted yet.
-        Dim Item As New IMDIFormStatusBarProgressItem(Me)
-        Return Item
+        Return New IMDIFormStatusBarProgressItem(Me)
     End Function
 
     Private Sub IMDIFormStatusBarProgress_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint

@@ -228,8 +228,7 @@ Public Class IPaneLabel
     End Sub
 
     Private Function GetFlags() As TextFormatFlags
-        Dim flags As TextFormatFlags = TextFormatFlags.WordEllipsis Or TextFormatFlags.VerticalCenter Or TextFormatFlags.HorizontalCenter
-        Return flags
+        Return TextFormatFlags.WordEllipsis Or TextFormatFlags.VerticalCenter Or TextFormatFlags.HorizontalCenter
     End Function
     ''' <summary>
     ''' The font never gets smaller than StartSize. Text that is already width wide or wider keeps
@@ -254,8 +253,7 @@ Public Class IPaneLabel
     Private Function GetFont(Size As Integer) As Font
         Dim style As FontStyle = FontStyle.Regular
         Dim size1 As Integer = Size
-        Dim stringFont = New Font("Calibri", size1, style, GraphicsUnit.Point)
-        Return stringFont
+        Return New Font("Calibri", size1, style, GraphicsUnit.Point)
     End Function
 
 End Class

@@ -195,14 +195,12 @@ Public Class IProgressBar
         Else
             fs = FontStyle.Regular
         End If
-        Dim f As New Font("Arial", 8.0!, fs, GraphicsUnit.Point)
-        Return f
+        Return New Font("Arial", 8.0!, fs, GraphicsUnit.Point)
     End Function
 
     Private Function GetFlags() As TextFormatFlags
         ' NoPrefix shows & literally, and WordEllipsis trims captions too long for the width.
-        Dim fl As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.VerticalCenter Or TextFormatFlags.WordEllipsis
-        Return fl
+        Return TextFormatFlags.NoPrefix Or TextFormatFlags.VerticalCenter Or TextFormatFlags.WordEllipsis
     End Function
 
 End Class

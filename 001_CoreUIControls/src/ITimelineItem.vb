@@ -79,8 +79,7 @@ Public Class ITimelineItem
     Friend ReadOnly Property RegionForMark() As Rectangle
         Get
             ' Offset 3 centres the 10 px mark in the 16 px label row: (16 - 10) / 2 = 3.
-            Dim r = New Rectangle(Region.X, Region.Y + 3, 10, 10)
-            Return r
+            Return New Rectangle(Region.X, Region.Y + 3, 10, 10)
         End Get
     End Property
 
@@ -96,8 +95,7 @@ Public Class ITimelineItem
             Else
                 s = Region.Width - RegionForMark.Width - 8 - 80
             End If
-            Dim r = New Rectangle(Region.X + RegionForMark.Width + 8, Region.Y, s, 16)
-            Return r
+            Return New Rectangle(Region.X + RegionForMark.Width + 8, Region.Y, s, 16)
         End Get
     End Property
 
@@ -117,8 +115,7 @@ Public Class ITimelineItem
             ' The text sits 4 px below the 16 px label row. For example, Region height 60
             ' gives Y + 20 and height 40. A Region under 20 px tall gives zero or negative
             ' height, so Contains never matches.
-            Dim r = New Rectangle(Region.X + RegionForMark.Width + 8, Region.Y + RegionForLabel.Height + m, Region.Width - RegionForMark.Width - 8, Region.Height - RegionForLabel.Height - m)
-            Return r
+            Return New Rectangle(Region.X + RegionForMark.Width + 8, Region.Y + RegionForLabel.Height + m, Region.Width - RegionForMark.Width - 8, Region.Height - RegionForLabel.Height - m)
         End Get
     End Property
 

@@ -61,12 +61,10 @@ Public Module TypeExtensions
                         If CType(ctr, Core.UI.Controls.IUserControl).TranslationName.Length > 0 Then
                             Return CType(ctr, Core.UI.Controls.IUserControl).TranslationName
                         Else
-                            Dim Name As String = ctr.Name
-                            Return Name
+                            Return ctr.Name
                         End If
                     Else
-                        Dim Name2 As String = ctr.Name
-                        Return Name2
+                        Return ctr.Name
                     End If
                 End If
                 ' Climbs to the nearest Form or UserControl ancestor. Without one, the topmost
@@ -79,17 +77,14 @@ Public Module TypeExtensions
                             If CType(ctr, Core.UI.Controls.IUserControl).TranslationName.Length > 0 Then
                                 Return CType(ctr, Core.UI.Controls.IUserControl).TranslationName
                             Else
-                                Dim Name2 As String = ctr.Name
-                                Return Name2
+                                Return ctr.Name
                             End If
                         Else
-                            Dim Name As String = ctr.Name
-                            Return Name
+                            Return ctr.Name
                         End If
                     End If
                 Loop
-                Dim Name2nd As String = ctr.Name
-                Return Name2nd
+                Return ctr.Name
             Catch ex As Exception
                 ' Any failure while resolving the owner yields an empty string instead of an
                 ' exception.
