@@ -172,7 +172,7 @@ Public Class IFormHeader
       .MaximumSize = .Size
       .Visible = False
       .TabStop = False
-      CType(ButtonOther, IHeaderButton).SendToBack()
+      ButtonOther.SendToBack()
     End With
     Me.Controls.Add(ButtonOther)
 
@@ -185,7 +185,7 @@ Public Class IFormHeader
       .MaximumSize = .Size
       .Visible = False
       .TabStop = False
-      CType(ButtonConfigure, IHeaderButton).SendToBack()
+      ButtonConfigure.SendToBack()
     End With
     Me.Controls.Add(ButtonConfigure)
 
@@ -199,7 +199,7 @@ Public Class IFormHeader
       .MaximumSize = .Size
       .Visible = False
       .TabStop = False
-      CType(ICSOverviewButton, IHeaderButton).SendToBack()
+      ICSOverviewButton.SendToBack()
     End With
     Me.Controls.Add(ICSOverviewButton)
 

@@ -346,17 +346,17 @@ Public Class IListView
     End Sub
     Public Shadows Sub SelectPrevVisibleItem()
         If Me.SelectedItems.Count > 0 Then
-            Me.PerformAction(CType(12, UltraListViewAction))
+            Me.PerformAction(UltraListViewAction.SelectPreviousItem)
         Else
-            Me.PerformAction(CType(0, UltraListViewAction))
+            Me.PerformAction(UltraListViewAction.SelectFirstItem)
         End If
 
     End Sub
     Public Shadows Sub SelectNextVisibleItem()
         If Me.SelectedItems.Count > 0 Then
-            Me.PerformAction(CType(13, UltraListViewAction))
+            Me.PerformAction(UltraListViewAction.SelectNextItem)
         Else
-            Me.PerformAction(CType(0, UltraListViewAction))
+            Me.PerformAction(UltraListViewAction.SelectFirstItem)
         End If
 
     End Sub
