@@ -1111,13 +1111,13 @@ Public Class IFormHeader
           ' width plus 6 is capped at that room.
           Dim desR As Integer = TextPositionX + TextWithSpaces + 3
           Dim dLen As Integer = Me.Width - (desR + RightVisibleControlsWidth)
-          Dim DescriptionText As Integer = TextRenderer.MeasureText(Description, fnt, New Size(Me.Width, Me.Height), GetFlags()).Width + 6
-          If DescriptionText > dLen Then DescriptionText = dLen
-          Dim DescriptionRect As Rectangle = New Rectangle(desR + 6, 0, DescriptionText - 6, HeightHeader - 3)
-          DescriptionWidth = DescriptionText + 3
+          Dim DescriptionTextWidth As Integer = TextRenderer.MeasureText(Description, fnt, New Size(Me.Width, Me.Height), GetFlags()).Width + 6
+          If DescriptionTextWidth > dLen Then DescriptionTextWidth = dLen
+          Dim DescriptionRect As Rectangle = New Rectangle(desR + 6, 0, DescriptionTextWidth - 6, HeightHeader - 3)
+          DescriptionWidth = DescriptionTextWidth + 3
 
           ' At 15 pixels or less nothing is drawn, but DescriptionWidth still reserves the space.
-          If DescriptionText > 15 Then
+          If DescriptionTextWidth > 15 Then
             TextRenderer.DrawText(e.Graphics, Description, fnt, DescriptionRect, IStyle.BaseForeColor, GetFlags())
             Using pn As New Pen(Color.FromArgb(180, 180, 180))
               e.Graphics.DrawLine(pn, desR, 8, desR, HeightHeader - 10)
@@ -1128,13 +1128,13 @@ Public Class IFormHeader
         If Description2.Length > 0 Then
           Dim desR As Integer = DescriptionWidth + TextPositionX + TextWithSpaces + 3
           Dim dLen As Integer = Me.Width - (desR + RightVisibleControlsWidth)
-          Dim Description2Text As Integer = TextRenderer.MeasureText(Description2, fnt, New Size(Me.Width, Me.Height), GetFlags()).Width + 6
-          If Description2Text > dLen Then Description2Text = dLen
-          Dim Descriptio2nRect As Rectangle = New Rectangle(desR + 6, 0, Description2Text - 6, HeightHeader - 3)
-          DescriptionWidth += Description2Text + 3
+          Dim Description2TextWidth As Integer = TextRenderer.MeasureText(Description2, fnt, New Size(Me.Width, Me.Height), GetFlags()).Width + 6
+          If Description2TextWidth > dLen Then Description2TextWidth = dLen
+          Dim Description2Rect As Rectangle = New Rectangle(desR + 6, 0, Description2TextWidth - 6, HeightHeader - 3)
+          DescriptionWidth += Description2TextWidth + 3
 
-          If Description2Text > 15 Then
-            TextRenderer.DrawText(e.Graphics, Description2, fnt, Descriptio2nRect, IStyle.BaseForeColor, GetFlags())
+          If Description2TextWidth > 15 Then
+            TextRenderer.DrawText(e.Graphics, Description2, fnt, Description2Rect, IStyle.BaseForeColor, GetFlags())
             Using pn As New Pen(Color.FromArgb(180, 180, 180))
               e.Graphics.DrawLine(pn, desR, 8, desR, HeightHeader - 10)
             End Using
