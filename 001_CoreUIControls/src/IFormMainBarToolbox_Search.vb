@@ -338,7 +338,7 @@ Partial Public Class IFormMainBarToolbox
     Public Shared Function cSQLDat(ByVal d As Object) As String
         ' Forces a string into SQL format for dates
 
-        Dim dum As String
+        Dim sqlDate As String
 
         Try
             If d Is Nothing Then
@@ -349,14 +349,14 @@ Partial Public Class IFormMainBarToolbox
             If dt.Year = 1 And dt.Month = 1 And dt.Day = 1 Then
                 Return "Null"
             Else
-                dum = "'" & Format(dt, "dd.MM.yyyy HH:mm:ss") & "'"
+                sqlDate = "'" & Format(dt, "dd.MM.yyyy HH:mm:ss") & "'"
             End If
 
         Catch
             Return "Null"
         End Try
 
-        Return dum
+        Return sqlDate
 
     End Function
 
@@ -368,7 +368,7 @@ Partial Public Class IFormMainBarToolbox
     Public Shared Function cSQLDat(ByVal d As Object, BeginDay As Boolean) As String
         ' Forces a string into SQL format for dates
 
-        Dim dum As String
+        Dim sqlDate As String
 
         Try
             If d Is Nothing Then
@@ -381,9 +381,9 @@ Partial Public Class IFormMainBarToolbox
             Else
 
                 If BeginDay Then
-                    dum = "'" & Format(dt, "dd.MM.yyyy 00:00:00") & "'"
+                    sqlDate = "'" & Format(dt, "dd.MM.yyyy 00:00:00") & "'"
                 Else
-                    dum = "'" & Format(dt, "dd.MM.yyyy 23:59:59") & "'"
+                    sqlDate = "'" & Format(dt, "dd.MM.yyyy 23:59:59") & "'"
                 End If
 
             End If
@@ -392,7 +392,7 @@ Partial Public Class IFormMainBarToolbox
             Return "Null"
         End Try
 
-        Return dum
+        Return sqlDate
 
     End Function
 
