@@ -30,11 +30,11 @@ Public Class ITimeLineUIEditor
     Private Sub LoadItems()
         ' First clear the listview
         lstItems.Items.Clear()
-        For Each IITem As Core.UI.Controls.ITimelineItem In Owner.Items
-            Dim IIt As Infragistics.Win.UltraWinListView.UltraListViewItem = lstItems.Items.Add(IITem.Key, IITem.Key)
+        For Each timelineItem As Core.UI.Controls.ITimelineItem In Owner.Items
+            Dim lvItem As Infragistics.Win.UltraWinListView.UltraListViewItem = lstItems.Items.Add(timelineItem.Key, timelineItem.Key)
             ' The sub-item column is keyed "Size" but its header reads "Label".
-            IIt.SubItems("Size").Value = IITem.Label
-            IIt.Tag = IITem
+            lvItem.SubItems("Size").Value = timelineItem.Label
+            lvItem.Tag = timelineItem
         Next
         SetButtonLayout()
     End Sub
@@ -112,8 +112,8 @@ Public Class ITimeLineUIEditor
     End Sub
 
     Private Function KeyExists(ByVal key As String) As Boolean
-        For Each IITem As Core.UI.Controls.ITimelineItem In Owner.Items
-            If IITem.Key = key Then Return True
+        For Each timelineItem As Core.UI.Controls.ITimelineItem In Owner.Items
+            If timelineItem.Key = key Then Return True
         Next
         Return False
     End Function
