@@ -106,9 +106,9 @@ Namespace Persistence
 
         Public Shared Sub ConfigurationSave(ByVal Control As Core.UI.Controls.IFormMainBarToolbox, ByVal Config As IFormMainBarSearchConfiguration)
             If Config IsNot Nothing Then
-                Dim Test = New ConfigurationAsyncSaver(Control.IxlezaLocation.Path.ToUpper, Config.XML)
+                Dim saver = New ConfigurationAsyncSaver(Control.IxlezaLocation.Path.ToUpper, Config.XML)
             Else
-                Dim Test = New ConfigurationAsyncSaver(Control.IxlezaLocation.Path.ToUpper, "")
+                Dim saver = New ConfigurationAsyncSaver(Control.IxlezaLocation.Path.ToUpper, "")
             End If
         End Sub
 
