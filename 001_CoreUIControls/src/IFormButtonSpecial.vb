@@ -382,24 +382,24 @@ Public Class IFormButtonSpecial
     ''' <remarks></remarks>
     Private Sub Me_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         'Draw left border
-        If ButtonRectInfo.IsMaiButtonnPressed Then
+        If ButtonRectInfo.IsMainButtonPressed Then
             ' Each access to a My.Resources bitmap returns a new Bitmap, so disposing it after
             ' drawing does not affect later paints.
             Using btnBitmap As Bitmap = My.Resources.btn2_press_l
-                e.Graphics.DrawImageUnscaled(btnBitmap, ButtonRectInfo.LetfBorderRectangle)
+                e.Graphics.DrawImageUnscaled(btnBitmap, ButtonRectInfo.LeftBorderRectangle)
             End Using
         ElseIf ButtonRectInfo.IsMainButtonHovered Then
             Using btnBitmap As Bitmap = My.Resources.btn2_hov_l
-                e.Graphics.DrawImageUnscaled(btnBitmap, ButtonRectInfo.LetfBorderRectangle)
+                e.Graphics.DrawImageUnscaled(btnBitmap, ButtonRectInfo.LeftBorderRectangle)
             End Using
         Else
             Using btnBitmap As Bitmap = My.Resources.btn2_normal_l
-                e.Graphics.DrawImageUnscaled(btnBitmap, ButtonRectInfo.LetfBorderRectangle)
+                e.Graphics.DrawImageUnscaled(btnBitmap, ButtonRectInfo.LeftBorderRectangle)
             End Using
         End If
 
         'Draw main buton
-        If ButtonRectInfo.IsMaiButtonnPressed Then
+        If ButtonRectInfo.IsMainButtonPressed Then
             Using btnBitmap As Bitmap = My.Resources.btn2_press_m
                 Using tBrush As New TextureBrush(btnBitmap)
                     e.Graphics.FillRectangle(tBrush, ButtonRectInfo.MainButtonRectangle)
@@ -420,7 +420,7 @@ Public Class IFormButtonSpecial
         End If
 
         'Draw right border
-        If ButtonRectInfo.IsAddButtonPressed Or ButtonRectInfo.IsMaiButtonnPressed Then
+        If ButtonRectInfo.IsAddButtonPressed Or ButtonRectInfo.IsMainButtonPressed Then
             ' The right border and add section follow the state of either part, so the whole
             ' right side reacts together with the main area.
             Using btnBitmap As Bitmap = My.Resources.btn2_press_r
@@ -443,7 +443,7 @@ Public Class IFormButtonSpecial
                 e.Graphics.DrawLine(btnBorderPen, ButtonRectInfo.AddButtonRectangle.Left - 1, ButtonRectInfo.AddButtonRectangle.Top + 1, ButtonRectInfo.AddButtonRectangle.Left - 1, ButtonRectInfo.AddButtonRectangle.Top + ButtonRectInfo.AddButtonRectangle.Height - 2)
             End Using
             'Draw background of add button 
-            If ButtonRectInfo.IsAddButtonPressed Or ButtonRectInfo.IsMaiButtonnPressed Then
+            If ButtonRectInfo.IsAddButtonPressed Or ButtonRectInfo.IsMainButtonPressed Then
                 Using btnBitmap As Bitmap = My.Resources.btn2_press_m
                     Using tBrush As New TextureBrush(btnBitmap)
                         e.Graphics.FillRectangle(tBrush, ButtonRectInfo.AddButtonRectangle)
@@ -534,7 +534,7 @@ Public Class IFormButtonSpecial
         ' The existing instance is updated in place rather than replaced, so the pressed and
         ' hovered flags set by the mouse handlers survive every recalculation.
         With iButtonRectangleInfo
-            .LetfBorderRectangle = New Rectangle(rect.Left, 0, 4, 27)
+            .LeftBorderRectangle = New Rectangle(rect.Left, 0, 4, 27)
 
             'Obtain the rectangle of add button but in the case does not have to be visible
             If ViewAddButton Then
@@ -571,7 +571,7 @@ Public Class IFormButtonSpecial
             End Using
             ' Example: caption measured at 50 gives txtWidth 54. With image, indicator and add
             ' section shown and no right padding: 4 + 20 + 54 + 24 + 20 + 4 = 126.
-            .OptimalWidth = .LetfBorderRectangle.Width + .MainButtonImageRectangle.Width + txtWidth + .MainButtonIndicatorRectangle.Width + .AddButtonRectangle.Width + .RightBorderRectangle.Width + PaddingRight
+            .OptimalWidth = .LeftBorderRectangle.Width + .MainButtonImageRectangle.Width + txtWidth + .MainButtonIndicatorRectangle.Width + .AddButtonRectangle.Width + .RightBorderRectangle.Width + PaddingRight
             .Rectangle = rect
         End With
     End Sub
@@ -586,12 +586,12 @@ Public Class IFormButtonSpecial
         Public Property MainButtonIndicatorRectangle As Rectangle
         Public Property MainButtonImageRectangle As Rectangle
         Public Property AddButtonRectangle As Rectangle
-        Public Property LetfBorderRectangle As Rectangle
+        Public Property LeftBorderRectangle As Rectangle
         Public Property RightBorderRectangle As Rectangle
         Public Property Rectangle As Rectangle
 
 
-        Friend Property IsMaiButtonnPressed() As Boolean = False
+        Friend Property IsMainButtonPressed() As Boolean = False
         Friend Property IsMainButtonHovered() As Boolean = False
         Friend Property IsAddButtonPressed() As Boolean = False
         Friend Property IsAddButtonHovered() As Boolean = False
@@ -604,9 +604,9 @@ Public Class IFormButtonSpecial
     ''' </summary>
     Private Sub CaptionButton_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         If ButtonRectInfo.MainButtonRectangle.Contains(e.Location) Then
-            ButtonRectInfo.IsMaiButtonnPressed = True
+            ButtonRectInfo.IsMainButtonPressed = True
         Else
-            ButtonRectInfo.IsMaiButtonnPressed = False
+            ButtonRectInfo.IsMainButtonPressed = False
         End If
         If ButtonRectInfo.AddButtonRectangle.Contains(e.Location) Then
             ButtonRectInfo.IsAddButtonPressed = True
@@ -617,7 +617,7 @@ Public Class IFormButtonSpecial
     End Sub
 
     Private Sub CaptionButton_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
-        ButtonRectInfo.IsMaiButtonnPressed = False
+        ButtonRectInfo.IsMainButtonPressed = False
         ButtonRectInfo.IsAddButtonPressed = False
         Me.Invalidate()
     End Sub
@@ -656,7 +656,7 @@ Public Class IFormButtonSpecial
         ButtonRectInfo.IsAddButtonHovered = False
         ' Leaving the control also clears the pressed state, so a button released outside does
         ' not keep its pressed look.
-        ButtonRectInfo.IsMaiButtonnPressed = False
+        ButtonRectInfo.IsMainButtonPressed = False
         ButtonRectInfo.IsAddButtonPressed = False
         Me.Invalidate()
     End Sub
