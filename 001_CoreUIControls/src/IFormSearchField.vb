@@ -148,7 +148,7 @@ Partial Public Class IFormSearchField
         If ViewDropDown Then
             ' The drop-down keeps its pressed look for as long as the popup is open. Opening and
             ' Closed keep IsDropDownShown in sync.
-            If IsPressedDopDown Or IsDropDownShown Then
+            If IsPressedDropDown Or IsDropDownShown Then
                 Using bmp As Bitmap = My.Resources.SF_button_mid_pressed
                     Using treatment As New TextureBrush(bmp)
                         e.Graphics.FillRectangle(treatment, GetDropDownRectangle)
@@ -222,9 +222,9 @@ Partial Public Class IFormSearchField
             IsPressed = False
         End If
         If GetDropDownRectangle.Contains(e.Location) Then
-            IsPressedDopDown = True
+            IsPressedDropDown = True
         Else
-            IsPressedDopDown = False
+            IsPressedDropDown = False
         End If
         Invalidate()
     End Sub
@@ -248,7 +248,7 @@ Partial Public Class IFormSearchField
     Private Sub Me_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         ' Both pressed states clear on any mouse-up, even if the cursor has left the button.
         IsPressed = False
-        IsPressedDopDown = False
+        IsPressedDropDown = False
         Invalidate()
     End Sub
 
@@ -422,7 +422,7 @@ Partial Public Class IFormSearchField
 
     Private IsPressed As Boolean = False
     Private IsHovered As Boolean = False
-    Private IsPressedDopDown As Boolean = False
+    Private IsPressedDropDown As Boolean = False
     Private IsHoveredDropDown As Boolean = False
     Private IsDropDownShown As Boolean = False
 
