@@ -326,7 +326,7 @@ Public Class ITabControlBase
     Public Sub New()
     End Sub
 
-    Private Sub SetBaseLaoyut()
+    Private Sub SetBaseLayout()
         Me.ViewStyle = Infragistics.Win.UltraWinTabControl.ViewStyle.Office2007
         Me.UseOsThemes = Infragistics.Win.DefaultableBoolean.False
         Me.UseAppStyling = False
@@ -369,7 +369,7 @@ Public Class ITabControlBase
     End Sub
 
     Private Sub ITabControlItems_Layout(sender As Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
-        Me.SetBaseLaoyut()
+        Me.SetBaseLayout()
     End Sub
 End Class
 ''' <summary>
@@ -384,7 +384,7 @@ Public Class ITabControlItems
         Me.DoubleBuffered = True
     End Sub
 
-    Private Sub SetBaseLaoyut()
+    Private Sub SetBaseLayout()
         Me.ViewStyle = Infragistics.Win.UltraWinTabControl.ViewStyle.Office2007
         Me.UseOsThemes = Infragistics.Win.DefaultableBoolean.False
         Me.UseAppStyling = False
@@ -426,6 +426,6 @@ Public Class ITabControlItems
     End Sub
 
     Private Sub ITabControlItems_Layout(sender As Object, e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
-        Me.SetBaseLaoyut()
+        Me.SetBaseLayout()
     End Sub
 End Class
