@@ -106,7 +106,7 @@ Namespace BI.Scheduller
 						.Append("					Cena_MJ_Nakupni, ")
 						.Append("					Cena_Celkem_PoSleve ")
 						.Append("			FROM	DOKLADY_Polozky with (nolock) ")
-						.Append("           WHERE   ID_DruhPohybu = " & 2 & " ")
+						.Append("           WHERE   ID_DruhPohybu = " & Documents.DruhPohybu.Vydej & " ")
 						.Append("			) Items  ON Items.ID_Prijemka = DeliveryNotes.ID  ")
 						' With LEFT JOINs, an item whose stock card or product row is missing
 						' still counts, but with NULL warehouse and catalog IDs.
@@ -114,7 +114,7 @@ Namespace BI.Scheduller
 						.Append("			SKLAD_Karty StockCard (nolock) on StockCard.ID = Items.ID_SkladKarta   ")
 						.Append("			LEFT JOIN ")
 						.Append("			SKLAD_Produkty CatalogSubitems with (nolock) ON CatalogSubitems.ID=StockCard.ID_Produkt  ")
-						.Append("WHERE		DeliveryNotes.ID_DruhVydeje in (SELECT " & 102 & " UNION SELECT " & 1 & " UNION SELECT ID FROM DOKLADY_CIS_Druh_Vydeje WHERE Statistiky=1) and ")
+						.Append("WHERE		DeliveryNotes.ID_DruhVydeje in (SELECT " & Documents.DruhVydeje.Reklamace & " UNION SELECT " & Documents.DruhVydeje.BeznyVydej & " UNION SELECT ID FROM DOKLADY_CIS_Druh_Vydeje WHERE Statistiky=1) and ")
 						' Only the current calendar year of the application server's clock is
 						' rebuilt. Rows for earlier years are never touched, and months that no
 						' longer have any qualifying documents keep their old values.
