@@ -88,11 +88,11 @@ Public Class Service
                         ' ID, and unlisted IDs become Other.
                         If User.IsSystem(UID) Then
                             Select Case UID
-                                Case -55, -155
+                                Case SystemUserList.Eshop, SystemUserList.Company
                                     Source = NotificationDocumentSource.Eshop
-                                Case -61, -65
+                                Case SystemUserList.PartnerEDI, SystemUserList.PartnerEDI2
                                     Source = NotificationDocumentSource.EDI
-                                Case -200, -201
+                                Case SystemUserList.API, SystemUserList.NxDEI
                                     Source = NotificationDocumentSource.API
                                 Case Else
                                     Source = NotificationDocumentSource.Other
