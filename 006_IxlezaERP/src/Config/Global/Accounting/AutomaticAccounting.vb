@@ -105,10 +105,10 @@ Namespace Config.Global.Accounting
             Get
                 ' Key 6009090005 belongs to this older page only. Setting it does not change
                 ' AutomaticAccountingV2.AutomaticAccountingEnabled.
-                Return GetValueBoolean(6009090005, False)
+                Return GetValueBoolean(SettingsCodes.AutomaticAccountingEnabled, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(6009090005, value)
+                SetValueBoolean(SettingsCodes.AutomaticAccountingEnabled, value)
             End Set
         End Property
 
