@@ -31,10 +31,10 @@ Namespace Config.Global.Accounting
             Get
                 ' -1 is used when unset and is cast straight to CountryModels. Nothing checks that
                 ' it is a defined member.
-                Return GetValueInteger(6009090024, -1)
+                Return GetValueInteger(SettingsCodes.CountryModelV2, -1)
             End Get
             Set(value As Ixleza.ElvaLia.Culture.CountryModels)
-                SetValueInteger(6009090024, value)
+                SetValueInteger(SettingsCodes.CountryModelV2, value)
             End Set
         End Property
 
@@ -49,10 +49,10 @@ Namespace Config.Global.Accounting
         Public Property VATCalculationForeign As Ixleza.ElvaLia.Documents.ForeignVATCalculationTypes
             Get
                 ' 0 is the fallback when no calculation type is stored.
-                Return GetValueInteger(6009090001, 0)
+                Return GetValueInteger(SettingsCodes.VATCalculationForeign, 0)
             End Get
             Set(value As Ixleza.ElvaLia.Documents.ForeignVATCalculationTypes)
-                SetValueInteger(6009090001, value)
+                SetValueInteger(SettingsCodes.VATCalculationForeign, value)
             End Set
         End Property
 
@@ -66,10 +66,10 @@ Namespace Config.Global.Accounting
             Get
                 ' 0 is the fallback source. The stored integer is cast to VATSources without
                 ' validation.
-                Return GetValueInteger(51129081, 0)
+                Return GetValueInteger(SettingsCodes.VATSource, 0)
             End Get
             Set(value As Ixleza.ElvaLia.Documents.VATSources)
-                SetValueInteger(51129081, value)
+                SetValueInteger(SettingsCodes.VATSource, value)
             End Set
         End Property
 
@@ -82,10 +82,10 @@ Namespace Config.Global.Accounting
             Get
                 ' This flag and SplitRoundingByVATRates are stored under separate keys and default
                 ' to False independently.
-                Return GetValueBoolean(51129082, False)
+                Return GetValueBoolean(SettingsCodes.MergeRoundingItemsAndRegularItemsInVATOverview, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(51129082, value)
+                SetValueBoolean(SettingsCodes.MergeRoundingItemsAndRegularItemsInVATOverview, value)
             End Set
         End Property
 
@@ -96,10 +96,10 @@ Namespace Config.Global.Accounting
         Public Property SplitRoundingByVATRates As Boolean
             Get
                 ' This falls back to False, so rounding is not split by rate unless enabled.
-                Return GetValueBoolean(51129083, False)
+                Return GetValueBoolean(SettingsCodes.SplitRoundingByVATRates, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(51129083, value)
+                SetValueBoolean(SettingsCodes.SplitRoundingByVATRates, value)
             End Set
         End Property
 
