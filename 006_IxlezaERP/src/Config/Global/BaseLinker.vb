@@ -33,10 +33,10 @@ Namespace Config.Global
                 ' Keys 77770700001 to 77770700008 identify this class's stored values. Changing a
                 ' key makes the property read a different slot, so values already saved under the
                 ' old key are no longer found.
-                Return GetValueString(77770700001, "")
+                Return GetValueString(SettingsCodes.BaseLinker_ServiceURL, "")
             End Get
             Set(value As String)
-                SetValueString(77770700001, value)
+                SetValueString(SettingsCodes.BaseLinker_ServiceURL, value)
             End Set
         End Property
 
@@ -52,10 +52,10 @@ Namespace Config.Global
         Public Property APIToken As String
             Get
                 ' An empty string comes back when no token has been stored.
-                Return GetValueString(77770700002, "")
+                Return GetValueString(SettingsCodes.BaseLinker_ApiToken, "")
             End Get
             Set(value As String)
-                SetValueString(77770700002, value)
+                SetValueString(SettingsCodes.BaseLinker_ApiToken, value)
             End Set
         End Property
 
@@ -75,10 +75,10 @@ Namespace Config.Global
                 ' -1 is the fallback when no status has been stored, so it marks an unset default
                 ' status. The list of choices comes from the BaseLinker status editor and
                 ' converter.
-                Return GetValueInteger(77770700003, -1)
+                Return GetValueInteger(SettingsCodes.BaseLinker_DefaultStatus, -1)
             End Get
             Set(value As Integer)
-                SetValueInteger(77770700003, value)
+                SetValueInteger(SettingsCodes.BaseLinker_DefaultStatus, value)
             End Set
         End Property
 
@@ -93,10 +93,10 @@ Namespace Config.Global
         Public Property BaselinkerMarketplacePass As String
             Get
                 ' An empty string comes back when no marketplace password has been stored.
-                Return GetValueString(77770700004, "")
+                Return GetValueString(SettingsCodes.BaseLinker_MarketplacePass, "")
             End Get
             Set(value As String)
-                SetValueString(77770700004, value)
+                SetValueString(SettingsCodes.BaseLinker_MarketplacePass, value)
             End Set
         End Property
 
@@ -112,10 +112,10 @@ Namespace Config.Global
             Get
                 ' This is the only property here without the ConfigurableByBranch attribute. It is
                 ' also off unless stored as True.
-                Return GetValueBoolean(77770700005, False)
+                Return GetValueBoolean(SettingsCodes.Baselinker_MarketplaceLogging, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(77770700005, value)
+                SetValueBoolean(SettingsCodes.Baselinker_MarketplaceLogging, value)
             End Set
         End Property
 
@@ -132,10 +132,10 @@ Namespace Config.Global
             Get
                 ' This falls back to 1, not -1, so an unset value still reads as a concrete eshop
                 ' ID.
-                Return GetValueInteger(77770700006, 1)
+                Return GetValueInteger(SettingsCodes.Baselinker_MarketplaceXMLFeedEshopID, 1)
             End Get
             Set(value As Integer)
-                SetValueInteger(77770700006, value)
+                SetValueInteger(SettingsCodes.Baselinker_MarketplaceXMLFeedEshopID, value)
             End Set
         End Property
 
@@ -151,10 +151,10 @@ Namespace Config.Global
         Public Property BaselinkerMarketplaceXMLFeedTypeID As Integer
             Get
                 ' Like the eshop ID, this falls back to 1 when unset, never to -1.
-                Return GetValueInteger(77770700007, 1)
+                Return GetValueInteger(SettingsCodes.Baselinker_MarketplaceXMLFeedTypeID, 1)
             End Get
             Set(value As Integer)
-                SetValueInteger(77770700007, value)
+                SetValueInteger(SettingsCodes.Baselinker_MarketplaceXMLFeedTypeID, value)
             End Set
         End Property
 
@@ -170,10 +170,10 @@ Namespace Config.Global
         Public Property BaselinkerMarketplaceCustomSourceID As Integer
             Get
                 ' -1 marks an order identifier that has not been set.
-                Return GetValueInteger(77770700008, -1)
+                Return GetValueInteger(SettingsCodes.Baselinker_MarketplaceCustomSourceID, -1)
             End Get
             Set(value As Integer)
-                SetValueInteger(77770700008, value)
+                SetValueInteger(SettingsCodes.Baselinker_MarketplaceCustomSourceID, value)
             End Set
         End Property
 
