@@ -28,7 +28,7 @@ Namespace Config.Global.CashRegister
         Public Property CorrectionPaymentConfimationType As Ixleza.ERP.CashDesk.TypPohybu
             Get
                 ' The stored integer is cast to TypPohybu, and 2 is used when nothing is stored.
-                Dim value As Ixleza.ERP.CashDesk.TypPohybu = GetValueInteger(100771, 2)
+                Dim value As Ixleza.ERP.CashDesk.TypPohybu = GetValueInteger(SettingsCodes.CorrectionPaymentConfimationType, 2)
                 ' Only Prijmovydoklad and Vydajovydoklad are accepted. Any other stored number
                 ' reads back as Vydajovydoklad.
                 If value = CashDesk.TypPohybu.Prijmovydoklad Or value = CashDesk.TypPohybu.Vydajovydoklad Then
@@ -40,7 +40,7 @@ Namespace Config.Global.CashRegister
 
             Set(value As Ixleza.ERP.CashDesk.TypPohybu)
                 ' The setter stores any value unchecked. Filtering happens only when reading.
-                SetValueInteger(100771, value)
+                SetValueInteger(SettingsCodes.CorrectionPaymentConfimationType, value)
             End Set
         End Property
 
