@@ -72,10 +72,10 @@ Namespace Config.Global.Currencies
         <CustomConverter(CustomConverters.EnumDescConverter)>
         Public Property SystemCurrrency As ElvaLia.Culture.Currencies
             Get
-                Return GetValueInteger(8, ElvaLia.Culture.Currencies._notset)
+                Return GetValueInteger(SettingsCodes.CurrencyDefault, ElvaLia.Culture.Currencies._notset)
             End Get
             Set(value As ElvaLia.Culture.Currencies)
-                SetValueInteger(8, value)
+                SetValueInteger(SettingsCodes.CurrencyDefault, value)
             End Set
         End Property
 
@@ -99,10 +99,10 @@ Namespace Config.Global.Currencies
         <Description("Převádět kurz na koeficient (1 / Kurz)")>
         Public Property RateDivide As Boolean
             Get
-                Return GetValueBoolean(1990100123, False)
+                Return GetValueBoolean(SettingsCodes.RateDivide, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(1990100123, value)
+                SetValueBoolean(SettingsCodes.RateDivide, value)
             End Set
         End Property
     End Class
@@ -115,12 +115,12 @@ Namespace Config.Global.Currencies
         <Description("")>
         Property ObdobiKurzu() As Perioda
             Get
-                Dim iResult As Integer = GetValueInteger(19900119, Perioda.Mesic)
+                Dim iResult As Integer = GetValueInteger(SettingsCodes.ObdobiKurzu, Perioda.Mesic)
                 ' Any stored value of 0 or below, e.g. unset or -1, reads as Mesicne.
                 Return If(iResult > 0, CType(iResult, Perioda), Perioda.Mesic)
             End Get
             Set(ByVal e As Perioda)
-                SetValueInteger(19900119, e)
+                SetValueInteger(SettingsCodes.ObdobiKurzu, e)
             End Set
         End Property
 
@@ -130,10 +130,10 @@ Namespace Config.Global.Currencies
         <Description("")>
         Public Property DynamicRate As Boolean
             Get
-                Return GetValueBoolean(199001201, False)
+                Return GetValueBoolean(SettingsCodes.DynamicRate, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(199001201, value)
+                SetValueBoolean(SettingsCodes.DynamicRate, value)
             End Set
         End Property
 
@@ -143,13 +143,13 @@ Namespace Config.Global.Currencies
         <Description("")>
         Property DynamicRateType() As ExRates.ExchangeRatePeriodSelection
             Get
-                Dim iResult As Integer = GetValueInteger(19900122, ExRates.ExchangeRatePeriodSelection.Base)
+                Dim iResult As Integer = GetValueInteger(SettingsCodes.DynamicRateType, ExRates.ExchangeRatePeriodSelection.Base)
                 ' Only 0 maps to Base. Other values, including negatives, pass through the cast
                 ' unchanged.
                 Return If(iResult = 0, ExRates.ExchangeRatePeriodSelection.Base, CType(iResult, ExRates.ExchangeRatePeriodSelection))
             End Get
             Set(ByVal e As ExRates.ExchangeRatePeriodSelection)
-                SetValueInteger(19900122, e)
+                SetValueInteger(SettingsCodes.DynamicRateType, e)
             End Set
         End Property
 
@@ -162,10 +162,10 @@ Namespace Config.Global.Currencies
         <Description("Převádět kurz na koeficient (1 / Kurz)")>
         Public Property RateDivide As Boolean
             Get
-                Return GetValueBoolean(1990100123, False)
+                Return GetValueBoolean(SettingsCodes.RateDivide, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(1990100123, value)
+                SetValueBoolean(SettingsCodes.RateDivide, value)
             End Set
         End Property
 
