@@ -34,10 +34,10 @@ Namespace Config.Global.Documents
             Get
                 ' The fallback 5 is a percentage: a selling price of 104 against a stock price of
                 ' 100 lies below it.
-                Return GetValueDouble(100272, 5)
+                Return GetValueDouble(SettingsCodes.MarginVerifyPercent, 5)
             End Get
             Set(value As Double)
-                SetValueDouble(100272, value)
+                SetValueDouble(SettingsCodes.MarginVerifyPercent, value)
             End Set
         End Property
 #End Region
@@ -65,10 +65,10 @@ Namespace Config.Global.Documents
                 ' This key, like the others from 60090900049 up, is above Int32.MaxValue
                 ' (2,147,483,647), so the literal is a Long. Because the code compiles, the key
                 ' parameter must take Long, and narrowing such a key to Integer would overflow.
-                Return GetValueBoolean(60090900049, False)
+                Return GetValueBoolean(SettingsCodes.VariableSymbolOnReceipts, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(60090900049, value)
+                SetValueBoolean(SettingsCodes.VariableSymbolOnReceipts, value)
             End Set
         End Property
 
@@ -77,10 +77,10 @@ Namespace Config.Global.Documents
         <Category("Úhrady")>
         Public Property VariableSymbolSingleMode As Boolean
             Get
-                Return GetValueBoolean(60090900050, False)
+                Return GetValueBoolean(SettingsCodes.VariableSymbolSingleMode, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(60090900050, value)
+                SetValueBoolean(SettingsCodes.VariableSymbolSingleMode, value)
             End Set
         End Property
 
@@ -89,10 +89,10 @@ Namespace Config.Global.Documents
         <Category("Úhrady")>
         Public Property DissallowPartialPaymentSimpleInvoice As Boolean
             Get
-                Return GetValueBoolean(60090900060, False)
+                Return GetValueBoolean(SettingsCodes.DissallowPartialPaymentSimpleInvoice, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(60090900060, value)
+                SetValueBoolean(SettingsCodes.DissallowPartialPaymentSimpleInvoice, value)
             End Set
         End Property
 #End Region
@@ -105,10 +105,10 @@ Namespace Config.Global.Documents
         <[ReadOnly](False)>
         Public Property AddCreditCardFee As Boolean
             Get
-                Return GetValueBoolean(60090900051, False)
+                Return GetValueBoolean(SettingsCodes.AddCreditCardFee, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(60090900051, value)
+                SetValueBoolean(SettingsCodes.AddCreditCardFee, value)
             End Set
         End Property
 
@@ -121,10 +121,10 @@ Namespace Config.Global.Documents
         <[ReadOnly](False)>
         Public Property CreditCardFeeAmount As Double
             Get
-                Return GetValueDouble(60090900052, 0.0)
+                Return GetValueDouble(SettingsCodes.CreditCardFeeAmount, 0.0)
             End Get
             Set(value As Double)
-                SetValueDouble(60090900052, value)
+                SetValueDouble(SettingsCodes.CreditCardFeeAmount, value)
             End Set
         End Property
 
@@ -136,10 +136,10 @@ Namespace Config.Global.Documents
             Get
                 ' Stored as Integer, so the limit can only be a whole amount. The fallback 0 is
                 ' the value the description calls "no limit".
-                Return GetValueInteger(60090900053, 0)
+                Return GetValueInteger(SettingsCodes.CreditCardFeeLimit, 0)
             End Get
             Set(value As Integer)
-                SetValueInteger(60090900053, value)
+                SetValueInteger(SettingsCodes.CreditCardFeeLimit, value)
             End Set
         End Property
 
@@ -152,10 +152,10 @@ Namespace Config.Global.Documents
             Get
                 ' The fallback is -1, not 0, so code reading this must treat -1 as "no card
                 ' chosen" before looking a card up.
-                Return GetValueInteger(60090900054, -1)
+                Return GetValueInteger(SettingsCodes.CreditCardAssignedService, -1)
             End Get
             Set(value As Integer)
-                SetValueInteger(60090900054, value)
+                SetValueInteger(SettingsCodes.CreditCardAssignedService, value)
             End Set
         End Property
 
@@ -165,10 +165,10 @@ Namespace Config.Global.Documents
         <[ReadOnly](False)>
         Public Property AccountingReportCardPayment As Boolean
             Get
-                Return GetValueBoolean(60090900055, False)
+                Return GetValueBoolean(SettingsCodes.AccountingReportCardPayment, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(60090900055, value)
+                SetValueBoolean(SettingsCodes.AccountingReportCardPayment, value)
             End Set
         End Property
 
@@ -178,10 +178,10 @@ Namespace Config.Global.Documents
         <[ReadOnly](False)>
         Public Property CardPaymentForInvoices As Boolean
             Get
-                Return GetValueBoolean(60090900056, False)
+                Return GetValueBoolean(SettingsCodes.CardPaymentForInvoices, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(60090900056, value)
+                SetValueBoolean(SettingsCodes.CardPaymentForInvoices, value)
             End Set
         End Property
 #End Region
@@ -199,10 +199,10 @@ Namespace Config.Global.Documents
                 ' 0.0F is a Single literal widened to Double. That is exact for zero, but a
                 ' non-zero Single fallback would carry float error (0.1F widens to
                 ' 0.100000001490116).
-                Return GetValueDouble(80000001, 0.0F)
+                Return GetValueDouble(SettingsCodes.PenaltyInvoicePercent, 0.0F)
             End Get
             Set(value As Double)
-                SetValueDouble(80000001, value)
+                SetValueDouble(SettingsCodes.PenaltyInvoicePercent, value)
             End Set
         End Property
 
@@ -213,10 +213,10 @@ Namespace Config.Global.Documents
         <Description("Uložit aktuální stav pohledávek do vydaného dokladu při vystavení (používá se při tisku)")>
         Public Property SaveDebtsToInvoice As Boolean
             Get
-                Return GetValueBoolean(28, False)
+                Return GetValueBoolean(SettingsCodes.SaveDebtsToInvoice, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(28, value)
+                SetValueBoolean(SettingsCodes.SaveDebtsToInvoice, value)
             End Set
         End Property
 
@@ -225,10 +225,10 @@ Namespace Config.Global.Documents
         <Description("Uložit aktuální stav bonusových bodů do vydaného dokladu při vystavení (používá se při tisku)")>
         Public Property SaveBonusPointsToInvoice As Boolean
             Get
-                Return GetValueBoolean(29, False)
+                Return GetValueBoolean(SettingsCodes.SaveBonusPointsToInvoice, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(29, value)
+                SetValueBoolean(SettingsCodes.SaveBonusPointsToInvoice, value)
             End Set
         End Property
 
@@ -238,10 +238,10 @@ Namespace Config.Global.Documents
         <Category("Realizace objednávek")>
         Public Property UpdateCustomerPriceOnDelivery As Boolean
             Get
-                Return GetValueBoolean(109909129, False)
+                Return GetValueBoolean(SettingsCodes.UpdateCustomerPriceOnDelivery, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(109909129, value)
+                SetValueBoolean(SettingsCodes.UpdateCustomerPriceOnDelivery, value)
             End Set
         End Property
 
@@ -250,10 +250,10 @@ Namespace Config.Global.Documents
         <Category("Zabezpečení")>
         Public Property RequireRightForPriceChange As Boolean
             Get
-                Return GetValueBoolean(109909131, False)
+                Return GetValueBoolean(SettingsCodes.RequireRightForPriceChange, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(109909131, value)
+                SetValueBoolean(SettingsCodes.RequireRightForPriceChange, value)
             End Set
         End Property
 
@@ -265,10 +265,10 @@ Namespace Config.Global.Documents
             Get
                 ' Days. Invoices and credit notes both fall back to 14, but they are stored under
                 ' separate keys (5 and 10031251), so changing one does not change the other.
-                Return GetValueInteger(5, 14)
+                Return GetValueInteger(SettingsCodes.BaseMaturityWireTransfer, 14)
             End Get
             Set(value As Integer)
-                SetValueInteger(5, value)
+                SetValueInteger(SettingsCodes.BaseMaturityWireTransfer, value)
             End Set
         End Property
 
@@ -392,10 +392,10 @@ Namespace Config.Global.Documents
         <Category("Realizace objednávek")>
         Public Property VSFromOrderNumber As Boolean
             Get
-                Return GetValueBoolean(2491118, False)
+                Return GetValueBoolean(SettingsCodes.Realization_VSFromOrderNumber, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491118, value)
+                SetValueBoolean(SettingsCodes.Realization_VSFromOrderNumber, value)
             End Set
         End Property
 
@@ -404,10 +404,10 @@ Namespace Config.Global.Documents
         <Category("Realizace objednávek")>
         Public Property DisableRealizationForPartnerWhoAlreadyHasDocumentToday As Boolean
             Get
-                Return GetValueBoolean(2491102, False)
+                Return GetValueBoolean(SettingsCodes.Realization_DisableRealizationForPartnerWhoAlreadyHasDocumentToday, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491102, value)
+                SetValueBoolean(SettingsCodes.Realization_DisableRealizationForPartnerWhoAlreadyHasDocumentToday, value)
             End Set
         End Property
 
@@ -416,10 +416,10 @@ Namespace Config.Global.Documents
         <Category("Realizace objednávek")>
         Public Property DisableRealizationForPartnerWhoHasUnpairedAdvanceInvoice As Boolean
             Get
-                Return GetValueBoolean(2491116, False)
+                Return GetValueBoolean(SettingsCodes.Realization_DisableRealizationForPartnerWhoHasUnpairedAdvanceInvoice, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491116, value)
+                SetValueBoolean(SettingsCodes.Realization_DisableRealizationForPartnerWhoHasUnpairedAdvanceInvoice, value)
             End Set
         End Property
 #End Region
@@ -431,10 +431,10 @@ Namespace Config.Global.Documents
         <Category("Expedice")>
         Public Property EnableReleaseOfOrdersFromOtherBranches As Boolean
             Get
-                Return GetValueBoolean(2491103, False)
+                Return GetValueBoolean(SettingsCodes.Release_EnableReleaseOfOrdersFromOtherBranches, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491103, value)
+                SetValueBoolean(SettingsCodes.Release_EnableReleaseOfOrdersFromOtherBranches, value)
             End Set
         End Property
 
@@ -443,10 +443,10 @@ Namespace Config.Global.Documents
         <Category("Expedice")>
         Public Property DisableReleasingOrderWithNote As Boolean
             Get
-                Return GetValueBoolean(2491115, False)
+                Return GetValueBoolean(SettingsCodes.Release_DisableReleasingOrderWithNote, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491115, value)
+                SetValueBoolean(SettingsCodes.Release_DisableReleasingOrderWithNote, value)
             End Set
         End Property
 
@@ -455,10 +455,10 @@ Namespace Config.Global.Documents
         <Category("Expedice")>
         Public Property EntireOnlyOrdersReleaseOnlyWhenAllItemsArePrepared As Boolean
             Get
-                Return GetValueBoolean(2491104, False)
+                Return GetValueBoolean(SettingsCodes.Release_EntireOnlyOrdersReleaseOnlyWhenAllItemsArePrepared, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491104, value)
+                SetValueBoolean(SettingsCodes.Release_EntireOnlyOrdersReleaseOnlyWhenAllItemsArePrepared, value)
             End Set
         End Property
 
@@ -469,10 +469,10 @@ Namespace Config.Global.Documents
             Get
                 ' Dispatch and realization each have their own skip flag (2491201 and 2491202),
                 ' and setting one does not affect the other.
-                Return GetValueBoolean(2491201, False)
+                Return GetValueBoolean(SettingsCodes.Release_SkipOrdersWithNotActiveTransportBranch, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491201, value)
+                SetValueBoolean(SettingsCodes.Release_SkipOrdersWithNotActiveTransportBranch, value)
             End Set
         End Property
 
@@ -481,10 +481,10 @@ Namespace Config.Global.Documents
         <Category("Realizace objednávek")>
         Public Property Realization_SkipOrdersWithNotActiveTransportBranch As Boolean
             Get
-                Return GetValueBoolean(2491202, False)
+                Return GetValueBoolean(SettingsCodes.Realization_SkipOrdersWithNotActiveTransportBranch, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491202, value)
+                SetValueBoolean(SettingsCodes.Realization_SkipOrdersWithNotActiveTransportBranch, value)
             End Set
         End Property
 
@@ -493,10 +493,10 @@ Namespace Config.Global.Documents
         <Category("Expedice")>
         Public Property NewOrderSetEntireOnly As Boolean
             Get
-                Return GetValueBoolean(2491107, False)
+                Return GetValueBoolean(SettingsCodes.Release_NewOrderSetEntireOnly, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491107, value)
+                SetValueBoolean(SettingsCodes.Release_NewOrderSetEntireOnly, value)
             End Set
         End Property
 
@@ -505,10 +505,10 @@ Namespace Config.Global.Documents
         <Category("Expedice")>
         Public Property WaitingOrdersReleaseWhenPreparedAtLeastOneNotWaitingOrder As Boolean
             Get
-                Return GetValueBoolean(2491106, False)
+                Return GetValueBoolean(SettingsCodes.Release_WaitingOrdersReleaseWhenPreparedAtLeastOneNotWaitingOrder, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491106, value)
+                SetValueBoolean(SettingsCodes.Release_WaitingOrdersReleaseWhenPreparedAtLeastOneNotWaitingOrder, value)
             End Set
         End Property
 
@@ -519,10 +519,10 @@ Namespace Config.Global.Documents
         <Category("Ostatní")>
         Public Property CurrentDayAsDateOfSupply As Boolean
             Get
-                Return Me.GetValueBoolean(2491105, False)
+                Return Me.GetValueBoolean(SettingsCodes.CurrentDayAsDateOfSupply, False)
             End Get
             Set(value As Boolean)
-                Me.SetValueBoolean(2491105, value)
+                Me.SetValueBoolean(SettingsCodes.CurrentDayAsDateOfSupply, value)
             End Set
         End Property
 
@@ -535,10 +535,10 @@ Namespace Config.Global.Documents
             Get
                 ' Independent of ForbidToAddNegativeItemIntoInvoice (2491112); nothing here keeps
                 ' the two flags consistent.
-                Return GetValueBoolean(2491109, False)
+                Return GetValueBoolean(SettingsCodes.AllowCreateNegativInvoice, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491109, value)
+                SetValueBoolean(SettingsCodes.AllowCreateNegativInvoice, value)
             End Set
         End Property
 #End Region
@@ -550,10 +550,10 @@ Namespace Config.Global.Documents
             Get
                 ' Independent of ForbidToAddNegativeItemIntoSimpleInvoice (2491114); nothing here
                 ' keeps the two flags consistent.
-                Return GetValueBoolean(2491111, False)
+                Return GetValueBoolean(SettingsCodes.AllowCreateNegativParagon, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491111, value)
+                SetValueBoolean(SettingsCodes.AllowCreateNegativParagon, value)
             End Set
         End Property
 #End Region
@@ -563,10 +563,10 @@ Namespace Config.Global.Documents
         <Category("UI")>
         Public Property ForbidToAddNegativeItemIntoInvoice As Boolean
             Get
-                Return GetValueBoolean(2491112, False)
+                Return GetValueBoolean(SettingsCodes.ForbidToAddNegativeItemIntoInvoice, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491112, value)
+                SetValueBoolean(SettingsCodes.ForbidToAddNegativeItemIntoInvoice, value)
             End Set
         End Property
 
@@ -575,10 +575,10 @@ Namespace Config.Global.Documents
         <Category("UI")>
         Public Property ForbidToAddNegativeItemIntoSimpleInvoice As Boolean
             Get
-                Return GetValueBoolean(2491114, False)
+                Return GetValueBoolean(SettingsCodes.ForbidToAddNegativeItemIntoSimpleInvoice, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(2491114, value)
+                SetValueBoolean(SettingsCodes.ForbidToAddNegativeItemIntoSimpleInvoice, value)
             End Set
         End Property
 
@@ -687,7 +687,7 @@ Namespace Config.Global.Documents
                 ' The fallback 1 is a raw integer, so the member it selects depends on the enum's
                 ' numbering rather than on a named member. Renumbering CreditOverloadBehavior
                 ' changes the behaviour when nothing is stored.
-                Dim value As Ixleza.ERP.Documents.Orders.CreditOverloadBehavior = Me.GetValueInteger(2200351, 1)
+                Dim value As Ixleza.ERP.Documents.Orders.CreditOverloadBehavior = Me.GetValueInteger(SettingsCodes.AutoFinisherCreditOverloadBehavior, 1)
                 ' A stored _DefaultSystemOption is reported as ExcludeFromFinisher, so this getter
                 ' never returns _DefaultSystemOption. Assigning it still stores it, and it then
                 ' reads back as ExcludeFromFinisher.
@@ -695,7 +695,7 @@ Namespace Config.Global.Documents
                 Return value
             End Get
             Set(value As Ixleza.ERP.Documents.Orders.CreditOverloadBehavior)
-                Me.SetValueInteger(2200351, value)
+                Me.SetValueInteger(SettingsCodes.AutoFinisherCreditOverloadBehavior, value)
             End Set
         End Property
         Friend Class AutoFinisherCreditOverloadBehaviorConverter : Inherits ComponentModel.TypeConverter
@@ -746,14 +746,14 @@ Namespace Config.Global.Documents
                 ' value is inferred as Integer here. Comparing it with enum members, assigning one
                 ' to it and returning it as CashPaymentLimitOverloadBehavior all rely on implicit
                 ' Integer/enum conversion, which needs Option Strict Off.
-                Dim value = Me.GetValueInteger(2200352, 1)
+                Dim value = Me.GetValueInteger(SettingsCodes.AutoFinisherCashDocOverloadBehavior, 1)
                 ' Same mapping as the credit setting: a stored _DefaultSystemOption reads back as
                 ' ExcludeFromFinisher.
                 If value = Ixleza.ERP.Documents.Orders.CashPaymentLimitOverloadBehavior._DefaultSystemOption Then value = Ixleza.ERP.Documents.Orders.CashPaymentLimitOverloadBehavior.ExcludeFromFinisher
                 Return value
             End Get
             Set(value As Ixleza.ERP.Documents.Orders.CashPaymentLimitOverloadBehavior)
-                Me.SetValueInteger(2200352, value)
+                Me.SetValueInteger(SettingsCodes.AutoFinisherCashDocOverloadBehavior, value)
             End Set
         End Property
 
@@ -764,7 +764,7 @@ Namespace Config.Global.Documents
         <Category("Automatizace")>
         Public Property AutoFinisherCashInvoiceOverloadBehavior As Ixleza.ERP.Documents.Orders.CashPaymentLimitOverloadBehavior
             Get
-                Dim value = Me.GetValueInteger(2200353, 1)
+                Dim value = Me.GetValueInteger(SettingsCodes.AutoFinisherCashInvoiceOverloadBehavior, 1)
                 ' Kept apart from the receipt setting at 2200352, so receipts and invoices can
                 ' handle an exceeded cash limit differently. Both map _DefaultSystemOption to
                 ' ExcludeFromFinisher.
@@ -772,7 +772,7 @@ Namespace Config.Global.Documents
                 Return value
             End Get
             Set(value As Ixleza.ERP.Documents.Orders.CashPaymentLimitOverloadBehavior)
-                Me.SetValueInteger(2200353, value)
+                Me.SetValueInteger(SettingsCodes.AutoFinisherCashInvoiceOverloadBehavior, value)
             End Set
         End Property
 
@@ -782,14 +782,14 @@ Namespace Config.Global.Documents
         <Category("Automatizace")>
         Public Property AutoFinisherCorrectionItemsBehavior As Ixleza.ERP.Documents.Orders.CorrectionItemsBehavior
             Get
-                Dim value = Me.GetValueInteger(2200355, 1)
+                Dim value = Me.GetValueInteger(SettingsCodes.AutoFinisherCorrectionItemsBehavior, 1)
                 ' Unlike the overload settings, _DefaultSystemOption here falls back to
                 ' ImportToDocument, not to exclusion.
                 If value = Ixleza.ERP.Documents.Orders.CorrectionItemsBehavior._DefaultSystemOption Then value = Ixleza.ERP.Documents.Orders.CorrectionItemsBehavior.ImportToDocument
                 Return value
             End Get
             Set(value As Ixleza.ERP.Documents.Orders.CorrectionItemsBehavior)
-                Me.SetValueInteger(2200355, value)
+                Me.SetValueInteger(SettingsCodes.AutoFinisherCorrectionItemsBehavior, value)
             End Set
         End Property
 
@@ -801,10 +801,10 @@ Namespace Config.Global.Documents
         <Category("Automatizace")>
         Public Property AutoFinisherAllowIssueOnCashPayment As Boolean
             Get
-                Return Me.GetValueBoolean(2200354, False)
+                Return Me.GetValueBoolean(SettingsCodes.AutoFinisherAllowIssueOnCashPayment, False)
             End Get
             Set(value As Boolean)
-                Me.SetValueBoolean(2200354, value)
+                Me.SetValueBoolean(SettingsCodes.AutoFinisherAllowIssueOnCashPayment, value)
             End Set
         End Property
 
@@ -817,10 +817,10 @@ Namespace Config.Global.Documents
         <Category("Nákladové listy")>
         Public Property PackingLabelSenderInfoBySystemBranch As Boolean
             Get
-                Return Me.GetValueBoolean(2600001, False)
+                Return Me.GetValueBoolean(SettingsCodes.PackingLabelSenderInfoBySystemBranch, False)
             End Get
             Set(value As Boolean)
-                Me.SetValueBoolean(2600001, value)
+                Me.SetValueBoolean(SettingsCodes.PackingLabelSenderInfoBySystemBranch, value)
             End Set
         End Property
 
@@ -830,10 +830,10 @@ Namespace Config.Global.Documents
         Public Property NumberOfDaysBackForPackingLabelsIntoManifest As Integer
             Get
                 ' Age limit in days, with a fallback of 7.
-                Return Me.GetValueInteger(2600002, 7)
+                Return Me.GetValueInteger(SettingsCodes.PackingLabel_NumberOfDaysBackForPackingLabelsIntoManifest, 7)
             End Get
             Set(value As Integer)
-                Me.SetValueInteger(2600002, value)
+                Me.SetValueInteger(SettingsCodes.PackingLabel_NumberOfDaysBackForPackingLabelsIntoManifest, value)
             End Set
         End Property
 
@@ -843,10 +843,10 @@ Namespace Config.Global.Documents
         <Category("Zálohové faktury")>
         Public Property CreateProformaInvoiceForOrdersPaidInAdvance As Boolean
             Get
-                Return Me.GetValueBoolean(2491120, False)
+                Return Me.GetValueBoolean(SettingsCodes.CreateProformaInvoiceForOrdersPaidInAdvance, False)
             End Get
             Set(value As Boolean)
-                Me.SetValueBoolean(2491120, value)
+                Me.SetValueBoolean(SettingsCodes.CreateProformaInvoiceForOrdersPaidInAdvance, value)
             End Set
         End Property
 
@@ -858,10 +858,10 @@ Namespace Config.Global.Documents
                 ' Only has a proforma invoice to pay when
                 ' CreateProformaInvoiceForOrdersPaidInAdvance creates one. This class does not tie
                 ' the two keys together.
-                Return Me.GetValueBoolean(2491123, False)
+                Return Me.GetValueBoolean(SettingsCodes.CreatePaymentProformaInvoiceForOrdersPaidInAdvance, False)
             End Get
             Set(value As Boolean)
-                Me.SetValueBoolean(2491123, value)
+                Me.SetValueBoolean(SettingsCodes.CreatePaymentProformaInvoiceForOrdersPaidInAdvance, value)
             End Set
         End Property
 
@@ -870,10 +870,10 @@ Namespace Config.Global.Documents
         <Category("Zálohové faktury")>
         Public Property AddOrderItemsIntoProformaInvoice As Boolean
             Get
-                Return Me.GetValueBoolean(2491121, False)
+                Return Me.GetValueBoolean(SettingsCodes.AddOrderItemsIntoProformaInvoice, False)
             End Get
             Set(value As Boolean)
-                Me.SetValueBoolean(2491121, value)
+                Me.SetValueBoolean(SettingsCodes.AddOrderItemsIntoProformaInvoice, value)
             End Set
         End Property
 
@@ -882,10 +882,10 @@ Namespace Config.Global.Documents
         <Category("Zálohové faktury")>
         Public Property GroupOrderItemsIntoProformaInvoiceByVATRate As Boolean
             Get
-                Return Me.GetValueBoolean(2491122, False)
+                Return Me.GetValueBoolean(SettingsCodes.GroupOrderItemsIntoProformaInvoiceByVATRate, False)
             End Get
             Set(value As Boolean)
-                Me.SetValueBoolean(2491122, value)
+                Me.SetValueBoolean(SettingsCodes.GroupOrderItemsIntoProformaInvoiceByVATRate, value)
             End Set
         End Property
 
@@ -1075,10 +1075,10 @@ Namespace Config.Global.Documents
                 ' The fallbacks (1 here, 2 for wire transfer) are raw PaymentMethods integers, so
                 ' the two defaults map to different members only while the enum numbering keeps
                 ' them apart.
-                Return Me.GetValueInteger(7001001, 1)
+                Return Me.GetValueInteger(SettingsCodes.DefaultPaymentMethodCashOnly, 1)
             End Get
             Set(value As Ixleza.ERP.Payments.PaymentMethods)
-                Me.SetValueInteger(7001001, value)
+                Me.SetValueInteger(SettingsCodes.DefaultPaymentMethodCashOnly, value)
             End Set
         End Property
 
@@ -1088,10 +1088,10 @@ Namespace Config.Global.Documents
         <CustomConverter(CustomConverters.EnumDescConverter)>
         Public Property DefaultPaymentMethodWireTransfer As Ixleza.ERP.Payments.PaymentMethods
             Get
-                Return Me.GetValueInteger(7001002, 2)
+                Return Me.GetValueInteger(SettingsCodes.DefaultPaymentMethodWireTransfer, 2)
             End Get
             Set(value As Ixleza.ERP.Payments.PaymentMethods)
-                Me.SetValueInteger(7001002, value)
+                Me.SetValueInteger(SettingsCodes.DefaultPaymentMethodWireTransfer, value)
             End Set
         End Property
 
