@@ -1367,10 +1367,10 @@ ConfigurableByBranch()>
     Public Property EshopName As String
         Get
             ' Empty string when unset.
-            Return GetValueString(20000027, "")
+            Return GetValueString(SettingsCodes.Eshop_Name, "")
         End Get
         Set(value As String)
-            SetValueString(20000027, value)
+            SetValueString(SettingsCodes.Eshop_Name, value)
         End Set
     End Property
 
@@ -1446,10 +1446,10 @@ ConfigurableByBranch()>
     Public Property AreDistributionStocksDisplayed As Boolean
         Get
             ' True when unset.
-            Return GetValueBoolean(700100079, True)
+            Return GetValueBoolean(SettingsCodes.Eshop_Stocks_ViewDistrubutionStocks, True)
         End Get
         Set(value As Boolean)
-            SetValueBoolean(700100079, value)
+            SetValueBoolean(SettingsCodes.Eshop_Stocks_ViewDistrubutionStocks, value)
         End Set
     End Property
 
