@@ -284,12 +284,12 @@ Namespace Config.Global.Logistics
                 ' With nothing stored this casts -1 to CalcTimeType. CType from Integer to an enum
                 ' does not check that any member has that number, so callers can receive a value
                 ' that matches no named member.
-                Return CType(GetValueInteger(61190900011L, -1), Global.Ixleza.ElvaLia.External.Google.CalcTimeType)
+                Return CType(GetValueInteger(SettingsCodes.CalcTimeMode, -1), Global.Ixleza.ElvaLia.External.Google.CalcTimeType)
             End Get
             Set(value As Global.Ixleza.ElvaLia.External.Google.CalcTimeType)
                 ' An enum widens to its underlying integer here, so the stored number is the
                 ' member's numeric value, not its name.
-                SetValueInteger(61190900011L, value)
+                SetValueInteger(SettingsCodes.CalcTimeMode, value)
             End Set
         End Property
 
@@ -299,10 +299,10 @@ Namespace Config.Global.Logistics
         <CustomConverter(CustomConverters.EnumDescConverter)>
         Public Property LogisticAlgorithmSource As Global.Ixleza.ElvaLia.External.Google.AlgorithmSource
             Get
-                Return CType(GetValueInteger(61190900023L, 0), Global.Ixleza.ElvaLia.External.Google.AlgorithmSource)
+                Return CType(GetValueInteger(SettingsCodes.LogisticAlgorithmSource, 0), Global.Ixleza.ElvaLia.External.Google.AlgorithmSource)
             End Get
             Set(value As Global.Ixleza.ElvaLia.External.Google.AlgorithmSource)
-                SetValueInteger(61190900023L, value)
+                SetValueInteger(SettingsCodes.LogisticAlgorithmSource, value)
             End Set
         End Property
 
@@ -313,10 +313,10 @@ Namespace Config.Global.Logistics
         Public Property WaypointDefaultParameter As Global.Ixleza.ElvaLia.Logistics.WaypointDefaultParameterType
             Get
                 ' As with CalcTimeMode, the -1 default is cast without a range check.
-                Return CType(GetValueInteger(61190900005L, -1), Global.Ixleza.ElvaLia.Logistics.WaypointDefaultParameterType)
+                Return CType(GetValueInteger(SettingsCodes.WaypointDefaultParameter, -1), Global.Ixleza.ElvaLia.Logistics.WaypointDefaultParameterType)
             End Get
             Set(value As Global.Ixleza.ElvaLia.Logistics.WaypointDefaultParameterType)
-                SetValueInteger(61190900005L, value)
+                SetValueInteger(SettingsCodes.WaypointDefaultParameter, value)
             End Set
         End Property
 
@@ -328,10 +328,10 @@ Namespace Config.Global.Logistics
             Get
                 ' The stored integer is cast without a range check. The default is the number 4,
                 ' so renumbering TaxDocDateFrom members changes which option that default selects.
-                Return CType(GetValueInteger(61190900024L, 4), Global.Ixleza.ElvaLia.Logistics.TaxDocDateFrom)
+                Return CType(GetValueInteger(SettingsCodes.LogisticDefaultTaxDocFrom, 4), Global.Ixleza.ElvaLia.Logistics.TaxDocDateFrom)
             End Get
             Set(value As Global.Ixleza.ElvaLia.Logistics.TaxDocDateFrom)
-                SetValueInteger(61190900024L, value)
+                SetValueInteger(SettingsCodes.LogisticDefaultTaxDocFrom, value)
             End Set
         End Property
 
@@ -342,10 +342,10 @@ Namespace Config.Global.Logistics
             Get
                 ' Counted in days, default 180. Per the description it limits only the "all
                 ' documents" age choice.
-                Return GetValueInteger(61190900025L, 180)
+                Return GetValueInteger(SettingsCodes.LogisticNumberOfDaysBackForTaxDocFrom, 180)
             End Get
             Set(value As Integer)
-                SetValueInteger(61190900025L, value)
+                SetValueInteger(SettingsCodes.LogisticNumberOfDaysBackForTaxDocFrom, value)
 
             End Set
         End Property
@@ -387,10 +387,10 @@ Namespace Config.Global.Logistics
         <CustomConverter(CustomConverters.EnumDescConverter)>
         Public Property PossibilityToMoveRoutePlanTargets As Global.Ixleza.ElvaLia.Logistics.PossibilityToMoveRoutePlanTargets
             Get
-                Return CType(GetValueInteger(61190900007L, 0), Global.Ixleza.ElvaLia.Logistics.PossibilityToMoveRoutePlanTargets)
+                Return CType(GetValueInteger(SettingsCodes.PossibilityToMoveRoutePlanTargets, 0), Global.Ixleza.ElvaLia.Logistics.PossibilityToMoveRoutePlanTargets)
             End Get
             Set(value As Global.Ixleza.ElvaLia.Logistics.PossibilityToMoveRoutePlanTargets)
-                SetValueInteger(61190900007L, value)
+                SetValueInteger(SettingsCodes.PossibilityToMoveRoutePlanTargets, value)
             End Set
         End Property
         <DisplayName("Průměrná doba nakládky/vykládky (min)")>
@@ -399,10 +399,10 @@ Namespace Config.Global.Logistics
         Public Property AverageDurationLoadingAndDischarge As Integer
             Get
                 ' Counted in minutes per stop, default 10.
-                Return GetValueInteger(61190900016L, 10)
+                Return GetValueInteger(SettingsCodes.AverageDurationLoadingAndDischarge, 10)
             End Get
             Set(value As Integer)
-                SetValueInteger(61190900016L, value)
+                SetValueInteger(SettingsCodes.AverageDurationLoadingAndDischarge, value)
             End Set
         End Property
 
@@ -414,10 +414,10 @@ Namespace Config.Global.Logistics
             Get
                 ' Kept as text, not as a time value. The default 7:00 has no leading zero, and
                 ' this getter neither parses nor validates what was stored.
-                Return GetValueString(61190900006L, "7:00")
+                Return GetValueString(SettingsCodes.DefaultTimeofDeparture, "7:00")
             End Get
             Set(value As String)
-                SetValueString(61190900006L, value)
+                SetValueString(SettingsCodes.DefaultTimeofDeparture, value)
             End Set
         End Property
 
@@ -428,10 +428,10 @@ Namespace Config.Global.Logistics
             Get
                 ' With False as the default for tolls, highways and ferries, route calculation
                 ' includes all three unless avoidance is switched on.
-                Return GetValueBoolean(61190900002L, False)
+                Return GetValueBoolean(SettingsCodes.TollsAvoid, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(61190900002L, value)
+                SetValueBoolean(SettingsCodes.TollsAvoid, value)
             End Set
         End Property
 
@@ -440,10 +440,10 @@ Namespace Config.Global.Logistics
         <Description("Nastavení výchozí hodnoty parametru pro výpočet trasy - dálnice")>
         Public Property HighwaysAvoid As Boolean
             Get
-                Return GetValueBoolean(61190900003L, False)
+                Return GetValueBoolean(SettingsCodes.HighwayAvoid, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(61190900003L, value)
+                SetValueBoolean(SettingsCodes.HighwayAvoid, value)
             End Set
         End Property
 
@@ -452,10 +452,10 @@ Namespace Config.Global.Logistics
         <Description("Nastavení výchozí hodnoty parametru pro výpočet trasy - trajekt")>
         Public Property FerriesAvoid As Boolean
             Get
-                Return GetValueBoolean(61190900004L, False)
+                Return GetValueBoolean(SettingsCodes.FerriesAvoid, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(61190900004L, value)
+                SetValueBoolean(SettingsCodes.FerriesAvoid, value)
             End Set
         End Property
     End Class
@@ -478,10 +478,10 @@ Namespace Config.Global.LabelPrinter
         <Description("Adresa REST API webové služby ve tvaru http://server:port")>
         Public Property ServiceURL As String
             Get
-                Return GetValueString(76670700001L, "")
+                Return GetValueString(SettingsCodes.LabelPrinter_ServiceURL, "")
             End Get
             Set(value As String)
-                SetValueString(76670700001L, value)
+                SetValueString(SettingsCodes.LabelPrinter_ServiceURL, value)
             End Set
         End Property
 
@@ -492,10 +492,10 @@ Namespace Config.Global.LabelPrinter
         <Description("Přidělená hodnota pro ""Client ID""")>
         Public Property ClientID As String
             Get
-                Return GetValueString(76670700002L, "")
+                Return GetValueString(SettingsCodes.LabelPrinter_ClientID, "")
             End Get
             Set(value As String)
-                SetValueString(76670700002L, value)
+                SetValueString(SettingsCodes.LabelPrinter_ClientID, value)
             End Set
         End Property
 
@@ -506,10 +506,10 @@ Namespace Config.Global.LabelPrinter
         <Description("Přidělená hodnota pro ""Client Secret""")>
         Public Property ClientSecret As String
             Get
-                Return GetValueString(76670700003L, "")
+                Return GetValueString(SettingsCodes.LabelPrinter_ClientSecret, "")
             End Get
             Set(value As String)
-                SetValueString(76670700003L, value)
+                SetValueString(SettingsCodes.LabelPrinter_ClientSecret, value)
             End Set
         End Property
 
@@ -520,10 +520,10 @@ Namespace Config.Global.LabelPrinter
         <Description("Přidělená hodnota pro ""Scope""")>
         Public Property Scope As String
             Get
-                Return GetValueString(76670700004L, "")
+                Return GetValueString(SettingsCodes.LabelPrinter_Scope, "")
             End Get
             Set(value As String)
-                SetValueString(76670700004L, value)
+                SetValueString(SettingsCodes.LabelPrinter_Scope, value)
             End Set
         End Property
 
@@ -791,10 +791,10 @@ Namespace Config.Global.Localization
         <Description("Split payment aktivní")>
         Public Property SplitPaymentActive As Boolean
             Get
-                Return GetValueBoolean(6009090011L, False)
+                Return GetValueBoolean(SettingsCodes.SplitPaymentActive, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(6009090011L, value)
+                SetValueBoolean(SettingsCodes.SplitPaymentActive, value)
             End Set
         End Property
 
@@ -805,10 +805,10 @@ Namespace Config.Global.Localization
             Get
                 ' Holds whole units only, default 0. Per the description, split payment applies
                 ' only to documents above this amount.
-                Return GetValueInteger(6009090012L, 0)
+                Return GetValueInteger(SettingsCodes.SplitPaymentPriceCond, 0)
             End Get
             Set(value As Integer)
-                SetValueInteger(6009090012L, value)
+                SetValueInteger(SettingsCodes.SplitPaymentPriceCond, value)
             End Set
         End Property
 
@@ -820,10 +820,10 @@ Namespace Config.Global.Localization
             Get
                 ' Unset reads as 0 cast to CountryModels. Per the description this setting drives
                 ' regional price rounding and VAT calculation.
-                Return CType(GetValueInteger(6009090015L, 0), CountryModels)
+                Return CType(GetValueInteger(SettingsCodes.DocumentsCountryModel, 0), CountryModels)
             End Get
             Set(value As CountryModels)
-                SetValueInteger(6009090015L, value)
+                SetValueInteger(SettingsCodes.DocumentsCountryModel, value)
             End Set
         End Property
 
@@ -835,10 +835,10 @@ Namespace Config.Global.Localization
         Public Property DefaultLanguage As Languages
             Get
                 ' Unset reads as 0 cast to Languages.
-                Return CType(GetValueInteger(6009090120L, 0), Languages)
+                Return CType(GetValueInteger(SettingsCodes.DefaultLanguage, 0), Languages)
             End Get
             Set(value As Languages)
-                SetValueInteger(6009090120L, value)
+                SetValueInteger(SettingsCodes.DefaultLanguage, value)
             End Set
         End Property
 
@@ -962,10 +962,10 @@ Namespace Config.Global.Localization
             Get
                 ' With nothing stored this returns the literal default text, not an empty string,
                 ' so a check for blank does not detect an unset value.
-                Return GetValueString(6009090031L, "YOUR_CLIENT_ID")
+                Return GetValueString(SettingsCodes.MicrosoftBINGClientID, "YOUR_CLIENT_ID")
             End Get
             Set(value As String)
-                SetValueString(6009090031L, value)
+                SetValueString(SettingsCodes.MicrosoftBINGClientID, value)
             End Set
         End Property
 
@@ -973,10 +973,10 @@ Namespace Config.Global.Localization
             Get
                 ' The same rule applies as for the client ID: unset reads as the literal default
                 ' text.
-                Return GetValueString(6009090032L, "YOUR_CLIENT_SECRET")
+                Return GetValueString(SettingsCodes.MicrosoftBINGClientSecret, "YOUR_CLIENT_SECRET")
             End Get
             Set(value As String)
-                SetValueString(6009090032L, value)
+                SetValueString(SettingsCodes.MicrosoftBINGClientSecret, value)
             End Set
         End Property
     End Class
