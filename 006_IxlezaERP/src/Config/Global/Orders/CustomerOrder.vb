@@ -48,10 +48,10 @@ Namespace Config.Global.Orders
         <Description("Při exportu objednávek na FTP pomocí naplánované úlohy zajistí, aby položky objednávek nebyly rušeny")>
         Public Property ExportOrdersNotCancellingItems As Boolean
             Get
-                Return GetValueInteger(2491117, False)
+                Return GetValueInteger(SettingsCodes.ExportOrdersNotCancellingItems, False)
             End Get
             Set(value As Boolean)
-                SetValueInteger(2491117, value)
+                SetValueInteger(SettingsCodes.ExportOrdersNotCancellingItems, value)
             End Set
         End Property
 
@@ -176,10 +176,10 @@ Namespace Config.Global.Orders
         <Description("")>
         Public Property ShowPositionsInRealizationGrid As Boolean
             Get
-                Return GetValueBoolean(110097, False)
+                Return GetValueBoolean(SettingsCodes.Realization_ShowPositionsInRealizationGrid, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(110097, value)
+                SetValueBoolean(SettingsCodes.Realization_ShowPositionsInRealizationGrid, value)
             End Set
         End Property
 
@@ -192,10 +192,10 @@ Namespace Config.Global.Orders
         <Description("")>
         Public Property ShowCustomerNameInRealizationGrid As Boolean
             Get
-                Return GetValueBoolean(110099, False)
+                Return GetValueBoolean(SettingsCodes.Realization_ShowCustomerNameInRealizationGrid, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(110099, value)
+                SetValueBoolean(SettingsCodes.Realization_ShowCustomerNameInRealizationGrid, value)
             End Set
         End Property
 
@@ -208,10 +208,10 @@ Namespace Config.Global.Orders
         <Description("")>
         Public Property ShowCustomerAddressInRealizationGrid As Boolean
             Get
-                Return GetValueBoolean(110100, False)
+                Return GetValueBoolean(SettingsCodes.Realization_ShowCustomerAddressInRealizationGrid, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(110100, value)
+                SetValueBoolean(SettingsCodes.Realization_ShowCustomerAddressInRealizationGrid, value)
             End Set
         End Property
 
@@ -224,10 +224,10 @@ Namespace Config.Global.Orders
         <Description("")>
         Public Property ShowRecipientNameInRealizationGrid As Boolean
             Get
-                Return GetValueBoolean(110101, False)
+                Return GetValueBoolean(SettingsCodes.Realization_ShowRecipientNameInRealizationGrid, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(110101, value)
+                SetValueBoolean(SettingsCodes.Realization_ShowRecipientNameInRealizationGrid, value)
             End Set
         End Property
 
@@ -240,10 +240,10 @@ Namespace Config.Global.Orders
         <Description("")>
         Public Property ShowRecipientAddressInRealizationGrid As Boolean
             Get
-                Return GetValueBoolean(110102, False)
+                Return GetValueBoolean(SettingsCodes.Realization_ShowRecipientAddressInRealizationGrid, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(110102, value)
+                SetValueBoolean(SettingsCodes.Realization_ShowRecipientAddressInRealizationGrid, value)
             End Set
         End Property
 
@@ -256,10 +256,10 @@ Namespace Config.Global.Orders
         <Description("")>
         Public Property ShowCustomerNotificationStatusGrid As Boolean
             Get
-                Return GetValueBoolean(110103, False)
+                Return GetValueBoolean(SettingsCodes.Realization_ShowCustomerNotificationStatusGrid, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(110103, value)
+                SetValueBoolean(SettingsCodes.Realization_ShowCustomerNotificationStatusGrid, value)
             End Set
         End Property
 
@@ -272,10 +272,10 @@ Namespace Config.Global.Orders
         <Description("")>
         Public Property CustomOrderOnlyOnEshop As Boolean
             Get
-                Return GetValueBoolean(110098, False)
+                Return GetValueBoolean(SettingsCodes.Realization_CustomOrdersOnlyForEshopOrders, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(110098, value)
+                SetValueBoolean(SettingsCodes.Realization_CustomOrdersOnlyForEshopOrders, value)
             End Set
         End Property
 
@@ -289,10 +289,10 @@ Namespace Config.Global.Orders
         Public Property PausedItems As Boolean
             Get
                 ' Pausing items is off unless stored as True.
-                Return GetValueBoolean(6009090026, False)
+                Return GetValueBoolean(SettingsCodes.Eshop_PauseEshopOrderItems, False)
             End Get
             Set(value As Boolean)
-                SetValueBoolean(6009090026, value)
+                SetValueBoolean(SettingsCodes.Eshop_PauseEshopOrderItems, value)
             End Set
         End Property
 
