@@ -58,10 +58,10 @@ Namespace Config.Global.Products
             Get
                 ' Stored as one string produced by the multi-warehouse converter. It is empty when
                 ' unset.
-                Return GetValueString(2220001, "")
+                Return GetValueString(SettingsCodes.WarehouseModule_AllowedStocksForEDI, "")
             End Get
             Set
-                SetValueString(2220001, Value)
+                SetValueString(SettingsCodes.WarehouseModule_AllowedStocksForEDI, Value)
             End Set
         End Property
 
@@ -107,10 +107,10 @@ Namespace Config.Global.Products
         Public Property ArchivedLocationsToleranceInDays As Integer
             Get
                 ' Default 0 when unset.
-                Return GetValueInteger(2020004, 0)
+                Return GetValueInteger(SettingsCodes.WMSArchivedLocationsToleranceInDays, 0)
             End Get
             Set
-                SetValueInteger(2020004, Value)
+                SetValueInteger(SettingsCodes.WMSArchivedLocationsToleranceInDays, Value)
             End Set
         End Property
 
@@ -165,10 +165,10 @@ Namespace Config.Global.Products
         Public Property LocationSystem As WhsLocationSystem
             Get
                 ' Default 0 is Extended.
-                Return GetValueInteger(70000001, 0)
+                Return GetValueInteger(SettingsCodes.Warehouse_LocationSystem, 0)
             End Get
             Set
-                SetValueInteger(70000001, Value)
+                SetValueInteger(SettingsCodes.Warehouse_LocationSystem, Value)
             End Set
         End Property
 
@@ -207,10 +207,10 @@ Namespace Config.Global.Products
         Public Property LocationLevel As WhsLocationLevel
             Get
                 ' Default 0 is OnProduct.
-                Return GetValueInteger(70010101, 0)
+                Return GetValueInteger(SettingsCodes.Warehouse_LocationLevel, 0)
             End Get
             Set
-                SetValueInteger(70010101, Value)
+                SetValueInteger(SettingsCodes.Warehouse_LocationLevel, Value)
             End Set
         End Property
 
@@ -221,7 +221,7 @@ Namespace Config.Global.Products
         Public Property PositionPattern As String
             Get
                 ' The default pattern is passed as the fallback for an unset key.
-                Dim pattern As String = GetValueString(70000003, "[PA]-[RA]-[RE]-[PO]-[O]")
+                Dim pattern As String = GetValueString(SettingsCodes.Warehouse_PositionPattern, "[PA]-[RA]-[RE]-[PO]-[O]")
 
                 ' A stored empty string also returns the default pattern. Clearing the value
                 ' therefore restores [PA]-[RA]-[RE]-[PO]-[O] rather than producing an empty
@@ -233,7 +233,7 @@ Namespace Config.Global.Products
                 End If
             End Get
             Set
-                SetValueString(70000003, Value)
+                SetValueString(SettingsCodes.Warehouse_PositionPattern, Value)
             End Set
         End Property
 
@@ -243,10 +243,10 @@ Namespace Config.Global.Products
         Public Property ReleaseSelectingLocationsType As SelectingLocationsType
             Get
                 ' Stored as the enum's integer value. Default 0 when unset.
-                Return GetValueInteger(70010102, 0)
+                Return GetValueInteger(SettingsCodes.Warehouse_ReleaseLocationOrder, 0)
             End Get
             Set
-                SetValueInteger(70010102, Value)
+                SetValueInteger(SettingsCodes.Warehouse_ReleaseLocationOrder, Value)
             End Set
         End Property
 
@@ -256,10 +256,10 @@ Namespace Config.Global.Products
         Public Property LocationTextTypeForSort As LocationTextTypeForSort
             Get
                 ' Stored as the enum's integer value. Default 0 when unset.
-                Return GetValueInteger(70010103, 0)
+                Return GetValueInteger(SettingsCodes.Warehouse_LocationTextTypeForSort, 0)
             End Get
             Set
-                SetValueInteger(70010103, Value)
+                SetValueInteger(SettingsCodes.Warehouse_LocationTextTypeForSort, Value)
             End Set
         End Property
 
@@ -269,10 +269,10 @@ Namespace Config.Global.Products
         Public Property AlwaysUseReceivingPositions As Boolean
             Get
                 ' Read only together with ReleaseSelectingLocationsType. Default False.
-                Return GetValueBoolean(70010104, False)
+                Return GetValueBoolean(SettingsCodes.Warehouse_AlwaysUseReceivingPositions, False)
             End Get
             Set
-                SetValueBoolean(70010104, Value)
+                SetValueBoolean(SettingsCodes.Warehouse_AlwaysUseReceivingPositions, Value)
             End Set
         End Property
 
@@ -281,10 +281,10 @@ Namespace Config.Global.Products
         <Description("Platí pouze pro Způsob výběru pozic pro expedici = Nejmenší počet pozic.")>
         Public Property AlwaysUsePickingPositions As Boolean
             Get
-                Return GetValueBoolean(70010105, False)
+                Return GetValueBoolean(SettingsCodes.Warehouse_AlwaysUsePickingPositions, False)
             End Get
             Set
-                SetValueBoolean(70010105, Value)
+                SetValueBoolean(SettingsCodes.Warehouse_AlwaysUsePickingPositions, Value)
             End Set
         End Property
 
@@ -293,10 +293,10 @@ Namespace Config.Global.Products
         <Description("Platí pouze pro Způsob výběru pozic pro expedici = Nejmenší počet pozic.")>
         Public Property UsePalletPositionsOnlyIfNecessary As Boolean
             Get
-                Return GetValueBoolean(70010106, False)
+                Return GetValueBoolean(SettingsCodes.Warehouse_UsePalletPositionsOnlyIfNecessary, False)
             End Get
             Set
-                SetValueBoolean(70010106, Value)
+                SetValueBoolean(SettingsCodes.Warehouse_UsePalletPositionsOnlyIfNecessary, Value)
             End Set
         End Property
 
@@ -608,10 +608,10 @@ Namespace Config.Global.Products
         Public Property NotToIncreaseLockedProductEndPrice As Boolean
             Get
                 ' Default False when unset.
-                Return GetValueBoolean(80000004, False)
+                Return GetValueBoolean(SettingsCodes.NotToIncreaseLockedProductEndPrice, False)
             End Get
             Set
-                SetValueBoolean(80000004, Value)
+                SetValueBoolean(SettingsCodes.NotToIncreaseLockedProductEndPrice, Value)
             End Set
         End Property
 
@@ -732,13 +732,13 @@ Namespace Config.Global.Products
                 Dim value As Integer = 1
 
                 ' The default -1 replaces the initial 1 assigned above.
-                value = GetValueInteger(999875602, -1)
+                value = GetValueInteger(SettingsCodes.OchranaMinimalniMarzeSkupiny, -1)
 
                 ' A stored 0 reads as ProtiNCDodavatele. Other stored values are cast unchanged.
                 If (value = 0) Then Return OchranaMinMarzeSkupiny.ProtiNCDodavatele Else Return value
             End Get
             Set
-                SetValueInteger(999875602, Value)
+                SetValueInteger(SettingsCodes.OchranaMinimalniMarzeSkupiny, Value)
             End Set
         End Property
 
@@ -748,10 +748,10 @@ Namespace Config.Global.Products
         Public Property WayOfAddingChainedItems As WaysOfAddingChainedItems
             Get
                 ' Stored as the enum's integer value. Default 0 when unset.
-                Return GetValueInteger(80001001, 0)
+                Return GetValueInteger(SettingsCodes.WayOfAddingChainedItems, 0)
             End Get
             Set
-                SetValueInteger(80001001, Value)
+                SetValueInteger(SettingsCodes.WayOfAddingChainedItems, Value)
             End Set
         End Property
 
@@ -773,7 +773,7 @@ Namespace Config.Global.Products
             Get
                 ' Members 1 to 3 pass through. The unset default 0 and any unknown value read as
                 ' BezPriority.
-                Select Case CType(GetValueInteger(70000002, 0), PriorityMinMaxZustatkuSkladovaKarta)
+                Select Case CType(GetValueInteger(SettingsCodes.Warehouse_MinMaxPriority, 0), PriorityMinMaxZustatkuSkladovaKarta)
                     Case PriorityMinMaxZustatkuSkladovaKarta.SkladovaKarta
                         Return PriorityMinMaxZustatkuSkladovaKarta.SkladovaKarta
                     Case PriorityMinMaxZustatkuSkladovaKarta.SkupinovaKarta
@@ -786,7 +786,7 @@ Namespace Config.Global.Products
             End Get
             Set
                 ' The setter stores the integer as given, so only the getter normalises it.
-                SetValueInteger(70000002, Value)
+                SetValueInteger(SettingsCodes.Warehouse_MinMaxPriority, Value)
             End Set
         End Property
 
