@@ -15,10 +15,10 @@ Public Class Tyre24
     <Description("Adresa API webové služby ve tvaru https://url_adresa")>
     Public Property ServiceURL As String
 		Get
-			Return GetValueString(88880800001, "https://api-b2b.alzura.com/")
+			Return GetValueString(SettingsCodes.Tyre24_ServiceURL, "https://api-b2b.alzura.com/")
 		End Get
 		Set
-			SetValueString(88880800001, Value)
+			SetValueString(SettingsCodes.Tyre24_ServiceURL, Value)
 		End Set
 	End Property
 
@@ -29,10 +29,10 @@ Public Class Tyre24
     <Description("Uživatel pro přihlášení k API službě Tyre24")>
     Public Property APIUsername As String
         Get
-            Return GetValueString(88880800002, "")
+            Return GetValueString(SettingsCodes.Tyre24_Username, "")
         End Get
         Set
-            SetValueString(88880800002, Value)
+            SetValueString(SettingsCodes.Tyre24_Username, Value)
         End Set
     End Property
 
@@ -43,10 +43,10 @@ Public Class Tyre24
     <Description("Heslo pro přihlášení k API službě Tyre24")>
     Public Property APIPassword As String
         Get
-            Return GetValueString(88880800003, "")
+            Return GetValueString(SettingsCodes.Tyre24_Password, "")
         End Get
         Set
-            SetValueString(88880800003, Value)
+            SetValueString(SettingsCodes.Tyre24_Password, Value)
         End Set
     End Property
 
@@ -59,10 +59,10 @@ Public Class Tyre24
         Get
             ' Defaults to "at". Per the Description, it is a lowercase country code such as de, pl
             ' or fr.
-            Return GetValueString(88880800004, "at")
+            Return GetValueString(SettingsCodes.Tyre24_CountryCode, "at")
         End Get
         Set
-            SetValueString(88880800004, Value)
+            SetValueString(SettingsCodes.Tyre24_CountryCode, Value)
         End Set
     End Property
 
