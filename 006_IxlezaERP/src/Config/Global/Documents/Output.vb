@@ -63,8 +63,8 @@ Namespace Config.Global.Documents
         Public Property VariableSymbolOnReceipts As Boolean
             Get
                 ' This key, like the others from 60090900049 up, is above Int32.MaxValue
-                ' (2,147,483,647), so the literal is a Long. Because the code compiles, the key
-                ' parameter must take Long, and narrowing such a key to Integer would overflow.
+                ' (2,147,483,647), so SettingsCodes and the key parameter are Long; narrowing
+                ' such a key to Integer would overflow.
                 Return GetValueBoolean(SettingsCodes.VariableSymbolOnReceipts, False)
             End Get
             Set(value As Boolean)
@@ -1025,10 +1025,10 @@ Namespace Config.Global.Documents
         Public Property MaxAgeOfDeliveryNotesInDaysWithExpiredItems As Integer
             Get
                 ' Age limit in days, with a fallback of 730.
-                Return Me.GetValueInteger(7001011, 730)
+                Return Me.GetValueInteger(SettingsCodes.MaxAgeOfDeliveryNotesInDaysWithExpiredItems, 730)
             End Get
             Set(value As Integer)
-                Me.SetValueInteger(7001011, value)
+                Me.SetValueInteger(SettingsCodes.MaxAgeOfDeliveryNotesInDaysWithExpiredItems, value)
             End Set
         End Property
 
@@ -1037,10 +1037,10 @@ Namespace Config.Global.Documents
         <Category("Expirované položky")>
         Public Property DaysBeforeExpiration As Integer
             Get
-                Return Me.GetValueInteger(7001012, 60)
+                Return Me.GetValueInteger(SettingsCodes.DaysBeforeExpiration, 60)
             End Get
             Set(value As Integer)
-                Me.SetValueInteger(7001012, value)
+                Me.SetValueInteger(SettingsCodes.DaysBeforeExpiration, value)
             End Set
         End Property
         '######################################################################################
