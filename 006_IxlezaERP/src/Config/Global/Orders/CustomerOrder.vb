@@ -302,21 +302,21 @@ Namespace Config.Global.Orders
         ''' </summary>
         Public Shared Function GetOrderTypeName(orderType As Ixleza.ERP.Documents.Orders.Customer.DruhObjednavky, lang As ElvaLia.Culture.Languages, defaultName As String)
             ' The key for Bezna is also the fallback for any order type not listed.
-            Dim modelID As Integer = 920000100
+            Dim modelID As Integer = SettingsCodesLang.Order_OrderType_Normal
             Try
                 Select Case orderType
                     Case ERP.Documents.Orders.Customer.DruhObjednavky.Bezna
-                        modelID = 920000100
+                        modelID = SettingsCodesLang.Order_OrderType_Normal
                     Case ERP.Documents.Orders.Customer.DruhObjednavky.Intradenni
-                        modelID = 920000104
+                        modelID = SettingsCodesLang.Order_OrderType_Intra
                     Case ERP.Documents.Orders.Customer.DruhObjednavky.Osobni
-                        modelID = 920000103
+                        modelID = SettingsCodesLang.Order_OrderType_Personal
                     Case ERP.Documents.Orders.Customer.DruhObjednavky.Skladova
-                        modelID = 920000101
+                        modelID = SettingsCodesLang.Order_OrderType_Stock
                     Case ERP.Documents.Orders.Customer.DruhObjednavky.SkladovaVyrobce
-                        modelID = 920000102
+                        modelID = SettingsCodesLang.Order_OrderType_StockProducer
                     Case Else
-                        modelID = 920000100
+                        modelID = SettingsCodesLang.Order_OrderType_Normal
                 End Select
 
                 Using c As New ElvaLia.SQLClient.SQLCommand("SELECT SET_VALUE_N from Z_SYSTEM_GLOBAL_SETTING_LANG with (nolock) where SET_ID=" & modelID & " AND LANG_ID=" & lang)
