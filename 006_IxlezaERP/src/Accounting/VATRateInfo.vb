@@ -9,7 +9,7 @@ Namespace Accounting
         ''' <summary>
         ''' -1 marks the placeholder returned for unknown IDs.
         ''' </summary>
-        Public ReadOnly Property ID As VATRateTypes = -1
+        Public ReadOnly Property ID As VATRateTypes = VATRateTypes._notset
         Public ReadOnly Property Type As String
             Get
                 Return ID.ToString()

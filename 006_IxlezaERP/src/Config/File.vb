@@ -54,7 +54,7 @@ Namespace Config
         ''' <summary>
         ''' Jazok
         ''' </summary>
-        Public Property Lang As Languages = -1
+        Public Property Lang As Languages = Languages._NA
 
         ''' <summary>
         ''' Datum uložení souboru

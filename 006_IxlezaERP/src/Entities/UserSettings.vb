@@ -45,7 +45,7 @@ Public Class UserSettings
   ''' <summary>
   ''' Holds -1 until a language is chosen, so it may match no named Languages member.
   ''' </summary>
-  Public Property PreferredLanguage As Languages = -1
+  Public Property PreferredLanguage As Languages = Languages._NA
   Public Property Administrator As Boolean
   Public ReadOnly Property IsLogged As Boolean
     Get

@@ -29,7 +29,7 @@ Public Class Address
     ''' <summary>
     ''' -1 means no country has been set.
     ''' </summary>
-    Public Property Country As Countries = -1
+    Public Property Country As Countries = Countries._notset
     Public Property Phone As String = ""
     Public Property Mobil As String = ""
     Public Property Email As String = ""

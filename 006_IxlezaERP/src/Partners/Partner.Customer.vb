@@ -60,7 +60,7 @@ Namespace Partners
             ViewCustomerPrice = 9
         End Enum
 
-        Public Property InvoicingPeriod As ElvaLia.Culture.InvoicingPeriod = -1
+        Public Property InvoicingPeriod As ElvaLia.Culture.InvoicingPeriod = ElvaLia.Culture.InvoicingPeriod._NA
 
         Public Sub Update()
             Update(Me)
@@ -621,7 +621,7 @@ Namespace Partners
 
         Public Class PartnerNotificationSetting
             Public Property Profile As Integer = -1
-            Public Property Language As ElvaLia.Culture.Languages = -1
+            Public Property Language As ElvaLia.Culture.Languages = ElvaLia.Culture.Languages._NA
             Public Property SupportedEvents As New SortedList(Of Notifier.NotificationEvents, Boolean)
         End Class
 
@@ -1935,7 +1935,7 @@ Namespace Partners
                 End Get
             End Property
 
-            Public Property CurrencyID As ElvaLia.Culture.Currencies = -1
+            Public Property CurrencyID As ElvaLia.Culture.Currencies = ElvaLia.Culture.Currencies._notset
             Public Property PaymentTypeID As Integer = -1
             Public Property PaymentTypeName As String = ""
 

@@ -125,7 +125,7 @@ Namespace Partners
         ''' <summary>
         ''' Základní měna partnera (odběratele)
         ''' </summary>
-        Public Property IDCurrency As Ixleza.ElvaLia.Culture.Currencies = -1
+        Public Property IDCurrency As Ixleza.ElvaLia.Culture.Currencies = Ixleza.ElvaLia.Culture.Currencies._notset
 
         ''' <summary>
         ''' Interní poznámka
@@ -572,7 +572,7 @@ Namespace Partners
             Get
                 Try
                     If IDPartner <= 0 Then Return Config.Configuration(Of Config.Global.Currencies.Currency).O().SystemCurrrency
-                    Dim C As Currencies = -1
+                    Dim C As Currencies = Currencies._notset
                     Using cmd As New SQLClient.SQLCommand("SELECT ID_Mena FROM SYSTEM_Kontakty with (nolock) where ID=" & IDPartner)
                         ' ToInt32(-1) turns an empty or non-numeric result into -1, which the next
                         ' test treats as unset.

@@ -37,7 +37,7 @@ Namespace Payments
             ''' <summary>ID konkretniho druhu uhrady (Hotovost, Bankovni Prevod, .....)</summary>
             Public Property IDDruh As Integer = -1
             ''' <summary>ID meny v jake je provedena uhrada</summary>
-            Public Property IDMenaCizi As ElvaLia.Culture.Currencies = -1
+            Public Property IDMenaCizi As ElvaLia.Culture.Currencies = ElvaLia.Culture.Currencies._notset
             ''' <summary>Castka uhrady v cizi mene</summary>
             Public Property Castka As Double = 0
             ''' <summary>Datum</summary>

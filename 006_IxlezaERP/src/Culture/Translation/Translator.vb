@@ -116,7 +116,7 @@ Public Class Translator
     ''' -1 means no language was set yet, so the first real assignment always passes the equality
     ''' check in the setter.
     ''' </summary>
-    Private Shared iActiveLanguage As Languages = -1
+    Private Shared iActiveLanguage As Languages = Languages._NA
     Public Shared Property ActiveLanguage As Languages
         Get
             Return ActiveLanguage(True)

@@ -31,7 +31,7 @@ Namespace Documents.Invoices
             MyBase.New(ID)
         End Sub
 
-        Public Property [Type] As Ixleza.ElvaLia.Documents.DocumentType = CType(-1, Ixleza.ElvaLia.Documents.DocumentType)
+        Public Property [Type] As Ixleza.ElvaLia.Documents.DocumentType = Ixleza.ElvaLia.Documents.DocumentType.NA_
         Public Overloads Property Number As String = ""
         Public Property NumberInternal As String = ""
         Public Property NumberPayment As String = ""

@@ -60,7 +60,7 @@ Namespace Documents.Invoices
 
                 With Me.Params
                     ' -1 is the default and means any document kind.
-                    If .DocumentType <> CType(-1, ElvaLia.Documents.DocumentType) Then
+                    If .DocumentType <> ElvaLia.Documents.DocumentType.NA_ Then
                         query.Append("And         ID_DruhDokladu=" & .DocumentType)
                     End If
                     ' Overdue mode ignores the date range. It matches invoices past due whose paid
@@ -116,7 +116,7 @@ Namespace Documents.Invoices
             ''' <summary>
             ''' -1 means no filter on document kind.
             ''' </summary>
-            Public Property DocumentType As ElvaLia.Documents.DocumentType = CType(-1, ElvaLia.Documents.DocumentType)
+            Public Property DocumentType As ElvaLia.Documents.DocumentType = ElvaLia.Documents.DocumentType.NA_
 
             ''' <summary>
             ''' When True, the date bounds are ignored and the due date decides instead.

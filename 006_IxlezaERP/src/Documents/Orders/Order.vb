@@ -32,8 +32,8 @@ Public MustInherit Class Order(Of TOrder As IOrder(Of TOrder, TOrderAmount, TOrd
     Property TransportID As Integer = -1
     Property FinalDocumentType As OrderFinalDocumentType = OrderFinalDocumentType._default
     Property CustomerOrderNumber As String = ""
-    Property CurrencyID As Currencies = -1
-    Property ForeignCurrencyID As Currencies = -1
+    Property CurrencyID As Currencies = Currencies._notset
+    Property ForeignCurrencyID As Currencies = Currencies._notset
     Property Note As String = ""
 
 	Public Sub New()

@@ -14,7 +14,7 @@ Namespace Marketing.Promotions
         ''' <summary>
         ''' Only the enum is kept; ForeignCurrency looks up its info on each read.
         ''' </summary>
-        Private iForeignCurrency As ElvaLia.Culture.Currencies = -1
+        Private iForeignCurrency As ElvaLia.Culture.Currencies = ElvaLia.Culture.Currencies._notset
 
         Public Sub New(ByVal IDPartner As Integer, ByVal ForeignCurrency As ElvaLia.Culture.Currencies)
             _IDPartner = IDPartner

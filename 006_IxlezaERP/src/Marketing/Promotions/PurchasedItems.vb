@@ -15,7 +15,7 @@ Namespace Marketing.Promotions
         Public ReadOnly Property Qty As Double = 0
         Public ReadOnly Property TotalPrice As Double = 0
         Public ReadOnly Property TotalPriceForeign As Double = 0
-        Public ReadOnly Property Currency As Currencies = CType(-1, Currencies)
+        Public ReadOnly Property Currency As Currencies = Currencies._notset
         Public ReadOnly Property ExRate As Double = 1.0
 
 #End Region

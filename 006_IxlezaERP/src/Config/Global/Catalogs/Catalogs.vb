@@ -173,7 +173,7 @@ Namespace Config.Global.Catalogs
                 ' -1 need not be a defined member, so callers must check it before using it as a
                 ' language. The match is on the enum member name, so a code such as "cs" resolves
                 ' only if Languages has a member with that name in some casing.
-                Dim result As ElvaLia.Culture.Languages = -1
+                Dim result As ElvaLia.Culture.Languages = ElvaLia.Culture.Languages._NA
 
                 ' GetEnumValues yields members sorted by underlying value, and Exit For keeps the
                 ' first match.

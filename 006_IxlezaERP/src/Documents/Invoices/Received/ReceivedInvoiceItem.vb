@@ -41,7 +41,7 @@ Namespace Documents.Invoices.Received
             Public ReadOnly Property IDDocument As Integer = -1
             Public ReadOnly Property IDSupplier As Integer = -1
             Public ReadOnly Property IDBranch As Integer = -1
-            Public ReadOnly Property ItemType As DocumentItemType = CType(-1, DocumentItemType)
+            Public ReadOnly Property ItemType As DocumentItemType = DocumentItemType._NA
             Public ReadOnly Property Qty As Double = 0
             Public ReadOnly Property IDCatalogItem As Integer = -1
 

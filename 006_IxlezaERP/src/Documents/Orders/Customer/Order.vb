@@ -92,7 +92,7 @@ Public Class Order
 	Public Class LoadParams
 		Public Property PaymentIncludeTemporary As Boolean = True
 		Public Property PriceLevel As PriceLevels = PriceLevels.Customer
-		Public Property Lang As Languages = -1
+		Public Property Lang As Languages = Languages._NA
 		Public Property IncludePrices As Boolean = False
 		Public Property IncludeItems As Boolean = False
 		Public Property ItemsParams As New OrderItem.LoadParams
@@ -596,7 +596,7 @@ Public Class Order
 	Public Class OrderRequest
 		Public Property SystemBranchID As Integer = -1
 		Public Property WarehouseID As Integer = -1
-		Public Property Language As Languages = -1
+		Public Property Language As Languages = Languages._NA
 		Public Property CustomerID As Integer = -1
 		Public Property CustomerBranchID As Integer = -1
 		Public Property TransportID As Integer = -1

@@ -617,7 +617,7 @@ Namespace Documents.Orders.Customer
         ''' </summary>
         Public MustInherit Class CreateParams
             Public Property GUID As String = ""
-            Public Property TypeID As DocumentItemType = -1
+            Public Property TypeID As DocumentItemType = DocumentItemType._NA
             Public Property IDOrder As Integer = -1
             Public Property IDService As Integer = -1 'id sluzby (use CatalogItemSubItemID for products)
             Public Property IDCatalogSubItem As Integer = -1 'id produktu
@@ -643,7 +643,7 @@ Namespace Documents.Orders.Customer
             Public Property UnitPriceRetailIncludeVATForeign As Double = 0
             Public Property UnitPriceCustomerForeign As Double = 0
             Public Property UnitPriceCustomerIncludeVATForeign As Double = 0
-            Public Property UnitPriceCurrency As Currencies = -1
+            Public Property UnitPriceCurrency As Currencies = Currencies._notset
 
             ''' <summary>
             ''' The "2" properties below are the subcustomer price level.
@@ -654,7 +654,7 @@ Namespace Documents.Orders.Customer
             Public Property UnitPriceRetailIncludeVATForeign2 As Double = 0
             Public Property UnitPriceCustomerForeign2 As Double = 0
             Public Property UnitPriceCustomerIncludeVATForeign2 As Double = 0
-            Public Property UnitPriceCurrency2 As Currencies = -1
+            Public Property UnitPriceCurrency2 As Currencies = Currencies._notset
 
             Public Property CustomerOrderItemID As Integer = -1
             Public Property CustomerInfo1 As String = ""
@@ -723,7 +723,7 @@ Namespace Documents.Orders.Customer
         End Class
 
         Public Class LoadParams
-            Public Property Lang As Languages = -1
+            Public Property Lang As Languages = Languages._NA
             Public Property IncludePrices As Boolean = False
             Public Property IncludeOrderItemJoins As Boolean = False
             Public Property OrderItemJoinsParams As New OrderItemJoin.LoadParams

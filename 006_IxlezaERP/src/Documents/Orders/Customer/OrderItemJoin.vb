@@ -29,7 +29,7 @@ Namespace Documents.Orders.Customer
 				Lang = Session.Info.Language
 			End Sub
 
-			Public Property Lang As ElvaLia.Culture.Languages = -1
+			Public Property Lang As ElvaLia.Culture.Languages = ElvaLia.Culture.Languages._NA
 		End Class
 
 #End Region

@@ -100,7 +100,7 @@ Namespace Documents.Orders.Customer
                 TransportPrepareItemsParams = New TransportPrepareItem.LoadParams(Lang)
             End Sub
 
-            Public Property Lang As Languages = -1
+            Public Property Lang As Languages = Languages._NA
             Public Property IncludeTransportPrepareItems As Boolean = False
             Public Property TransportPrepareItemsParams As New TransportPrepareItem.LoadParams
 

@@ -112,7 +112,7 @@ Namespace Documents.Orders.Customer
 
 #Region "Properties"
 
-      Property Lang As Languages = -1
+      Property Lang As Languages = Languages._NA
 
 #End Region
 
