@@ -44,7 +44,7 @@ Namespace Accounting
                 For Each itm In Rates
                     If CInt(itm.ID) = RateID Then Return itm
                 Next
-                Return New VATRateInfo(-1, Global.Ixleza.ERP.Culture.Translation.Translator.TranslateObject("(nenastaveno)"), 0)
+                Return New VATRateInfo(VATRateTypes._notset, Global.Ixleza.ERP.Culture.Translation.Translator.TranslateObject("(nenastaveno)"), 0)
             End Get
         End Property
 

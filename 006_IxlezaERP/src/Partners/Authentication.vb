@@ -29,8 +29,8 @@ Namespace Partners
             Me._IDPartner = -1
             Me._IDPartnerBranch = -1
             Me._IDPartnerUser = -1
-            Me._Country = -1
-            Me._IDPartnerCurrency = -1
+            Me._Country = ElvaLia.Culture.Countries._notset
+            Me._IDPartnerCurrency = ElvaLia.Culture.Currencies._notset
             Me._Token = ""
             Me._TokenEnabled = False
             Me._ValidTo = Nothing

@@ -147,8 +147,8 @@ Public Class CustomerTransport
                 While SQL.Read
 
                     Dim IDTransport As Integer = SQL.ReadInt32("TransportID")
-                    Dim IDPaymentMethod As PaymentMethods = SQL.ReadEnum(Of PaymentMethods)("IDPayment", -1)
-                    Dim IDCountry As Countries = SQL.ReadEnum(Of Countries)("IDCountry", -1) 'Cilova zeme, popr. urcuje jestli se dana platba nabizi v dane zemi
+                    Dim IDPaymentMethod As PaymentMethods = SQL.ReadEnum(Of PaymentMethods)("IDPayment", PaymentMethods._NA)
+                    Dim IDCountry As Countries = SQL.ReadEnum(Of Countries)("IDCountry", Countries._notset) 'Cilova zeme, popr. urcuje jestli se dana platba nabizi v dane zemi
                     Dim IDBranch As Integer = SQL.ReadInt32("IDBranch") 'Cilova pobochka, popr. urcuje jestli se dana platba nabizi v dane pobocce
                     Dim UnlimitedPrice As Boolean = SQL.ReadBoolean("UnlimitedPrice")
                     Dim PriceFrom As Double = SQL.ReadDouble("PriceFrom", 0)
@@ -210,7 +210,7 @@ Public Class CustomerTransport
                                                     With .Price
                                                         .Quantity = 1
 
-                                                        .IDCurrencyForeign = SQL.ReadEnum(Of Currencies)("IDCurrency", -1)
+                                                        .IDCurrencyForeign = SQL.ReadEnum(Of Currencies)("IDCurrency", Currencies._notset)
                                                         .ExRate = SQL.ReadDouble("ExRate")
                                                         .VATRate = SQL.ReadDouble("DPHSazba")
 

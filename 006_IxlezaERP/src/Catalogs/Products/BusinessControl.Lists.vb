@@ -471,7 +471,7 @@ Namespace Catalogs.Products
                     Command.CommandText = q.Text
                     Do While Command.Read
                         Result.Add(New CatalogItemConditionsCountry(
-                            Command.ReadEnum(Of Countries)("IDCountry", -1),
+                            Command.ReadEnum(Of Countries)("IDCountry", Countries._notset),
                             Command.ReadEnum(Of CatalogItemConditionsType)("Condition", CatalogItemConditionsType.Unknown)
                         ))
                     Loop

@@ -783,7 +783,7 @@ Namespace Catalogs.Products
                     While SQL.Read
                         Condition = SQL.ReadEnum(Of CatalogItemConditionsType)("Condition", CatalogItemConditionsType.Unknown)
                         Dim IDCatalogItem As Integer = SQL.ReadInt32("IDCatalogItem", -1)
-                        Dim IDCountry As ElvaLia.Culture.Countries = SQL.ReadEnum(Of ElvaLia.Culture.Countries)("IDCountry", -1)
+                        Dim IDCountry As ElvaLia.Culture.Countries = SQL.ReadEnum(Of ElvaLia.Culture.Countries)("IDCountry", ElvaLia.Culture.Countries._notset)
                         If ContainsKey(IDCatalogItem) Then
                             With Me(IDCatalogItem)
                                 .Conditions.Countries.Add(New CatalogItemConditionsCountry(IDCountry, Condition))

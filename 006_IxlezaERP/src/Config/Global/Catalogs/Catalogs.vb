@@ -1186,7 +1186,7 @@ Namespace Config.Global.Catalogs
             Get
                 ' The fallback -1 need not be a defined Countries member, so treat the country as
                 ' unset until a value is stored.
-                Return GetValueEnum(Of ElvaLia.Culture.Countries)(500010004, -1)
+                Return GetValueEnum(Of ElvaLia.Culture.Countries)(500010004, ElvaLia.Culture.Countries._notset)
             End Get
             Set(value As ElvaLia.Culture.Countries)
                 SetValueEnum(Of ElvaLia.Culture.Countries)(500010004, value)

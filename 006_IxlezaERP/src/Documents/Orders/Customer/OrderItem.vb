@@ -135,7 +135,7 @@ Namespace Documents.Orders.Customer
                 Dim ID As Integer = Database.Table.AddRow("OBJEDNAVKY_Polozky")
                 Dim IDOrderCurrencyForeign = Order.ForeignCurrencyID(p.IDOrder)
                 Dim PartnerID = Order.PartnerID(p.IDOrder)
-                Dim ExRate = ExchangeRate.GetExRate(10, IDOrderCurrencyForeign, -1).exRate
+                Dim ExRate = ExchangeRate.GetExRate(ElvaLia.Culture.ExRates.ExRatePurposes.SellInvoice, IDOrderCurrencyForeign, -1).exRate
                 Dim IDUnit = CatalogItem.IDUnitBase(p.IDService)
                 Using cmdItem As New SQLCommand
                     ' CustomerItemID and IDParent are always -1, so service lines made here are
@@ -691,7 +691,7 @@ Namespace Documents.Orders.Customer
             End Sub
 
             Public Sub New()
-                TypeID = -1
+                TypeID = DocumentItemType._NA
             End Sub
 
         End Class
