@@ -284,14 +284,14 @@ Namespace Catalogs
 		End Property
 
 		''' <summary>
-		''' -1 is returned through the enum type when there is no parts-database article.
+		''' ArticleStates.unknown (-1) is returned when there is no parts-database article.
 		''' </summary>
 		Public ReadOnly Property IDState As ArticleStates
 			Get
 				If (TecDocItem IsNot Nothing) Then
 					Return TecDocItem.IDState
 				Else
-					Return -1
+					Return ArticleStates.unknown
 				End If
 			End Get
 		End Property

@@ -578,7 +578,7 @@ Namespace Partners
                         If m.Read Then
                             nSet.Profile = m.ReadInt32("NotificationVersionID", -1)
                             nSet.Language = m.ReadInt32("NotificationLanguageID", -1)
-                            If nSet.Language = -1 Then nSet.Language = Config.Configuration(Of Config.Global.Localization.CountryOptions).O.DefaultLanguage
+                            If nSet.Language = ElvaLia.Culture.Languages._NA Then nSet.Language = Config.Configuration(Of Config.Global.Localization.CountryOptions).O.DefaultLanguage
 
                             nSet.SupportedEvents = GetNotificationEvents(ID)
                             Return nSet

@@ -163,7 +163,7 @@ Public Class CustomerTransport
                             ' applies to all of them.
                             If (IDPaymentMethod = -1 Or tpayment.ID = IDPaymentMethod) Then
 
-                                If (IDCountry = -1 Or IDCountry = Me.IDCountryDestination) Then
+                                If (IDCountry = Countries._notset Or IDCountry = Me.IDCountryDestination) Then
 
                                     If (IDBranch = -1 Or IDBranch = Me.IDBranch) Then
 

@@ -691,7 +691,7 @@ Namespace Catalogs.Products
                     While SQL.Read
                         Dim IDCatalogItem As Integer = SQL.ReadInt32("IDCatalogItem", -1)
                         If ContainsKey(IDCatalogItem) Then
-                            Dim Attr As New ElvaLia.Catalogs.ArticleAttribute(SQL.ReadString("AttributeName"), SQL.ReadString("Hodnota_Text"), SQL.ReadDouble("Hodnota_Cislo"), -1, SQL.ReadString("UnitName"), ElvaLia.Catalogs.AttributeType.General, False)
+                            Dim Attr As New ElvaLia.Catalogs.ArticleAttribute(SQL.ReadString("AttributeName"), SQL.ReadString("Hodnota_Text"), SQL.ReadDouble("Hodnota_Cislo"), ElvaLia.General.Units.unknown, SQL.ReadString("UnitName"), ElvaLia.Catalogs.AttributeType.General, False)
                             DirectCast(Me.Item(IDCatalogItem), CatalogItem).Attributes.Add(Attr)
                         End If
                     End While

@@ -216,7 +216,7 @@ Public Class Order
 			TransportBranchID = -1
 			PaymentType = PaymentTypes._NA
 			PaymentMethod = Payments.PaymentMethods._NA
-			CurrencyForeignID = -1
+			CurrencyForeignID = Currencies._notset
 			ExRate = 1
 			SubcustomerInfo = Nothing
 			BusinessCaseID = -1
@@ -657,7 +657,7 @@ Public Class Order
 	Private Shared Function FillRestOfTheInformation(ByRef p As CreateParams) As Boolean
 		Try
 			If p.OrderType = DruhObjednavky._NA Then p.OrderType = DruhObjednavky.Bezna
-			If p.CurrencyForeignID = -1 Then p.CurrencyForeignID = Partners.Partner.IDCurrency(p.PartnerID)
+			If p.CurrencyForeignID = Currencies._notset Then p.CurrencyForeignID = Partners.Partner.IDCurrency(p.PartnerID)
 			' A rate of exactly 1 counts as unset. Whenever the foreign currency differs from the
 			' main one, it is replaced by the partner's sell rate, so an explicit rate of 1 cannot
 			' be kept in that case.
