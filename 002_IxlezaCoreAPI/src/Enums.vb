@@ -40,11 +40,11 @@ End Enum
 
 Public Enum ResponseStatusCategory
     ''' <summary>
-    ''' Values 200, 400, 403, 500 and 501 match the HTTP status codes of the same name.
+    ''' Values 200, 400, 401, 403, 500 and 501 match the HTTP status codes of the same name.
     ''' </summary>
     OK = 200
     BadRequest = 400
-    Unauthenticated = 104
+    Unauthenticated = 401
     Forbidden = 403
     ProcessingError = 500
     NotImplemented = 501

@@ -42,4 +42,10 @@ Public Class ApiRequestTests
         request.Items.Add(New Ixleza.Core.API.Orders.RequestItem)
         Assert.Empty(Errors(request))
     End Sub
+
+    <Fact>
+    Public Sub UnauthenticatedStatusFallsInTheUnauthorizedCategory()
+        Assert.Equal(401, CInt(Ixleza.Core.API.ToResponseStatusCategory(Ixleza.Core.API.ResponseStatus.Unauthenticated)))
+    End Sub
+
 End Class
