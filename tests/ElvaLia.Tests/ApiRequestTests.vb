@@ -48,4 +48,9 @@ Public Class ApiRequestTests
         Assert.Equal(401, CInt(Ixleza.Core.API.ToResponseStatusCategory(Ixleza.Core.API.ResponseStatus.Unauthenticated)))
     End Sub
 
+    <Fact>
+    Public Sub PriceReadWithoutReliabilityHasNoInformation()
+        Dim price = JsonConvert.DeserializeObject(Of Ixleza.Core.API.Catalogs.CatalogItemPrice)("{""UnitPrice"":10}")
+        Assert.Equal(Ixleza.Core.API.Catalogs.CatalogItemPriceReliability.NoInformation, price.Reliability)
+    End Sub
 End Class

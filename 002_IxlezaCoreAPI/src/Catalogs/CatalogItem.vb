@@ -118,7 +118,7 @@ Namespace Catalogs
         Property UnitPriceRetail As Double
         Property Note As String
 
-        Property Reliability As CatalogItemPriceReliability
+        Property Reliability As CatalogItemPriceReliability = CatalogItemPriceReliability.NoInformation
         ''' <summary>
         ''' With Reliability, the quantity above which that reliability applies; 0 when unset.
         ''' </summary>
