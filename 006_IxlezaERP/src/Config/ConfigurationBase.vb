@@ -28,8 +28,10 @@ Namespace Config
             Dim pdReadonly As System.ComponentModel.PropertyDescriptor = System.ComponentModel.TypeDescriptor.GetProperties(Me.GetType)(propertyName)
             ' Throws NullReferenceException unless propertyName names a property of the runtime
             ' type. Changing this attribute instance changes what property grids show for that
-            ' property.
+            ' property. A property that declares no ReadOnly attribute gets the shared default
+            ' instance, which every such property uses, so it is left as it is.
             Dim readOnlyCheck As System.ComponentModel.ReadOnlyAttribute = pdReadonly.Attributes(GetType(System.ComponentModel.ReadOnlyAttribute))
+            If readOnlyCheck Is System.ComponentModel.ReadOnlyAttribute.Default Then Exit Sub
             ' ReadOnlyAttribute has no setter, so its private field is written through reflection:
             ' isReadOnly on .NET Framework, the auto-property's backing field under Mono.
             Dim FieldIsReadOnly As System.Reflection.FieldInfo = readOnlyCheck.GetType().GetField("isReadOnly", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance)
