@@ -31,4 +31,19 @@ Public Class ConfigurationTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub RemoteControlPasswordKeepsTheWebServicePassword()
+        ConfigurationRepository.Loaded = True
+        Try
+            Dim aci As New Ixleza.ERP.Config.Global.Catalogs.ACI()
+            aci.WSPassword = "ws"
+            aci.RemoteControlPassword = "remote"
+            Assert.Equal("ws", aci.WSPassword)
+            Assert.Equal("remote", aci.RemoteControlPassword)
+        Finally
+            ConfigurationRepository.ResetToDefault(False)
+            ConfigurationRepository.Loaded = False
+        End Try
+    End Sub
+
 End Class

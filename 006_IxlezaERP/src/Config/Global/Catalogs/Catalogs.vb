@@ -940,10 +940,10 @@ Namespace Config.Global.Catalogs
         <Description("")>
         Public Property RemoteControlPassword As String
             Get
-                Return GetValueString(8110574, "")
+                Return GetValueString(8110575, "")
             End Get
             Set(value As String)
-                SetValueString(8110574, value)
+                SetValueString(8110575, value)
             End Set
         End Property
 
