@@ -46,4 +46,19 @@ Public Class ConfigurationTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub LastBoughtCountKeepsTheShowLastBoughtFlag()
+        ConfigurationRepository.Loaded = True
+        Try
+            Dim eshop As New Ixleza.ERP.Config.Global.Internet.EshopV9()
+            eshop.MaxLastOrderProductsCount = 25
+            eshop.ShowLastBoughtProductsInBasket = True
+            Assert.Equal(25, eshop.MaxLastOrderProductsCount)
+            Assert.True(eshop.ShowLastBoughtProductsInBasket)
+        Finally
+            ConfigurationRepository.ResetToDefault(False)
+            ConfigurationRepository.Loaded = False
+        End Try
+    End Sub
+
 End Class

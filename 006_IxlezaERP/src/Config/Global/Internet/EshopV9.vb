@@ -633,10 +633,10 @@ ConfigurableByBranch()>
     <Description("")>
     Public Property MaxLastOrderProductsCount As Integer
         Get
-            Return GetValueInteger(8110502, 10)
+            Return GetValueInteger(8110716, 10)
         End Get
         Set(value As Integer)
-            SetValueInteger(8110502, value)
+            SetValueInteger(8110716, value)
         End Set
     End Property
 
