@@ -161,6 +161,7 @@ Public MustInherit Class ConfigurationRepository
         RaiseEvent ConfigurationLoaded()
     End Sub
     Public Shared Sub LoadAllConfiguration()
+        SyncLock AllPropertiesList
         Try
             Using cmd As New SQLCommand()
                 Dim R As SqlDataReader = Nothing
@@ -209,6 +210,7 @@ Public MustInherit Class ConfigurationRepository
         Catch ex As Exception
             Errors.Logger.LogEx(ex, Reflection.MethodBase.GetCurrentMethod())
         End Try
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Returns at once. The caches are refreshed later on a separate thread, so callers cannot rely
@@ -230,6 +232,7 @@ Public MustInherit Class ConfigurationRepository
                 cmd.CommandText = "SELECT SET_ID, isnull(SET_VALUE,'') as SET_VALUE, SET_VALUE_N, XML_Configuration  From Z_SYSTEM_GLOBAL_SETTING with (nolock) WHERE SET_ID is not null AND isnull(SET_BranchID,-1) = -1 "
                 R = cmd.ExecuteReader()
                 While R.Read()
+                    SyncLock AllPropertiesList
                     If AllPropertiesList.ContainsKey(CLng(R("SET_ID"))) Then
                         ' Overwrites Value and ValueN and clears Modified, which drops any unsaved
                         ' local change to this entry. ValueXML of an existing entry keeps its
@@ -242,12 +245,14 @@ Public MustInherit Class ConfigurationRepository
                     Else
                         AllPropertiesList.Add(CLng(R("SET_ID")), New StoredValue(CLng(R("SET_ID")), CStr(R("SET_VALUE")), R("SET_VALUE_N").ToString.Trim, R("XML_Configuration").ToString))
                     End If
+                    End SyncLock
                 End While
                 R.Close()
 
                 cmd.CommandText = "SELECT isnull(SET_BranchID,-1) as BranchID, SET_ID, isnull(SET_VALUE,'') as SET_VALUE, SET_VALUE_N, XML_Configuration  From Z_SYSTEM_GLOBAL_SETTING with (nolock) WHERE SET_ID is not null AND isnull(SET_BranchID,-1) != -1 "
                 R = cmd.ExecuteReader()
                 While R.Read()
+                    SyncLock AllPropertiesList
                     Dim BranchID As Int32 = CInt(R("BranchID"))
                     Dim PropertiesList As SortedList(Of Long, StoredValue) = Nothing
                     If AllPropertiesListByBranch.ContainsKey(BranchID) Then
@@ -266,6 +271,7 @@ Public MustInherit Class ConfigurationRepository
                     Else
                         PropertiesList.Add(CLng(R("SET_ID")), New StoredValue(CLng(R("SET_ID")), CStr(R("SET_VALUE")), R("SET_VALUE_N").ToString.Trim, R("XML_Configuration").ToString))
                     End If
+                    End SyncLock
                 End While
                 R.Close()
             End Using
@@ -324,6 +330,7 @@ Public MustInherit Class ConfigurationRepository
         Try
             Using cmd As New SQLCommand()
 
+                SyncLock AllPropertiesList
                 For Each ID As Long In AllPropertiesList.Keys
                     Dim c As Int32 = 0
                     ' With ModifiedOnly False every cached entry is written. Modified is never
@@ -375,6 +382,7 @@ Public MustInherit Class ConfigurationRepository
                         End If
                     Next
                 Next
+                End SyncLock
             End Using
         Catch ex As Exception
             Throw ex
@@ -388,9 +396,11 @@ Public MustInherit Class ConfigurationRepository
     ''' the table are not deleted here.
     ''' </summary>
     Public Shared Sub ResetToDefault(Permanent As Boolean)
+        SyncLock AllPropertiesList
         AllPropertiesList.Clear()
         AllPropertiesListByBranch.Clear()
         If Permanent Then SaveAllConfiguration(True)
+        End SyncLock
     End Sub
     Protected Sub SetValueEnum(Of Enumeration)(ID As Integer, Val As Enumeration)
         SetValueInteger(ID, CInt(CObj(Val)))
@@ -398,6 +408,7 @@ Public MustInherit Class ConfigurationRepository
     Protected Sub SetValueInteger(ID As Long, Val As Integer)
         ' In reset mode the supplied value is ignored and the stored entry is removed instead. The
         ' same applies to every SetValue* method.
+        SyncLock AllPropertiesList
         If ResetPropertyMode Then
             ResetProperty(ID)
         Else
@@ -428,8 +439,10 @@ Public MustInherit Class ConfigurationRepository
                 PropertiesList(ID).Modified = True
             End If
         End If
+        End SyncLock
     End Sub
     Protected Sub SetValueBoolean(ID As Long, Val As Boolean)
+        SyncLock AllPropertiesList
         If ResetPropertyMode Then
             ResetProperty(ID)
         Else
@@ -457,9 +470,11 @@ Public MustInherit Class ConfigurationRepository
                 PropertiesList(ID).Modified = True
             End If
         End If
+        End SyncLock
     End Sub
 
     Protected Sub SetValueString(ID As Long, Val As String)
+        SyncLock AllPropertiesList
         If ResetPropertyMode Then
             ResetProperty(ID)
         Else
@@ -486,11 +501,13 @@ Public MustInherit Class ConfigurationRepository
                 PropertiesList(ID).Modified = True
             End If
         End If
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Writes ValueN only. Value and ValueXML of an existing entry are left as they are.
     ''' </summary>
     Protected Sub SetValueNString(ID As Long, Val As String)
+        SyncLock AllPropertiesList
         If ResetPropertyMode Then
             ResetProperty(ID)
         Else
@@ -517,8 +534,10 @@ Public MustInherit Class ConfigurationRepository
                 PropertiesList(ID).Modified = True
             End If
         End If
+        End SyncLock
     End Sub
     Protected Sub SetValueXML(ID As Long, Val As String)
+        SyncLock AllPropertiesList
         If ResetPropertyMode Then
             ResetProperty(ID)
         Else
@@ -545,8 +564,10 @@ Public MustInherit Class ConfigurationRepository
                 PropertiesList(ID).Modified = True
             End If
         End If
+        End SyncLock
     End Sub
     Protected Sub SetValueDouble(ID As Long, Val As Double)
+        SyncLock AllPropertiesList
         If ResetPropertyMode Then
             ResetProperty(ID)
         Else
@@ -573,8 +594,10 @@ Public MustInherit Class ConfigurationRepository
                 PropertiesList(ID).Modified = True
             End If
         End If
+        End SyncLock
     End Sub
     Protected Sub SetValueDate(ID As Long, Val As [Object])
+        SyncLock AllPropertiesList
         If ResetPropertyMode Then
             ResetProperty(ID)
         Else
@@ -608,8 +631,10 @@ Public MustInherit Class ConfigurationRepository
                 PropertiesList(ID).Modified = True
             End If
         End If
+        End SyncLock
     End Sub
     Protected Sub SetValueStringList(ID As Long, Value As List(Of String))
+        SyncLock AllPropertiesList
         If ResetPropertyMode Then
             ResetProperty(ID)
         Else
@@ -648,6 +673,7 @@ Public MustInherit Class ConfigurationRepository
                 PropertiesList(ID).Modified = True
             End If
         End If
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Languages are stored through their integer codes in the same "|" format as
@@ -679,6 +705,7 @@ Public MustInherit Class ConfigurationRepository
     End Sub
     Protected Sub SetValueIntegerList(ID As Long, Value As List(Of Int32))
 
+        SyncLock AllPropertiesList
         If ResetPropertyMode Then
             ResetProperty(ID)
         Else
@@ -714,9 +741,11 @@ Public MustInherit Class ConfigurationRepository
                 PropertiesList(ID).Modified = True
             End If
         End If
+        End SyncLock
 
     End Sub
     Protected Sub SetValueLocalizedString(ID As Long, Value As SortedList(Of Languages, String))
+        SyncLock AllPropertiesList
         If ResetPropertyMode Then
             ResetProperty(ID)
         Else
@@ -750,6 +779,7 @@ Public MustInherit Class ConfigurationRepository
                 PropertiesList(ID).Modified = True
             End If
         End If
+        End SyncLock
     End Sub
     ''' <summary>
     ''' Removes the entry only from the cache in the current scope. A removed branch entry makes
@@ -757,6 +787,7 @@ Public MustInherit Class ConfigurationRepository
     ''' SaveAllConfiguration deletes no rows, so the row in the table stays.
     ''' </summary>
     Protected Sub ResetProperty(ID As Long)
+        SyncLock AllPropertiesList
         If IDBranch = -1 Then
             If AllPropertiesList.ContainsKey(ID) Then
                 AllPropertiesList.Remove(ID)
@@ -769,6 +800,7 @@ Public MustInherit Class ConfigurationRepository
                 End If
             End If
         End If
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -1099,6 +1131,7 @@ Jump:
             Return LoadValueSpecific(ID, CStr(DefaultVal)).Value
         End If
 
+        SyncLock AllPropertiesList
         If IDBranch = -1 Then
             If AllPropertiesList.ContainsKey(ID) Then
                 Return AllPropertiesList(ID).Value
@@ -1122,6 +1155,7 @@ Jump:
                 Return DefaultVal
             End If
         End If
+        End SyncLock
     End Function
     ''' <summary>
     ''' Same lookup order as GetValue, but a missing entry gives "" rather than a default.
@@ -1131,6 +1165,7 @@ Jump:
         If Loaded = False Then
             Return LoadValueSpecific(ID, "").ValueN
         End If
+        SyncLock AllPropertiesList
         If IDBranch = -1 Then
             If AllPropertiesList.ContainsKey(ID) Then
                 Return AllPropertiesList(ID).ValueN
@@ -1154,6 +1189,7 @@ Jump:
                 Return ""
             End If
         End If
+        End SyncLock
     End Function
     ''' <summary>
     ''' Same lookup order as GetValueN, applied to ValueXML.
@@ -1163,6 +1199,7 @@ Jump:
         If Loaded = False Then
             Return LoadValueSpecific(ID, "").ValueXML
         End If
+        SyncLock AllPropertiesList
         If IDBranch = -1 Then
             If AllPropertiesList.ContainsKey(ID) Then
                 Return AllPropertiesList(ID).ValueXML
@@ -1186,6 +1223,7 @@ Jump:
                 Return ""
             End If
         End If
+        End SyncLock
     End Function
 #End Region
 
