@@ -30,4 +30,11 @@ Public Class BeaconTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PrintServiceEndRestartingIsToldApartFromItsBegin()
+        ' Events reach the handlers as the number read back from the events table.
+        Dim received = CType(CInt(Events.NETPRINT_PrintServiceEndRestarting), Events)
+        Assert.NotEqual(Events.NETPRINT_PrintServiceBeginRestarting, received)
+    End Sub
+
 End Class

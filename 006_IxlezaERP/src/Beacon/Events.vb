@@ -1,6 +1,6 @@
 Namespace Beacon
 ''' <summary>
-''' Negative values are system events; the rest are grouped by area, such as 201 to 207 for printing
+''' Negative values are system events; the rest are grouped by area, such as 201 to 208 for printing
 ''' and 301 to 311 for the phone line. All values must fit in Integer; the largest here, 600119001,
 ''' does.
 ''' </summary>
@@ -25,7 +25,7 @@ Public Enum Events
     NETPRINT_DocumnetSpooled = 201
     NETPRINT_DocumnetPrinted = 202
     NETPRINT_PrintServiceBeginRestarting = 203
-    NETPRINT_PrintServiceEndRestarting = 203
+    NETPRINT_PrintServiceEndRestarting = 208
     NETPRINT_PrintServiceEndRestartingError = 204
     NETPRINT_AttmeptToRestartPrintServices = 205
     NETPRINT_DocumnetBeginPrint = 206
