@@ -24,7 +24,7 @@ Public Enum TypVazby
 
     ObjednavkaOdberatelePolozka = 4
 
-    ObjednavkaDodavateli = 14
+    ObjednavkaDodavateli = 21
 
     '14
     ObjednavkaDodavateliPolozkaPrima = 14
