@@ -36,6 +36,7 @@ Namespace Company
 						.IDMainWarehouse = shcCommand.ReadInt32("IDMainWarehouse", -1)
 					End With
 
+					MyBase.TryAdd(shoBranch.ID, New Department(shoBranch.ID, shoBranch.Name))
 				End While
 			End Using
 
