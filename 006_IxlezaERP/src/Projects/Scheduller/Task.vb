@@ -253,7 +253,7 @@ SELECT		Items.ID,
 
                     ' Any closed or finished processing state overrides the stored IDState, so the
                     ' list never shows an open task state for finished work.
-                    If it.ProcessingState = TaskProcessingStates.Closed Or it.ProcessingState = TaskProcessingStates.ClosedNotPublished Or it.ProcessingState = TaskProcessingStates.ClosedPublished Or it.ProcessingState = TaskProcessingStates.Finished Then
+                    If it.ProcessingState = TaskProcessingStates.Closed Or it.ProcessingState = TaskProcessingStates.ClosedNotPublished Or it.ProcessingState = TaskProcessingStates.ClosedPublished Or it.ProcessingState = TaskProcessingStates.Finished Or it.ProcessingState = TaskProcessingStates.Canceled Or it.ProcessingState = TaskProcessingStates.Refused Then
                         it.TasktState = TasktStates.IsClosed
                     Else
                         it.TasktState = c.ReadEnum(Of TasktStates)("IDState", TasktStates._NA)
