@@ -41,7 +41,7 @@ Public Class IPBlackList
 		Try
 			Using Cmd As New SQLClient.SQLCommand
 				' Deletes every row holding this address, not just one.
-				Cmd.CommandText = "DELETE SHOP_BlackList where IPAdresa = " & Cmd.AddParameter("IPAdresa", SqlDbType.NVarChar, IPAddress) & " "
+				Cmd.CommandText = "DELETE SHOP_BlackList where IPAdresa = " & Cmd.AddParameter("IPAdresa", SqlDbType.NVarChar, SQLClient.Utils.Strings.CorrectSQLString(IPAddress, 20)) & " "
 				Cmd.ExecuteNonQuery(SQLClient.RegularQueries.NoLock)
 			End Using
 		Catch Ex As Exception
@@ -55,7 +55,7 @@ Public Class IPBlackList
 	Public Shared Function Contains(ByVal IPAddress As String) As Boolean
 		Try
 			Using Cmd As New SQLClient.SQLCommand
-				Cmd.CommandText = "SELECT count(*) FROM SHOP_BlackList with (nolock) where IPAdresa = " & Cmd.AddParameter("IPAdresa", SqlDbType.NVarChar, IPAddress) & " "
+				Cmd.CommandText = "SELECT count(*) FROM SHOP_BlackList with (nolock) where IPAdresa = " & Cmd.AddParameter("IPAdresa", SqlDbType.NVarChar, SQLClient.Utils.Strings.CorrectSQLString(IPAddress, 20)) & " "
 				' Any row with the address counts. On error it returns False, so Add goes on to
 				' insert.
 				Return Cmd.ExecuteScalar(SQLClient.RegularQueries.NoLock).ToString().ToInt32() > 0
