@@ -73,12 +73,12 @@ Public Class OPPCodes
 		Get
 			Try
 				Using SQLCommand As New SQLCommand("SELECT OPPCodes FROM DOKLADY_CustomInfo with (nolock) WHERE ID_Doklad=" & IDDoklad)
-					' A missing row and a failed query both give an empty string.
+					' A missing row gives an empty string; a failed query is logged and passed on.
 					Return SQLCommand.ScalarString("").Trim
 				End Using
 			Catch Exc As Exception
 				Logger.LogEx(Exc, System.Reflection.MethodBase.GetCurrentMethod)
-				Return ""
+				Throw
 			End Try
 		End Get
 	End Property
