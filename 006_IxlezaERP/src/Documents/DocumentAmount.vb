@@ -120,6 +120,7 @@ Namespace Documents
 
             Catch ex As Exception
                 Errors.Logger.LogEx(ex, System.Reflection.MethodBase.GetCurrentMethod)
+                Throw
             End Try
         End Sub
 
