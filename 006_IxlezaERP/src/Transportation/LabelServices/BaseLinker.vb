@@ -1495,6 +1495,8 @@ Namespace Transportation.LabelServices
 
                     Dim tag As New Entities.Seo.CurrentLanguageTags
                     If EshopConfiguration.WebBranch > -1 And ExportTypeConfiguration.NameOfProduct = Ecommerce.XMLFeed.XmlFeedNameSetting.Template Then
+                        TemplateNameList = Configuration(Of Config.Global.Internet.EshopV9).O(EshopConfiguration.WebBranch).ExternalTools.BaseLinker.ProductName
+                        TemplateName = GetLocalizedTranslate(TemplateNameList, ExportTypeConfiguration.URLLanguage)
                         rtn = TagDecode(TemplateName, tag, "", "", Nazev, NazevDodatecny, "", BrandName, "", "", "", "", "", "", If(PouzitVNazvuTDKod = False, KodZbozi, TecDocCode), "", "", "")
                     Else
                         Dim PartsName As String = (Nazev & " " & NazevDodatecny & "").Trim
