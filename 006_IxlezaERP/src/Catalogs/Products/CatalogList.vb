@@ -399,7 +399,7 @@ Namespace Catalogs.Products
                                     .CodeTecDoc = SQL.ReadString("CatalogItemTecDocCode")
                                     .Name = SQL.ReadString("CatalogItemName")
                                     .NameExtended = SQL.ReadString("CatalogItemName2")
-                                    .NameUnified = "General"
+                                    .NameUnified = SQL.ReadString("CatalogItemNameUnified")
                                     .Description = SQL.ReadString("CatalogItemDesc")
                                     .Ecommerce.DescriptionPlain = SQL.ReadString("EcommerceCatalogItemDesc")
                                     .VATRate = SQL.ReadDouble("VATRate")
