@@ -34,4 +34,11 @@ Public Class SeoTests
         Assert.Contains("var seznam_value = 1235;", sklik)
     End Sub
 
+    <Fact>
+    Public Sub PageViewEventListsTheArticleImagesAsOneObject()
+        Dim m As New Modul
+        Dim script = m.GetGTMPageViewEvent(New Ixleza.ERP.Entities.UserSettings With {.ID = 5}, "cs", Nothing, "blog", "", "", "", "", "Oleje", "", New List(Of String) From {"a.jpg", "b.jpg"}, "")
+        Assert.Contains("'articleSubHeadline' : undefined,'articleImage' : [{'1x10' : 'a.jpg','4x31' : 'b.jpg'}],'articleDescription' : undefined", script)
+    End Sub
+
 End Class

@@ -942,16 +942,16 @@ Namespace Entities.Seo
             result.Append(String.Format("'articleHeadline' : '{0}',", Validate.ToString(articleHeadLine)))
             result.Append(String.Format("'articleSubHeadline' : {0},", GetGTMStringValue(articleSubHeadline)))
             If articleImage IsNot Nothing Then
-                result.Append("' 'articleImage' : [{")
+                result.Append("'articleImage' : [{")
                 For a = 0 To articleImage.Count - 1
                     If a = 0 Then
                         result.Append(String.Format("'1x1{0}' : '{1}'", a, articleImage(a)))
                     End If
                     If a = 1 Then
-                        result.Append(String.Format("'4x3{0}' : '{1}'", a, articleImage(a)))
+                        result.Append(String.Format(",'4x3{0}' : '{1}'", a, articleImage(a)))
                     End If
                     If a = 2 Then
-                        result.Append(String.Format("'16x9{0}' : '{1}'", a, articleImage(a)))
+                        result.Append(String.Format(",'16x9{0}' : '{1}'", a, articleImage(a)))
                     End If
                 Next
                 result.Append("}],")
