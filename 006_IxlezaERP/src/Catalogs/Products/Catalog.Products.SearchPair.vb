@@ -97,7 +97,7 @@ Namespace Catalogs.Products
                         CMD &= vbCrLf & "        SKLAD_Produkty CatalogItems with (nolock) "
                         CMD &= vbCrLf & "        ON  CatalogItems.ID_Level=1 And "
                         CMD &= vbCrLf & "            CatalogItems.Archivace = 0 And "
-                        CMD &= vbCrLf & "            CatalogItems.SearchCode         =    Input.Code And "
+                        CMD &= vbCrLf & "            (CatalogItems.CarovyKod         =    Input.Code Or CatalogItems.ID In (Select ID_Skupina FROM SKLAD_Produkty_EAN with (nolock) WHERE BarCode = Input.Code And Archived = 0)) And "
                         CMD &= vbCrLf & "            CatalogItems.TecDOC_BrandName   =    Input.Brand "
                         CMD &= vbCrLf & "GROUP BY    Input.ID,"
                         CMD &= vbCrLf & "            Input.Code,"
