@@ -32,7 +32,7 @@ Public Class ConfigurationTests
     End Sub
 
     <Fact>
-    Public Sub RemoteControlPasswordKeepsTheWebServicePassword()
+    Public Sub SettingsThatSharedACodeKeepTheirOwnValues()
         ConfigurationRepository.Loaded = True
         Try
             Dim aci As New Ixleza.ERP.Config.Global.Catalogs.ACI()
@@ -40,16 +40,6 @@ Public Class ConfigurationTests
             aci.RemoteControlPassword = "remote"
             Assert.Equal("ws", aci.WSPassword)
             Assert.Equal("remote", aci.RemoteControlPassword)
-        Finally
-            ConfigurationRepository.ResetToDefault(False)
-            ConfigurationRepository.Loaded = False
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub LastBoughtCountKeepsTheShowLastBoughtFlag()
-        ConfigurationRepository.Loaded = True
-        Try
             Dim eshop As New Ixleza.ERP.Config.Global.Internet.EshopV9()
             eshop.MaxLastOrderProductsCount = 25
             eshop.ShowLastBoughtProductsInBasket = True
