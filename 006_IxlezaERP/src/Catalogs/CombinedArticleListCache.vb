@@ -17,13 +17,14 @@ Public Class CombinedArticleListCache(Of TList As CombinedArticleList)
                 ' Limit size of cache
                 Dim MaxCacheSize = Configuration(Of [Global].Products.Performance).O.ClientCacheSize
                 ' ConcurrentDictionary has no insertion order, so eviction takes the first
-                ' enumerated key; a size of 0 disposes even the new list.
+                ' enumerated key; a size of 0 drops even the new list. Evicted lists are not
+                ' disposed, since the caller that added one or took it from Retrieve may still use it.
                 While Cache.Count > MaxCacheSize
                     Dim Oldest = CType(Nothing, TList)
 
                     ' We don't care if the automatism skims the first entry away that was just about to be deleted, as long as we do
                     Dim OldestKey = Cache.Keys(0)
-                    If Cache.TryRemove(OldestKey, Oldest) Then Oldest.Dispose()
+                    Cache.TryRemove(OldestKey, Oldest)
                 End While
             End If
         End If
