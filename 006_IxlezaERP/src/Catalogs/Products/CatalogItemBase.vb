@@ -443,7 +443,7 @@ Public MustInherit Class CatalogItemBase
                                 Case CatalogItemDepositType.Goods
                                     .Type = Core.API.Catalogs.DepositTypes.Zboží
                                 Case CatalogItemDepositType.NonGoods
-                                    .Type = Core.API.Catalogs.DepositTypes.Zboží
+                                    .Type = Core.API.Catalogs.DepositTypes.NonGoods
                             End Select
                             .Name = dep.Name
                             .Code = dep.Code
