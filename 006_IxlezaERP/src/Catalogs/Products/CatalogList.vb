@@ -70,9 +70,10 @@ Namespace Catalogs.Products
         ''' </summary>
         Public Sub New(ByVal Type As CatalogListTypes, Purpose As ArticleListPurpose)
             ' Uses the session's branch and warehouse, with -1 for partner and partner branch and
-            ' no preset. IDs stays Nothing and Purpose keeps its default Standard.
+            ' no preset. IDs stays Nothing.
             Options = New CatalogListParams(Session.Info.IDStredisko, Session.Info.IDSklad, -1, -1, CatalogListPresets.none)
             _ListType = Type
+            _Purpose = Purpose
         End Sub
 
         ''' <summary>
