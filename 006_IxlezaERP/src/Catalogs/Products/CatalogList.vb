@@ -1877,19 +1877,22 @@ Namespace Catalogs.Products
                                     End If
                                 Next
 
-                                For Each Transport In TransportsDelivery
-                                    Dim NewDelivery As New CatalogItemProductDeliveryTime
-                                    With NewDelivery
-                                        .DepartureTime = Transport.NearestDeparture(avbInt.NearestSupplierDelivery)
-                                        .ETA = .DepartureTime.AddHours(Transport.Delivery.Hours).AddMinutes(Transport.Delivery.Minutes)
-                                        .IDTransport = Transport.ID
-                                        .TransportName = Transport.Name
-                                        .TransportVariantName = Transport.VariantName
-                                    End With
+                                ' As for supplier stock, no departures without a branch delivery.
+                                If avbInt.NearestSupplierDelivery.Ticks > 0 Then
+                                    For Each Transport In TransportsDelivery
+                                        Dim NewDelivery As New CatalogItemProductDeliveryTime
+                                        With NewDelivery
+                                            .DepartureTime = Transport.NearestDeparture(avbInt.NearestSupplierDelivery)
+                                            .ETA = .DepartureTime.AddHours(Transport.Delivery.Hours).AddMinutes(Transport.Delivery.Minutes)
+                                            .IDTransport = Transport.ID
+                                            .TransportName = Transport.Name
+                                            .TransportVariantName = Transport.VariantName
+                                        End With
 
-                                    avbInt.DeliveryTimes.Add(NewDelivery)
-                                    currentItem.DeliveryTimes.SetFastestETA(NewDelivery.ETA)
-                                Next
+                                        avbInt.DeliveryTimes.Add(NewDelivery)
+                                        currentItem.DeliveryTimes.SetFastestETA(NewDelivery.ETA)
+                                    Next
+                                End If
                             End If
                         Next
                         For Each avbSup In product.AvailabilitySupplier.Values
