@@ -52,6 +52,8 @@ Namespace Catalogs.Products
                         .Append("FROM       SKLAD_Produkty ")
                         ' Only top-level products are listed.
                         .Append("WHERE      ID_Level=1 ")
+                        If Options.ExcludeArchived Then .Append("AND        Archivace=0 ")
+                        If Options.BrandLimitation.Count > 0 Then .Append("AND        TecDOC_BrandName IN (" & String.Join(",", Options.BrandLimitation.Select(Function(Brand, i) cmd.AddParameter("Brand" & i, SqlDbType.NVarChar, Brand))) & ") ")
                     End With
                     cmd.CommandText = qu.Text
                     Dim id As Integer
