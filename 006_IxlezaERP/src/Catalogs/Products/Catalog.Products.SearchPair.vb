@@ -114,7 +114,7 @@ Namespace Catalogs.Products
                         CMD &= vbCrLf & "        SKLAD_Produkty CatalogItems with (nolock) "
                         CMD &= vbCrLf & "        ON  CatalogItems.ID_Level=1 And "
                         CMD &= vbCrLf & "            CatalogItems.Archivace = 0 And "
-                        CMD &= vbCrLf & "            CatalogItems.SearchCode         =    Input.Code And "
+                        CMD &= vbCrLf & "            (CatalogItems.Kod_OE            =    Input.Code Or CatalogItems.ID In (" & If(Config.Configuration(Of Config.Global.Development.BackwardCompatibility).O().EnableOEWithManufacturers, "SELECT con.ID_Skupina FROM SKLAD_Produkty_OE_List oe with (nolock) JOIN SKLAD_Produkty_OE_Connection con with (nolock) ON oe.ID=con.ID_OE WHERE oe.OE = Input.Code", "SELECT IDSkupina FROM SKLAD_Produkty_OE with (nolock) WHERE OE = Input.Code") & ")) And "
                         CMD &= vbCrLf & "            CatalogItems.TecDOC_BrandName   =    Input.Brand "
                         CMD &= vbCrLf & "GROUP BY    Input.ID,"
                         CMD &= vbCrLf & "            Input.Code,"
