@@ -360,8 +360,9 @@ Public Class OptimalizationModel
 		' are never saved.
 		If Me.ID <= 0 Then Exit Sub
 
-		' Each step catches and logs its own errors, so a failure in one does not stop the next
-		' and nothing is rolled back.
+		' Each step catches and logs its own errors. The document type and item steps delete the
+		' old rows first, so they also pass their errors on: a failure there stops the save and
+		' reaches the caller, and nothing is rolled back.
 		SaveModelInfo()
 		SaveModelDocTypes()
 		SaveModelItems()
@@ -415,13 +416,14 @@ Public Class OptimalizationModel
 				Next
 			Catch ex As Exception
 				Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
+				Throw
 			End Try
 		End Using
 	End Sub
 
 	''' <summary>
 	''' Expects StartItem and FinishItem to be set, as IsValid requires. Existing assignment rows
-	''' are deleted before any new row is written.
+	''' are deleted before any new row is written, so a failure is logged and passed on.
 	''' </summary>
 	Protected Sub SaveModelItems()
 		Using sqlCommand As New ElvaLia.SQLClient.SQLCommand
@@ -496,6 +498,7 @@ Public Class OptimalizationModel
 				sqlCommand.ExecuteNonQuery()
 			Catch ex As Exception
 				Logger.LogEx(ex, System.Reflection.MethodInfo.GetCurrentMethod)
+				Throw
 			End Try
 		End Using
 	End Sub
