@@ -52,6 +52,7 @@ Public Class ContactList
                     With Item
 							.Type = SQL.ReadEnum(Of Partners.ContactBaseTypes)("TypKontaktuID",  ContactBaseTypes._none)
 							.Content = SQL.ReadString("ObsahKontaktu")
+							.GUID = SQL.Reader("GUID", "").ToString
                         .IsMain = SQL.ReadBoolean("Je_Hlavni", False)
                         .IsAdministrative = SQL.ReadBoolean("TypA", False)
                         .IsBusiness = SQL.ReadBoolean("TypO", False)
