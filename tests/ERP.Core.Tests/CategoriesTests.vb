@@ -40,4 +40,15 @@ Public Class CategoriesTests
         Assert.Equal("1~2~3", cats.GetEndNodesBySearch("olejove").Single().FullCategoryIDsPath)
     End Sub
 
+    <Fact>
+    Public Sub AnItemAddedUnderARootWithParentZeroGetsTheRootInItsPath()
+        Dim cats As New Categories
+        cats.Items.Add(New CategoryItem(1, "Filtry", 0) With {.ParentID = 0})
+        Dim child As New CategoryItem(2, "Filtry oleje", 0) With {.ParentID = 1}
+
+        Assert.True(cats.AddItem(child))
+        Assert.Equal("1", child.FullCategoryIDsPath)
+        Assert.Equal({"Filtry"}, child.FullPathNames)
+    End Sub
+
 End Class

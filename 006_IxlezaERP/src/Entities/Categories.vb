@@ -62,10 +62,10 @@ Public Class Categories
         Next
         If parentItem IsNot Nothing Then
             Dim id = item.ParentID
-            ' The walk stops at the first ancestor whose ParentID is -1 or lower, so roots must
-            ' carry such a value for it to end. Example: with an empty path, an item under 5,
-            ' whose ParentID is -1, gets ID path "5" and one name.
-            While id > -1
+            ' The walk stops at the first ancestor whose ParentID is 0 or lower, which marks a root
+            ' as in the tree builders. Example: with an empty path, an item under 5, whose
+            ' ParentID is -1, gets ID path "5" and one name.
+            While id > 0
                 Dim ancestor As CategoryItem = Nothing
                 For Each candidate As CategoryItem In Items
                     If candidate.ID = id Then
