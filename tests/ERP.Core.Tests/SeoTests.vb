@@ -41,4 +41,15 @@ Public Class SeoTests
         Assert.Contains("'articleSubHeadline' : undefined,'articleImage' : [{'1x10' : 'a.jpg','4x31' : 'b.jpg'}],'articleDescription' : undefined", script)
     End Sub
 
+    <Fact>
+    Public Sub SeoTagTemplateWithoutAGlobalEntryTakesTheMissingOnesFromTheDefault()
+        Dim template As New SortedList(Of Languages, String) From {{Languages.pl, "Filtry PL"}}
+        Dim defaults As New SortedList(Of Languages, String) From {{Languages._NA, "Filtry"}, {Languages.pl, "Filtry"}}
+
+        Dim result = New Modul().GetSeoTagTemplate(template, defaults)
+
+        Assert.Equal("Filtry", result(Languages._NA))
+        Assert.Equal("Filtry PL", result(Languages.pl))
+    End Sub
+
 End Class

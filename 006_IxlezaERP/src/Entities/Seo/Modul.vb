@@ -1724,7 +1724,7 @@ Namespace Entities.Seo
                 'Kontrola, zda existují doplňky z Defaultu
                 If Not result.ContainsKey(Languages._NA) Then
                     For Each template In defaultSeoTagTemplate
-                        result.Add(template.Key, template.Value)
+                        If Not result.ContainsKey(template.Key) Then result.Add(template.Key, template.Value)
                     Next
                 End If
             End If
