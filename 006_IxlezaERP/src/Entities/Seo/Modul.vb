@@ -1301,9 +1301,10 @@ Namespace Entities.Seo
             httpRequest.ContentType = "application/json"
             Dim byteData() As Byte = UTF8Encoding.UTF8.GetBytes(ajaxContent.ToString)
             httpRequest.ContentLength = byteData.Length
-            Dim requestStream As IO.Stream = httpRequest.GetRequestStream()
-            requestStream.Write(byteData, 0, byteData.Length)
-            requestStream.Close()
+            Using requestStream As IO.Stream = httpRequest.GetRequestStream()
+                requestStream.Write(byteData, 0, byteData.Length)
+            End Using
+            httpRequest.GetResponse().Close()
         End Sub
 #End Region
 #Region "Facebook pixel"
