@@ -1071,6 +1071,7 @@ Namespace Transportation.LabelServices
                         isnull(SKUPINY.Kod_OE, '') AS Kod_OE,
                         isNull(SKLAD_Produkty_Obrazky.HasImg, 0) As HasImg,
                         isNull(SKLAD_Produkty_Obrazky_URL.HasImgURL, 0) As HasImgURL,
+                        (SELECT TOP 1 Img.Obrazek_URL FROM SKLAD_Produkty_Obrazky Img with (nolock) WHERE Img.ID_Produkt=IDs.ID AND LEN(Img.Obrazek_URL) > 0 ORDER BY Img.SortIndex, Img.ID) As ImgURL,
                         isNull(SKLADEM.MJ_Skladem, 0) As QUANTITY,
                         isNull(SklademDodavatele.MJ_Skladem, 0) As QUANTITY_SUPP,
                         isNull(SKLADEM.MJ_Skladem, 0)+isNull(SklademDodavatele.MJ_Skladem,0) As QUANTITY_TOTAL,
@@ -1274,6 +1275,7 @@ Namespace Transportation.LabelServices
                             If CType(SQL.Reader("HASIMGURL", 0), String).ToInt32(0) = 1 Then
                                 HasImgURL = True
                             End If
+                            Dim ImgURL As String = CType(SQL.Reader("ImgURL", ""), String) & ""
 
                             Dim TecDocCode As String = CType(SQL.Reader("TecDoc_Code"), String)
                             Dim TecDocCodePair As String = CType(SQL.Reader("TecDoc_Code_Pair"), String)
@@ -1315,9 +1317,9 @@ Namespace Transportation.LabelServices
                                 product.Add("description", POPIS)
                             End If
 
-                            If URLToProduct.Length > 0 Then
+                            If ImgURL.Length > 0 Then
                                 Dim imgList = New List(Of String)
-                                imgList.Add(URLToProduct)
+                                imgList.Add(ImgURL)
                                 product.Add("images", imgList)
                             End If
                             ' The exported quantity follows MergeStocks, matching the sort and the
