@@ -41,7 +41,7 @@ Public Enum TypVazby
 
     VydejkaPolozka = 4
 
-    PrijatyDodaciList = 15
+    PrijatyDodaciList = 22
 
     PrijatyDodaciListPolozka = 16
 
