@@ -104,7 +104,8 @@ Public MustInherit Class ConfigurationRepository
     ''' returns, so a property grid shows or hides each property without new attribute classes.
     ''' Properties marked InternalProperty are always hidden. With a branch selected, only
     ''' properties marked ConfigurableByBranch are shown. With no branch (-1), every non-internal
-    ''' property is shown.
+    ''' property is shown. A property that declares no Browsable attribute gets the shared default
+    ''' instance, which every such property uses, so it is left as it is.
     ''' </summary>
     Private Sub SetAllPropertiesAttribute()
         Dim PI As Reflection.PropertyInfo() = Me.GetType.GetProperties()
@@ -117,6 +118,7 @@ Public MustInherit Class ConfigurationRepository
                     Dim cfgByBranch As ConfigurableByBranch = CType(object_property.Attributes(GetType(ConfigurableByBranch)), ConfigurableByBranch)
 
                     Dim P1 As BrowsableAttribute = CType(object_property.Attributes(GetType(BrowsableAttribute)), BrowsableAttribute)
+                    If P1 Is BrowsableAttribute.Default Then Continue For
                     Dim P2 As InternalProperty = CType(object_property.Attributes(GetType(InternalProperty)), InternalProperty)
 
                     If P2 IsNot Nothing Then
