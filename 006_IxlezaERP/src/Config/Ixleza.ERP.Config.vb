@@ -251,13 +251,19 @@ Public MustInherit Class ConfigurationRepositoryUser
 
     ''' <summary>
     ''' Clearing drops the cached values of every user, not only IDUser. Getters then return their
-    ''' defaults until the next load.
+    ''' defaults until the next load. Saving the emptied cache would write nothing, so Permanent
+    ''' deletes the stored rows of every user as well.
     ''' </summary>
     Public Shared Sub ResetToDefault(Permanent As Boolean)
         SyncLock CacheLock
         AllUsersPropertiesList.Clear()
         End SyncLock
-        If Permanent Then SaveAllConfiguration(True)
+        If Permanent Then
+            Using cmd As SQLCommand = New SQLCommand("DELETE FROM GLOBAL_Setting_User")
+                cmd.ExecuteNonQuery(3)
+            End Using
+            Beacon.Controler.UIPrivate.AddEvent(Beacon.EventsPrivate.UserSettingChanged)
+        End If
     End Sub
 
     ''' <summary>
