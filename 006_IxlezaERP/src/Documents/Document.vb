@@ -132,11 +132,14 @@ Namespace Documents
                 .Append("   (")
 
                 ' Only the listed document types append a subquery. Their type and kind numbers
-                ' must match how rows are stored in DOKLADY.
+                ' must match how rows are stored in DOKLADY, OBJEDNAVKY and DOKLADY_Prijemky.
                 Select Case GetType([Document])
                     Case GetType(Orders.Supplier.Order)
+                        .Append("SELECT ID FROM OBJEDNAVKY WHERE ID=@ID And ID_Typ=" & CInt(Orders.TypObjednavky.uDodavatele))
                     Case GetType(Orders.Customer.Order)
+                        .Append("SELECT ID FROM OBJEDNAVKY WHERE ID=@ID And ID_Typ=" & CInt(Orders.TypObjednavky.Odberatele))
                     Case GetType(DeliveryNotes.Issued.DeliveryNote)
+                        .Append("SELECT ID FROM DOKLADY_Prijemky WHERE ID=@ID And ID_Typ=" & CInt(DruhPohybu.Vydej))
                     Case GetType(DeliveryNotes.Received.ReceiptOfGoods)
                         .Append("SELECT ID FROM DOKLADY WHERE ID=" & ID & " And ID_TypDokladu=" & CInt(DocumentPosition.Received) & " And ID_DruhDokladu=" & CInt(ElvaLia.Documents.DocumentType.SupplierDeliveryNote) & "")
                     Case GetType(Invoices.Issued.Invoice)
@@ -156,7 +159,8 @@ Namespace Documents
             End With
             Using SAC As New SQLCommand
                 SAC.CommandText = SQL.Text
-                ' True only when a DOKLADY row with this ID carries the given type and kind pair.
+                SAC.AddParameter("ID", SqlDbType.Int, ID)
+                ' True only when a row with this ID carries the given type (and kind) in its table.
                 Return SAC.ScalarBoolean
             End Using
         End Function
