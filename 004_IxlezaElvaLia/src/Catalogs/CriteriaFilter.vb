@@ -354,7 +354,7 @@ Namespace Catalogs
         ''' <value>Keys collection.</value>
         ''' <returns>Keys collection.</returns>
         <Browsable(False)>
-        Public Shadows ReadOnly Property Keys As IList(Of Integer)
+        Public Shadows ReadOnly Property Keys As IList(Of String)
             Get
                 ' Browsable(False) keeps these members out of property grids.
                 Return MyBase.Keys
