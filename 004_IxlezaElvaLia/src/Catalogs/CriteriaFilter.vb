@@ -391,7 +391,7 @@ Namespace Catalogs
         ''' <value>Comparer object.</value>
         ''' <returns>Comparer object.</returns>
         <Browsable(False)>
-        Public Shadows ReadOnly Property Comparer As System.Collections.Generic.IComparer(Of Integer)
+        Public Shadows ReadOnly Property Comparer As System.Collections.Generic.IComparer(Of String)
             Get
                 Return MyBase.Comparer
             End Get
