@@ -54,4 +54,12 @@ Public Class BaseLinkerTests
             listener.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub InvoiceVATNumberIsSentAsGiven()
+        Dim order As New BaseLinker.OrderInfoClass()
+        order.InitCommon(1, "CZK", "", False, True, "", -1)
+        order.InitInvoicingInfo("Novák & syn", "CZ01234567", "Dlouhá 5", "Praha", "11000", "CZ")
+        Assert.Equal("CZ01234567", JObject.Parse(order.GetOrderRequest)("invoice_nip").ToString())
+    End Sub
 End Class

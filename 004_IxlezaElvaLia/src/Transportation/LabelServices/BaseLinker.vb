@@ -149,7 +149,7 @@ Namespace Transportation.LabelServices
                 Me.iDelivery_CountryCode = Delivery_CountryCode
             End Sub
 
-            Public Sub InitInvoicingInfo(ByVal Invoice_CompanyName As String, ByVal Invoice_VATNo As Decimal, ByVal Invoice_Address As String, ByVal Invoice_City As String, ByVal Invoice_ZipCode As String, ByVal Invoice_CountryCode As String)
+            Public Sub InitInvoicingInfo(ByVal Invoice_CompanyName As String, ByVal Invoice_VATNo As String, ByVal Invoice_Address As String, ByVal Invoice_City As String, ByVal Invoice_ZipCode As String, ByVal Invoice_CountryCode As String)
                 Me.iInvoice_CompanyName = Invoice_CompanyName
                 Me.iInvoice_VATNo = Invoice_VATNo
                 Me.iInvoice_Address = Invoice_Address
