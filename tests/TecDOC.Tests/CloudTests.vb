@@ -122,4 +122,20 @@ Public Class CloudTests
         Dim list As New ArticleList(params)
         Assert.IsAssignableFrom(Of ServiceModel.CommunicationException)(Assert.ThrowsAny(Of Exception)(Sub() list.Process()))
     End Sub
+
+    <Fact>
+    Public Sub DetailsOfArticlesLoadedByIDForAnEngineAskWithTheArticleAsItsLink()
+        Answers.Add("getDirectArticlesByIds7", "<data><array><directArticle><articleId>7001</articleId><articleNo>OC 90</articleNo><brandNo>30</brandNo><genericArticleId>7</genericArticleId></directArticle></array></data><status>200</status>")
+        Answers.Add("getAssignedArticlesByIds7", "<data><array><assignedArticle><articleId>7001</articleId></assignedArticle></array></data><status>200</status>")
+        Dim address As String = Nothing
+        Using listener = StartService(address)
+            Manager.InitializeCloud(address, 99, "CZ", "", Languages.de, "cloud-engine", "", "")
+            Dim engine As New Vehicles.Engine(New Ixleza.ElvaLia.Catalogs.Vehicles.Model(New Ixleza.ElvaLia.Catalogs.Vehicles.Manufacturer(TecDocTargetType.CarsAndTrucks, 16, "VW"), 5000), 18000, "1.9 TDI")
+            Dim list As New ArticleList(New ArticleList.ParamsByArticleIDs("cloud-engine", Languages.de, New List(Of Integer) From {7001}, False, engine, ArticleListParams.Presets.detail))
+            list.Process()
+            Dim details = Requests.Last()
+            Assert.Contains("getAssignedArticlesByIds7", details)
+            Assert.Contains("<articleLinkId>7001</articleLinkId>", details)
+        End Using
+    End Sub
 End Class

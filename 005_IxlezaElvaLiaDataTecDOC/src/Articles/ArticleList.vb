@@ -117,7 +117,7 @@ Namespace Articles
                                     If .FilterArticleIDs.Count = 0 Or .FilterArticleIDs.Contains(Article.directArticle.articleId) Then
                                         If .Engine IsNot Nothing Then
                                             Dim Part As New Article(Me, Article.directArticle.articleId, Article.directArticle.articleState, Article.directArticle.brandNo, Article.directArticle.articleNo,
-                                                                Article.directArticle.articleName, Article.directArticle.brandName, .Engine.ID, Article.directArticle.genericArticleId, .Engine)
+                                                                Article.directArticle.articleName, Article.directArticle.brandName, Article.directArticle.articleId, Article.directArticle.genericArticleId, .Engine)
                                             With Part
                                                 TryAdd(.ID, Part)
                                             End With
