@@ -370,9 +370,9 @@ Public MustInherit Class DocumentItemBase
 
         Dim VATFactor As Double = 1 + (iVATRate / 100)
         ' Totals are always built from the absolute quantity, so a negative quantity still yields
-        ' positive amounts. The sign is exposed only through QuantityNegative. Quantity 0 is not
-        ' guarded: the total-to-unit branches then divide by zero, which gives Infinity or NaN for
-        ' Double rather than an exception.
+        ' positive amounts. The sign is exposed only through QuantityNegative. At quantity 0 the
+        ' total-to-unit branches keep the unit price, as the Quantity branch does, instead of
+        ' dividing by zero.
         Dim AbsQuantity As Double = Math.Abs(iQuantity)
 
         Select Case Type
@@ -433,7 +433,7 @@ Public MustInherit Class DocumentItemBase
             ' total stays 100.
             Case ValueType.TotalPriceRetail
                 iTotalPriceRetail = Math.Round(Value, RoundDigits)
-                iUnitPriceRetail = Math.Round(iTotalPriceRetail / AbsQuantity, RoundDigits)
+                iUnitPriceRetail = If(AbsQuantity = 0, iUnitPriceRetail, Math.Round(iTotalPriceRetail / AbsQuantity, RoundDigits))
 
                 Select Case RetailPriceBehavior
                     Case RetailPriceBehaviors.HoldCustomerDiscount
@@ -454,7 +454,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalPriceRetailIncVAT
                 iTotalPriceRetailIncVAT = Math.Round(Value, RoundDigits)
-                iUnitPriceRetailIncVAT = Math.Round(iTotalPriceRetailIncVAT / AbsQuantity, RoundDigits)
+                iUnitPriceRetailIncVAT = If(AbsQuantity = 0, iUnitPriceRetailIncVAT, Math.Round(iTotalPriceRetailIncVAT / AbsQuantity, RoundDigits))
 
                 Select Case RetailPriceBehavior
                     Case RetailPriceBehaviors.HoldCustomerDiscount
@@ -504,7 +504,7 @@ Public MustInherit Class DocumentItemBase
             ' comes from totals, not from unit prices.
             Case ValueType.TotalPriceCustomer
                 iTotalPriceCustomer = Math.Round(Value, RoundDigits)
-                iUnitPriceCustomer = Math.Round(iTotalPriceCustomer / AbsQuantity, RoundDigits)
+                iUnitPriceCustomer = If(AbsQuantity = 0, iUnitPriceCustomer, Math.Round(iTotalPriceCustomer / AbsQuantity, RoundDigits))
                 iUnitDiscountValue = iUnitPriceRetail - iUnitPriceCustomer
                 iTotalDiscountValue = iTotalPriceRetail - iTotalPriceCustomer
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetail) * (iTotalPriceRetail - iTotalPriceCustomer), 2)
@@ -514,7 +514,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalPriceCustomerIncVAT
                 iTotalPriceCustomerIncVAT = Math.Round(Value, RoundDigits)
-                iUnitPriceCustomerIncVAT = Math.Round(iTotalPriceCustomerIncVAT / AbsQuantity, RoundDigits)
+                iUnitPriceCustomerIncVAT = If(AbsQuantity = 0, iUnitPriceCustomerIncVAT, Math.Round(iTotalPriceCustomerIncVAT / AbsQuantity, RoundDigits))
                 iUnitDiscountValueIncVAT = iUnitPriceRetailIncVAT - iUnitPriceCustomerIncVAT
                 iTotalDiscountValueIncVAT = iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailIncVAT) * (iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT), 2)
@@ -548,7 +548,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalDiscountValue
                 iTotalDiscountValue = Math.Round(Value, RoundDigits)
-                iUnitDiscountValue = Math.Round(iTotalDiscountValue / AbsQuantity, RoundDigits)
+                iUnitDiscountValue = If(AbsQuantity = 0, iUnitDiscountValue, Math.Round(iTotalDiscountValue / AbsQuantity, RoundDigits))
                 iTotalPriceCustomer = iTotalPriceRetail - iTotalDiscountValue
                 iUnitPriceCustomer = iUnitPriceRetail - iUnitDiscountValue
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetail) * (iTotalPriceRetail - iTotalPriceCustomer), 2)
@@ -558,7 +558,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalDiscountValueIncVAT
                 iTotalDiscountValueIncVAT = Math.Round(Value, RoundDigits)
-                iUnitDiscountValueIncVAT = Math.Round(iTotalDiscountValueIncVAT / AbsQuantity, RoundDigits)
+                iUnitDiscountValueIncVAT = If(AbsQuantity = 0, iUnitDiscountValueIncVAT, Math.Round(iTotalDiscountValueIncVAT / AbsQuantity, RoundDigits))
                 iTotalPriceCustomerIncVAT = iTotalPriceRetailIncVAT - iTotalDiscountValueIncVAT
                 iUnitPriceCustomerIncVAT = iUnitPriceRetailIncVAT - iUnitDiscountValueIncVAT
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailIncVAT) * (iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT), 2)
@@ -614,7 +614,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalPriceRetailForeign
                 iTotalPriceRetailForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitPriceRetailForeign = Math.Round(iTotalPriceRetailForeign / AbsQuantity, RoundDigitsForeign)
+                iUnitPriceRetailForeign = If(AbsQuantity = 0, iUnitPriceRetailForeign, Math.Round(iTotalPriceRetailForeign / AbsQuantity, RoundDigitsForeign))
 
                 Select Case RetailPriceBehavior
                     Case RetailPriceBehaviors.HoldCustomerDiscount
@@ -635,7 +635,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalPriceRetailIncVATForeign
                 iTotalPriceRetailIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitPriceRetailIncVATForeign = Math.Round(iTotalPriceRetailIncVATForeign / AbsQuantity, RoundDigitsForeign)
+                iUnitPriceRetailIncVATForeign = If(AbsQuantity = 0, iUnitPriceRetailIncVATForeign, Math.Round(iTotalPriceRetailIncVATForeign / AbsQuantity, RoundDigitsForeign))
 
                 Select Case RetailPriceBehavior
                     Case RetailPriceBehaviors.HoldCustomerDiscount
@@ -678,7 +678,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalPriceCustomerForeign
                 iTotalPriceCustomerForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitPriceCustomerForeign = Math.Round(iTotalPriceCustomerForeign / AbsQuantity, RoundDigitsForeign)
+                iUnitPriceCustomerForeign = If(AbsQuantity = 0, iUnitPriceCustomerForeign, Math.Round(iTotalPriceCustomerForeign / AbsQuantity, RoundDigitsForeign))
                 iUnitDiscountValueForeign = iUnitPriceRetailForeign - iUnitPriceCustomerForeign
                 iTotalDiscountValueForeign = iTotalPriceRetailForeign - iTotalPriceCustomerForeign
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailForeign) * (iTotalPriceRetailForeign - iTotalPriceCustomerForeign), 2)
@@ -688,7 +688,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalPriceCustomerIncVATForeign
                 iTotalPriceCustomerIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitPriceCustomerIncVATForeign = Math.Round(iTotalPriceCustomerIncVATForeign / AbsQuantity, RoundDigitsForeign)
+                iUnitPriceCustomerIncVATForeign = If(AbsQuantity = 0, iUnitPriceCustomerIncVATForeign, Math.Round(iTotalPriceCustomerIncVATForeign / AbsQuantity, RoundDigitsForeign))
                 iUnitDiscountValueIncVATForeign = iUnitPriceRetailIncVATForeign - iUnitPriceCustomerIncVATForeign
                 iTotalDiscountValueIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailIncVATForeign) * (iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign), 2)
@@ -721,7 +721,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalDiscountValueForeign
                 iTotalDiscountValueForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitDiscountValueForeign = Math.Round(iTotalDiscountValueForeign / AbsQuantity, RoundDigitsForeign)
+                iUnitDiscountValueForeign = If(AbsQuantity = 0, iUnitDiscountValueForeign, Math.Round(iTotalDiscountValueForeign / AbsQuantity, RoundDigitsForeign))
                 iTotalPriceCustomerForeign = iTotalPriceRetailForeign - iTotalDiscountValueForeign
                 iUnitPriceCustomerForeign = iUnitPriceRetailForeign - iUnitDiscountValueForeign
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailForeign) * (iTotalPriceRetailForeign - iTotalPriceCustomerForeign), 2)
@@ -731,7 +731,7 @@ Public MustInherit Class DocumentItemBase
 
             Case ValueType.TotalDiscountValueIncVATForeign
                 iTotalDiscountValueIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-                iUnitDiscountValueIncVATForeign = Math.Round(iTotalDiscountValueIncVATForeign / AbsQuantity, RoundDigitsForeign)
+                iUnitDiscountValueIncVATForeign = If(AbsQuantity = 0, iUnitDiscountValueIncVATForeign, Math.Round(iTotalDiscountValueIncVATForeign / AbsQuantity, RoundDigitsForeign))
                 iTotalPriceCustomerIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalDiscountValueIncVATForeign
                 iUnitPriceCustomerIncVATForeign = iUnitPriceRetailIncVATForeign - iUnitDiscountValueIncVATForeign
                 iDiscountPercent = Math.Round((100 / iTotalPriceRetailIncVATForeign) * (iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign), 2)
