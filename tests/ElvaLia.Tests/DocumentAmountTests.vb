@@ -61,4 +61,13 @@ Public Class DocumentAmountTests
         Assert.Equal(5.5D, doc.RoundingsWithVAT)
         Assert.Equal(424.86D, doc.Total)
     End Sub
+
+    <Fact>
+    Public Sub ATotalEnteredBeforeTheQuantityKeepsTheUnitPrice()
+        Dim l = Line(21, 0, 50)
+        l.TotalPriceCustomer = 100
+        Assert.Equal(50.0, l.UnitPriceCustomer)
+        l.Quantity = 2
+        Assert.Equal(100.0, l.TotalPriceCustomer)
+    End Sub
 End Class

@@ -618,8 +618,8 @@ Namespace Documents
         iTotalPriceRetail = Math.Round(Value, RoundDigits)
         ' Entering a total derives the unit price by division and rounds it. Example: a total of
         ' 100.00 at quantity 3 gives a unit price of 33.33, while the entered total stays 100.00.
-        ' With quantity zero, the Double division gives Infinity or NaN instead of throwing.
-        iUnitPriceRetail = Math.Round(iTotalPriceRetail / Quantity, RoundDigits)
+        ' With quantity zero, the unit price is kept, as a quantity change keeps it.
+        iUnitPriceRetail = If(Quantity = 0, iUnitPriceRetail, Math.Round(iTotalPriceRetail / Quantity, RoundDigits))
         Select Case RetailPriceBehavior
           Case RetailPriceBehaviors.HoldCustomerDiscount
             iUnitPriceCustomer = Math.Round(iUnitPriceRetail - (iUnitPriceRetail / 100 * iDiscountPercent), RoundDigits)
@@ -639,7 +639,7 @@ Namespace Documents
 
       Case ValueType.TotalPriceRetailIncVAT
         iTotalPriceRetailIncVAT = Math.Round(Value, RoundDigits)
-        iUnitPriceRetailIncVAT = Math.Round(iTotalPriceRetailIncVAT / Quantity, RoundDigits)
+        iUnitPriceRetailIncVAT = If(Quantity = 0, iUnitPriceRetailIncVAT, Math.Round(iTotalPriceRetailIncVAT / Quantity, RoundDigits))
         Select Case RetailPriceBehavior
           Case RetailPriceBehaviors.HoldCustomerDiscount
             iUnitPriceCustomerIncVAT = Math.Round(iUnitPriceRetailIncVAT - (iUnitPriceRetailIncVAT / 100 * iDiscountPercent), RoundDigits)
@@ -679,7 +679,7 @@ Namespace Documents
 
       Case ValueType.TotalPriceCustomer
         iTotalPriceCustomer = Math.Round(Value, RoundDigits)
-        iUnitPriceCustomer = Math.Round(iTotalPriceCustomer / Quantity, RoundDigits)
+        iUnitPriceCustomer = If(Quantity = 0, iUnitPriceCustomer, Math.Round(iTotalPriceCustomer / Quantity, RoundDigits))
         iUnitDiscountValue = iUnitPriceRetail - iUnitPriceCustomer
         iTotalDiscountValue = iTotalPriceRetail - iTotalPriceCustomer
         ' For total entries the percent is taken from totals, for unit entries from unit prices.
@@ -690,7 +690,7 @@ Namespace Documents
 
       Case ValueType.TotalPriceCustomerIncVAT
         iTotalPriceCustomerIncVAT = Math.Round(Value, RoundDigits)
-        iUnitPriceCustomerIncVAT = Math.Round(iTotalPriceCustomerIncVAT / Quantity, RoundDigits)
+        iUnitPriceCustomerIncVAT = If(Quantity = 0, iUnitPriceCustomerIncVAT, Math.Round(iTotalPriceCustomerIncVAT / Quantity, RoundDigits))
         iUnitDiscountValueIncVAT = iUnitPriceRetailIncVAT - iUnitPriceCustomerIncVAT
         iTotalDiscountValueIncVAT = iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT
         iDiscountPercent = Math.Round(100 / iTotalPriceRetailIncVAT * (iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT), 2)
@@ -720,7 +720,7 @@ Namespace Documents
 
       Case ValueType.TotalDiscountValue
         iTotalDiscountValue = Math.Round(Value, RoundDigits)
-        iUnitDiscountValue = Math.Round(iTotalDiscountValue / Quantity, RoundDigits)
+        iUnitDiscountValue = If(Quantity = 0, iUnitDiscountValue, Math.Round(iTotalDiscountValue / Quantity, RoundDigits))
         iTotalPriceCustomer = iTotalPriceRetail - iTotalDiscountValue
         iUnitPriceCustomer = iUnitPriceRetail - iUnitDiscountValue
         iDiscountPercent = Math.Round(100 / iTotalPriceRetail * (iTotalPriceRetail - iTotalPriceCustomer), 2)
@@ -729,7 +729,7 @@ Namespace Documents
 
       Case ValueType.TotalDiscountValueIncVAT
         iTotalDiscountValueIncVAT = Math.Round(Value, RoundDigits)
-        iUnitDiscountValueIncVAT = Math.Round(iTotalDiscountValueIncVAT / Quantity, RoundDigits)
+        iUnitDiscountValueIncVAT = If(Quantity = 0, iUnitDiscountValueIncVAT, Math.Round(iTotalDiscountValueIncVAT / Quantity, RoundDigits))
         iTotalPriceCustomerIncVAT = iTotalPriceRetailIncVAT - iTotalDiscountValueIncVAT
         iUnitPriceCustomerIncVAT = iUnitPriceRetailIncVAT - iUnitDiscountValueIncVAT
         iDiscountPercent = Math.Round(100 / iTotalPriceRetailIncVAT * (iTotalPriceRetailIncVAT - iTotalPriceCustomerIncVAT), 2)
@@ -775,7 +775,7 @@ Namespace Documents
 
       Case ValueType.TotalPriceRetailForeign
         iTotalPriceRetailForeign = Math.Round(Value, RoundDigitsForeign)
-        iUnitPriceRetailForeign = Math.Round(iTotalPriceRetailForeign / Quantity, RoundDigitsForeign)
+        iUnitPriceRetailForeign = If(Quantity = 0, iUnitPriceRetailForeign, Math.Round(iTotalPriceRetailForeign / Quantity, RoundDigitsForeign))
         Select Case RetailPriceBehavior
           Case RetailPriceBehaviors.HoldCustomerDiscount
             iUnitPriceCustomerForeign = Math.Round(iUnitPriceRetailForeign - (iUnitPriceRetailForeign / 100 * iDiscountPercent), RoundDigitsForeign)
@@ -793,7 +793,7 @@ Namespace Documents
 
       Case ValueType.TotalPriceRetailIncVATForeign
         iTotalPriceRetailIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-        iUnitPriceRetailIncVATForeign = Math.Round(iTotalPriceRetailIncVATForeign / Quantity, RoundDigitsForeign)
+        iUnitPriceRetailIncVATForeign = If(Quantity = 0, iUnitPriceRetailIncVATForeign, Math.Round(iTotalPriceRetailIncVATForeign / Quantity, RoundDigitsForeign))
         Select Case RetailPriceBehavior
           Case RetailPriceBehaviors.HoldCustomerDiscount
             iUnitPriceCustomerIncVATForeign = Math.Round(iUnitPriceRetailIncVATForeign - (iUnitPriceRetailIncVATForeign / 100 * iDiscountPercent), RoundDigitsForeign)
@@ -829,7 +829,7 @@ Namespace Documents
 
       Case ValueType.TotalPriceCustomerForeign
         iTotalPriceCustomerForeign = Math.Round(Value, RoundDigitsForeign)
-        iUnitPriceCustomerForeign = Math.Round(iTotalPriceCustomerForeign / Quantity, RoundDigitsForeign)
+        iUnitPriceCustomerForeign = If(Quantity = 0, iUnitPriceCustomerForeign, Math.Round(iTotalPriceCustomerForeign / Quantity, RoundDigitsForeign))
         iUnitDiscountValueForeign = iUnitPriceRetailForeign - iUnitPriceCustomerForeign
         iTotalDiscountValueForeign = iTotalPriceRetailForeign - iTotalPriceCustomerForeign
         iDiscountPercent = Math.Round(100 / iTotalPriceRetailForeign * (iTotalPriceRetailForeign - iTotalPriceCustomerForeign), 2)
@@ -838,7 +838,7 @@ Namespace Documents
 
       Case ValueType.TotalPriceCustomerIncVATForeign
         iTotalPriceCustomerIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-        iUnitPriceCustomerIncVATForeign = Math.Round(iTotalPriceCustomerIncVATForeign / Quantity, RoundDigitsForeign)
+        iUnitPriceCustomerIncVATForeign = If(Quantity = 0, iUnitPriceCustomerIncVATForeign, Math.Round(iTotalPriceCustomerIncVATForeign / Quantity, RoundDigitsForeign))
         iUnitDiscountValueIncVATForeign = iUnitPriceRetailIncVATForeign - iUnitPriceCustomerIncVATForeign
         iTotalDiscountValueIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign
         iDiscountPercent = Math.Round(100 / iTotalPriceRetailIncVATForeign * (iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign), 2)
@@ -865,7 +865,7 @@ Namespace Documents
 
       Case ValueType.TotalDiscountValueForeign
         iTotalDiscountValueForeign = Math.Round(Value, RoundDigitsForeign)
-        iUnitDiscountValueForeign = Math.Round(iTotalDiscountValueForeign / Quantity, RoundDigitsForeign)
+        iUnitDiscountValueForeign = If(Quantity = 0, iUnitDiscountValueForeign, Math.Round(iTotalDiscountValueForeign / Quantity, RoundDigitsForeign))
         iTotalPriceCustomerForeign = iTotalPriceRetailForeign - iTotalDiscountValueForeign
         iUnitPriceCustomerForeign = iUnitPriceRetailForeign - iUnitDiscountValueForeign
         iDiscountPercent = Math.Round(100 / iTotalPriceRetailForeign * (iTotalPriceRetailForeign - iTotalPriceCustomerForeign), 2)
@@ -874,7 +874,7 @@ Namespace Documents
 
       Case ValueType.TotalDiscountValueIncVATForeign
         iTotalDiscountValueIncVATForeign = Math.Round(Value, RoundDigitsForeign)
-        iUnitDiscountValueIncVATForeign = Math.Round(iTotalDiscountValueIncVATForeign / Quantity, RoundDigitsForeign)
+        iUnitDiscountValueIncVATForeign = If(Quantity = 0, iUnitDiscountValueIncVATForeign, Math.Round(iTotalDiscountValueIncVATForeign / Quantity, RoundDigitsForeign))
         iTotalPriceCustomerIncVATForeign = iTotalPriceRetailIncVATForeign - iTotalDiscountValueIncVATForeign
         iUnitPriceCustomerIncVATForeign = iUnitPriceRetailIncVATForeign - iUnitDiscountValueIncVATForeign
         iDiscountPercent = Math.Round(100 / iTotalPriceRetailIncVATForeign * (iTotalPriceRetailIncVATForeign - iTotalPriceCustomerIncVATForeign), 2)
