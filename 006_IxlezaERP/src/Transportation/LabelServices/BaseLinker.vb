@@ -1263,7 +1263,6 @@ Namespace Transportation.LabelServices
                             Dim ID As Integer = CType(SQL.Reader("ID", -1), Integer)
                             Dim KodZbozi As String = CType(SQL.Reader("KODZBOZI", ""), String) & ""
 
-                            Dim TecDocBrandID As Integer = CType(SQL.Reader("TecDoc_BrandID", -1), Integer)
                             Dim TecDocBrandName As String = CType(SQL.Reader("TecDoc_BrandName", ""), String)
                             Dim HasImg As Boolean = False
 
@@ -1278,11 +1277,8 @@ Namespace Transportation.LabelServices
                             Dim ImgURL As String = CType(SQL.Reader("ImgURL", ""), String) & ""
 
                             Dim TecDocCode As String = CType(SQL.Reader("TecDoc_Code"), String)
-                            Dim TecDocCodePair As String = CType(SQL.Reader("TecDoc_Code_Pair"), String)
                             Dim PRODUCTNAME As String = CType(SQL.Reader("PRODUCTNAME", ""), String) & ""
                             Dim PRODUCTNAME2 As String = CType(SQL.Reader("PRODUCTNAME2", ""), String) & ""
-
-                            Dim URLToProduct As String = GenerateURLToProduct(EshopConfiguration.EshopVersion, ExportTypeConfiguration.URLLanguage, EshopConfiguration.EshopURL, ID, KodZbozi, TecDocBrandID, TecDocBrandName, TecDocCodePair, PRODUCTNAME)
 
                             Dim CarovyKod As String = CType(SQL.Reader("BarCode", ""), String) & ""
                             CarovyKod = CarovyKod.Trim
