@@ -129,9 +129,9 @@ Namespace Warehouse.Inventory
 		Shared Sub CreateLocationOrder(InventoryOrderID As Integer, LocationID As Integer, AssignedUserID As Integer, EndPreviousOrdersOnLocation As Boolean)
 			Using CMD As New SQLClient.SQLCommand()
 				Try
-					' The row is added first and filled by the second UPDATE. The close of pending
+					' The row is added first and filled by the second UPDATE. The close of ToCheck
 					' orders runs earlier in the same batch, before this row is given OrderID,
-					' LocationID and Pending status, so it never closes the new order.
+					' LocationID and ToCheck status, so it never closes the new order.
 					Dim NewLocationOrderID = CInt(Database.Table.AddRow("INVENTURA_Dynamic_LocationOrder"))
 					If EndPreviousOrdersOnLocation Then
 						CMD.CommandText = " 
